@@ -1,0 +1,10 @@
+Imports System.Windows
+Imports System.Windows.Controls
+Imports GrapeCity.Windows.SpreadGrid
+Imports SkClasses
+
+Partial Public Class d
+    Inherits Window
+    Implements IDisposable
+
+End Class

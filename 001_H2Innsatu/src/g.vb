@@ -1,0 +1,21 @@
+Option Strict Off
+Imports Microsoft.VisualBasic
+Imports System
+Imports SkClasses
+Imports SkClasses.skProgressViewMethod
+Imports System.Data.OleDb
+Imports H2Classes.Model
+Imports FarPoint.Win.Spread.FpSpread
+
+Partial Public Class g
+    Inherits System.Windows.Controls.UserControl
+
+    ''' <summary>
+    ''' Unset variables of this type default to Position, the zero value.
+    ''' </summary>
+    Public Enum setMode
+        Position
+        Range
+    End Enum
+
+End Class
