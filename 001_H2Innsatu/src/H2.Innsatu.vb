@@ -28,7 +28,7 @@ Imports SkClasses.WPF.Commands
 Imports SkClasses.Model.ModelLog
 Imports GrapeCity
 
-Partial Public Class H2_Insatu
+Partial Public Class g
 	Inherits UserControl
 	Implements IDisposable
 

@@ -3,7 +3,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses.Common.SkLog
 Imports H2Classes.Model
 
-Partial Public Class PrintSettingsControl
+Partial Public Class g
     Inherits System.Windows.Controls.UserControl
     Implements IDisposable
 

@@ -330,9 +330,10 @@ Public Enum HyoshiMode
     Print = 2
 End Enum
 
-Public Delegate Sub ProgressBaer_changedEventHandler(valuePercent As Integer, ValueText As String)
 
 End Class
+
+Public Delegate Sub ProgressBaer_changedEventHandler(valuePercent As Integer, ValueText As String)
 ''' <summary>
 ''' This is a value type, so reading it from a list or assigning it copies it. Changes to a copy do
 ''' not reach the stored value.

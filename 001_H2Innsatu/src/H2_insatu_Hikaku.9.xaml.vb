@@ -4,7 +4,6 @@ Partial Public Class H2_insatu_Hikaku
     ''' <summary>
     ''' Handlers receive a percentage and a text; both delegates share this signature.
     ''' </summary>
-    Public Delegate Sub ProgressBaer_changedEventHandler(ByVal valuePercent As Integer, ByVal ValueText As String)
     Public Delegate Sub 検索_ClosedEventHandler(ByVal valuePercent As Integer, ByVal ValueText As String)
 
 End Class

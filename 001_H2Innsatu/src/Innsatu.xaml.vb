@@ -10,20 +10,10 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports GrapeCity.Windows.BarCode.Internal
 Imports System.Runtime.CompilerServices
 
-Partial Public Class H2_Insatu
+Partial Public Class d
     Inherits System.Windows.Window
 
 
-    Private _dic定数 As Dictionary(Of String, Object)
-    Private _intClose As Integer
-    Public Shared gdbl拡大率 As Double
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
-
-    Friend WithEvents Ribbon As Microsoft.Windows.Controls.Ribbon.Ribbon
-    Friend WithEvents RibbonTab_Home As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents RibbonTab_CodeTikan As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents TabControl0 As System.Windows.Controls.TabControl
 
 
 #Region "Win API宣言"
@@ -150,7 +140,6 @@ Partial Public Class H2_Insatu
     End Sub
 
 #Region "—————————通知ログファイル作成エラーー——————————"
-    Public Delegate Sub ProgressBaer_changedEventHandler(valuePercent As Integer, ValueText As String)
 
     Public Delegate Sub MyDelegate()
 

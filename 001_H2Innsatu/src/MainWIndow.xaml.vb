@@ -18,7 +18,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses.Common.Runtime
 Imports System.Windows.Controls
 
-Partial Public Class MainWindow
+Partial Public Class d
     Inherits System.Windows.Window
 
     ''' <summary>

@@ -20,7 +20,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
 
 
-Partial Public Class d_帳票印刷定義Window
+Partial Public Class d
     Inherits System.Windows.Window
 
     ''' <summary>

@@ -12,50 +12,13 @@ Imports H2Classes
 Imports H2Classes.View
 Imports H2Classes.ViewModel
 
-Partial Public Class Kihon_View
+Partial Public Class d
     Inherits System.Windows.Window
 
     ''' <summary>
     ''' The ribbon controls are declared WithEvents so that handlers using Handles clauses
     ''' attach to them.
     ''' </summary>
-    Friend WithEvents Kihon_View As Global.H2.Kihon.Kihon_View
-    Friend WithEvents Ribbon As Microsoft.Windows.Controls.Ribbon.Ribbon
-    Friend WithEvents RibbonToggleButton_RibbonMini As Microsoft.Windows.Controls.Ribbon.RibbonToggleButton
-    Friend WithEvents Tab_設定 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Group2_3 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_計算設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents RibbonButton_施工P設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group_表示設定 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_表示設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group_機能設定 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_機能設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group_複数設計書 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_複数設計書 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group2_6 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_暗証番号 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Tab_変更出来高設計 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Group1_5 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_積算追加 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents RibbonButton_積算削除 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group_設計書入力モード As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents ComboBox_設計書入力モード As System.Windows.Controls.ComboBox
-    Friend WithEvents Tab_履歴 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Group1_6 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents ComboBox_歩掛年度_履歴 As System.Windows.Controls.ComboBox
-    Friend WithEvents RibbonTab_開発 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Group9_1 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_単価の種類_単価名の一覧確認 As System.Windows.Controls.Button
-    Friend WithEvents Group9_2 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton設計書読込設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group9_3 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents Tab_保守 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Group2_2 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_発注者マスター保守 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents RibbonButton_計算設定マスター保守 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group2_4 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_設定保存 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents Group2_5 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
 
     Private Sub BukakariSyosaiOpenCommandExecute(sender As Object, e As Windows.Input.ExecutedRoutedEventArgs)
         Try

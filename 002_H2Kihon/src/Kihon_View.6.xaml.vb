@@ -1,6 +1,6 @@
 Imports System.Windows
 
-Partial Public Class Kihon_View
+Partial Public Class d
     Inherits Window
 
     ''' <summary>

@@ -31,28 +31,13 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     ''' Every list property returns Nothing while this is Nothing, and the filtered lists share
     ''' their row objects with it.
     ''' </summary>
-    Protected Friend Overridable Property _KeisanSettei_MeisaiCollection As SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of H2Classes.Model.Row_KeisanSettei_Meisai)
 
 #End Region
 
 #Region "施工パッケージ設定"
 
-    Public Property ViewModel_自動計上設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
 
-    Public Property ViewModel_設計書明細自動判定設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_基礎単価検索機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_設計書比較設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_直工機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_単価表機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_印刷等出力機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_基礎単価機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_経費機能設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_基本入力設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_自動読込設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_テーブルパラメータ As H2Classes.ViewModel.ViewModel_施工パッケージ設定
-    Public Property ViewModel_システム As H2Classes.ViewModel.ViewModel_施工パッケージ設定
 
-    Public Property ViewModel_施工P設定 As H2Classes.ViewModel.ViewModel_施工パッケージ設定
 
 #End Region
 

@@ -12,9 +12,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei : Implements INotifyPropertyCh
 
     Protected _明細プロパティ設定親明細区分 As String
 
-    Protected Friend Overridable Property _KeisanSettei_MeisaiCollection As ItemPropertyChangedObservableCollection(Of Row_KeisanSettei_Meisai)
 
-    Public Property 計算設定名称 As String
 
     ''' <summary>
     ''' 項目の行データを取得

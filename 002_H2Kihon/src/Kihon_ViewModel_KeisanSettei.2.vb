@@ -16,9 +16,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
 #Region "プロパティ"
 
-    Public Property マイナス金額端数処理 As Integer
 
-    Public Property 県別仕様区分 As String
 
 
 #End Region

@@ -5,16 +5,10 @@ Imports SkClasses.Common
 Partial Public Class Kihon_ViewModel_KeisanSettei
     Implements System.ComponentModel.INotifyPropertyChanged
     Implements IDisposable
-    Protected myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Protected Global_Variable As H2Classes.Model.Global_Variable
 
 #Region "行クラス"
-    Protected _Row_KeisanSettei_Header As Row_KeisanSettei_Header
-    Protected _明細金額端数処理桁Items As 明細金額端数処理桁数Items
 
-    Protected _vm明細種類別端数処理 As Kihon_ViewModel_明細種類別端数処理
 
-    Protected _vm明細種類別小数端数処理 As Kihon_ViewModel_明細種類別小数端数処理
 #End Region
 
 #Region "設計書_積算オプションのTrim"

@@ -1,7 +1,7 @@
 Imports System.Windows
 Imports H2.Select
 
-Partial Public Class 設計書
+Partial Public Class d
     Inherits System.Windows.Window
 
 #Region "Fields And Properties (Models And Services)"
@@ -13,32 +13,16 @@ Partial Public Class 設計書
     ''' 2019/10/01
     ''' vs 16 対応
     ''' </remarks>
-    Private _Kihon_ViewModel As Kihon_ViewModel
-    Private _Kihon_ViewModel_歩掛年月日 As H2Classes.ViewModel.ViewModel_歩掛年月日
     ''' <summary>
     ''' 表示モードを新規または変更とする
     ''' </summary>
     ''' <remarks></remarks>
-    Private _表示モード_新規or変更 As Boolean
 
 
 #End Region
 
 #Region "Fields And Properties (UI)"
 
-    Friend WithEvents RibbonButton_計算設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents TabItem_SoukatuJyouhou As System.Windows.Controls.TabItem
-    Friend WithEvents Select_View_ComboBox_Haccyuusya As H2.Select.Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_KeisanSettei As H2.Select.Select_View_ComboBox
-    Friend WithEvents ComboBox_TankaTekiyoubi As System.Windows.Controls.ComboBox
-    Friend WithEvents Select_View_ComboBox_単価地区 As H2.Select.Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_経費区分 As H2.Select.Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_週休2日補正 As H2.Select.Select_View_ComboBox
-    Friend WithEvents Expander_単価詳細設定 As System.Windows.Controls.Expander
-    Friend WithEvents Button_地区で絞る As System.Windows.Controls.Button
-    Friend WithEvents TabItem_複数設計書 As System.Windows.Controls.TabItem
-    Friend WithEvents Kihon_View_工事費1 As Kihon_View_複数設計書
-    Friend WithEvents Border_PopupMessage As System.Windows.Controls.Border
 
 #End Region
 
@@ -48,33 +32,27 @@ Partial Public Class 設計書
     ''' Failures in the handlers below are written here and to the file log as warnings and are not
     ''' rethrown, so the window stays open with whatever state was set before the failing step.
     ''' </summary>
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
 
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
 
     ''' <summary>
     ''' While True, the deferred check in ComboBox_発注者マスター_filter_and_Select does not start the
     ''' orderer timer.
     ''' </summary>
-    Private bln自動読込実行中 As Boolean
 
     ''' <summary>
     ''' When True, the calculation-setting combo tooltip shows "元名称：" followed by the selected row's
     ''' ID.
     ''' </summary>
-    Private _bln広島県単価 As Boolean
 
     ''' <summary>
     ''' 計算設定保管バックアップ Uesd 広島改修
     ''' </summary>
     ''' <remarks></remarks>
-    Private _LoadedSekkeisyoSelectedKeisanSetteiMaster As H2Classes.Model.Row_KeisanSetteiMaster
 
 
     ''' <summary>
     ''' Started only from the ApplicationIdle callback in ComboBox_発注者マスター_filter_and_Select.
     ''' </summary>
-    Private tm_Haccyusya As System.Windows.Forms.Timer
 
 #End Region
 
@@ -205,7 +183,6 @@ Partial Public Class 設計書
     ''' Re-entrancy guard. It is set on entry and released at Loaded priority, so selection changes
     ''' raised while this handler's cascade runs are ignored.
     ''' </summary>
-    Private blnComboBox_TankaTekiyoubi切り替え中 As Boolean
     Private Sub ComboBox_TankaTekiyoubi_SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs)
         Try
             If ComboBox_TankaTekiyoubi.IsKeyboardFocusWithin = False Then
@@ -384,7 +361,6 @@ Partial Public Class 設計書
     ''' <summary>
     ''' Guard as for the price date. It is released at Loaded priority on both exit paths below.
     ''' </summary>
-    Private blnComboBox_週休2日の補正_切り替え中 As Boolean
     Private Sub Select_View_ComboBox_週休2日補正_SelectionChanged(sender As Object, e As EventArgs)
         If Select_View_ComboBox_週休2日補正.IsKeyboardFocusWithin = False Then Return
         If blnComboBox_週休2日の補正_切り替え中 = True Then Return
@@ -488,8 +464,6 @@ Partial Public Class 設計書
     ''' When either flag is set, the settings handlers feed the auto-load step instead of the normal
     ''' cascade. The flag below is cleared once an auto-load step completes.
     ''' </summary>
-    Private _bln自動読込成功 As Boolean
-    Private _bln未確定発注者_自動読込 As Boolean
 
     ''' <summary>
     ''' 発注者コンボボックスのアイテムソースをセットする

@@ -19,9 +19,6 @@ Partial Public Class d
 
     Private Global_Variable As H2Classes.Model.Global_Variable
 
-    Friend WithEvents Select_View_ComboBox_Haccyuusya As H2.Select.Select_View_ComboBox
-    Friend WithEvents TextBlock_計算設定 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_歩掛年度 As System.Windows.Controls.TextBlock
 
 #End Region
 

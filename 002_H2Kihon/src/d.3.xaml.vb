@@ -57,25 +57,6 @@ Partial Public Class d
 #End Region
 
 #Region "Controls"
-    Friend WithEvents Group_複数設計書 As Global.Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents ComboBox_設計書入力モード As Global.System.Windows.Controls.ComboBox
-    Friend WithEvents Tab_設計書読込 As Global.Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents RowDefinition_設定内容 As Global.System.Windows.Controls.RowDefinition
-    Friend WithEvents TabItem_KojiInfo As Global.System.Windows.Controls.TabItem
-    Friend WithEvents TabItem_SoukatuJyouhou As Global.System.Windows.Controls.TabItem
-    Friend WithEvents Grid_総括情報 As Global.System.Windows.Controls.Grid
-    Friend WithEvents Select_View_ComboBox_KeisanSettei As Global.H2.Select.Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_単価地区 As Global.H2.Select.Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_経費区分 As Global.H2.Select.Select_View_ComboBox
-    Friend WithEvents Expander_単価詳細設定 As Global.System.Windows.Controls.Expander
-    Friend WithEvents GcSpreadGrid_工事情報 As Global.GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents TabItem_複数設計書 As Global.System.Windows.Controls.TabItem
-    Friend WithEvents GCSpreadGrid_自動読込値表示 As Global.GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents Button_Gasan As Global.System.Windows.Controls.Button
-    Friend WithEvents TextBlock_GotoKeihi_IH As Global.System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_GotoCyoko_IH As Global.System.Windows.Controls.TextBlock
-    Friend WithEvents ButtonCyokko As Global.System.Windows.Controls.Button
-    Friend WithEvents Checkbox_YomikomiVisible2 As Global.System.Windows.Controls.CheckBox
 #End Region 'Controls
 
     Private Sub Kihon_View_Loaded(sender As Object, e As RoutedEventArgs)

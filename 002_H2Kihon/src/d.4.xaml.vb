@@ -17,10 +17,6 @@ Partial Public Class d
 
     Dim _bln自動読込成功 As Boolean
 
-    Friend WithEvents RibbonButton_計算設定 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents ComboBox_歩掛年月日 As System.Windows.Controls.ComboBox
-    Friend WithEvents Label_週休2日の補正 As System.Windows.Controls.Label
-    Friend WithEvents Select_View_ComboBox_週休2日補正 As H2.Select.Select_View_ComboBox
 
     ''' <summary>
     ''' Returns True when a row was selected, either because it was the only visible row or because

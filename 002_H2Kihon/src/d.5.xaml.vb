@@ -28,12 +28,6 @@ Partial Public Class d
 
     Private _strTyohyoByYomikomi As String
 
-    Friend WithEvents TabControl_Kihon As System.Windows.Controls.TabControl
-    Friend WithEvents Select_View_ComboBox_CyouhyouPattern As H2.Select.Select_View_ComboBox
-    Friend WithEvents Kihon_View_工事費1 As Kihon_View_複数設計書
-    Friend WithEvents GCSpreadGrid_設定内容表示 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents GCSpreadGrid_設定内容表示2 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents Border_PopupMessage As System.Windows.Controls.Border
 
     Private Function ComboBox_経費区分_filter_and_Select(ByVal フィルタ条件 As String, ByVal selectInstance As Row_KeihikubunMaster, ByRef DropDownOpen As Boolean) As Boolean
 

@@ -18,7 +18,6 @@ Partial Public Class d
     Private Shared _cmndParaOutputCommand As RoutedCommand
     Private _vm設定Base As ViewModel_パラメータセンタ設定一覧
 
-    Friend WithEvents TabItem_KoujiJyouhou As System.Windows.Controls.TabItem
 
     Private Sub RibbonButton_機能設定_Click(sender As Object, e As RoutedEventArgs)
         Dim str旧設定 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_パラメータセンタ設定

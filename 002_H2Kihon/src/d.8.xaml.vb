@@ -33,11 +33,6 @@ Partial Public Class d
 
 #Region "変数"
 
-    Friend WithEvents ComboBox_CyohyoTeigi As System.Windows.Controls.ListBox
-    Friend WithEvents ToolBar_xlView As System.Windows.Controls.DockPanel
-    Friend WithEvents GcSpreadGrid_xlViewer As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents Grid_工事情報_項目リスト As System.Windows.Controls.Grid
-    Friend WithEvents Button_表示編集 As System.Windows.Controls.Button
 #End Region
 
 #Region "コンボボックス選択関連のイベント"

@@ -7,8 +7,6 @@ Imports H2Classes.ViewModel
 Partial Public Class d
     Inherits System.Windows.Window
 
-    Friend WithEvents ComboBox_歩掛年度_履歴 As System.Windows.Controls.ComboBox
-    Friend WithEvents Button_歩掛年月日_New As System.Windows.Controls.Button
 
     Private Function ComboBox_歩掛年月日_filter_and_Select(selectInstance As Date, ByRef DropDownOpen As Boolean) As Boolean
 

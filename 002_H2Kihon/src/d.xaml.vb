@@ -32,17 +32,6 @@ Partial Public Class d
     Private _GcSpreadGrid As GcSpreadGrid
 #End Region
 
-    Friend WithEvents RibbonTab_開発 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents ComboBox_TankaTekiyoubi As System.Windows.Controls.ComboBox
-    Friend WithEvents ComboBox_歩掛年度 As System.Windows.Controls.ComboBox
-    Friend WithEvents ExGcSpreadGrid_TankaSyusaiSettei_Kiso As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents ExGcSpreadGrid_TankaSyusaiSettei_Sonryou As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents Image_単価詳細設定 As System.Windows.Controls.Image
-    Friend WithEvents lbl未設定単価 As System.Windows.Controls.Label
-    Friend WithEvents lblシステム未設定 As System.Windows.Controls.Label
-    Friend WithEvents lbl発注者と異なる As System.Windows.Controls.Label
-    Friend WithEvents Button_発注者設定に戻す As System.Windows.Controls.Button
-    Friend WithEvents Button_地区で絞る As System.Windows.Controls.Button
 
 #Region "単価詳細設定 Image"
     ''' <summary>

@@ -5,26 +5,18 @@ Imports H2Classes
 Imports H2Classes.Model
 Imports SkClasses.Common
 
-Partial Public Class MainWindow
+Partial Public Class d
     Inherits System.Windows.Window
 
-    Friend WithEvents Select_View_ComboBox_Haccyuusya As H2.[Select].Select_View_ComboBox
-    Friend WithEvents Select_View_ComboBox_経費区分 As H2.[Select].Select_View_ComboBox
-    Friend WithEvents TabItem_複数設計書 As System.Windows.Controls.TabItem
 
-    Private _Kihon_ViewModel_歩掛年月日 As ViewModel.ViewModel_歩掛年月日
 
     ''' <summary>イベントログ用オブジェクト</summary>
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
 
     ''' <summary>ファイルログ用オブジェクト</summary>
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
 
     ''' <summary>自動計上テスト用。本番は False。</summary>
-    Private _blnTestModeJidoKeijo As Boolean
 
     ''' <summary>自動計上テスト用csvパス</summary>
-    Private _strTestModeCsvPath As String
 
     ''' <summary> ※現　在　未　使　用 ※ 自動計上からの呼び出しを受けて設計書の属する経費区分を返す</summary>
     ''' <param name="FilePath">検索対象の設計書パス</param>

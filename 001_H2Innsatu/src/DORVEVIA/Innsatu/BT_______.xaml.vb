@@ -20,45 +20,11 @@ Imports SkClasses.Win.SkGcSpread
 Imports SkClasses.WPF.Gakusyu
 Imports H2Classes.Model.H2GcSpread
 
-Namespace Global.DORVEVIA.Innsatu
+Namespace Global.H2.Innsatu
 
     Partial Public Class d
         Inherits Window
 
-        Private _パターンID As String
-        Private _dic帳票 As Dictionary(Of String, Object)
-        Private _dic定数 As Dictionary(Of String, Object)
-        Private _dic基本項目 As Dictionary(Of String, String)
-        Private _dic追加項目 As Dictionary(Of String, String)
-        Private _dic設定値 As Dictionary(Of String, Object)
-        ''' <summary>
-        ''' 基準日のオルグノートに記入された対象児一覧
-        ''' </summary>
-        ''' <remarks></remarks>
-        Private _lstU000_U040_Kijyun As List(Of Row_U000_U040)
-        Private _lstU000_U040_Taisyo As List(Of Row_U000_U040)
-
-        Private _strTemplateID() As String
-
-        Private _strTemplateExcelFileWorkPath As String             'EXCELテンプレートファイル名に　ワークファイル名を付け加え→FTPテンプレートの移送先として使用するEXCELファイルのワークパスをセットして返す。
-        Private _intTabItemF As Integer                             'TabControlの生成済フラグ:0：未生成のTab　1：既存のTab2：仮Tabを生成済
-
-        Public Shared Current As d
-
-        Private _strSyuturyokuMode_org As String
-        Private _strOutputPath As String
-
-        Private myEventlog As SKEventLog
-        Private myFilelog As SKFileLog
-
-        Private _Grid_ColumnDefinition_TabControl0_Collespand As Boolean           '開閉状態確認フラグ、Falseのとき閉じ
-
-        Public Shared gstrWorkExcelFileFullPath As String
-        Public Shared gintEsc As Integer
-
-        Friend WithEvents GcSpreadGrid1 As GcSpreadGrid
-        Friend WithEvents Grid_ColumnDefinition_TabContorl0 As System.Windows.Controls.ColumnDefinition
-        Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
 
         ''' <summary>
         ''' Returns True even when Excel_Export fails, after a message; False only when an exception

@@ -12,7 +12,7 @@ Imports System.Data.SqlClient
 Imports H2Classes.Model.DataSet_Sonota
 Imports SkClasses.Common
 Imports System.Diagnostics
-Namespace Global.DORVEVIA.Innsatu
+Namespace Global.H2.Innsatu
     Partial Public Class H2_Insatu_ViewModelCodeTukekae
         Implements INotifyPropertyChanged, IDisposable
         Private myEventlog As SkLog.SKEventLog

@@ -23,7 +23,7 @@ Imports GrapeCity.Windows.SpreadGrid.Printing
 Imports DORVEVIA.Innsatu.Select.H2_CommonCode_Select
 Imports SkClasses.WPF.Gakusyu
 
-Namespace Global.DORVEVIA.Innsatu
+Namespace Global.H2.Innsatu
     Partial Public Class H2_Insatu_ViewModelHyoji
         Implements IDisposable, INotifyPropertyChanged
 

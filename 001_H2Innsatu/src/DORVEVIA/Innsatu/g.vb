@@ -7,7 +7,7 @@ Imports System.Windows.Input
 Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
 Imports SkClasses.WPF.WPF.Controls.SpreadGridExtensions
-Namespace Global.DORVEVIA.Innsatu
+Namespace Global.H2.Innsatu
 Partial Public Class g
     Inherits UserControl
     Implements IDisposable

@@ -6,31 +6,13 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkLog
 
-Namespace Global.DORVEVIA.Kihon
 Partial Public Class d
     Inherits Window
 
-    Private _Kihon_ViewModel_歩掛年月日 As ViewModel_歩掛年月日
 
-    Private Global_Variable As H2Classes.Model.Global_Variable
 
-    Private _blnLoaded As Boolean
 
-    Private _blnTestModeJidoKeijo As Boolean
-    Private bln速度チェックログ書出し As Boolean
-    Private _bln自動読込成功 As Boolean
 
-    Friend WithEvents TextBlock_歩掛年度_Message As TextBlock
-    Friend WithEvents TextBlock_単価適用日_Message As TextBlock
-    Friend WithEvents ComboBox_TankaTekiyoubi As ComboBox
-    Friend WithEvents Label_TankaChiku As Label
-    Friend WithEvents TextBlock_単価地区_Message As TextBlock
-    Friend WithEvents Image_単価地区 As Image
-    Friend WithEvents ComboBox_歩掛年度 As ComboBox
-    Friend WithEvents TextBox_施工パッケージ設定 As TextBox
-    Friend WithEvents Select_View_ComboBox_経費区分 As DORVEVIA.Select.Select_View_ComboBox
-    Friend WithEvents Item1 As StatusBarItem
-    Friend WithEvents Item2 As StatusBarItem
 
 #Region "mix1_積算インスタンス"
 
@@ -409,4 +391,3 @@ Partial Public Class d
     End Function
 
 End Class
-End Namespace

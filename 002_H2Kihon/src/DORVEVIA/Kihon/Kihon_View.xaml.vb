@@ -10,28 +10,12 @@ Imports System.Windows.Controls.Primitives
 Imports System.Windows.Documents
 Imports System.Windows.Interop
 
-Namespace Global.DORVEVIA.Kihon
 Partial Public Class d
     Inherits System.Windows.Window
 
-    Dim Gloval_Protect As SkProtection.SkProtection.SkProtection_GI
-    Dim _bln自動読込結果表示 As Boolean
-    Dim _bln画像読込 As Boolean
 
     '2023/3/13追加
-    Dim _自動リンク機能 As Boolean
 
-    Friend WithEvents Group9_2 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents Tab_設計書読込 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents RowDefinition_設定内容 As System.Windows.Controls.RowDefinition
-    Friend WithEvents Button_YomikomiVisible As System.Windows.Controls.Button
-    Friend WithEvents GCSpreadGrid_設定内容表示 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents TabControl_設定内容表示 As System.Windows.Controls.TabControl
-    Friend WithEvents tabitem_setteinaiyou As System.Windows.Controls.TabItem
-    Friend WithEvents tabitem_yomikomi As System.Windows.Controls.TabItem
-    Friend WithEvents GCSpreadGrid_自動読込値表示 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents Button_YomikomiVisible2 As System.Windows.Controls.Button
-    Friend WithEvents Checkbox_YomikomiVisible2 As System.Windows.Controls.CheckBox
 
     Public Property 自動リンク機能 As Boolean
         Get
@@ -189,4 +173,3 @@ Partial Public Class d
         End Try
     End Sub
 End Class
-End Namespace

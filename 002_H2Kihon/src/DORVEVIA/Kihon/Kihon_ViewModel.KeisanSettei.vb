@@ -6,21 +6,15 @@ Imports H2Classes.Model
 Imports SkClasses.Common
 Imports SkClasses.WPF.Collections
 
-Namespace Global.DORVEVIA.Kihon
     Partial Public Class Kihon_ViewModel_KeisanSettei
         Implements INotifyPropertyChanged, IDisposable
 
 #Region "データModel(Row_T000_在来設定データ)"
-        Protected myEventlog As SkLog.SKEventLog
-        Protected Global_Variable As H2Classes.Model.Global_Variable
 
-        Protected _Row_KeisanSettei_Header As Row_KeisanSettei_Header
         Private _GItoGYConvert As Boolean
 #End Region
 
 #Region "VM_施工パッケージ"
-        Protected Friend WithEvents _KeisanSettei_HasusyoriCollection As SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)
-        Protected Friend WithEvents _KeisanSettei_MeisaiCollection As SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of H2Classes.Model.Row_KeisanSettei_Meisai)
 
         Protected Overridable Function Update_ViewModel設計書_Row_T031_施工P設定(RowT031 As Row_T031_設計書_積算) As Boolean
             Dim parameter As New SkClasses.Common.SkStringMath.SkStringData
@@ -329,4 +323,3 @@ Namespace Global.DORVEVIA.Kihon
 #End Region
 
     End Class
-End Namespace

@@ -3,7 +3,6 @@ Imports System.Windows
 Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses
 
-Namespace Global.DORVEVIA.Kihon
 Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Syuukei
     Implements IDisposable
 
@@ -259,4 +258,3 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Syuukei
     End Sub
 
 End Class
-End Namespace

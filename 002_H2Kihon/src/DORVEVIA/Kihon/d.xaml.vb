@@ -8,29 +8,20 @@ Imports DORVEVIA.[Select]
 Imports SkClasses.Common.SkLog
 Imports SkClasses.Common.SkStringMath
 
-Namespace Global.DORVEVIA.Kihon
     Partial Public Class d
         Inherits System.Windows.Window
 
-        Friend WithEvents Select_View_ComboBox_Haccyuusya As Select_View_ComboBox
-        Friend WithEvents Select_View_ComboBox_KeisanSettei As Select_View_ComboBox
-        Friend WithEvents Select_View_ComboBox_単価地区 As Select_View_ComboBox
 
-        Private _Kihon_ViewModel As Kihon_ViewModel
 
         ''' <summary>
         ''' Both loaders do nothing unless this is True, and then return True without touching any
         ''' selection.
         ''' </summary>
-        Private _表示モード_新規or変更 As Boolean
-        Private myEventlog As SKEventLog
-        Private myFilelog As SKFileLog
 
         ''' <summary>
         ''' Set when the order's client name has no match in the client list. Neither loader clears
         ''' it.
         ''' </summary>
-        Private _bln未確定発注者_自動読込 As Boolean
         ''' <summary>
         ''' Older overload without a combo index; it runs the whole chain the way index 1 does in
         ''' the overload below. Unlike that overload, an unmatched client leaves the combo and
@@ -552,4 +543,3 @@ Namespace Global.DORVEVIA.Kihon
         End Function
 
     End Class
-End Namespace

@@ -1,0 +1,15 @@
+' Stand-in for GrapeCity SpreadGrid for WPF: CellValueChangedEventArgs, data of a grid event.
+Namespace GrapeCity.Windows.SpreadGrid
+
+    Public Class CellValueChangedEventArgs
+        Inherits EventArgs
+
+        Public Sub New(row As Integer, column As Integer)
+            Me.CellPosition = New CellPosition(row, column)
+        End Sub
+
+        Public Property CellPosition As CellPosition
+
+    End Class
+
+End Namespace

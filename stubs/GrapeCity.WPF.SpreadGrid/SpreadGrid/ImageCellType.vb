@@ -1,0 +1,9 @@
+' Stand-in for GrapeCity SpreadGrid for WPF: ImageCellType, a cell type (settings only; drawing stays plain).
+Namespace GrapeCity.Windows.SpreadGrid
+
+    Public Class ImageCellType
+        Inherits CellType
+
+    End Class
+
+End Namespace

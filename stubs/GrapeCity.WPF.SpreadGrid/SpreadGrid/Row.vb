@@ -1,0 +1,41 @@
+' Stand-in for GrapeCity SpreadGrid for WPF: Row, one grid row; keeps its cells and the bound item it shows.
+Namespace GrapeCity.Windows.SpreadGrid
+
+    Public Class Row
+
+        Friend Owner As GcSpreadGrid
+        Friend ReadOnly CellMap As New Dictionary(Of Column, Cell)
+
+        Public Property DataItem As Object
+
+        Public ReadOnly Property Item As Object
+            Get
+                Return DataItem
+            End Get
+        End Property
+
+        Public ReadOnly Property IsBound As Boolean
+            Get
+                Return DataItem IsNot Nothing
+            End Get
+        End Property
+
+        Public Property Height As Double = 20
+        Public Property IsVisible As Boolean = True
+        Public Property Locked As Boolean
+        Public Property IsReadOnly As Boolean
+        Public Property Background As Brush
+        Public Property Foreground As Brush
+        Public Property Tag As Object
+        Public Property IsNewRow As Boolean
+
+        Public ReadOnly Property Index As Integer
+            Get
+                If Owner Is Nothing Then Return -1
+                Return Owner.Rows.IndexOf(Me)
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

@@ -1,0 +1,69 @@
+' Stand-in for GrapeCity SpreadGrid for WPF: RowCollection, the grid's rows (Add/Insert/Remove by index and count).
+Imports System.Collections.ObjectModel
+Imports System.Collections.Specialized
+
+Namespace GrapeCity.Windows.SpreadGrid
+
+    Public Class RowCollection
+        Inherits Collection(Of Row)
+
+        Private ReadOnly _owner As GcSpreadGrid
+
+        Friend Sub New(owner As GcSpreadGrid)
+            _owner = owner
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As Row)
+            item.Owner = _owner
+            MyBase.InsertItem(index, item)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            Me.Items(index).Owner = Nothing
+            MyBase.RemoveItem(index)
+        End Sub
+
+        Friend Sub ClearRows()
+            For Each r In Me.Items
+                r.Owner = Nothing
+            Next
+            MyBase.ClearItems()
+        End Sub
+
+        Friend Sub SetCount(value As Integer)
+            While Count < value
+                MyBase.InsertItem(Count, New Row() With {.Owner = _owner})
+            End While
+            While Count > value AndAlso Count > 0
+                MyBase.RemoveItem(Count - 1)
+            End While
+        End Sub
+
+        ' Adds count empty rows at the end.
+        Public Overloads Sub Add(count As Integer)
+            Insert(Me.Count, count)
+        End Sub
+
+        ' Inserts count empty rows at index.
+        Public Overloads Sub Insert(index As Integer, count As Integer)
+            For i = 0 To count - 1
+                MyBase.InsertItem(index + i, New Row() With {.Owner = _owner})
+            Next
+            _owner.OnRowsChanged(NotifyCollectionChangedAction.Add)
+        End Sub
+
+        ' Removes count rows from index.
+        Public Overloads Sub Remove(index As Integer, count As Integer)
+            For i = 1 To count
+                If index < Me.Count Then RemoveItem(index)
+            Next
+            _owner.OnRowsChanged(NotifyCollectionChangedAction.Remove)
+        End Sub
+
+        Public Overloads Sub RemoveAt(index As Integer, count As Integer)
+            Remove(index, count)
+        End Sub
+
+    End Class
+
+End Namespace
