@@ -2,7 +2,7 @@ Imports H2.Classes.Report
 Imports H2.Innsatu.ReportHelper
 Imports SkClasses
 
-Partial Public Class H2_WeldenixUtiwake
+Partial Public Class H2_HiroshimaUtiwake
 
     ''' <summary>
     ''' Builds the hidden/printed row list for the simplified civil-works disaster-recovery cost

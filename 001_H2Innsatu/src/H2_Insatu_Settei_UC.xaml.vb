@@ -108,51 +108,6 @@ Partial Public Class g
 
     Private disposedValue As Boolean
 
-    Friend WithEvents H2_InsatuSttei_UC As PrintSettingsControl
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents StackPanel_Template As System.Windows.Controls.StackPanel
-    Friend WithEvents CheckBox_Syanai As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_Title As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_Grid As System.Windows.Controls.CheckBox
-    Friend WithEvents Button_Hensyu As System.Windows.Controls.Button
-    Friend WithEvents Button_Yomikomi As System.Windows.Controls.Button
-    Friend WithEvents Button_TemplateToroku As System.Windows.Controls.Button
-    Friend WithEvents TextBox_CopySu As System.Windows.Controls.TextBox
-    Friend WithEvents TabControlSettei As System.Windows.Controls.TabControl
-    Friend WithEvents TabItemKyotu As System.Windows.Controls.TabItem
-    Friend WithEvents GcSS00 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents TabItemHyoshi As System.Windows.Controls.TabItem
-    Friend WithEvents Row_GcSSFiledKomokuH As System.Windows.Controls.RowDefinition
-    Friend WithEvents Grid_GcSSFiledKomokuH As System.Windows.Controls.Grid
-    Friend WithEvents GcSSFiledKomokuH As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents GridSplitter1 As System.Windows.Controls.GridSplitter
-    Friend WithEvents GridRightColumnDef As System.Windows.Controls.ColumnDefinition
-    Friend WithEvents GridImage_01 As System.Windows.Controls.Grid
-    Friend WithEvents Stack01 As System.Windows.Controls.StackPanel
-    Friend WithEvents Popup1 As System.Windows.Controls.Primitives.Popup
-    Friend WithEvents GcSSImage_01 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents GcSSImage_02 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents GridSplitter3 As System.Windows.Controls.GridSplitter
-    Friend WithEvents GcSSGrid As System.Windows.Controls.Grid
-    Friend WithEvents Row_GcSSFiledKomoku As System.Windows.Controls.RowDefinition
-    Friend WithEvents Grid_GcSSFiledKomoku As System.Windows.Controls.Grid
-    Friend WithEvents GcSSFiledKomoku As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents GridSplitter2 As System.Windows.Controls.GridSplitter
-    Friend WithEvents Grid_GcSSNiniKomoku As System.Windows.Controls.Grid
-    Friend WithEvents GcSSNiniKomoku As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents Grid_説明 As System.Windows.Controls.Grid
-    Friend WithEvents TextBox_項目説明 As System.Windows.Controls.TextBox
-    Friend WithEvents TabItemItiran As System.Windows.Controls.TabItem
-    Friend WithEvents GcSS04 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents TabItemKeihi As System.Windows.Controls.TabItem
-    Friend WithEvents GcSS05 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents StackPanel_Progress As System.Windows.Controls.StackPanel
-    Friend WithEvents ProgressBar1 As System.Windows.Controls.ProgressBar
-    Friend WithEvents TextBlock_ProgressText As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBox_Slider As System.Windows.Controls.TextBox
-    Friend WithEvents Button_ScaleSlider_Minus As System.Windows.Controls.Button
-    Friend WithEvents ScaleSlider As System.Windows.Controls.Slider
-    Friend WithEvents Button_ScaleSlider_Plus As System.Windows.Controls.Button
 
     ''' <summary>
     ''' InitializeComponent loads the XAML and assigns the named elements declared above, so

@@ -202,10 +202,10 @@ ByVal strToTemplateID As String
 ByVal strKanrikubun As String,
 ByVal strPaternID As String,
 ByVal strTemplateID As String,
-ByVal objE010,
-ByVal objE011,
-ByVal objE012,
-ByVal objE013,
+ByVal objE010 As Object,
+ByVal objE011 As Object,
+ByVal objE012 As Object,
+ByVal objE013 As Object,
 ByVal objM010 As String
     ) As Boolean
         Dim Ds_Hyoujyun_rec As DataSet_Hyoujyun.T182Row

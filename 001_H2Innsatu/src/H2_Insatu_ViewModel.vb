@@ -80,6 +80,7 @@ Partial Public Class H2_Insatu_ViewModel
 
     Public Property _strWorkExcelFileFullPath As String
 
+    Public Delegate Sub Update_ProgressChangedEventHandler(valuePercent As Integer)
     Public Event Update_ProgressChanged As Update_ProgressChangedEventHandler
 
 #End Region

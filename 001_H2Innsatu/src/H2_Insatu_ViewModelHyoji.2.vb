@@ -8,7 +8,6 @@ Partial Public Class H2_Insatu_ViewModelHyoji
     Implements IDisposable
     Implements System.ComponentModel.INotifyPropertyChanged
 
-    Public Property _dic定数 As Dictionary(Of String, Object)
 
     ''' <summary>行数固定の複数単価表の場合ページ分の高さ取得を行う</summary>
     ''' <param name="intRuisekiPageNo">累積ページ番号</param>

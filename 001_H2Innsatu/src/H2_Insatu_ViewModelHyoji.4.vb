@@ -8,6 +8,7 @@ Imports FenleTra.Common
 Imports FenleTra.Common.SkLog
 Imports FenleTra.Common.SkStringMath
 Imports NorsaVik.NorsaVik
+Imports SkClasses.Common.SkLog
 Partial Public Class H2_Insatu_ViewModelHyoji
     Implements System.IDisposable
     Implements INotifyPropertyChanged

@@ -1,6 +1,7 @@
 Option Explicit On
 Option Strict Off
 Imports System.ComponentModel
+Imports H2Classes.Model
 Imports jp.co.ixtevia.h2
 Imports h2.H2_Insatu_ModelHyoji
 Imports H2.Innsatu.Data

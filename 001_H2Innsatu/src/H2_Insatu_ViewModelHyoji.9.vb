@@ -94,7 +94,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
     ''' <summary>
     ''' 内訳書　広島
     ''' </summary>
-    Private Function Disp_Preview_Hiroshima_Initial労務賃金Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2.Kihon.H2_HiroshimaUtiwake) As Boolean
+    Private Function Disp_Preview_Hiroshima_Initial労務賃金Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2_HiroshimaUtiwake) As Boolean
         If 広島内訳設計書Data Is Nothing Then Return False
         Try
             '労務単価決定
@@ -169,7 +169,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
     ''' <summary>
     ''' 内訳書　広島（回帰処理で表示）
     ''' </summary>
-    Public Function Disp_Preview_Hiroshima_労務賃金Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2.Kihon.H2_HiroshimaUtiwake) As Boolean
+    Public Function Disp_Preview_Hiroshima_労務賃金Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2_HiroshimaUtiwake) As Boolean
 
         If 広島内訳設計書Data Is Nothing Then Return False
 
@@ -284,7 +284,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
     ''' <summary>
     ''' 内訳書　広島(現場調書・工種種目等,労務調書)
     ''' </summary>
-    Public Function Disp_Preview_Hiroshima_労務調書労務費Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2.Kihon.H2_HiroshimaUtiwake) As Boolean
+    Public Function Disp_Preview_Hiroshima_労務調書労務費Set(GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, 広島内訳設計書Data As H2_HiroshimaUtiwake) As Boolean
         If 広島内訳設計書Data Is Nothing Then Return False
 
         ' These report types are handled entirely by the Fukuyama variant.

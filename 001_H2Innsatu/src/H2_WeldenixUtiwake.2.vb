@@ -3,7 +3,7 @@ Imports H2.Kihon
 Imports H2Classes.Model
 Imports SkClasses.Common
 
-Partial Public Class H2_WeldenixUtiwake
+Partial Public Class H2_HiroshimaUtiwake
 
     ''' <summary>
     ''' 農林用帳票テンプレート取得

@@ -14,7 +14,7 @@ Imports SkClasses.WPF.View.PDF
 ''' H2_WeldenixUtiwake
 ''' </summary>
 ''' <remarks></remarks>
-Partial Public Class H2_WeldenixUtiwake
+Partial Public Class H2_HiroshimaUtiwake
 
 
 #Region "文字列"

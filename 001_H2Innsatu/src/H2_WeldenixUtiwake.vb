@@ -1,10 +1,9 @@
-Partial Public Class H2_WeldenixUtiwake
+Partial Public Class H2_HiroshimaUtiwake
 
     ''' <summary>
     ''' Picks the labels and visibility of the closing total lines. Only 0 and 1 are handled; every
     ''' other value takes the Case Else branches, which append the same entries as Case 0.
     ''' </summary>
-    Private _工事費計出力項目Mode As Integer
 
     ''' <summary>
     ''' Builds the cost-line template for the 治山林道 estimate report as one string. Each entry is a

@@ -13,7 +13,6 @@ Imports SkClasses.Protection
 Partial Public Class H2_insatu_Hikaku
     Inherits Window
 
-    Public Property _dicPrm As Dictionary(Of String, Object)
 
     ''' <summary>
     ''' コード付け替え処理

@@ -62,7 +62,6 @@ Partial Public Class H2_insatu_Hikaku
     ''' </summary>
     Public Shared gdicID_RecNo_00 As New Dictionary(Of Integer, Integer)
     Public Shared gdicID_RecNo_01 As New Dictionary(Of Integer, Integer)
-    Public Property _dicPrm As Dictionary(Of String, Object)     ' 帳票作成用パラメータ
 
     Public Event 検索_Closed As 検索_ClosedEventHandler
     Private _パターンID As String                                   ' 作成パターン

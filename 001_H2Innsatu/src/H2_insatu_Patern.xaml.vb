@@ -1360,11 +1360,11 @@ ByVal e As GrapeCity.Windows.SpreadGrid.SpreadCellEditEndedEventArgs)
 
     End Sub
 
-    Private Sub GcSSTeigi_InitializingNewItem(sender As Object, e As InitializingNewItemEventArgs)
+    Private Sub GcSSTeigi_InitializingNewItem(sender As Object, e As GrapeCity.Windows.SpreadGrid.InitializingNewItemEventArgs)
 
     End Sub
 
-    Private Sub gcssPatern_InitializingNewItem(sender As Object, e As InitializingNewItemEventArgs)
+    Private Sub gcssPatern_InitializingNewItem(sender As Object, e As GrapeCity.Windows.SpreadGrid.InitializingNewItemEventArgs)
         ' Rows created directly start as visible user patterns, created now.
         With CType(e.NewItem, ItiranPaternClaas)
             .更新日 = Nothing

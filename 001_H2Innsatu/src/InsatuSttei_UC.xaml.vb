@@ -10,39 +10,15 @@ Partial Public Class g
     Inherits System.Windows.Controls.UserControl
 
 #Region "コントロールの配置"
-    Dim H2_Insatu_ViewModel1 As H2_Insatu_ViewModel
 
-    Private _recTemplateProperty As TemplateProperty    'テンプレートプロパティーレコード
-    Private _intGcSSFiledKomokuMenuHeader_F As Integer  'gcssFiledKomokuのヘッダーメニュー初期化0:初期化する 1:初期化しない
-    Private _strgcssFiledKomoku_Copy As String          'コンテキストメニューのコピーと貼り付け
-    Private _intPopUpMenuGyo_FiledKomoku As Integer      '挿入、コピー、貼り付けしたときに継承されるレコードのインデックスを表す
-    Private _RemovedPosition As String                  '画像シートの変更を行う座標を表す
-    Private _DragFrom As String                         'ドラッグの終了を判定する
-    Private _InitFlg As Integer                         '画面初期化中フラグ
-    Private _InitTemplateReadFlg As Integer             '初期値テンプレートパターン読み込みフラグ
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Private _intgcssFiledKomoku_CopyRowCount As Integer
 
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents CheckBox_Title As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_Grid As System.Windows.Controls.CheckBox
-    Friend WithEvents GridImage_01 As System.Windows.Controls.Grid
-    Friend WithEvents GcSSImage_01 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-    Friend WithEvents Grid_GcSSFiledKomoku As System.Windows.Controls.Grid
-    Friend WithEvents GcSSFiledKomoku As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents Grid_GcSSNiniKomoku As System.Windows.Controls.Grid
-    Friend WithEvents GcSSNiniKomoku As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents ProgressBar1 As System.Windows.Controls.ProgressBar
-    Friend WithEvents TextBlock_ProgressText As System.Windows.Controls.TextBlock
-    Friend WithEvents ScaleSlider As System.Windows.Controls.Slider
 
     ''' <summary>
     ''' The drag source must supply the "Range" and "SpreadGridXml" data formats. The target
     ''' area comes from the first selected range, so at least one selection must exist. If
     ''' set_CellPosition returns False, nothing is pasted and _DragFrom keeps its value.
     ''' </summary>
-    Private Sub GcSSImage_01_Drop(sender As Object, e As DragEventArgs)
+    Private Sub GcSSImage_01_Drop(sender As Object, e As System.Windows.DragEventArgs)
         Dim dragData As CellRange = CType(e.Data.GetData("Range"), CellRange)
         Dim tmpRanges As System.Collections.ObjectModel.ReadOnlyCollection(Of CellRange) =
                             GcSSImage_01.SelectedRanges
@@ -79,7 +55,7 @@ Partial Public Class g
     ''' Moving the active cell under the cursor matters because Drop pastes at the active cell.
     ''' Points outside cells, such as headers, leave the active cell unchanged.
     ''' </summary>
-    Private Sub GcSSImage_01_DragOver(sender As Object, e As DragEventArgs)
+    Private Sub GcSSImage_01_DragOver(sender As Object, e As System.Windows.DragEventArgs)
         'ドロップされる要素上にマウスカーソルがあるときに実行されるイベント
         'ドロップされる要素を表す型は IDropTarget インターフェイスを継承する必要がある
         Dim HitTestInfo = GcSSImage_01.HitTest(e.GetPosition(GcSSImage_01))
@@ -97,7 +73,7 @@ Partial Public Class g
         DoEvents()
     End Sub
 
-    Private Sub ProgressBar1_ValueChanged(sender As Object, e As RoutedPropertyChangedEventArgs(Of Double))
+    Private Sub ProgressBar1_ValueChanged(sender As Object, e As RoutedPropertyChangedEventArgs(Of Double)) Handles ProgressBar1.ValueChanged
         ' The text block may not be assigned yet when this event first fires.
         If Me.TextBlock_ProgressText IsNot Nothing Then
             Me.TextBlock_ProgressText.Text = CInt(Me.ProgressBar1.Value) & "%"

@@ -15,35 +15,16 @@ Imports H2Classes.Model.DataSet_Sonota
 Partial Public Class g
 	Inherits System.Windows.Controls.UserControl
 
-	Dim _lstKomokumei As List(Of T400Row)
-	Private _TemplateActiveCell As Cell
 
-	Private _IsTemplateEditingFiledKomoku As Boolean
-	Private _IsTemplateEditingNiniKoumoku As Boolean
-	Private _IsNiniKomokuEditing As Boolean
-	Private _IsFiledKomokuEditing As Boolean
-	Private _IsCellDragging As Boolean
 
 	''' <summary>
 	''' Set by GcSSImage_01_CellEnter from the matched item row, and read when the template edit
 	''' ends.
 	''' </summary>
-	Private _EditingRowIdx As Integer
 
-	Private _InitFlg As Integer
 
-	Public Property _dic設定値 As Dictionary(Of String, Object)
-	Public Property _dic基本項目 As Dictionary(Of String, String)
-	Public Property _dic追加項目 As Dictionary(Of String, String)
 
-	Friend WithEvents GcSSImage_01 As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
-	Friend WithEvents GcSSFiledKomoku As ExGcSpreadGrid
-	Friend WithEvents GcSSNiniKomoku As ExGcSpreadGrid
-	Private _IsKomokuExist As Boolean
-	Private _lstT400 As List(Of T400Row)
 
-	Private myEventlog As SKEventLog
-	Private myFilelog As SKFileLog
 
 	Private Sub GcSSImage_01_CellEditEnded(sender As Object, e As SpreadCellEditEndedEventArgs)
 		Try

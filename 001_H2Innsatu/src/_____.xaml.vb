@@ -11,9 +11,7 @@ Imports SkClasses.Common
 Partial Public Class d
     Inherits System.Windows.Window
     Implements System.IDisposable
-    Implements System.Windows.Markup.IComponentConnector
 
-    Implements System.Windows.Markup.IStyleConnector
 
     ''' <summary>
     ''' 現在のページを表示する。
@@ -478,12 +476,12 @@ Partial Public Class d
                         Dim g1 As Integer = 0
                         Dim b1 As Integer = 0
                         If String.IsNullOrWhiteSpace(strフォント色) = False Then
-                            If _H2_Insatu_ViewModel1.RGB_変数変換(strフォント色, r1, g1, b1) = True Then
+                            If RGB_変数変換(strフォント色, r1, g1, b1) = True Then
                                 grid(colX, rowY).Foreground = New SolidColorBrush(Color.FromArgb(255, r1, g1, b1))
                             End If
                         End If
                         If String.IsNullOrWhiteSpace(str背景色) = False Then
-                            If _H2_Insatu_ViewModel1.RGB_変数変換(str背景色, r1, g1, b1) = True Then
+                            If RGB_変数変換(str背景色, r1, g1, b1) = True Then
                                 grid(colX, rowY).Background = New SolidColorBrush(Color.FromArgb(255, r1, g1, b1))
                             End If
                         End If

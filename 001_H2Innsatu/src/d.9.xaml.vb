@@ -122,7 +122,7 @@ Partial Public Class d
 
     End Sub
 
-    Private Sub GcSSCodeTukekaePatern_InitializingNewItem(sender As Object, e As InitializingNewItemEventArgs)
+    Private Sub GcSSCodeTukekaePatern_InitializingNewItem(sender As Object, e As GrapeCity.Windows.SpreadGrid.InitializingNewItemEventArgs)
         ' Same defaults that CellBeginEdit fills in for existing rows whose values are Nothing.
         DirectCast(e.NewItem, ItiranPaternClaas).表示 = True
         DirectCast(e.NewItem, ItiranPaternClaas).分類1 = "ユーザー"

@@ -702,7 +702,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
 
     Private Sub エクセル形式で保存_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim str保存先Path As String = ""
-        Printer出力_Excel(str保存先Path)
+        Excel形式保存("Excel", OutputFileName(".xlsx"), str保存先Path, "")
 
     End Sub
 
@@ -758,11 +758,4 @@ Partial Public Class h2_innsatu_ExecelOutPut
 
     End Function
 
-    Public Property _intPageNo_old As Integer
-    Public Property _intTabindex_old As Integer
-    ''' <summary>
-    ''' Constants looked up by name, such as "&lt;item&gt;欄小数桁". They are passed to rounding and
-    ''' formula placement.
-    ''' </summary>
-    Public Property _dic定数 As Dictionary(Of String, Object)
 End Class

@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports H2.Innsatu.H2_Insatu_Main
 Imports H2Classes.ViewModel
 

@@ -160,52 +160,52 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     ''' Each read builds a new filtered collection from the rows whose 項目名 is "単位当り金額", so adding or
     ''' removing rows here does not change the source collection.
     ''' </summary>
-    Public ReadOnly Property 単位当り金額端数処理Collection As ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)
+    Public ReadOnly Property 単位当り金額端数処理Collection As ItemPropertyChangedObservableCollection(Of Kihon_Model.row_KeisanSettei_HasuSyori)
         Get
             If Me._KeisanSettei_HasusyoriCollection Is Nothing Then
                 Return Nothing
             End If
             Dim ltmp = Me._KeisanSettei_HasusyoriCollection.Where(Function(a) a.項目名 = "単位当り金額").ToList
-            Return New ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)(ltmp)
+            Return New ItemPropertyChangedObservableCollection(Of Kihon_Model.row_KeisanSettei_HasuSyori)(ltmp)
         End Get
     End Property
-    Public ReadOnly Property 明細単価端数処理Collection As ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)
+    Public ReadOnly Property 明細単価端数処理Collection As ItemPropertyChangedObservableCollection(Of Kihon_Model.row_KeisanSettei_HasuSyori)
         Get
             If Me._KeisanSettei_HasusyoriCollection Is Nothing Then
                 Return Nothing
             End If
             Dim ltmp = Me._KeisanSettei_HasusyoriCollection.Where(Function(a) a.項目名 = "明細_単価").ToList
-            Return New ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)(ltmp)
+            Return New ItemPropertyChangedObservableCollection(Of Kihon_Model.row_KeisanSettei_HasuSyori)(ltmp)
         End Get
     End Property
-    Private _Current明細数量端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
-    Private _Current明細金額端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
-    Private _Current単位当り金額端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
-    Public Property Current明細数量端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
+    Private _Current明細数量端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
+    Private _Current明細金額端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
+    Private _Current単位当り金額端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
+    Public Property Current明細数量端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
         Get
             Return Me._Current明細数量端数処理
         End Get
-        Set(value As H2Classes.Model.row_KeisanSettei_HasuSyori)
+        Set(value As Kihon_Model.row_KeisanSettei_HasuSyori)
             Me._Current明細数量端数処理 = value
             ' The event fires on every assignment, even for the same row, with the row as sender
             ' and the enum member name as the target key; no PropertyChanged is raised.
             RaiseEvent CurrentHasuSyoriMeisaiChanged(value, New CurrentHasuSyoriMeisaiChangedEventArgs(端数処理設定対象.明細_数量.ToString("F"), value))
         End Set
     End Property
-    Public Property Current明細金額端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
+    Public Property Current明細金額端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
         Get
             Return Me._Current明細金額端数処理
         End Get
-        Set(value As H2Classes.Model.row_KeisanSettei_HasuSyori)
+        Set(value As Kihon_Model.row_KeisanSettei_HasuSyori)
             Me._Current明細金額端数処理 = value
             RaiseEvent CurrentHasuSyoriMeisaiChanged(value, New CurrentHasuSyoriMeisaiChangedEventArgs(端数処理設定対象.明細_金額.ToString("F"), value))
         End Set
     End Property
-    Public Property Current単位当り金額端数処理 As H2Classes.Model.row_KeisanSettei_HasuSyori
+    Public Property Current単位当り金額端数処理 As Kihon_Model.row_KeisanSettei_HasuSyori
         Get
             Return Me._Current単位当り金額端数処理
         End Get
-        Set(value As H2Classes.Model.row_KeisanSettei_HasuSyori)
+        Set(value As Kihon_Model.row_KeisanSettei_HasuSyori)
             Me._Current単位当り金額端数処理 = value
             RaiseEvent CurrentHasuSyoriMeisaiChanged(value, New CurrentHasuSyoriMeisaiChangedEventArgs(端数処理設定対象.表題_単位当り金額.ToString("F"), value))
         End Set

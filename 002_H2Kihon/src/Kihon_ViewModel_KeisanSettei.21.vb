@@ -35,7 +35,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
             End If
             Dim x10_選択ItemsResult As List(Of H2Classes.Model.Row_T400) = Get_端数処理選択リストFromT400()
-            Dim c10_端数処理CollectionFromHasuSyoriCollection = New ItemPropertyChangedObservableCollection(Of H2Classes.Model.row_KeisanSettei_HasuSyori)
+            Dim c10_端数処理CollectionFromHasuSyoriCollection = New ItemPropertyChangedObservableCollection(Of Kihon_Model.row_KeisanSettei_HasuSyori)
             Dim c20_端数処理CollectionFromMeisaiCollection = New ItemPropertyChangedObservableCollection(Of H2Classes.Model.Row_KeisanSettei_Meisai)
             Dim Item0 = New 端数処理to端数処理Parameter変換Items
             'M035を分解して計算設定明細項目を中に充てる

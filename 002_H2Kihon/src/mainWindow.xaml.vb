@@ -586,7 +586,8 @@ Partial Public Class d
         End Try
     End Sub
 
-    Private Sub Button_積算1_Click(sender As Object)
+    Private Sub Button_積算1_Click(sender As Object, e As RoutedEventArgs)
+        change積算(1)
     End Sub
 
     Public Function 複数設計書_入力チェック_False()

@@ -12,8 +12,8 @@ Partial Public Class Master_View_KeisanSettei
     Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
     Implements IDisposable
 
-    Private myEventlog As FenleTra.Common.DalteNix.ElvoBex
-    Private myFilelog As FenleTra.Common.DalteNix.DordaVia
+    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
+    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
     Private Global_Variable As H2Classes.Model.Global_Variable
 #Region "プロパティ"
     Private _linkPasteRowMenuItem As System.Windows.Controls.MenuItem
@@ -30,8 +30,8 @@ Partial Public Class Master_View_KeisanSettei
 
     Sub New()
 
-        myEventlog = TryCast(Application.Current.Properties("eventlog"), FenleTra.Common.DalteNix.ElvoBex)
-        myFilelog = TryCast(Application.Current.Properties("filelog"), FenleTra.Common.DalteNix.DordaVia)
+        myEventlog = TryCast(Application.Current.Properties("eventlog"), SkClasses.Common.SkLog.SKEventLog)
+        myFilelog = TryCast(Application.Current.Properties("filelog"), SkClasses.Common.SkLog.SKFileLog)
         Global_Variable = TryCast(Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
         ' この呼び出しは、デザイナーで必須です。
         InitializeComponent()
@@ -41,8 +41,8 @@ Partial Public Class Master_View_KeisanSettei
     End Sub
 
     Sub New(vm As H2Classes.ViewModel.ViewModel_KeisanSettei)
-        myEventlog = TryCast(Application.Current.Properties("eventlog"), FenleTra.Common.DalteNix.ElvoBex)
-        myFilelog = TryCast(Application.Current.Properties("filelog"), FenleTra.Common.DalteNix.DordaVia)
+        myEventlog = TryCast(Application.Current.Properties("eventlog"), SkClasses.Common.SkLog.SKEventLog)
+        myFilelog = TryCast(Application.Current.Properties("filelog"), SkClasses.Common.SkLog.SKFileLog)
         Global_Variable = TryCast(Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
         ' この呼び出しは、デザイナーで必須です。
         InitializeComponent()

@@ -67,7 +67,7 @@ Partial Public Class Select_View
             Return _select_View_UserControl.Ribbon
         End Get
     End Property
-    Protected _select_View_UserControl As H2.Select.h
+    Protected _select_View_UserControl As H2.Select.Select_View_UserControl
     Private _SelectedItems As List(Of Row_Select_Base)
     Public Sub New()
         '********************************************************************************

@@ -490,8 +490,8 @@ Public Class Select_ViewModel_Data_基礎単価
             'Update開始
             ConvertDataTableToCsv(lstT216, "C:\work\T216.txt")
 
-            Dim dbconn As New Data.OleDb.OleDbConnection
-            Dim dbcom As New Data.OleDb.OleDbCommand
+            Dim dbconn As New System.Data.OleDb.OleDbConnection
+            Dim dbcom As New System.Data.OleDb.OleDbCommand
             dbconn.ConnectionString = _dm_User._strConnectionString
             dbcom.Connection = dbconn
             dbconn.Open()
@@ -529,11 +529,11 @@ Public Class Select_ViewModel_Data_基礎単価
                                             & ") And ((T216.D001) = ?));"
                 dbcom.CommandText = str開発登録更新
                 dbcom.Parameters.Clear()
-                dbcom.Parameters.Add("@M900", Data.OleDb.OleDbType.VarWChar).Value = objM900値
-                dbcom.Parameters.Add("@L000", Data.OleDb.OleDbType.Integer).Value = int設計書No
-                dbcom.Parameters.Add("@L001", Data.OleDb.OleDbType.Integer).Value = int親No
-                dbcom.Parameters.Add("@D000", Data.OleDb.OleDbType.Date).Value = d運用開始年月
-                dbcom.Parameters.Add("@D001", Data.OleDb.OleDbType.Date).Value = d有効終了年月
+                dbcom.Parameters.Add("@M900", System.Data.OleDb.OleDbType.VarWChar).Value = objM900値
+                dbcom.Parameters.Add("@L000", System.Data.OleDb.OleDbType.Integer).Value = int設計書No
+                dbcom.Parameters.Add("@L001", System.Data.OleDb.OleDbType.Integer).Value = int親No
+                dbcom.Parameters.Add("@D000", System.Data.OleDb.OleDbType.Date).Value = d運用開始年月
+                dbcom.Parameters.Add("@D001", System.Data.OleDb.OleDbType.Date).Value = d有効終了年月
                 dbcom.ExecuteNonQuery()
                 Trace.WriteLine("Update:" & lstT216.Count & " ： " & intCount)
             Next

@@ -133,8 +133,8 @@ Public Class Select_View_Base
                     Me.SelectedItem_HyoujyunUser = ""
                 End If
             Catch ex As Exception
-                myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-                myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+                myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+                myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
             End Try
 
         End Set
@@ -414,8 +414,8 @@ Public Class Select_View_Base
             End If
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
 
     End Sub
@@ -489,8 +489,8 @@ Public Class Select_View_Base
                 Me.GcSpreadGrid_Meisai.ItemsSource = Nothing
             End If
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
 
         Return True
@@ -598,8 +598,8 @@ Public Class Select_View_Base
                 End Sub, System.Windows.Threading.DispatcherPriority.Loaded)
             Me.GcSpreadGrid_Meisai.Locked = True
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
@@ -649,8 +649,8 @@ Public Class Select_View_Base
 
             RaiseEvent ConfirmValue(gc.SelectedItem)
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
     ''' <summary>
@@ -843,8 +843,8 @@ Public Class Select_View_Base
         Try
             SS_SizeChanged_sub()
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
     ''' <summary>
@@ -858,8 +858,8 @@ Public Class Select_View_Base
                 If blance > 0 Then Me.GcSpreadGrid_Meisai.Columns(0).Width = blance
             End If
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
 
     End Sub
@@ -974,8 +974,8 @@ Public Class Select_View_Base
                                           End Sub, System.Windows.Threading.DispatcherPriority.Loaded)
             End If
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 End Class

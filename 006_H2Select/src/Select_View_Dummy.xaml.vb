@@ -11,6 +11,7 @@ Imports SkClasses.WPF.TextBoxDoubleClickDragCopy
 Imports System.Windows
 Imports H2.Kiniri
 Imports System.Windows.Media
+Imports h = H2.Select.Select_View_UserControl
 
 
 ''' <summary>

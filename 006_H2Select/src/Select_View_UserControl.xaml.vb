@@ -1,16 +1,11 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Controls.Primitives
+Imports h = H2.Select.Select_View_UserControl
 
-Partial Public Class h
+Partial Public Class Select_View_UserControl
     Inherits UserControl
 
-    Friend WithEvents Button_検索開始 As Button
-    Friend WithEvents Button3 As Button
-    Friend WithEvents Button_明細 As Button
-    Friend WithEvents button_OK As Button
-    Friend WithEvents Button_階層を検索 As Button
-    Friend WithEvents Button_確定 As Button
 
     Public Delegate Sub usercontrolから閉じるEventHandler()
     Public Delegate Sub 画面閉じるEventHandler()

@@ -33,34 +33,9 @@ Imports GrapeCityJP.SpreadGrid.Input.Commands
 
 Imports H2.[Select]
 
-Partial Public Class h
+Partial Public Class Select_View_UserControl
     Inherits System.Windows.Controls.UserControl
 
-    Friend WithEvents Select_View_UserControl As H2.[Select].h
-    Friend WithEvents GridRoot As System.Windows.Controls.Grid
-    Friend WithEvents Ribbon As Microsoft.Windows.Controls.Ribbon.Ribbon
-    Friend WithEvents HomeTab As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents RibbonGroup_階層明細開く As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents Button_Open_Kaisou As System.Windows.Controls.Button
-    Friend WithEvents Button_Open_Meisai As System.Windows.Controls.Button
-    Friend WithEvents RibbonGroup_複数選択 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents Button_multiSelect As System.Windows.Controls.Button
-    Friend WithEvents RibbonGroup_歩掛年月日 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents DatePicker_歩掛年月日 As System.Windows.Controls.DatePicker
-    Friend WithEvents RibbonGroup_検索 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents TextBox_検索 As System.Windows.Controls.TextBox
-    Friend WithEvents RibbonGroup_テスト用 As Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents RibbonButton_基礎単価選択 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents RibbonTab_表示 As Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents Panel_基礎単価検索 As System.Windows.Controls.StackPanel
-    Friend WithEvents Grid_検索キーワードパネル As System.Windows.Controls.Grid
-    Friend WithEvents TextBox_検索キーワード_名称規格_入力文字列 As SkClasses.WPF.Windows.Controls.ExAutoCompleteBox
-    Friend WithEvents ComboBox_単位 As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_コード As System.Windows.Controls.TextBox
-    Friend WithEvents Button_全体検索 As System.Windows.Controls.Button
-    Friend WithEvents CheckBox_単価表 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_基礎単価 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_損料単価 As System.Windows.Controls.CheckBox
 
 #Region "設定 private"
     ''' <summary>

@@ -17,7 +17,7 @@ Imports Microsoft.Win32
 
 Partial Public Class H2_JyokeSentaku
     Inherits Window
-    Implements IDisposable, IComponentConnector, IStyleConnector
+    Implements IDisposable
 
     Private Sub Label_コード_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs)
         If _blnDoubleClickF Then

@@ -465,7 +465,7 @@ Partial Public Class H2_JyokeSentaku
                     aBuf.選択条件 = aBuf.選択条件
                     H2_SP_Yobidashi.gbln詳細な指定_データF = True
                     aBuf.詳細な指定 = aBuf.詳細な指定
-                    Call aBuf.詳細な指定_データ()
+                    Dim str詳細な指定_データ As String = aBuf.詳細な指定_データ
                     aBuf.選択番号 = aBuf.選択番号
                 Next
                 H2_SP_Yobidashi.gbln選択条件F = False

@@ -15,9 +15,7 @@ Partial Public Class H2_JyokeSentaku
 #Region "変数"
 
     ''' <summary>発注者名</summary>
-    Public Property _strHacyusya As String
     ''' <summary>設定用辞書</summary>
-    Public Property _dic設定 As Dictionary(Of String, Object)
 
 #End Region
 

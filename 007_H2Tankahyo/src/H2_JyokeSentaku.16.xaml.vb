@@ -13,8 +13,6 @@ Partial Public Class H2_JyokeSentaku
 
 #Region " 変数 property 定数 "
 
-    Public Property _strHacyusya As String
-    Public Property _dic設定 As Dictionary(Of String, Object)
 
 #End Region
 

@@ -28,11 +28,9 @@ Imports H2.SekisanMeisai
 Partial Public Class H2_JyokeSentaku
     Inherits System.Windows.Window
 
-    Public Property _strHacyusya As String
 
 
 #Region "プロパティ"
-    Public Property _dic設定 As Dictionary(Of String, Object)
 
 #End Region
 

@@ -15,8 +15,6 @@ Partial Public Class H2_JyokeSentaku
     Inherits System.Windows.Window
     Implements System.IDisposable
 
-    Public Property _strHacyusya As String
-    Public Property _dic設定 As Dictionary(Of String, Object)
 
 
     Private Function menuItem追加() As Boolean

@@ -10,9 +10,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Partial Public Class H2_JyokeSentaku
     Inherits System.Windows.Window
 
-    Public Property _strHacyusya As String
 
-    Public Property _dic設定 As Dictionary(Of String, Object)
 
 
 #Region " 項目選択 "

@@ -38,7 +38,7 @@ Partial Public Class H2_JyokeSentaku
             ' A run starting at row 0 starts with no insertion offset.
             If intGyo_Jyoken = 0 Then intGyo_Jyoken_Hosei = 0 '20200818 Add
 
-            Dim objTankahyo_View As New H2.Select.H2_ViewModelClass 'GYOMAXJY
+            Dim objTankahyo_View As New H2_ViewModelClass 'GYOMAXJY
             Dim lstJyokenList As New List(Of ListClass)
             Dim JyokenJID As New H2_SP_JyokenJIdo
             Dim lstJyoken As New List(Of JyokenClass)

@@ -13,9 +13,7 @@ Partial Public Class H2_JyokeSentaku
     ''' 呼び出し元から渡される発注者
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property _strHacyusya As String                          ' 20200423 変更 追加
 
-    Public Property _dic設定 As Dictionary(Of String, Object)  'Xamlで使うため
 
 #Region "コンボボックスの選択メソッド"
     ''' <summary>

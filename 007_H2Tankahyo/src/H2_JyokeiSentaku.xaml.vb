@@ -17,7 +17,7 @@ Imports System.Windows.Markup
 Partial Public Class H2_JyokeSentaku
 
     Inherits System.Windows.Window
-    Implements System.IDisposable, System.Windows.Markup.IComponentConnector, System.Windows.Markup.IStyleConnector
+    Implements System.IDisposable
 
 
 End Class

@@ -14,8 +14,6 @@ Partial Public Class H2_JyokeSentaku
     ''' Keys such as 自動積み上げ and 適用基準単価 are read with the indexer. A missing key throws, and the
     ''' checks then return False.
     ''' </summary>
-    Public Property _dic設定 As Dictionary(Of String, Object)
-    Public Property _resultMode As String
 
 #Region "単価表明細_単位チェック"
     Private Function 単価表明細_単位チェック(lstTankahyoMeisai As List(Of Tankahyou_Meisai)) As Boolean
@@ -313,12 +311,12 @@ Partial Public Class H2_JyokeSentaku
             ' change that call makes to gdict421 or gdicGakusyu is therefore overwritten.
             dic.dicCopy(dic111, gdict421)
             dic.dicCopy(dicGakusyu, gdicGakusyu)
-            割増_損耗費引継ぎ_準備()
+            割増_損耗費引継ぎ_準備("")
             ' -2 turns the close into a cancel. The flag is reset to 0 first, and the snapshot
             ' restore and T040 update are skipped.
             If gintautotan = -2 Then
                 gintautotan = 0
-                btnCancel_sub()
+                btnCancel_sub("cancel")
                 Exit Sub
             End If
             ' The loop runs over a copy because entries of gdicT040 are reassigned inside it.

@@ -396,7 +396,7 @@ Partial Public Class H2_SP_JyokenJIdo
                                                     strPDF条件 As String,
                                                     str発注者_条件 As String,
                                                     strTitle As String,
-                                                    lstJyokenMeisai As List(Of JyokenClasses.Jyoken_Meisai)
+                                                    lstJyokenMeisai As List(Of Jyoken_Meisai)
                                                    ) As String
 
         Try

@@ -2,9 +2,6 @@ Imports System.Windows
 
 Partial Public Class H2_SP_Keisan
 
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Private skData As SkClasses.Common.SkStringMath.SkStringData
 
     ''' <summary>
     ''' 条件名の数字 x 実数入力値(例：距離:220(実数入力_範囲_0))

@@ -1,4 +1,4 @@
-Imports SkClasses.Common
+﻿Imports SkClasses.Common
 Imports H2.Tankahyo.SekisanCommon
 
 Partial Public Class H2_SP_Yobidashi
@@ -271,6 +271,7 @@ Partial Public Class H2_SP_Yobidashi
         標準
         広島非表示
         広島見積単価
+        土研見積単価
     End Enum
 
 End Class

@@ -173,12 +173,12 @@ Partial Public Class H2_SP_Yobidashi
             gdicT010.Clear()
             gdic参照コード.Clear()
 
-            Global_H2Select.gdicSelectedJoken.Clear()
-            Global_H2Select.gdicSelecteditiran.Clear()
+            gdicSelectedJoken.Clear()
+            gdicSelecteditiran.Clear()
 
-            Global_H2Select.gdicHikitugiJyoken.Clear()
+            gdicHikitugiJyoken.Clear()
             ' -1 marks that no handed-over condition is selected.
-            Global_H2Select.gintHikitugiJyoken = -1
+            gintHikitugiJyoken = -1
 
             glstsp_Keisu.Clear()
             gdic設定.Clear()
@@ -189,8 +189,8 @@ Partial Public Class H2_SP_Yobidashi
             gdic追加コンボリスト.Clear()
             gdic発注者別_基準単価.Clear()
 
-            Global_Tankahyo_Bill.gintautotan = 0
-            Global_Tankahyo_Bill.gintautotan_新規 = 0
+            gintautotan = 0
+            gintautotan_新規 = 0
             gstrMode_sub = ""
             gintMitumjoriHyoji = 0
             ' The in-house mode flag is reset to 1, not 0. 計上明細 overrides it only when a numeric
@@ -203,8 +203,8 @@ Partial Public Class H2_SP_Yobidashi
             gintGamenNo = -1
             gintjyoukentab = 0
             gstrSaiKeisanOkikaeInfo = ""
-            Global_Tankahyo_Bill.gstrSaiKeisanMitumoriTanka = ""
-            Global_Tankahyo_Bill.gblnSaiKeisanMitumoriTankaNG = False
+            gstrSaiKeisanMitumoriTanka = ""
+            gblnSaiKeisanMitumoriTankaNG = False
             gstrPDF条件 = ""
             gstrPDF条件_Work = ""
             gstr単価表名 = ""
@@ -223,10 +223,10 @@ Partial Public Class H2_SP_Yobidashi
             glstKisotanka.Clear()
             _dicAtaiKijyun.Clear()
             _dic設定ワーク.Clear()
-            Global_H2Select.gdic条件置換_タイトル.Clear()
-            Global_H2Select.gdic条件置換_選択項目.Clear()
+            gdic条件置換_タイトル.Clear()
+            gdic条件置換_選択項目.Clear()
             gbln変更更新 = False
-            Global_H2Select.gbln積上単価表の直接照合に継続を適用する単価表 = False
+            gbln積上単価表の直接照合に継続を適用する単価表 = False
             gstr自動確定ログ = ""
             gintgakusyujoken = 0
 
@@ -303,7 +303,7 @@ Partial Public Class H2_SP_Yobidashi
         Dim dic As New Dictionary
         Dim str一覧定義_全 As String = ""
         If dicNet.ContainsKey("一覧定義") Then str一覧定義_全 = dicNet("一覧定義")
-        Dim wnd As New H2Classes.View.View_Hosyu_Jyoken
+        Dim wnd As New View_Hosyu_Jyoken
         Dim clsJyoken As New H2Classes.Model.JyokenClass
         wnd.dic設定 = gdic設定
         wnd.str一覧定義_全 = str一覧定義_全
@@ -344,7 +344,7 @@ Partial Public Class H2_SP_Yobidashi
         'ProKubuの設定
         Global_Protect.ProKubu = CInt(dic.ValueGet(gdic設定, "prokubu", 0))
 
-        Dim wnd As New H2Classes.View.View_Hosyu_kisoItiran
+        Dim wnd As New View_Hosyu_kisoItiran
         wnd.lstKensakuTaisyoMeisai = _lstKensakuTaisyoMeisai
         wnd.str一覧定義名 = ""
         wnd.dic設定 = dic設定

@@ -19,7 +19,7 @@ Partial Public Class H2_SP_Yobidashi
     Private Function dic設定のチェック(ByRef dic設定 As Dictionary(Of String, Object), ByRef strHacyusya As String) As Boolean
         Try
             Dim dic As New SkClasses.Common.Dictionary
-            Dim vm As New H2Classes.ViewModel.H2_ViewModelClass
+            Dim vm As New H2_ViewModelClass
             ParaCheck("自動積み上げ", "しない", dic設定)
 
             ParaCheck("条件_発注者", gstr条件_発注者, dic設定)

@@ -1,4 +1,4 @@
-#Region "インポート"
+﻿#Region "インポート"
 
 Imports H2.Sekisan.Common.SekisanFunctions
 Imports H2.Sekisan.H2_SekiSan_Tool
@@ -138,14 +138,6 @@ Friend Shared gblnEH公土研 As Boolean = False
     Friend Shared gblnH2Mode As Boolean = True '2025.06.10 H2固定でいいかな?
     Friend Shared gblnIH速度改善 As Boolean = False
     Friend Shared gstr自動確定ログ As String = ""
-
-    Friend Enum TorokuTankaHyoji
-        標準 = 0
-        精工 = 1
-        精工_25 = 2
-        建設物価_25 = 3
-        時間比例 = 4
-    End Enum
 
     ''' <summary>
     ''' 0 here is TorokuTankaHyoji.標準.

@@ -267,7 +267,7 @@ Partial Public Class H2_SP_Yobidashi
             ' After this message the End statement terminates the whole application, so
             ' callers never receive the return value.
             System.Windows.Forms.MessageBox.Show(files条件_txt.Count & "件の変換を終わりました。")
-            End
+            Environment.Exit(0) ' (End is not allowed in a library; this ends the process the same way)
             Return True
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)

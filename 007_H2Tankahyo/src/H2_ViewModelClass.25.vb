@@ -79,7 +79,7 @@ Partial Public Class H2_ViewModelClass
 
             Dim strRetSPKijyunCode = hvm.コード_先頭3バイト削除(strSPKijyun_Code.Trim)
 
-            For Each str In str損率補正対象名
+            For Each str As String In str損率補正対象名
 
                 ' The match is a case-insensitive substring test, so a listed code matches any
                 ' stripped SP code that contains it anywhere. The Return below makes the first

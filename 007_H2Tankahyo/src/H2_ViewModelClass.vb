@@ -148,7 +148,7 @@ Partial Public Class H2_ViewModelClass
             If String.IsNullOrWhiteSpace(skData.PrmGet(str新年度, "鏡")) = False Then
                 ViewModel_Jacic.変換正規化To物調_CSV(strTemp, str新年度, Sp_Jyoken_新)
             End If
-            For Each str In Split(strTemp, vbCrLf)
+            For Each str As String In Split(strTemp, vbCrLf)
                 If String.IsNullOrWhiteSpace(str) Then Continue For
                 Sp_Jyoken_新.Add(cls_H2_SP_Models.Get_SP_keisu(str))
             Next
@@ -156,7 +156,7 @@ Partial Public Class H2_ViewModelClass
             If String.IsNullOrWhiteSpace(skData.PrmGet(str旧年度, "鏡")) = False Then
                 ViewModel_Jacic.変換正規化To物調_CSV(strTemp, str旧年度, Sp_Jyoken_旧)
             End If
-            For Each str In Split(strTemp, vbCrLf)
+            For Each str As String In Split(strTemp, vbCrLf)
                 If String.IsNullOrWhiteSpace(str) Then Continue For
                 Sp_Jyoken_旧.Add(cls_H2_SP_Models.Get_SP_keisu(str))
             Next
@@ -226,7 +226,7 @@ Partial Public Class H2_ViewModelClass
                     Dim strReader = Split(strCsv, vbCrLf)
 
                     Dim cls_H2_SP_Models As New H2Classes.Model.H2_SP_Models
-                    For Each str In strReader
+                    For Each str As String In strReader
                         If String.IsNullOrWhiteSpace(str) Then Continue For
                         Dim Sp_Jyoken As New H2Classes.Model.JyokenClass
                         Sp_Jyoken = cls_H2_SP_Models.Get_SP_keisu(str)

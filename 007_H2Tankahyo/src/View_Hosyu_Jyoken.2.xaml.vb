@@ -13,44 +13,22 @@ Partial Public Class View_Hosyu_Jyoken
 
 #Region "初期設定"
 
-    Private _lstJyokenClass As List(Of JyokenClass)
 
     ''' <summary>
     ''' Windowプロパティ設定　Dictionary
     ''' </summary>
-    Public Property dic設定 As Dictionary(Of String, Object)
 
-    Private _str一覧定義_全 As String
 
     ''' <summary>
     ''' Row index from the previous selection change, starting at 0.
     ''' </summary>
-    Private _intRoeOld As Integer
 
 #End Region
 
-    Private _lstKensakuTaisyoMeisai As List(Of KensakuTaisyoMeisai_Model)
 
-    Private _lst検索対象 As List(Of 検索対象)
 
-    Private _dic階層All As Dictionary(Of Integer, String)
 
-    Private _blnTextBox_コード_一覧定義_TextChangedF As Boolean
 
-    Friend WithEvents TabControl_設定 As System.Windows.Controls.TabControl
-    Friend WithEvents Grid_検索結果 As System.Windows.Controls.Grid
-    Friend WithEvents Label_spKubun As System.Windows.Controls.Label
-    Friend WithEvents ComboBox_spKubun As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_タイトル名 As System.Windows.Controls.TextBox
-    Friend WithEvents GcSpreadGrid_コード_一覧定義 As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents StackPanel_一覧定義選択 As System.Windows.Controls.StackPanel
-    Friend WithEvents TextBox_検索コード As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_spKubun_旧 As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_タイトル名_旧 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_コード_一覧定義_旧 As System.Windows.Controls.TextBox
-    Friend WithEvents ExDataGrid_検索結果 As SkClasses.WPF.Windows.Controls.ExDataGrid
-    Friend WithEvents TextBlock_項目名 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_説明 As System.Windows.Controls.TextBox
 
 #Region "イベント"
 

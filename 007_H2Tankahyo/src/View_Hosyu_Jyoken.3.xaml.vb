@@ -14,14 +14,12 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 Partial Public Class View_Hosyu_Jyoken
     Inherits System.Windows.Window
 
-    Private Global_Protect As SkProtection.SkProtection.SkProtection_GI
 
 #Region "コンボボックス【基準コード】【CSV Plus項目】【区分】"
 #End Region
 #Region "str一覧定義_全 "
 #End Region
 #Region "_str一覧定義_選択"
-    Private _str一覧定義_選択 As String
 #End Region
 
 #Region "_lstKensakuTaisyoMeisai"
@@ -30,14 +28,6 @@ Partial Public Class View_Hosyu_Jyoken
 #Region "_lst検索対象 "
 #End Region
 
-    Friend WithEvents TextBox_追加行数 As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_一覧定義選択 As Select_View_ComboBox
-    Friend WithEvents TextBox_検索キーワード As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_除外検索キーワード As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_有効キーワード As System.Windows.Controls.TextBox
-    Friend WithEvents Label_所用時間 As System.Windows.Controls.Label
-    Friend WithEvents Label_対象データ As System.Windows.Controls.Label
-    Friend WithEvents Label_検索エンジン As System.Windows.Controls.Label
 
     ''' <summary>
     ''' Merges codes into the active cell of the list-definition column. The cell holds

@@ -12,45 +12,8 @@ Imports GrapeCity.Windows.SpreadGrid.Print
 Partial Public Class View_Hosyu_Jyoken
     Inherits System.Windows.Window
 
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Private skData As SkStringData
 
-    Private _bln編集F As Boolean
 
-    Friend WithEvents GcSpreadGrid_CsvPlus As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents CheckBox_締固め密度 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_締固め密度_国 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_締固め密度_都 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_変数_締固め密度 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_変数_締固め密度_国 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_変数_締固め密度_都 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_厚み補正 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_厚み補正_国 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_厚み補正_都 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_変数_厚み補正 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_変数_厚み補正_国 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_変数_厚み補正_都 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_散布量補正 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_散布量補正 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_乳剤補正 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_乳剤補正 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_全明細補正 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_全明細補正 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_削除 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_下限 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_下限_含 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_下限 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_上限 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox_上限_含 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_上限 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_表示 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_表示 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_単価係数 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_単価係数 As System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_ブロック数 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_ブロック数 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBlock_編集 As System.Windows.Controls.TextBlock
 
     Private Sub TextBox_厚み補正_都_TextChanged(sender As Object, e As System.Windows.Controls.TextChangedEventArgs)
         Try

@@ -510,6 +510,11 @@ Partial Public Class Global_Const_発注者マスター
         Public Property 週休補正区分 As String = ""
         Public Property 階層 As String = ""
         Public Property 週休補正係数Dictionary As New Dictionary(Of String, String)
+        ''' <summary>The text the entry is listed under.</summary>
+        Public Property DisplayLabel As String = ""
+        ''' <summary>The group the entry is listed in (its 階層 group); below 0 for none.</summary>
+        Public Property 階層GroupNo As Integer = -1
+        Public Property 階層GroupName As String = ""
 
         ''' <summary>
         ''' The 週休補正係数_* items of the parameter string, keys kept with their prefix; empty when there are none.
@@ -527,7 +532,7 @@ Partial Public Class Global_Const_発注者マスター
         End Function
 
         Public Overrides Function ToString() As String
-            Return If(String.IsNullOrEmpty(Name), 週休補正区分, Name)
+            Return If(String.IsNullOrEmpty(DisplayLabel), If(String.IsNullOrEmpty(Name), 週休補正区分, Name), DisplayLabel)
         End Function
     End Class
 

@@ -118,13 +118,75 @@ Namespace H2Classes.Model
 
         Public Shared Property Isプログラム区分別色設定有り As Boolean = False
 
-        Public Shared Property BackgroundColor_WindowBase As String = SystemColors.WindowColor.ToString
-        Public Shared Property BackgroundColor_SelectedTabItem As String = SystemColors.WindowColor.ToString
-        Public Shared Property BackgroundColor_NormalTabItem As String = SystemColors.ControlColor.ToString
-        Public Shared Property BackgroundColor_Label As String = SystemColors.ControlColor.ToString
-        Public Shared Property BackgroundColor_WindowButtonPannel As String = SystemColors.ControlColor.ToString
-        Public Shared Property ForegroundColor_WindowBase As String = SystemColors.WindowTextColor.ToString
-        Public Shared Property ForegroundColor_Label As String = SystemColors.ControlTextColor.ToString
+        Private Shared _BackgroundColor_WindowBase As String = Nothing
+        Public Shared Property BackgroundColor_WindowBase As String
+            Get
+                Return If(_BackgroundColor_WindowBase, SystemColors.WindowColor.ToString)
+            End Get
+            Set(value As String)
+                _BackgroundColor_WindowBase = value
+            End Set
+        End Property
+
+        Private Shared _BackgroundColor_SelectedTabItem As String = Nothing
+        Public Shared Property BackgroundColor_SelectedTabItem As String
+            Get
+                Return If(_BackgroundColor_SelectedTabItem, SystemColors.WindowColor.ToString)
+            End Get
+            Set(value As String)
+                _BackgroundColor_SelectedTabItem = value
+            End Set
+        End Property
+
+        Private Shared _BackgroundColor_NormalTabItem As String = Nothing
+        Public Shared Property BackgroundColor_NormalTabItem As String
+            Get
+                Return If(_BackgroundColor_NormalTabItem, SystemColors.ControlColor.ToString)
+            End Get
+            Set(value As String)
+                _BackgroundColor_NormalTabItem = value
+            End Set
+        End Property
+
+        Private Shared _BackgroundColor_Label As String = Nothing
+        Public Shared Property BackgroundColor_Label As String
+            Get
+                Return If(_BackgroundColor_Label, SystemColors.ControlColor.ToString)
+            End Get
+            Set(value As String)
+                _BackgroundColor_Label = value
+            End Set
+        End Property
+
+        Private Shared _BackgroundColor_WindowButtonPannel As String = Nothing
+        Public Shared Property BackgroundColor_WindowButtonPannel As String
+            Get
+                Return If(_BackgroundColor_WindowButtonPannel, SystemColors.ControlColor.ToString)
+            End Get
+            Set(value As String)
+                _BackgroundColor_WindowButtonPannel = value
+            End Set
+        End Property
+
+        Private Shared _ForegroundColor_WindowBase As String = Nothing
+        Public Shared Property ForegroundColor_WindowBase As String
+            Get
+                Return If(_ForegroundColor_WindowBase, SystemColors.WindowTextColor.ToString)
+            End Get
+            Set(value As String)
+                _ForegroundColor_WindowBase = value
+            End Set
+        End Property
+
+        Private Shared _ForegroundColor_Label As String = Nothing
+        Public Shared Property ForegroundColor_Label As String
+            Get
+                Return If(_ForegroundColor_Label, SystemColors.ControlTextColor.ToString)
+            End Get
+            Set(value As String)
+                _ForegroundColor_Label = value
+            End Set
+        End Property
 
 #End Region
 

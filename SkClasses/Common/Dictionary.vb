@@ -7,9 +7,7 @@ Namespace SkClasses.Common
     ''' `Dictionary` with no type arguments in the parts means this class.
     ''' </summary>
     Public Class Dictionary
-#If HK_DICT Then
         Inherits DORVEVIA.Maintenance.Dictionary
-#End If
 
     End Class
 

@@ -20,11 +20,11 @@ Namespace My
         ''' Returns information about the current application.
         ''' </summary>
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>
-        Friend ReadOnly Property Application() As Application
+        Friend ReadOnly Property Application() As Global.H2.Maintenance.Application
             Get
                 ' The result is Nothing when no WPF Application is running, and the cast fails if
                 ' Current is not of this project's Application type.
-                Return CType(Global.System.Windows.Application.Current, Application)
+                Return CType(Global.System.Windows.Application.Current, Global.H2.Maintenance.Application)
             End Get
         End Property
 

@@ -56,6 +56,32 @@ Namespace My
             End Set
         End Property
         
+        ''' <summary>Server of the blank list database 000000.mdb (H2_ListAccdb.FileExist).</summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://updates.example/")>  _
+        Public Property ダウンロードサーバー() As String
+            Get
+                Return CType(Me("ダウンロードサーバー"),String)
+            End Get
+            Set
+                Me("ダウンロードサーバー") = value
+            End Set
+        End Property
+        
+        ''' <summary>Second server of 000000.mdb, tried when the first fails.</summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://mirror.example/")>  _
+        Public Property ミラーサーバー() As String
+            Get
+                Return CType(Me("ミラーサーバー"),String)
+            End Get
+            Set
+                Me("ミラーサーバー") = value
+            End Set
+        End Property
+        
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString),  _

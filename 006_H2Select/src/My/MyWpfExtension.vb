@@ -14,7 +14,10 @@ Namespace My
         ''' </summary>
         Private s_Computer As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.Devices.Computer)
         Private s_User As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.ApplicationServices.User)
-        Private s_Windows As New ThreadSafeObjectProvider(Of MyWindows)
+        ''' <summary>Made on first use, so My.Computer / My.User work where WPF is absent.</summary>
+        Private NotInheritable Class WindowsHolder
+            Friend Shared ReadOnly s_Windows As New ThreadSafeObjectProvider(Of MyWindows)
+        End Class
         Private s_Log As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.Logging.Log)
 
         <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
@@ -47,7 +50,7 @@ Namespace My
         Friend ReadOnly Property Windows() As MyWindows
             <Global.System.Diagnostics.DebuggerHidden()> _
             Get
-                Return s_Windows.GetInstance()
+                Return WindowsHolder.s_Windows.GetInstance()
             End Get
         End Property
 
@@ -116,7 +119,7 @@ Namespace My
                 Return MyBase.GetHashCode
             End Function
             <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Friend Overloads Function GetType() As Global.System.Type
+            Friend Overloads Function [GetType]() As Global.System.Type
                 Return GetType(MyWindows)
             End Function
             <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
@@ -126,211 +129,8 @@ Namespace My
 
 
 
-            ''' <summary>
-            ''' Reading creates the window on first use and caches it in the field. Setting accepts
-            ''' only Nothing, which drops the cache so that the next read builds a new window. For
-            ''' example, after My.Windows.Select_View = Nothing, the next read returns a fresh
-            ''' Select_View.
-            ''' </summary>
-            Public Property Select_View() As Select_View
-                Get
-                    Me.m_Select_View = Create__Instance__(Of Select_View)(Me.m_Select_View)
-                    Return Me.m_Select_View
-                End Get
-                Set(ByVal value As Select_View)
-                    ' Assigning the instance already held is a no-op, even though it is not
-                    ' Nothing.
-                    If (value Is Me.m_Select_View) Then Return
-                    ' Any other non-Nothing value throws, so a window cannot be swapped in from
-                    ' outside.
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View)
-                End Set
-            End Property
-            ''' <summary>
-            ''' The field is public but hidden from IntelliSense. Writing it directly skips the
-            ''' Nothing-only check in the setter.
-            ''' </summary>
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View As Select_View
-
-
-            ''' <summary>
-            ''' Same create-on-read, clear-on-Nothing behaviour as Select_View.
-            ''' </summary>
-            Public Property Select_View_Dummy() As Select_View_Dummy
-                Get
-                    Me.m_Select_View_Dummy = Create__Instance__(Of Select_View_Dummy)(Me.m_Select_View_Dummy)
-                    Return Me.m_Select_View_Dummy
-                End Get
-                Set(ByVal value As Select_View_Dummy)
-                    If (value Is Me.m_Select_View_Dummy) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_Dummy)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_Dummy As Select_View_Dummy
-
-
-            Public Property Select_View_Files() As Select_View_Files
-                Get
-                    Me.m_Select_View_Files = Create__Instance__(Of Select_View_Files)(Me.m_Select_View_Files)
-                    Return Me.m_Select_View_Files
-                End Get
-                Set(ByVal value As Select_View_Files)
-                    If (value Is Me.m_Select_View_Files) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_Files)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_Files As Select_View_Files
-
-
-            Public Property Select_View_ListBox() As Select_View_ListBox
-                Get
-                    Me.m_Select_View_ListBox = Create__Instance__(Of Select_View_ListBox)(Me.m_Select_View_ListBox)
-                    Return Me.m_Select_View_ListBox
-                End Get
-                Set(ByVal value As Select_View_ListBox)
-                    If (value Is Me.m_Select_View_ListBox) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_ListBox)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_ListBox As Select_View_ListBox
-
-
-            ''' <summary>
-            ''' The property name, field name and type name must all match the window class exactly,
-            ''' including the Japanese part.
-            ''' </summary>
-            Public Property Select_View_xaml_マスター() As Select_View_xaml_マスター
-                Get
-                    Me.m_Select_View_xaml_マスター = Create__Instance__(Of Select_View_xaml_マスター)(Me.m_Select_View_xaml_マスター)
-                    Return Me.m_Select_View_xaml_マスター
-                End Get
-                Set(ByVal value As Select_View_xaml_マスター)
-                    If (value Is Me.m_Select_View_xaml_マスター) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_xaml_マスター)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_xaml_マスター As Select_View_xaml_マスター
-
-
-            Public Property Select_View_xaml_単独選択画面() As Select_View_xaml_単独選択画面
-                Get
-                    Me.m_Select_View_xaml_単独選択画面 = Create__Instance__(Of Select_View_xaml_単独選択画面)(Me.m_Select_View_xaml_単独選択画面)
-                    Return Me.m_Select_View_xaml_単独選択画面
-                End Get
-                Set(ByVal value As Select_View_xaml_単独選択画面)
-                    If (value Is Me.m_Select_View_xaml_単独選択画面) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_xaml_単独選択画面)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_xaml_単独選択画面 As Select_View_xaml_単独選択画面
-
-
-            Public Property Select_View_xaml_基礎単価() As Select_View_xaml_基礎単価
-                Get
-                    Me.m_Select_View_xaml_基礎単価 = Create__Instance__(Of Select_View_xaml_基礎単価)(Me.m_Select_View_xaml_基礎単価)
-                    Return Me.m_Select_View_xaml_基礎単価
-                End Get
-                Set(ByVal value As Select_View_xaml_基礎単価)
-                    If (value Is Me.m_Select_View_xaml_基礎単価) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_xaml_基礎単価)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_xaml_基礎単価 As Select_View_xaml_基礎単価
-
-
-            Public Property Select_View_xaml_設計書() As Select_View_xaml_設計書
-                Get
-                    Me.m_Select_View_xaml_設計書 = Create__Instance__(Of Select_View_xaml_設計書)(Me.m_Select_View_xaml_設計書)
-                    Return Me.m_Select_View_xaml_設計書
-                End Get
-                Set(ByVal value As Select_View_xaml_設計書)
-                    If (value Is Me.m_Select_View_xaml_設計書) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_xaml_設計書)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_xaml_設計書 As Select_View_xaml_設計書
-
-            Public Property Select_View_一覧定義Viewer() As Select_View_一覧定義Viewer
-                Get
-                    Me.m_Select_View_一覧定義Viewer = Create__Instance__(Of Select_View_一覧定義Viewer)(Me.m_Select_View_一覧定義Viewer)
-                    Return Me.m_Select_View_一覧定義Viewer
-                End Get
-                Set(ByVal value As Select_View_一覧定義Viewer)
-                    If (value Is Me.m_Select_View_一覧定義Viewer) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_一覧定義Viewer)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_一覧定義Viewer As Select_View_一覧定義Viewer
-
-            Public Property Select_View_検索() As Select_View_検索
-                Get
-                    Me.m_Select_View_検索 = Create__Instance__(Of Select_View_検索)(Me.m_Select_View_検索)
-                    Return Me.m_Select_View_検索
-                End Get
-                Set(ByVal value As Select_View_検索)
-                    If (value Is Me.m_Select_View_検索) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_検索)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_検索 As Select_View_検索
-
-            Public Property Select_View_計算設定比較() As Select_View_計算設定比較
-                Get
-                    Me.m_Select_View_計算設定比較 = Create__Instance__(Of Select_View_計算設定比較)(Me.m_Select_View_計算設定比較)
-                    Return Me.m_Select_View_計算設定比較
-                End Get
-                Set(ByVal value As Select_View_計算設定比較)
-                    If (value Is Me.m_Select_View_計算設定比較) Then Return
-                    If (value IsNot Nothing) Then
-                        Throw New Global.System.ArgumentException("Property can only be set to Nothing")
-                    End If
-                    Me.Dispose__Instance__(Me.m_Select_View_計算設定比較)
-                End Set
-            End Property
-            <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Never)> _
-            Public m_Select_View_計算設定比較 As Select_View_計算設定比較
-
-
+            ' The window properties (My.Windows.Select_View …) are made by the compiler from the
+            ' MyGroupCollection attribute, so none is written here.
         End Class
     End Module
 End Namespace

@@ -116,15 +116,11 @@ Namespace SkClasses.Common.SkStringMath
         ''' </summary>
         Public Function Get_dicserializeValue(ByVal strSerialize As String, ByVal strSection As String, ByVal strKey As String) As String
             If String.IsNullOrWhiteSpace(strSerialize) Then Return ""
-#If HK_DICT Then
             Dim fc As New SkClasses.Common.Dictionary
             Dim dic As New Dictionary(Of String, Object)
             If fc.dicserializeReverce(0, dic, strSerialize) = False Then Return ""
             Dim strMes As String = ""
             Return fc.valueGet2(dic, strSection & "," & strKey, strMes)
-#Else
-            Return ""
-#End If
         End Function
 
 #End Region
@@ -349,39 +345,7 @@ Namespace SkClasses.Common.SkStringMath
 
 #End Region
 
-#Region "XML"
 
-        ''' <summary>The file a table is kept in by DataTable_WriteXml_XmlFile: &lt;temp&gt;\&lt;name&gt;.xml.</summary>
-        Public Function DataTable_XmlFilePath(ByVal strName As String) As String
-            Return IO.Path.Combine(IO.Path.GetTempPath, strName & ".xml")
-        End Function
-
-        ''' <summary>Writes the table (with schema) to the temporary XML file named strName.</summary>
-        Public Function DataTable_WriteXml_XmlFile(ByVal dt As DataTable, ByVal strName As String) As Boolean
-            Try
-                dt.WriteXml(DataTable_XmlFilePath(strName), XmlWriteMode.WriteSchema)
-                Return True
-            Catch ex As Exception
-                Return False
-            End Try
-        End Function
-
-        ''' <summary>Replaces the table's rows with those kept in the temporary XML file named strName.</summary>
-        Public Function DataTable_ReadXml_XmlFile(ByVal dt As DataTable, ByVal strName As String) As Boolean
-            Dim path As String = DataTable_XmlFilePath(strName)
-            If Not IO.File.Exists(path) Then Return False
-            Try
-                Dim tmp As DataTable = dt.Clone
-                tmp.ReadXml(path)
-                dt.Clear()
-                dt.Merge(tmp)
-                Return True
-            Catch ex As Exception
-                Return False
-            End Try
-        End Function
-
-#End Region
 
 #Region "計算（SkStringMath へ）"
 

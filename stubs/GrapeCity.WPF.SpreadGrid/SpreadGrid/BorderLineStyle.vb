@@ -1,4 +1,4 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: BorderLineStyle (enumeration).
+' Stand-in for GrapeCity SpreadGrid for WPF: BorderLineStyle (enumeration; members as the project's code names them).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Enum BorderLineStyle
@@ -10,8 +10,10 @@ Namespace GrapeCity.Windows.SpreadGrid
         Dotted
         Dot
         DoubleDash
-        Double
+        [Double]
         Hair
+        DashDotDot
+        Solid
     End Enum
 
 End Namespace

@@ -4,6 +4,8 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class ButtonCellType
         Inherits CellType
 
+        Public Property Content As Object
+
     End Class
 
 End Namespace

@@ -5,6 +5,7 @@ Imports System.ComponentModel
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Class Cell
+        Inherits Data.SpreadElement
 
         Private ReadOnly _row As Row
         Private ReadOnly _column As Column
@@ -50,13 +51,18 @@ Namespace GrapeCity.Windows.SpreadGrid
             End Set
         End Property
 
-        ' The value as shown: formatted with FormatString when one is set.
-        Public ReadOnly Property Text As String
+        ' The value as shown: formatted with FormatString when one is set. Setting it sets the value to the text.
+        Public Property Text As String
+            Set(value As String)
+                Me.Value = value
+            End Set
             Get
                 Dim v = Value
                 If v Is Nothing Then Return ""
-                If Not String.IsNullOrEmpty(FormatString) AndAlso TypeOf v Is IFormattable Then
-                    Return DirectCast(v, IFormattable).ToString(FormatString, Nothing)
+                Dim fmt = FormatString
+                If String.IsNullOrEmpty(fmt) AndAlso TypeOf InheritedCellType Is GeneralCellType Then fmt = DirectCast(InheritedCellType, GeneralCellType).FormatString
+                If Not String.IsNullOrEmpty(fmt) AndAlso TypeOf v Is IFormattable Then
+                    Return DirectCast(v, IFormattable).ToString(fmt, Nothing)
                 End If
                 Return v.ToString()
             End Get
@@ -64,16 +70,54 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Property FormatString As String
         Public Property Formula As String
-        Public Property CellType As CellType
-        Public Property Locked As Boolean
         Public Property IsReadOnly As Boolean
-        Public Property Background As Brush
-        Public Property Foreground As Brush
         Public Property FontWeight As FontWeight = FontWeights.Normal
         Public Property FontSize As Double
-        Public Property HorizontalAlignment As CellHorizontalAlignment
-        Public Property VerticalAlignment As CellVerticalAlignment
         Public Property Tag As Object
+        Public Property ColumnSpan As Integer = 1
+        Public Property RowSpan As Integer = 1
+        Public Property Focusable As Boolean = True
+        Public Property FontFamily As FontFamily
+        Public Property TextIndent As Double
+        Public Property StyleName As String
+        Public Property BorderLeft As BorderLine
+        Public Property BorderTop As BorderLine
+        Public Property BorderRight As BorderLine
+        Public Property BorderBottom As BorderLine
+
+        ' The style in effect for the cell (its own font settings; unset ones fall back to the grid's).
+        Public ReadOnly Property InheritedStyle As StyleInfo
+            Get
+                Return New StyleInfo() With {.FontFamily = FontFamily, .FontSize = If(FontSize > 0, FontSize, CType(Nothing, Double?)),
+                    .FontWeight = FontWeight, .Background = Background, .Foreground = Foreground,
+                    .BorderLeft = BorderLeft, .BorderTop = BorderTop, .BorderRight = BorderRight, .BorderBottom = BorderBottom}
+            End Get
+        End Property
+
+        ' The plain stand-in edits values directly, so a cell is never in edit mode.
+        Public ReadOnly Property IsEditing As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
+        ' The cell type in effect: the cell's own, else its column's.
+        Public ReadOnly Property InheritedCellType As CellType
+            Get
+                If CellType IsNot Nothing Then Return CellType
+                Return _column.CellType
+            End Get
+        End Property
+
+        Private _element As SpreadGridCellElement
+
+        ' The element that shows the cell.
+        Public ReadOnly Property Element As SpreadGridCellElement
+            Get
+                If _element Is Nothing Then _element = New SpreadGridCellElement()
+                Return _element
+            End Get
+        End Property
         Public Property ValidationErrors As New List(Of Object)
 
         Public ReadOnly Property Row As Row

@@ -9,6 +9,18 @@ Namespace GrapeCity.Windows.SpreadGrid
             _owner = owner
         End Sub
 
+        Public ReadOnly Property Columns As ColumnCollection
+            Get
+                Return _owner.Columns
+            End Get
+        End Property
+
+        Public ReadOnly Property Rows As RowCollection
+            Get
+                Return _owner.Rows
+            End Get
+        End Property
+
         Default Public ReadOnly Property Item(row As Integer, column As Integer) As Cell
             Get
                 Dim r = _owner.Rows(row)

@@ -1,4 +1,4 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: CellHorizontalAlignment (enumeration).
+' Stand-in for GrapeCity SpreadGrid for WPF: CellHorizontalAlignment (enumeration; members as the project's code names them).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Enum CellHorizontalAlignment
@@ -6,6 +6,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         Left
         Center
         Right
+        Stretch
     End Enum
 
 End Namespace

@@ -6,7 +6,12 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Sub New(row As Integer, column As Integer)
             Me.CellPosition = New CellPosition(row, column)
+            Me.Row = row
+            Me.Column = column
         End Sub
+
+        Public Property Row As Integer
+        Public Property Column As Integer
 
         Public Property CellPosition As CellPosition
 

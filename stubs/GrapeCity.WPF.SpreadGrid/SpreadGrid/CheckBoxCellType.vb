@@ -4,6 +4,12 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class CheckBoxCellType
         Inherits CellType
 
+        Public Property IsThreeState As Boolean
+        Public Property Content As Object
+        Public Property ContentTemplate As DataTemplate
+        Public Property FalseContent As Object
+        Public Property TrueContent As Object
+
     End Class
 
 End Namespace

@@ -1,11 +1,14 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: ClipboardCopyOptions (enumeration).
+' Stand-in for GrapeCity SpreadGrid for WPF: ClipboardCopyOptions (enumeration; members as the project's code names them).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Enum ClipboardCopyOptions
         None
+        All
+        AllColumns
+        ExcludeRowHeader
+        NoColumnHeaders
         Value
         Style
-        All
     End Enum
 
 End Namespace

@@ -3,6 +3,7 @@
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Class Column
+        Inherits SpreadBand
 
         Friend Owner As GcSpreadGrid
 
@@ -10,28 +11,42 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Property ColumnName As String
         Public Property Header As Object
         Public Property HeaderText As String
+        <System.ComponentModel.TypeConverter(GetType(ColumnWidthConverter))>
         Public Property Width As Double = 64
         Public Property MinWidth As Double
         Public Property IsVisible As Boolean = True
         Public Property Visibility As Visibility = Visibility.Visible
         Public Property IsReadOnly As Boolean
-        Public Property Locked As Boolean
-        Public Property CellType As CellType
+        <System.ComponentModel.TypeConverter(GetType(DataFieldConverter))>
         Public Property DataField As DataField
         Public Property CellBinding As BindingBase
         Public Property Binding As BindingBase
-        Public Property Background As Brush
-        Public Property Foreground As Brush
         Public Property Focusable As Boolean = True
         Public Property CanUserFilter As Boolean
         Public Property CanUserSort As Boolean = True
         Public Property CanUserResize As Boolean = True
         Public Property CanUserAutoFit As Boolean = True
         Public Property ShowSortIndicator As Boolean = True
-        Public Property HorizontalAlignment As CellHorizontalAlignment
-        Public Property VerticalAlignment As CellVerticalAlignment
         Public Property CellValidator As CellValidator
         Public Property Tag As Object
+        Public Property FilterDropDownList As FilterDropDownList
+        Public Property MergePolicy As MergePolicy
+        Public Property CellOverflow As String
+        Public Property PopupEditor As String
+        Public ReadOnly Property GroupHeader As New SpreadGridArea(1, 1)
+        Public ReadOnly Property GroupFooter As New SpreadGridArea(1, 1)
+
+        Public Shared ReadOnly StyleProperty As DependencyProperty =
+            DependencyProperty.Register("Style", GetType(Style), GetType(Column))
+
+        Public Property Style As Style
+            Get
+                Return CType(GetValue(StyleProperty), Style)
+            End Get
+            Set(value As Style)
+                SetValue(StyleProperty, value)
+            End Set
+        End Property
 
         Public ReadOnly Property Index As Integer
             Get
@@ -51,6 +66,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         Friend Function BindingPath() As String
             Dim b As BindingBase = If(CellBinding, Binding)
             If b Is Nothing AndAlso TypeOf DataField Is BindingDataField Then b = DirectCast(DataField, BindingDataField).Binding
+            If b Is Nothing AndAlso TypeOf DataField Is PropertyDataField Then Return DirectCast(DataField, PropertyDataField).Property
             Dim bb = TryCast(b, System.Windows.Data.Binding)
             If bb Is Nothing OrElse bb.Path Is Nothing Then Return Nothing
             Return bb.Path.Path

@@ -4,6 +4,11 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class DataTemplateCellType
         Inherits CellType
 
+        Public Property DisplayElementTemplate As DataTemplate
+        Public Property EditElementTemplate As DataTemplate
+        Public Property DisplayTemplate As DataTemplate
+        Public Property EditTemplate As DataTemplate
+
     End Class
 
 End Namespace

@@ -4,6 +4,13 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class DateTimeCellType
         Inherits CellType
 
+        Public Property FieldSet As Editors.DateFieldSet
+        Public Property DisplayFieldSet As Editors.DateDisplayFieldSet
+        Public Property WatermarkDisplayNull As String
+        Public Property WatermarkDisplayNullForeground As Brush
+        Public Property WatermarkDisplayEmptyEra As String
+        Public Property DropDownButtonVisibility As CellButtonVisibility
+
     End Class
 
 End Namespace

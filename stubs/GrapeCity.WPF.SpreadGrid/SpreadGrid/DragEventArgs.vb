@@ -1,14 +1,11 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: DragEventArgs, data of a grid event.
+' Stand-in for GrapeCity SpreadGrid for WPF: DragEventArgs, data of the grid's DragEnded event (the moved range).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Class DragEventArgs
-        Inherits RoutedEventArgs
+        Inherits EventArgs
 
-        Public Property Data As IDataObject
-
-        Public Function GetPosition(relativeTo As IInputElement) As Point
-            Return New Point()
-        End Function
+        Public Property FromRange As CellRange
+        Public Property ToRange As CellRange
 
     End Class
 

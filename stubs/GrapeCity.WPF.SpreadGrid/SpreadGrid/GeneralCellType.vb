@@ -4,6 +4,9 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class GeneralCellType
         Inherits CellType
 
+        Public Property FormatString As String
+        Public Property TextWrapping As TextWrapping
+
     End Class
 
 End Namespace

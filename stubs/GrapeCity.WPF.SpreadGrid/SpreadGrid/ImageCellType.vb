@@ -4,6 +4,9 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class ImageCellType
         Inherits CellType
 
+        Public Property Stretch As Stretch = Stretch.Uniform
+        Public Property ImageConverter As IImageSourceConverter
+
     End Class
 
 End Namespace

@@ -1,4 +1,4 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: ReferenceStyle (enumeration).
+' Stand-in for GrapeCity SpreadGrid for WPF: ReferenceStyle (enumeration; members as the project's code names them).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Enum ReferenceStyle

@@ -2,6 +2,7 @@
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Class Row
+        Inherits SpreadBand
 
         Friend Owner As GcSpreadGrid
         Friend ReadOnly CellMap As New Dictionary(Of Column, Cell)
@@ -22,12 +23,22 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Property Height As Double = 20
         Public Property IsVisible As Boolean = True
-        Public Property Locked As Boolean
         Public Property IsReadOnly As Boolean
-        Public Property Background As Brush
-        Public Property Foreground As Brush
         Public Property Tag As Object
         Public Property IsNewRow As Boolean
+        Public Property RowType As RowType = RowType.Data
+
+        ' The cells of this row, one per column of the grid.
+        Public ReadOnly Property Cells As List(Of Cell)
+            Get
+                Dim list As New List(Of Cell)
+                If Owner Is Nothing Then Return list
+                For c = 0 To Owner.Columns.Count - 1
+                    list.Add(Owner.Cells(Index, c))
+                Next
+                Return list
+            End Get
+        End Property
 
         Public ReadOnly Property Index As Integer
             Get

@@ -30,6 +30,13 @@ Namespace GrapeCity.Windows.SpreadGrid
             MyBase.ClearItems()
         End Sub
 
+        Friend Sub Reorder(order As List(Of Row))
+            Me.Items.Clear()
+            For Each r In order
+                Me.Items.Add(r)
+            Next
+        End Sub
+
         Friend Sub SetCount(value As Integer)
             While Count < value
                 MyBase.InsertItem(Count, New Row() With {.Owner = _owner})
@@ -58,6 +65,11 @@ Namespace GrapeCity.Windows.SpreadGrid
                 If index < Me.Count Then RemoveItem(index)
             Next
             _owner.OnRowsChanged(NotifyCollectionChangedAction.Remove)
+        End Sub
+
+        ' Adds count rows that belong to no bound item.
+        Public Sub AddUnboundRow(Optional count As Integer = 1)
+            Add(count)
         End Sub
 
         Public Overloads Sub RemoveAt(index As Integer, count As Integer)

@@ -1,7 +1,9 @@
-' Stand-in for GrapeCity SpreadGrid for WPF: SelectionType (enumeration).
+' Stand-in for GrapeCity SpreadGrid for WPF: SelectionType (enumeration; members as the project's code names them).
 Namespace GrapeCity.Windows.SpreadGrid
 
     Public Enum SelectionType
+        [New]
+        Add
         Cell
         Row
         Column

@@ -10,9 +10,9 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Property CellPosition As CellPosition
 
-        Public Property BeginEditAction As BeginEditAction
-        Public Property EditCaretPosition As Integer
-        Public Property ProcessNavigationKeys As Boolean
+        Public Property BeginEditAction As SpreadBeginEditAction
+        Public Property EditCaretPosition As EditCaretPosition
+        Public Property ProcessNavigationKeys As ProcessNavigationKeys
 
     End Class
 

@@ -15,8 +15,6 @@ Imports System.Diagnostics
 Namespace Global.H2.Innsatu
     Partial Public Class H2_Insatu_ViewModelCodeTukekae
         Implements INotifyPropertyChanged, IDisposable
-        Private myEventlog As SkLog.SKEventLog
-        Private myFilelog As SkLog.SKFileLog
 
         ''' <summary>
         ''' Needs a strKomokumei with at least 21 slots (0 to 20). A shorter array throws inside the

@@ -28,8 +28,6 @@ Namespace Global.H2.Innsatu
         Implements IDisposable, INotifyPropertyChanged
 
         '2024/5/7 DORVEVIA No30783_【V_1-501】新しいフォルダーを使用した場合の記憶について検討_20240416
-        Dim myEventlog As SKEventLog
-        Dim myFilelog As SKFileLog
 
         ''' <summary>
         ''' 見積書・内訳書 出力用　データ出力判定(計算)メソッド

@@ -12,19 +12,6 @@ Partial Public Class g
     Inherits UserControl
     Implements IDisposable
 
-    Friend WithEvents H2_InsatuSttei_UC As g
-    Friend WithEvents Grid1 As Grid
-    Friend WithEvents StackPanel_Template As StackPanel
-    Friend WithEvents CheckBox_Syanai As CheckBox
-    Friend WithEvents CheckBox_Title As CheckBox
-    Friend WithEvents CheckBox_Grid As CheckBox
-    Friend WithEvents Button_Hensyu As Button
-    Friend WithEvents Button_Yomikomi As Button
-    Friend WithEvents Button_TemplateToroku As Button
-    Friend WithEvents TextBox_CopySu As TextBox
-    Friend WithEvents TabControlSettei As TabControl
-    Friend WithEvents TabItemKyotu As TabItem
-    Friend WithEvents GcSS00 As GcSpreadGrid
 
 #Region "Mouse Operation PreviewMouseRightButtonDown 印刷設定関連"
 
@@ -468,7 +455,6 @@ Partial Public Class g
 #End Region
 
 #Region "IDisposable Support"
-    Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)

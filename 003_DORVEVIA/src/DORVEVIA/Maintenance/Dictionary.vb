@@ -5,7 +5,7 @@ Namespace DORVEVIA.Maintenance
 ''' generic collection, while New DORVEVIA.Maintenance.Dictionary creates this class.
 ''' </summary>
 Public Class Dictionary
-        Dim skData As New SkStringMath.SkStringData
+        Dim skData As New SkClasses.Common.SkStringMath.SkStringData
 
     ''' <summary>
     ''' Json形式の文字列をDictionary(Of String, Object)に変換します。
@@ -780,8 +780,8 @@ Public Class Dictionary
         ' by Add in this order: each group's matching records, sorted by padded code, then all
         ' unmatched records sorted the same way.
         Try
-            Dim skf As New SkStringMath.SkStringData
-            Dim skm As New SkStringMath.SkStringMath
+            Dim skf As New SkClasses.Common.SkStringMath.SkStringData
+            Dim skm As New SkClasses.Common.SkStringMath.SkStringMath
 
             Dim dicScode As New SortedDictionary(Of String, Integer)
             Dim dicScodeW As New SortedDictionary(Of String, Integer)
@@ -925,7 +925,7 @@ Public Class Dictionary
     ''' <returns></returns>
     Public Function CodeNoNukidashi(strCode As String, intRecKey As Integer, int桁数 As Integer) As String
         Try
-            Dim skm As New SkStringMath.SkStringMath
+            Dim skm As New SkClasses.Common.SkStringMath.SkStringMath
             Dim strNew As String = ""
             Dim strNo As String = ""
             ' Code "AB12C3" with record 7 and 桁数 -1 is built as "AB_", StrSuti("D12","12"), "_C_",

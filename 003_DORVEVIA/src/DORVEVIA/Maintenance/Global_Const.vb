@@ -493,7 +493,7 @@ Public Class 週休補正
     ''' </summary>
     Public Shared Function Generate週休補正係数Dictionary(ByVal strM900 As String) As Dictionary(Of String, String)
         Dim 週休補正係数変数辞書 As New Dictionary(Of String, String)
-        Dim open計算式 As Dictionary(Of String, String) = DORVEVIA.Maintenance.SkStringMath.SkStringData.PrmToDictionary(strM900)
+        Dim open計算式 As Dictionary(Of String, String) = SkClasses.Common.SkStringMath.SkStringData.PrmToDictionary(strM900)
 
         For Each key As String In open計算式.Keys
             ' String.StartsWith with one argument uses culture-sensitive comparison. Matching keys

@@ -13,7 +13,7 @@ Imports System.Globalization
 Namespace DORVEVIA.Maintenance
     Public Class H2_ListAccdb
 
-        Private App_Properties As Application = Windows.Application.Current
+        Private App_Properties As H2.Maintenance.Application = Windows.Application.Current
 
         Private ReadOnly Property _rootFolder As String
             Get
@@ -23,8 +23,8 @@ Namespace DORVEVIA.Maintenance
 
         Friend Function ConnectionString_create(ByVal mode As String) As String
             Dim cu As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
-            Dim _app As Application = Windows.Application.Current
-            Dim wDecrypter As New SkSecurity.SkSimple3Des(_app.Protect.project_id & _app.Protect.Encryption_key0 & _app.Protect.Encryption_key1 & _app.Protect.Encryption_key2)
+            Dim _app As H2.Maintenance.Application = Windows.Application.Current
+            Dim wDecrypter As New SkClasses.Common.SkSecurity.SkSimple3Des(_app.Protect.project_id & _app.Protect.Encryption_key0 & _app.Protect.Encryption_key1 & _app.Protect.Encryption_key2)
             Dim OLEconnectionString As New OleDbConnectionStringBuilder
             OLEconnectionString.ConnectionString = My.Settings.ListAccdbConnectionString
             Dim updateFileName As String = System.IO.Path.GetDirectoryName(cu)
@@ -50,7 +50,7 @@ Namespace DORVEVIA.Maintenance
         End Function
 
         Friend Function FileExist() As Boolean
-            Dim _app As Application = Windows.Application.Current
+            Dim _app As H2.Maintenance.Application = Windows.Application.Current
             Dim _path As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)), "dload", _app.Protect.Protection_Code.ToString("000000") & ".mdb")
             Dim wc As New WebClient
             'ファイルが存在しない場合ダウンロードしてフォルダを作成する
@@ -60,16 +60,16 @@ Namespace DORVEVIA.Maintenance
                 End If
                 'ファイルをダウンロード
                 Try
-                    wc.DownloadFile("http://updates.example/000000.mdb", _path)
+                    wc.DownloadFile(New Uri(New Uri(My.Settings.ダウンロードサーバー), "000000.mdb"), _path)
                 Catch ex As Exception
-                    App_Properties.myLogFile.Append("http://updates.example/000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
+                    App_Properties.myLogFile.Append(My.Settings.ダウンロードサーバー & "000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
                 End Try
             End If
             If System.IO.File.Exists(_path) = False Then
                 Try
-                    wc.DownloadFile("http://mirror.example/000000.mdb", _path)
+                    wc.DownloadFile(New Uri(New Uri(My.Settings.ミラーサーバー), "000000.mdb"), _path)
                 Catch ex As Exception
-                    App_Properties.myLogFile.Append("http://mirror.example/000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
+                    App_Properties.myLogFile.Append(My.Settings.ミラーサーバー & "000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
                     My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\" & _app.Protect.project_id & _app.Protect.Registry_Name & "\mainte", "dload", "3")
                     End
                 End Try
@@ -82,15 +82,15 @@ Namespace DORVEVIA.Maintenance
             Dim wc As New WebClient
             'mdbファイルをダウンロード
             Try
-                wc.DownloadFile("http://mirror.example/000000.mdb", Path.Combine(strDownPath, "000000.mdb"))
+                wc.DownloadFile(New Uri(New Uri(My.Settings.ミラーサーバー), "000000.mdb"), Path.Combine(strDownPath, "000000.mdb"))
             Catch ex As Exception
-                App_Properties.myLogFile.Append("http://mirror.example/000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
+                App_Properties.myLogFile.Append(My.Settings.ミラーサーバー & "000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
             End Try
             Return True
         End Function
 
         Friend Function checkUpdate(ByRef ListAccdb_Data As List(Of H2_ListAccdb_Data)) As Boolean
-            Dim _app As Application = Windows.Application.Current
+            Dim _app As H2.Maintenance.Application = Windows.Application.Current
             Dim _baseFolder As String = Path.GetDirectoryName(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location))
 
             Dim taTempT100 As New DORVEVIA.Maintenance.listModelTableAdapters.T100TableAdapter
@@ -212,7 +212,7 @@ Namespace DORVEVIA.Maintenance
         End Function
 
         Friend Function Update_ErrorData(ByVal argDownLoadList As List(Of DORVEVIA.Maintenance.Net.DownLoadData)) As Boolean
-            Dim _SkStringData As New SkStringMath.SkStringData
+            Dim _SkStringData As New SkClasses.Common.SkStringMath.SkStringData
             Dim taTempT100 As New DORVEVIA.Maintenance.listModelTableAdapters.T100TableAdapter
 
             Dim dtTempT100 As New listModel.T100DataTable

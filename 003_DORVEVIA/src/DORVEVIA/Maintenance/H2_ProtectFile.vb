@@ -1,5 +1,5 @@
-Imports DORVEVIA.Maintenance.SkStringMath
-Imports DORVEVIA.Maintenance.SkProtection.SkProtection
+Imports SkClasses.Common.SkStringMath
+Imports DORVEVIA.Maintenance.NorsaVik.NorsaVik
 Imports System.ComponentModel
 
 
@@ -9,7 +9,7 @@ Namespace DORVEVIA.Maintenance
 ''' permission data.
 ''' </summary>
 Public Class H2_ProtectFile
-    Private App_Properties As Application = Application.Current()
+    Private App_Properties As H2.Maintenance.Application = System.Windows.Application.Current()
     Private intProtection_Code As Integer = 0
     ''' <summary>
     ''' プロテクトファイルチェック、サーバーチェック

@@ -1,9 +1,9 @@
 Imports System.IO
 Imports System.Threading
-Imports H2.Maintenance.SkProtection
-Imports H2.Maintenance.SkSecurity
-Imports H2.Maintenance.SkLog
-Imports H2.Maintenance.h2Log
+Imports DORVEVIA.Maintenance.NorsaVik
+Imports SkClasses.Common.SkSecurity
+Imports SkClasses.Common.SkLog
+Imports DORVEVIA.Maintenance.h2Log
 Imports H2.Maintenance
 
 Namespace H2.Maintenance
@@ -16,7 +16,7 @@ Partial Public Class Application
 
     Dim appMutex As Mutex '多重起動防止用
 
-    Public Protect As SkProtection_GI = SkProtection_GI.Instance 'プロテクト
+    Public Protect As NorsaVik_GI = NorsaVik_GI.Instance 'プロテクト
     Public myEventlog As New SKEventLog 'イベントログ
     Public myLogFile As New h2LogFile 'ログファイル
     Friend RunMode As String = ""
@@ -41,9 +41,9 @@ Partial Public Class Application
                 End If
             End If
 
-            Windows.Application.Current.Properties("Protect") = Protect 'プロテクト
-            Windows.Application.Current.Properties("myEventlog") = myEventlog 'イベントログ
-            Windows.Application.Current.Properties("myLogFile") = myLogFile 'ログファイル
+            System.Windows.Application.Current.Properties("Protect") = Protect 'プロテクト
+            System.Windows.Application.Current.Properties("myEventlog") = myEventlog 'イベントログ
+            System.Windows.Application.Current.Properties("myLogFile") = myLogFile 'ログファイル
 
             Dim CurrentDirectory As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
@@ -59,7 +59,7 @@ Partial Public Class Application
 
             If File.Exists(inpfilename) Then
                 'HC暗号を外して設定ファイルから読み込む
-                Dim IniFile As New H2.Maintenance.SkFile.SkFile
+                Dim IniFile As New SkClasses.Common.SkFile.SkFile
                 Dim addinfo As String = Nothing
                 addinfo = IniFile.IniFile_Get("プロテクト", "プログラム", "", inpfilename)
                 If addinfo.Length > 0 Then
@@ -100,7 +100,7 @@ Partial Public Class Application
                 myLogFile.Append("多重起動はできません。", EventLogEntryType.Warning, 1)
                 appMutex.Close()
                 appMutex = Nothing
-                Windows.Application.Current.Shutdown()
+                System.Windows.Application.Current.Shutdown()
                 End
             End If
 
@@ -190,7 +190,7 @@ Partial Public Class Application
                 End If
                 appMutex.Close()
                 appMutex = Nothing
-                Windows.Application.Current.Shutdown()
+                System.Windows.Application.Current.Shutdown()
 
             End If
 
@@ -245,7 +245,7 @@ Partial Public Class Application
                 appMutex.Close()
                 appMutex = Nothing
             End If
-            Windows.Application.Current.Shutdown()
+            System.Windows.Application.Current.Shutdown()
         End Try
 
     End Sub
@@ -257,7 +257,7 @@ Partial Public Class Application
             If appMutex IsNot Nothing Then
                 appMutex.ReleaseMutex()
                 appMutex.Close()
-                Windows.Application.Current.Shutdown()
+                System.Windows.Application.Current.Shutdown()
             End If
 
         Catch ex As Exception

@@ -8,6 +8,7 @@ Namespace H2.Maintenance
 ''' </summary>
 Public Enum LockStarPkIfResult
    Success
+   N_NORMAL_TERMINATION = Success
    InitializeFailed
    Failed
    InvalidArgument

@@ -4,7 +4,7 @@ Imports System.IO
 
 Namespace H2.Maintenance
 Public Class ct_Renkei
-    Private SkProcess As New Diagnostics.Process
+    Private SkProcess As New SkClasses.Common.Diagnostics.Process
 
     ''' <summary>
     ''' Captured once, when the class is first used. If Application.Current was Nothing then, this

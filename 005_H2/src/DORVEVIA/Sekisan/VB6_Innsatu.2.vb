@@ -13,7 +13,7 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports H2Classes.View
 
-Namespace DORVEVIA.Sekisan
+Namespace H2.Sekisan
 Partial Public Class VB6_Innsatu
 
 #Disable Warning BC42105 ' 値を返さない Function の最後にパスがありません

@@ -6,7 +6,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
 Imports SkClasses
 
-Namespace DORVEVIA.Sekisan
+Namespace H2.Sekisan
     Partial Public Class VB6_Innsatu
 
         ''' <summary>

@@ -5,7 +5,7 @@ Imports H2Classes.Model
 Imports SkClasses.Common.SkLog
 Imports SkClasses.Common.SkStringMath
 
-Namespace DORVEVIA.Sekisan
+Namespace H2.Sekisan
 Partial Public Class VB6_Kihon
 #Region "SelectのプロパティSet_PutプロパティGet_Put"
 

@@ -20,7 +20,7 @@ Imports H2Classes.WPF.Design
 Imports GrapeCity.Windows.SpreadGrid.Data
 Imports Microsoft.VisualBasic.CompilerServices
 
-Namespace DORVEVIA.Sekisan
+Namespace H2.Sekisan
 
     <ComClass(VB6_Kihon.ClassId, VB6_Kihon.InterfaceId, VB6_Kihon.EventsId)>
     Partial Public Class VB6_Kihon

@@ -119,6 +119,7 @@ Public Class Sekisan_View_SplashScreen
             ' 経過時間インスタンスの生成間隔を設定する
             _Window_Close_Timer.Interval = New TimeSpan(0, 0, 5)
             AddHandler _Window_Close_Timer.Tick, AddressOf Window_Close_Timer_Tick
+            _Window_Close_Timer.Start()
         Catch ex As Exception
             _myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
             _myFilelog.Append(ex.Message, EventLogEntryType.Warning)

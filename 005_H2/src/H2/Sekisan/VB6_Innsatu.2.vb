@@ -10,11 +10,6 @@ Imports H2Classes.Model
 Namespace H2.Sekisan
 
 Partial Public Class VB6_Innsatu
-    ''' <summary>
-    ''' Kept between calls so the comparison window is reused. Its close handler is attached only
-    ''' when the window is first created, so repeated calls never stack handlers.
-    ''' </summary>
-    Private _H2_insatu_Hikaku1 As H2_insatu_Hikaku
 
     ''' <summary>
     ''' Chooses a screen from gdicPrm("モード"). On an unknown mode it shows a message and returns

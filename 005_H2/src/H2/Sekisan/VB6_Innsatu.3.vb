@@ -17,7 +17,6 @@ Namespace H2.Sekisan
     Partial Public Class VB6_Innsatu
 
 #Region "_intF"
-        Private _intF As Integer
 
         Private Function Get登録単価一覧情報(strData As String) As List(Of String)
             Dim strData_dsp() As String

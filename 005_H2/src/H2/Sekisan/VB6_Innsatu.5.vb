@@ -25,23 +25,23 @@ Partial Public Class VB6_Innsatu
             Dim dicコード付替 As New Dictionary(Of String, Object)
             Dim dicその他 As New Dictionary(Of String, Object)
             If dic親.ContainsKey("dic帳票") Then
-                For Each data In dic親("dic帳票") '分類を元にTrueを絞る処理
-                    If ob.ValueGet(data.Value, "分類1", "") = strKey Then
-                        dic帳票.Add(data.Key, data.Value)
+                For Each dataItem In dic親("dic帳票") '分類を元にTrueを絞る処理
+                    If ob.ValueGet(dataItem.Value, "分類1", "") = strKey Then
+                        dic帳票.Add(dataItem.Key, dataItem.Value)
                     End If
                 Next
             End If
             If dic親.ContainsKey("dicコード付替") Then
-                For Each data In dic親("dicコード付替") '分類を元にTrueを絞る処理
-                    If ob.ValueGet(data.Value, "分類1", "") = strKey Then
-                        dicコード付替.Add(data.Key, data.Value)
+                For Each dataItem In dic親("dicコード付替") '分類を元にTrueを絞る処理
+                    If ob.ValueGet(dataItem.Value, "分類1", "") = strKey Then
+                        dicコード付替.Add(dataItem.Key, dataItem.Value)
                     End If
                 Next
             End If
             If dic親.ContainsKey("dicその他") Then
-                For Each data In dic親("dicその他") '分類を元にTrueを絞る処理
-                    If data.Value("分類1") = strKey Then
-                        dicその他.Add(data.Key, data.Value)
+                For Each dataItem In dic親("dicその他") '分類を元にTrueを絞る処理
+                    If dataItem.Value("分類1") = strKey Then
+                        dicその他.Add(dataItem.Key, dataItem.Value)
                     End If
                 Next
             End If
@@ -210,16 +210,16 @@ Partial Public Class VB6_Innsatu
         ' Example: "[定義]P[区切]T1[区切]N[区切]E[区切]S[定義]" splits into "", "P[区切]T1[区切]N[区切]E[区切]S" and
         ' "". Here index 1 is "T1", index 3 is "E" and index 4 is "S".
         Dim Splitdata() As String = Split(strM015_M_予備1, "[定義]")
-        For Each data In Splitdata
-            If data.Length = 0 Then
+        For Each dataItem In Splitdata
+            If dataItem.Length = 0 Then
                 Continue For
             End If
             ' Pieces alternate between field lists and the empty strings left by adjacent
             ' "[定義][定義]" markers. Fields are pattern, key, name, expense detail and settings, as
             ' written by set帳票名称U030. A later piece with the same key overwrites an earlier match.
-            If Split(data, "[区切]")(1) = str定義ID Then
-                str経費明細情報 = Split(data, "[区切]")(3)
-                str設定情報 = Split(data, "[区切]")(4)
+            If Split(dataItem, "[区切]")(1) = str定義ID Then
+                str経費明細情報 = Split(dataItem, "[区切]")(3)
+                str設定情報 = Split(dataItem, "[区切]")(4)
             End If
         Next
 

@@ -14,43 +14,7 @@ Partial Public Class VB6_Innsatu
 #Region "定数 & メンバー変数"
 
 #Region "メンバー変数"
-    Dim _lstTankahyoItiran As List(Of KensakuTaisyoMeisai_Model)                    '検索条件指定対象一覧
-    Dim _lstTankahyoItiran_Master As List(Of KensakuTaisyoMeisai_Model)                    '検索条件指定対象一覧
-
-    Private Property Global_Variable As H2Classes.Model.Global_Variable
-
-    '---------------------------------------------------------------------
-    ' 発注者関連追加
-    Dim _str発注者 As String
-    Dim _str発注者_Master As String                       '画面遷移時は退避し設定する
-    Dim _str発注者_表示用 As String                       '画面遷移時は退避し設定する
-    '---------------------------------------------------------------------
-    Dim _int条件自動設定 As Integer     '1:自動検索 2:自動除外
-
-    '---------------------------------------------------------------------
-    '翌翌年度のコードチェック用
-    Dim _dic工種 As Dictionary(Of String, Boolean)
-    Private Gloval_Protect As SkProtection.SkProtection.SkProtection_GI
-    Private skDBAccess As SKCommon.Access
-    Dim _DicKaisoAll As Dictionary(Of String, Object)
-    Dim _DicHyoAll As Dictionary(Of String, Object)
-    Dim _Dic検索 As Dictionary(Of String, Object)
-    Dim _Dic設計書情報 As Dictionary(Of String, Object)
-
-    '単価一覧と対象件数対応表
-    Dim _dicTankahyoItiran_Taio As Dictionary(Of String, Integer)
-
-
-    'オリジナル版用
-    Dim _gOpenPDFInfo As String
-
-
-    '1:単価情報新規登録  2:単価情報修正  3:単価情報削除
-    Dim _intProgram_Mode As Integer
-
-    '↑の画面比較用
-
-
+    ' The fields of this class are declared (initialised) in DORVEVIA/Sekisan/VB6_Innsatu.vb.
 #End Region
 
 #End Region
@@ -163,8 +127,6 @@ Partial Public Class VB6_Innsatu
         ' Set even when disposing is False, so later calls do nothing.
         Me.disposedValue = True
     End Sub
-
-    Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 
     ' このコードは、破棄可能なパターンを正しく実装できるように Visual Basic によって追加されました。
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -324,7 +324,7 @@ Namespace H2.Sekisan
 
                 Dim strMode As String = StrConv(Mode, vbWide)
                 Select Case strMode
-                    Case "ParameterStringBuilder"
+                    Case "ＰＡＲＡＭＥＴＥＲＳＴＲＩＮＧＢＵＩＬＤＥＲ"
                         ''------------------------------------------
                         ' 印刷の前半を使う文字列生成
                         ''------------------------------------------
@@ -770,7 +770,7 @@ Namespace H2.Sekisan
                         DicTool.ValueSet(gdicPrm, "return", Result2)
                         bolReturn = True
 
-                    Case "設計書比較_次へ"
+                    Case "設計書比較＿次へ"
                         Dim 列index As Integer = -1
                         Dim 行index As Integer = -1
                         ' The next and previous steps need the comparison window to be loaded and
@@ -792,7 +792,7 @@ Namespace H2.Sekisan
                             DicTool.ValueSet(gdicPrm, "L002_00", 列index)
                             DicTool.ValueSet(gdicPrm, "L002_01", 行index)
                         End If
-                    Case "設計書比較_前へ"
+                    Case "設計書比較＿前へ"
                         Dim 列index As Integer = -1
                         Dim 行index As Integer = -1
                         If Not _H2_insatu_Hikaku1 Is Nothing AndAlso _H2_insatu_Hikaku1.IsLoaded = True AndAlso H2.Innsatu.H2_insatu_Hikaku.glstU000_U040_Kijyun_01.Count > 0 Then
@@ -1072,7 +1072,7 @@ Namespace H2.Sekisan
                                                 MessageBox.Show("パラメータ不正です。")
 
                                             End If
-                                        Case "印刷機労材", "印刷単価表", "印刷単価表_施工パッケージ"
+                                        Case "印刷機労材", "印刷単価表", "印刷単価表＿施工パッケージ"
                                             If convert_InnsatuDic(gdicPrm, gdicPrm) Then
                                                 If apsub.VB6_DataFill(Sekkeisyono, Sekisanno) Then
                                                     Dim form1 As New H2.Innsatu.Innsatu_View_Keihi(gdicPrm)

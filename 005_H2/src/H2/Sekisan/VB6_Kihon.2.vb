@@ -16,8 +16,6 @@ Namespace H2.Sekisan
 Partial Public Class VB6_Kihon
 
 #Region " Private "
-    Private _vm_T030_設計書 As H2Classes.ViewModel.ViewModel_T030_設計書       '設計書
-    Private bln速度チェックログ書出し As Boolean
 #End Region
 
 #Region " Method "

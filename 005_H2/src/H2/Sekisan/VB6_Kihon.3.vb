@@ -15,21 +15,15 @@ Imports SkClasses.ViewModel
 Namespace H2.Sekisan
 Partial Public Class VB6_Kihon
 
-    Dim _select_View_Controller As H2.Select.Select_View_UserControl_Controller
 
-    Dim _Select_ViewModel_Kensaku_Controller As H2.Select.Select_ViewModel_Kensaku_Controller
 
     ''' <summary>
     ''' Per-category results for 複数コード名称 lookups. A fresh dictionary is set when that category's
     ''' search is initialised outside replacement mode.
     ''' </summary>
-    Dim _dic複数コード名称_単価表_Cache As Dictionary(Of String, Object)
 
-    Dim _dic複数コード名称_機械運転_Cache As Dictionary(Of String, Object)
 
-    Dim _dic複数コード名称_基礎単価_Cache As Dictionary(Of String, Object)
 
-    Dim _dic複数コード名称_損料単価_Cache As Dictionary(Of String, Object)
 
 
     ''' <summary>

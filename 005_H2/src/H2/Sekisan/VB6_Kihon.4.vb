@@ -26,7 +26,6 @@ Partial Public Class VB6_Kihon
 #End Region
 
 #Region "Select_クラスインスタンス"
-    Private _dicパラメータセンタ設定_優先順 As Dictionary(Of String, Object)
 
 #End Region
 

@@ -19,7 +19,6 @@ Namespace H2.Sekisan
 Partial Public Class VB6_Kihon
     Implements IDisposable
 #Region "メンバー変数"
-    Private skDBAccess As SkClasses.Common.Access
 
 #End Region
 

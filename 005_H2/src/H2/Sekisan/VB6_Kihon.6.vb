@@ -10,7 +10,6 @@ Imports SkProtection
 Namespace H2.Sekisan
 Partial Public Class VB6_Kihon
 
-    Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 
     Public Function Show_SekoPackageSettei(ByRef gdicPrm As System.Collections.Generic.Dictionary(Of String, Object)) As Boolean
         Try

@@ -10,14 +10,11 @@ Namespace H2.Sekisan
         Implements IDisposable
 
 
-        Private _H2_KihonView_Select_View_ComboBox_Haccyuusya_ViewModel As H2.Select.Select_ViewModel_Base
 
 #Region "設計書切り換え根拠Id(直近の)"
-        Private _設計書ID As Integer
 
 #End Region
 
-        Private _前回DataPath As String
 #Region "メソッド"
 
 #Region "IN_JidouPrmHosyu"

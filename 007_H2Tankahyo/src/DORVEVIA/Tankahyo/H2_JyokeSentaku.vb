@@ -8,33 +8,8 @@ Imports SkClasses.Common
 
 #End Region
 
-Namespace Global.DORVEVIA.Tankahyo
     Partial Public Class H2_JyokeSentaku
         Inherits System.Windows.Window
-        Implements IDisposable
-
-        Friend WithEvents Grid_Root As System.Windows.Controls.Grid
-        Friend WithEvents StackPanel1 As System.Windows.Controls.StackPanel
-        Friend WithEvents btnOK As System.Windows.Controls.Button
-        Friend WithEvents btnCancel As System.Windows.Controls.Button
-        Friend WithEvents btnTokutan As System.Windows.Controls.Button
-
-        Friend WithEvents CheckBox1 As System.Windows.Controls.CheckBox
-        Friend WithEvents Button_置換 As System.Windows.Controls.Button
-        Friend WithEvents Button_置換_単価表 As System.Windows.Controls.Button
-        Friend WithEvents Button_置換_登録単価 As System.Windows.Controls.Button
-
-        Friend WithEvents JyokenBorder As System.Windows.Controls.Border
-        Friend WithEvents stpJyoken As System.Windows.Controls.StackPanel
-        Friend WithEvents chkJyokenGakusyu As System.Windows.Controls.RadioButton
-        Friend WithEvents chkJyokenGakusyuNashi As System.Windows.Controls.RadioButton
-        Friend WithEvents Border_ＩＣＴ活用 As System.Windows.Controls.Border
-        Friend WithEvents StackPanel_ＩＣＴ活用 As System.Windows.Controls.StackPanel
-        Friend WithEvents CheckBox_ＩＣＴ活用 As System.Windows.Controls.CheckBox
-        Friend WithEvents Border_pdf条件自動設定 As System.Windows.Controls.Border
-        Friend WithEvents StackPanel_pdf条件自動設定 As System.Windows.Controls.StackPanel
-        Friend WithEvents CheckBox_pdf条件自動設定 As System.Windows.Controls.CheckBox
-        Friend WithEvents Border_pdf条件 As System.Windows.Controls.Border
 
 #Region "●【右クリックメニュー】"
 
@@ -353,7 +328,6 @@ Namespace Global.DORVEVIA.Tankahyo
 #End Region
 
 #Region "IDisposable Support"
-        Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 
         Protected Overridable Sub Dispose(disposing As Boolean)
             ' The flag stops a second call from clearing the lists again.
@@ -398,4 +372,3 @@ Namespace Global.DORVEVIA.Tankahyo
 
 
     End Class
-End Namespace

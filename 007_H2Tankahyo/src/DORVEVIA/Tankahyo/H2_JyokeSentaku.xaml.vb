@@ -12,47 +12,10 @@ Imports H2Classes.ServerAccess
 Imports H2Classes.TankaLibrary.Classes
 Imports SkClasses.WPF.Windows.Controls
 
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class H2_JyokeSentaku
     Inherits System.Windows.Window
 
-#Region "Property＆プロパティ変数(数が多い場合)"
-    Dim myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Dim myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Dim skData As SkClasses.Common.SkStringMath.SkStringData
-
-#End Region
-
-#Region "コントロール"
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents Button_発注図書明細_明細 As System.Windows.Controls.Button
-    Friend WithEvents dgrJyoken As SkClasses.WPF.Windows.Controls.ExDataGrid
-#End Region
-
-#Region "変数"
-
-    Dim _strJyoken() As String
-    Dim _strJyoken_Old() As String
-    Dim _lstJyoken As List(Of JyokenClass)   '条件定義
-    Dim _lstJyokenMeisai As List(Of Jyoken_Meisai)   '条件明細
-    Dim _lstTankahyoMeisai As List(Of Tankahyou_Meisai)   '単価表明細
-    Dim _lstTankahyoShiki As List(Of Tankahyou_Shiki)   '単価表式
-    Dim _lstTankahyoHensu As List(Of Tankahyou_Hensu)   '単価表変数
-    Dim _lstTankahyoHyodai As List(Of Tankahyou_Hyodai)   '単価表表題明細
-    Dim _intClose As Integer
-    Dim _intMaxRow_Jyoken As Integer
-    Dim _lstKisoTanka As List(Of KisoTanka)   '基礎単価
-    Dim _lstKisotankaItiran As List(Of KisoTanka)   '選択絞込み条件等で一致する基礎単価
-    Private _int条件再設定F
-    Private _IsEnableItiranSentakuGakysyu As Boolean
-
-    Private _dicHosei As Dictionary(Of String, Decimal)
-    Private _dicShiki_Hosei_Moji As Dictionary(Of String, String)
-    Private _dicAtaiKijyun As Dictionary(Of String, Decimal)
-    Private _dicAtaiTiku As Dictionary(Of String, Decimal)
-    Private _dicSelectedJoken As Dictionary(Of String, String)
-
-#End Region
+' (fields and controls of this piece stand in H2_JyokeSentaku.xaml.vb and the XAML)
 
 #Region "Atai_cbx_GotFocus(実装)"
     ''' <summary>
@@ -301,4 +264,3 @@ Partial Public Class H2_JyokeSentaku
 #End Region
 
 End Class
-End Namespace

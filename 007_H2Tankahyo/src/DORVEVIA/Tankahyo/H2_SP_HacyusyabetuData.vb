@@ -5,10 +5,7 @@ Imports DORVEVIA.Sekisan.H2_SekisanData
 Imports SkClasses.Common
 Imports SkClasses.Common.SkLog
 
-Namespace Global.DORVEVIA.Tankahyo
     Partial Public Class H2_SP_HacyusyabetuData
-        Private myEventlog As SKEventLog
-        Private myFilelog As SKFileLog
 
         ''' <summary>
         ''' 横浜市の処理です。
@@ -38,4 +35,3 @@ Namespace Global.DORVEVIA.Tankahyo
 
     End Class
 
-End Namespace

@@ -6,12 +6,8 @@ Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkLog
 Imports SkClasses.Common.SkStringMath
 
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class H2_SP_JyokenJIdo
 
-    Private myEventlog As SKEventLog    'ログ書き込み用
-    Private myFilelog As SKFileLog
-    Private skData As SkStringData
     ''' <summary>
     ''' 条件自動入力
     ''' </summary>
@@ -174,4 +170,3 @@ Partial Public Class H2_SP_JyokenJIdo
     End Function
 
 End Class
-End Namespace

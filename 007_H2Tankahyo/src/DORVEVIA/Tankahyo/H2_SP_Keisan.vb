@@ -7,7 +7,6 @@ Imports H2Classes.Model
 Imports SkClasses
 Imports SkClasses.Common
 Imports SkClasses.Common.SkStringMath
-Namespace Global.DORVEVIA.Tankahyo
 
     Partial Public Class H2_SP_Keisan
         ''' <summary>
@@ -362,4 +361,3 @@ Namespace Global.DORVEVIA.Tankahyo
 
 
     End Class
-End Namespace

@@ -1,11 +1,5 @@
 Imports H2.Tankahyo
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class H2_SP_Yobidashi
-    Implements IDisposable
-
-    Private myEventlog As SkClasses.Common.SkLog.SKEventLog
-    Private myFilelog As SkClasses.Common.SkLog.SKFileLog
-    Private skData As SkClasses.Common.SkStringMath.SkStringData
 
     ''' <summary>
     ''' 自動積上_積上単価表判定_自動確定初期値_大阪
@@ -611,4 +605,3 @@ Partial Public Class H2_SP_Yobidashi
     End Function
 
 End Class
-End Namespace

@@ -3,21 +3,12 @@ Imports System.Windows.Forms
 Imports SkClasses.Common.SkLog
 Imports SkClasses.Common.SkStringMath
 
-Namespace Global.DORVEVIA.Tankahyo
     Partial Public Class H2_SP_Yobidashi
-        Implements IDisposable
-
-        Friend Shared gstrM900_表題 As String
-        Friend Shared gdic設定 As Dictionary(Of String, Object)
         ''' <summary>
-        ''' Lines are joined by "[改行]", and each line's first character is matched against a
+        ''' gstrPDF条件_Work: lines are joined by "[改行]", and each line's first character is matched against a
         ''' condition title's first character. Settling a condition removes its lines from this
         ''' shared field.
         ''' </summary>
-        Friend Shared gstrPDF条件_Work As String
-        Friend Shared gstr単価表名 As String
-        Friend Shared gstr単価表コード As String
-        Friend Shared gstr条件_発注者 As String
 
         ''' <summary>
         ''' Settles one condition value for the current title. The result goes into dicNet under
@@ -369,4 +360,3 @@ GOT_SUB2:
         End Sub
 
     End Class
-End Namespace

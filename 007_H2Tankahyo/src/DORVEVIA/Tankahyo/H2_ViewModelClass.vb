@@ -13,7 +13,6 @@ Imports DORVEVIA.ViewModel
 Imports DORVEVIA.Select
 Imports DORVEVIA.Innsatu
 
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class H2_ViewModelClass
 
     ''' <summary>
@@ -1124,4 +1123,3 @@ Partial Public Class H2_ViewModelClass
     End Sub
 
 End Class
-End Namespace

@@ -3,7 +3,6 @@ Imports System.Windows
 Imports System.Windows.Data
 Imports System.Windows.Media
 
-Namespace Global.DORVEVIA.Tankahyo
 Public Class ViewModel_Hosyu_kisoItiran
     Dim Global_Variable As H2Classes.Model.Global_Variable = TryCast(Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
     Dim myEventlog As SkClasses.Common.SkLog.SKEventLog = TryCast(Application.Current.Properties("eventlog"), SkClasses.Common.SkLog.SKEventLog)
@@ -442,7 +441,7 @@ Public Class ViewModel_Hosyu_kisoItiran
                 str一覧定義詳細 = str一覧定義詳細 & ";除外コード=" & rec一覧定義.除外コード
             Next
             Dim str検索対象文字 As String = ""
-            Dim m_Vr As New DORVEVIA.Select.Select_ViewModel_Data_基礎単価
+            Dim m_Vr As New H2.Select.Select_ViewModel_Data_基礎単価
             m_Vr.getItemsSource_Meisai_テキスト対応版()
             lst検索対象 = TryCast(Application.Current.Properties("T116_基礎単価_明細"), List(Of H2Classes.Model.検索対象))
             dic階層All = TryCast(Application.Current.Properties("T116_基礎単価_明細_dic階層"), Dictionary(Of Integer, String))
@@ -713,4 +712,3 @@ Public Class ViewModel_Hosyu_kisoItiran
         End Try
     End Function
 End Class
-End Namespace

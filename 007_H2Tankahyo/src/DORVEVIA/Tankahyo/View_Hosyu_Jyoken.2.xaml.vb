@@ -11,7 +11,6 @@ Imports DORVEVIA.Select
 Imports H2Classes.Model.tp基本_
 Imports DORVEVIA.Sekisan
 
-Namespace Global.DORVEVIA.Tankahyo
 
     Partial Public Class View_Hosyu_Jyoken
         Inherits System.Windows.Window
@@ -54,7 +53,7 @@ Namespace Global.DORVEVIA.Tankahyo
                 ' returns True.
                 If Global_Protect.ProKubu >= 13 Then
                     If dic一覧定義 IsNot Nothing AndAlso dic一覧定義.Count > 0 Then
-                        Me.ComboBox_一覧定義選択.ViewModel = New DORVEVIA.Select.Select_ViewModel_CyouhyouPattern(dic一覧定義)
+                        Me.ComboBox_一覧定義選択.ViewModel = New H2.Select.Select_ViewModel_CyouhyouPattern(dic一覧定義)
                         Me.ComboBox_一覧定義選択.getItemsSource()
                     End If
                 End If
@@ -453,4 +452,3 @@ Namespace Global.DORVEVIA.Tankahyo
 
     End Class
 
-End Namespace

@@ -9,13 +9,10 @@ Imports GrapeCity.Windows.SpreadGrid.Data
 Imports H2Classes.Model
 Imports SkClasses.Common.SkStringFormat
 
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class View_Hosyu_Jyoken
     Inherits Window
 
-    Public Property lstSP_CsvPlus As List(Of SP_CsvPlus)
 
-    Public Property dic設定 As Dictionary(Of String, Object)
 
     Private Sub GcSpreadGrid_CsvPlus_CellEditEnded(sender As Object, e As SpreadCellEditEndedEventArgs)
 
@@ -374,4 +371,3 @@ Partial Public Class View_Hosyu_Jyoken
     End Sub
 
 End Class
-End Namespace

@@ -4,14 +4,11 @@ Imports H2.Tankahyo
 Imports System.Windows
 Imports System.Windows.Controls
 
-Namespace Global.DORVEVIA.Tankahyo
 Partial Public Class View_Hosyu_Jyoken
     Inherits System.Windows.Window
 
     '一覧表示項目
 
-    Public Property dic設定 As Dictionary(Of String, Object)
-    Public Property str一覧定義_全 As String
 
     Private Sub Button_参照実行_Click(sender As Object, e As RoutedEventArgs)
         Try
@@ -246,4 +243,3 @@ Partial Public Class View_Hosyu_Jyoken
     End Sub
 
 End Class
-End Namespace

@@ -10,7 +10,6 @@ Imports SkClasses.Common.SkLog
 Imports SkClasses.WPF.Windows.Controls
 Imports SkClasses.WPF.Windows.SpreadGrid
 
-Namespace Global.DORVEVIA.Tankahyo
 
     Partial Public Class View_Hosyu_Jyoken
         Inherits System.Windows.Window
@@ -245,4 +244,3 @@ Namespace Global.DORVEVIA.Tankahyo
             End If
         End Sub
     End Class
-End Namespace

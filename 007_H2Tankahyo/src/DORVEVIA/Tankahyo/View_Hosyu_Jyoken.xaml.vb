@@ -23,7 +23,6 @@ Imports SkClasses.WPF.Windows.Controls
 Imports SkClasses.WPF.Windows.SpreadGrid
 Imports SkProtection.SkProtection
 
-Namespace Global.DORVEVIA.Tankahyo
     <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class View_Hosyu_Jyoken
         Inherits Window
@@ -62,91 +61,6 @@ Namespace Global.DORVEVIA.Tankahyo
         Private _intgcSSNiniKomoku_CopyRowCount As Integer
         Private disposedValue As Boolean
 
-        Friend WithEvents RowDefinition_0 As RowDefinition
-        Friend WithEvents RowDefinition_1 As RowDefinition
-        Friend WithEvents RowDefinition_2 As RowDefinition
-        Friend WithEvents RowDefinition_3 As RowDefinition
-        Friend WithEvents TextBlock_基準地区名 As TextBlock
-        Friend WithEvents TextBlock_コード As TextBlock
-        Friend WithEvents TextBlock_単価表名 As TextBlock
-        Friend WithEvents Button_ソート表示順 As Button
-        Friend WithEvents Button_ソートList順 As Button
-        Friend WithEvents ComboBo_参照元 As ComboBox
-        Friend WithEvents Button_参照実行 As Button
-        Friend WithEvents Button_行追加 As Button
-        Friend WithEvents TextBox_追加行数 As TextBox
-        Friend WithEvents StackPanel_Template As StackPanel
-        Friend WithEvents Button_削除 As Button
-        Friend WithEvents Button_テスト実行 As Button
-        Friend WithEvents Button_OK As Button
-        Friend WithEvents Button_Cancel As Button
-        Friend WithEvents GcSpreadGrid_CsvPlus As ExGcSpreadGrid
-        Friend WithEvents TabControl_設定 As TabControl
-        Friend WithEvents TabItem_検索結果 As TabItem
-        Friend WithEvents Grid_検索結果 As Grid
-        Friend WithEvents StackPanel_一覧定義文字列作成 As StackPanel
-        Friend WithEvents Button_自動作成 As Button
-        Friend WithEvents Label_spKubun As Label
-        Friend WithEvents ComboBox_spKubun As ComboBox
-        Friend WithEvents TextBox_タイトル名 As TextBox
-        Friend WithEvents GcSpreadGrid_コード_一覧定義 As ExGcSpreadGrid
-        Friend WithEvents StackPanel_一覧定義選択 As StackPanel
-        Friend WithEvents ComboBox_一覧定義選択 As DORVEVIA.Select.Select_View_ComboBox
-        Friend WithEvents Button_定義編集_作成 As Button
-        Friend WithEvents Button_OK_定義選択 As Button
-        Friend WithEvents Button_Cancel_定義選択 As Button
-        Friend WithEvents Button_一覧定義作成 As Button
-        Friend WithEvents TextBox_検索コード As TextBox
-        Friend WithEvents TextBox_検索キーワード As TextBox
-        Friend WithEvents TextBox_除外検索キーワード As TextBox
-        Friend WithEvents TextBox_有効キーワード As TextBox
-        Friend WithEvents Label_所用時間 As Label
-        Friend WithEvents Label_対象データ As Label
-        Friend WithEvents Label_検索エンジン As Label
-        Friend WithEvents TabItem_一覧定義_旧 As TabItem
-        Friend WithEvents StackPanel_一覧定義_旧 As StackPanel
-        Friend WithEvents Label_spKubun_旧 As Label
-        Friend WithEvents ComboBox_spKubun_旧 As ComboBox
-        Friend WithEvents TextBox_タイトル名_旧 As TextBox
-        Friend WithEvents TextBox_コード_一覧定義_旧 As TextBox
-        Friend WithEvents TabItem_パラメータ As TabItem
-        Friend WithEvents WrapPanel_パラメータ As WrapPanel
-        Friend WithEvents CheckBox_締固め密度 As CheckBox
-        Friend WithEvents TextBox_締固め密度_国 As TextBox
-        Friend WithEvents TextBox_締固め密度_都 As TextBox
-        Friend WithEvents CheckBox_変数_締固め密度 As CheckBox
-        Friend WithEvents TextBox_変数_締固め密度_国 As TextBox
-        Friend WithEvents TextBox_変数_締固め密度_都 As TextBox
-        Friend WithEvents CheckBox_厚み補正 As CheckBox
-        Friend WithEvents TextBox_厚み補正_国 As TextBox
-        Friend WithEvents TextBox_厚み補正_都 As TextBox
-        Friend WithEvents CheckBox_変数_厚み補正 As CheckBox
-        Friend WithEvents TextBox_変数_厚み補正_国 As TextBox
-        Friend WithEvents TextBox_変数_厚み補正_都 As TextBox
-        Friend WithEvents CheckBox_散布量補正 As CheckBox
-        Friend WithEvents TextBox_散布量補正 As TextBox
-        Friend WithEvents CheckBox_乳剤補正 As CheckBox
-        Friend WithEvents TextBox_乳剤補正 As TextBox
-        Friend WithEvents CheckBox_全明細補正 As CheckBox
-        Friend WithEvents TextBox_全明細補正 As TextBox
-        Friend WithEvents CheckBox_削除 As CheckBox
-        Friend WithEvents CheckBox_下限 As CheckBox
-        Friend WithEvents CheckBox_下限_含 As CheckBox
-        Friend WithEvents TextBox_下限 As TextBox
-        Friend WithEvents CheckBox_上限 As CheckBox
-        Friend WithEvents CheckBox_上限_含 As CheckBox
-        Friend WithEvents TextBox_上限 As TextBox
-        Friend WithEvents CheckBox_表示 As CheckBox
-        Friend WithEvents TextBox_表示 As TextBox
-        Friend WithEvents CheckBox_単価係数 As CheckBox
-        Friend WithEvents TextBox_単価係数 As TextBox
-        Friend WithEvents CheckBox_ブロック数 As CheckBox
-        Friend WithEvents TextBox_ブロック数 As TextBox
-        Friend WithEvents TextBlock_編集 As TextBlock
-        Friend WithEvents ExDataGrid_検索結果 As ExDataGrid
-        Friend WithEvents TextBlock_項目名 As TextBlock
-        Friend WithEvents TextBlock_説明 As TextBox
-        Friend WithEvents GcSpreadGrid_改訂履歴 As ExGcSpreadGrid
 
         Public Sub New()
             InitializeComponent()
@@ -219,4 +133,3 @@ Namespace Global.DORVEVIA.Tankahyo
         End Sub
 
     End Class
-End Namespace

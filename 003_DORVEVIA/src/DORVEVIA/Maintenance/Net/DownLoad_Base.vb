@@ -162,7 +162,7 @@ Namespace DORVEVIA.Maintenance.Net
             ' goes ahead.
             If DownLoadList.BytesReceivedResumeOnly < 1 AndAlso System.IO.File.Exists(DownLoadList.destPath) Then
                 Dim SKAppDir As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location))
-                Dim log As New DORVEVIA.Maintenance.SkLog.SKFileLog
+                Dim log As New SkClasses.Common.SkLog.SKFileLog
 
                 ' One log file per day, in a "dload" folder under the parent of the assembly's
                 ' directory.

@@ -303,7 +303,7 @@ Public Class NorsaVik_GI
                     FileOpen(intNow_New, strFile, OpenMode.Binary, OpenAccess.Write)
                     ' FirstRecord:=1 rewinds to the start. Later FileGet calls continue
                     ' sequentially from the current position.
-                    FileGet(intNow, Pro, FirstRecord:=1)
+                    FileGet(intNow, Pro, RecordNumber:=1)
                     Do Until EOF(intNow)
                         If Pro.Usr_Key = Protection_Code Then
                             FilePut(intNow_New, Pro)
@@ -348,7 +348,7 @@ Public Class NorsaVik_GI
             FileOpen(intNow, strFile, OpenMode.Binary, OpenAccess.Read)
 
             If EOF(intNow) = False Then
-                FileGet(intNow, Pro, FirstRecord:=1)
+                FileGet(intNow, Pro, RecordNumber:=1)
 
                 If Pro.Usr_Key = Protection_Code Then
                     strData = System.Text.Encoding.Unicode.GetString(Pro.Usr_Nam)

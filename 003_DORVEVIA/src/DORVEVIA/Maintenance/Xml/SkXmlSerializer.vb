@@ -2,7 +2,7 @@ Imports System
 Imports System.IO
 Imports System.Xml
 Imports System.Xml.Serialization
-Imports DORVEVIA.Maintenance.SkSecurity
+Imports SkClasses.Common
 
 Namespace DORVEVIA.Maintenance.Xml
 ''' <summary>

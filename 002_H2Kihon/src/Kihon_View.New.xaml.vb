@@ -1,0 +1,223 @@
+Imports System.Windows.Threading
+Imports H2Classes.ViewModel
+Imports SkClasses.Common.SkLog
+
+' 基本設定 window (class d): the constructor, IDisposable and the members the pieces call that no
+' file of the first commit holds. Written from their callers: the pieces read the fields set here
+' and never assign them, and views/kihon_view.xaml wires the handlers below.
+Partial Public Class d
+
+    ''' <summary>
+    ''' Opens the window on a design document. 表示モード_新規or変更 is True for a new document
+    ''' (mode 新規) and False when an existing one is changed (mode 変更).
+    ''' </summary>
+    Public Sub New(ByVal 設計書ViewModel As ViewModel_T030_設計書, ByVal 表示モード_新規or変更 As Boolean)
+        InitializeComponent()
+
+        myEventlog = TryCast(Application.Current.Properties("eventlog"), SKEventLog)
+        myFilelog = TryCast(Application.Current.Properties("filelog"), SKFileLog)
+        Global_Variable = TryCast(Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
+        Gloval_Protect = TryCast(Application.Current.Properties("protect"), SkProtection.SkProtection.SkProtection_GI)
+
+        _表示モード_新規or変更 = 表示モード_新規or変更
+        _Kihon_ViewModel = New Kihon_ViewModel(設計書ViewModel)
+        _Kihon_ViewModel_歩掛年月日 = New ViewModel_歩掛年月日
+
+        ' Started where no 発注者 is selected; its tick opens the 発注者 list once.
+        tm_Haccyusya = New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler tm_Haccyusya.Tick, AddressOf tm_Haccyusya_Tick
+
+        ' 歩掛詳細 opens through this command (Button_BukaSyosai).
+        If BukakariSyosaiOpenCommand Is Nothing Then BukakariSyosaiOpenCommand = New RoutedCommand()
+        BukakariSyosaiInitialize()
+
+        ' パラメータデータ書出し (Ctrl+F12 in 保守者モード, Kihon_View_PreviewKeyUp).
+        If _cmndParaOutputCommand Is Nothing Then _cmndParaOutputCommand = New RoutedCommand()
+        Me.CommandBindings.Add(New CommandBinding(_cmndParaOutputCommand, AddressOf ParaOutputCommandExecute, AddressOf CanParaOutputCommandExecute))
+        AddHandler Me.PreviewKeyUp, AddressOf Kihon_View_PreviewKeyUp
+    End Sub
+
+    Private Sub tm_Haccyusya_Tick(sender As Object, e As EventArgs)
+        Try
+            tm_Haccyusya.Stop()
+            If Select_View_ComboBox_Haccyuusya.IsLoaded AndAlso Select_View_ComboBox_Haccyuusya.SelectedItem Is Nothing Then
+                Select_View_ComboBox_Haccyuusya.IsDropDownOpen = True
+            End If
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+#Region "IDisposable Support"
+    Protected Overridable Sub Dispose(disposing As Boolean)
+        If Not disposedValue Then
+            If disposing Then
+                If tm_Haccyusya IsNot Nothing Then tm_Haccyusya.Dispose()
+            End If
+        End If
+        disposedValue = True
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' The IH layout (クラフト向けレイアウト) belongs to the editions that run as IH.Sekisan.exe,
+    ''' ProKubu 6 and 19 (003 ct_Renkei).
+    ''' </summary>
+    Public Function IsLayout_IH() As Boolean
+        If Gloval_Protect Is Nothing Then Return False
+        Return Gloval_Protect.ProKubu = 6 OrElse Gloval_Protect.ProKubu = 19
+    End Function
+
+    ''' <summary>
+    ''' The preview return buttons are shown only while a preview is displayed.
+    ''' </summary>
+    Private Sub ShowPreview(ByVal blnPreview As Boolean)
+        Dim v As Visibility = If(blnPreview, Visibility.Visible, Visibility.Collapsed)
+        Button_PreviewBack.Visibility = v
+        Button_PreviewBack_Sokatu.Visibility = v
+    End Sub
+
+    Private Sub Kihon_View_Initialized(sender As Object, e As EventArgs)
+        If bln速度チェックログ書出し Then
+            myFilelog.Append(vbTab & Now.ToString("yyyy/MM/dd HH:mm:ss:") & Now.Millisecond & "  Kihon_View_Initialized 開始 ", EventLogEntryType.Warning, 1)
+        End If
+    End Sub
+
+#Region "自動読込結果の表示"
+    Private Sub Button_YomikomiVisible_Click(sender As Object, e As RoutedEventArgs) Handles Button_YomikomiVisible.Click, Button_YomikomiVisible2.Click
+        Try
+            Dim bln表示 As Boolean = (TabControl_設定内容表示.Visibility <> Visibility.Visible)
+            _bln自動読込結果表示 = bln表示
+            自動読込み結果表示切替(bln表示)
+            If bln表示 Then
+                TabControl_設定内容表示.SelectedIndex = 1
+                GCSpreadGrid_自動読込値表示.ItemsSource = _Kihon_ViewModel.Get自動読込発注図書値(_Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_自動読込基本情報)
+            End If
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    Private Sub Checkbox_YomikomiVisible2_Click(sender As Object, e As RoutedEventArgs) Handles Checkbox_YomikomiVisible2.Click
+        Try
+            If _Kihon_ViewModel._ViewModel_環境設定 IsNot Nothing Then
+                _Kihon_ViewModel._ViewModel_環境設定.IH_PDFYomikomiValueVisble = (Checkbox_YomikomiVisible2.IsChecked = True)
+            End If
+            自動読込み結果表示切替(True)
+            If Checkbox_YomikomiVisible2.IsChecked <> True Then
+                RowDefinition_設定内容.Height = New GridLength(0)
+            End If
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+#End Region
+
+#Region "積算の切替"
+    Private Sub Button_積算0_Click(sender As Object, e As RoutedEventArgs)
+        change積算(0)
+    End Sub
+
+    Private Sub Button_積算2_Click(sender As Object, e As RoutedEventArgs)
+        change積算(2)
+    End Sub
+
+    Private Sub Button_積算3_Click(sender As Object, e As RoutedEventArgs)
+        change積算(3)
+    End Sub
+#End Region
+
+#Region "ステップ移動"
+    ''' <summary>
+    ''' 次へ / 戻る: select the next or previous visible tab of TabControl_Kihon.
+    ''' </summary>
+    Private Sub Button_NextStep_Click(sender As Object, e As RoutedEventArgs)
+        SelectStepTab(1)
+    End Sub
+
+    Private Sub Button_BackStep_Click(sender As Object, e As RoutedEventArgs)
+        SelectStepTab(-1)
+    End Sub
+
+    Private Sub SelectStepTab(ByVal intStep As Integer)
+        Dim i As Integer = TabControl_Kihon.SelectedIndex + intStep
+        While i >= 0 AndAlso i < TabControl_Kihon.Items.Count
+            Dim item As TabItem = TryCast(TabControl_Kihon.Items(i), TabItem)
+            If item IsNot Nothing AndAlso item.Visibility = Visibility.Visible AndAlso item.IsEnabled Then
+                item.IsSelected = True
+                Exit Sub
+            End If
+            i += intStep
+        End While
+    End Sub
+#End Region
+
+#Region "帳票プレビューの表示倍率"
+    ''' <summary>
+    ''' The two zoom buttons carry Tag -1 (smaller) and 1 (larger) and move ScaleSlider1 by its
+    ''' SmallChange.
+    ''' </summary>
+    Private Sub Button_Scale_Click(sender As Object, e As RoutedEventArgs)
+        Dim intDirection As Integer = CInt(DirectCast(sender, FrameworkElement).Tag)
+        ScaleSlider1.Value = ScaleSlider1.Value + intDirection * ScaleSlider1.SmallChange
+    End Sub
+
+    ''' <summary>
+    ''' The three fit buttons carry the xlViewFitToViewer mode in Tag: FitToWidth, FitToHeight,
+    ''' ShowEntire.
+    ''' </summary>
+    Private Sub Button_FitToViewer_Click(sender As Object, e As RoutedEventArgs)
+        xlViewFitToViewer(CStr(DirectCast(sender, FrameworkElement).Tag))
+    End Sub
+#End Region
+
+#Region "変更・出来高設計"
+    ''' <summary>
+    ''' 積算の追加: the dialog picks the free 積算ID (1 to 3), its title and input mode; the new
+    ''' 積算 is then made active.
+    ''' </summary>
+    Private Sub RibbonButton_積算追加_Click(sender As Object, e As RoutedEventArgs)
+        Try
+            Dim wnd As New Kihon_View_積算_変更出来高設計書_編集(_Kihon_ViewModel.T030_設計書インスタンス)
+            wnd.Owner = Me
+            If wnd.ShowDialog() = True Then
+                change積算(wnd._create積算ID)
+            End If
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 積算追加 is possible while a 積算ID from 1 to 3 is free; 積算削除 applies to an added 積算,
+    ''' not to 積算 0.
+    ''' </summary>
+    Private Sub update積算追加削除ボタン()
+        Dim lst = _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.lstT031_設計書_積算
+        Dim active = _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算
+        RibbonButton_積算追加.IsEnabled = lst.Where(Function(c) c.T031_L001_積算ID >= 1 AndAlso c.T031_L001_積算ID <= 3).Count < 3
+        RibbonButton_積算削除.IsEnabled = active IsNot Nothing AndAlso active.T031_L001_積算ID <> 0
+    End Sub
+
+    ''' <summary>
+    ''' Shows the document's 入力支援モード (T030_I012: 1 変更, 2 出来高, 0 新規・その他) in the ribbon.
+    ''' </summary>
+    Private Sub 設計書入力モード切り替え(ByVal 積算ID As Integer, ByVal 入力支援モード As Integer)
+        ComboBox_設計書入力モード.SelectedValue = 入力支援モード
+    End Sub
+
+    Private Sub ComboBox_設計書入力モード_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        If ComboBox_設計書入力モード.SelectedValue Is Nothing OrElse _Kihon_ViewModel Is Nothing Then Exit Sub
+        _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_I012_入力支援モード = CInt(ComboBox_設計書入力モード.SelectedValue)
+    End Sub
+#End Region
+
+End Class

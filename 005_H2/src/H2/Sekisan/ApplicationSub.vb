@@ -1,0 +1,311 @@
+Option Strict Off
+Imports System.Collections
+Imports System.Data.OleDb
+Imports SkClasses.Common.SkLog
+Imports H2Classes.Model
+
+Namespace H2.Sekisan
+    ''' <summary>
+    ''' Start-up of the estimating program (Application_Startup) and of the COM entry classes (the staged
+    ''' VB6_* members). Everything the windows read at construction is put into Application.Current.Properties:
+    ''' the loggers ("eventlog", "filelog", "messagelog"), the protection ("protect"), the program variables
+    ''' ("variable"), the data sets, the unit-price lists ("lst_tankasyurui", "lst_tankaname"), "dic_calc_data"
+    ''' and, for the program, the shown splash window ("SplashScreen"). A failed start-up check returns False;
+    ''' its reason is in StartupMessage.
+    ''' Written from its callers: Application.xaml.vb, VB6_Innsatu (Show_Innsatu, Show_KiniriView, Getパラメータ…)
+    ''' and VB6_Kihon (Show_MeisaiProperty*).
+    ''' </summary>
+    Partial Public Class ApplicationSub
+
+        ''' <summary>The reason the last start-up step failed ("" when none did).</summary>
+        Public Property StartupMessage As String = ""
+
+        Private Shared ReadOnly Property Props As IDictionary
+            Get
+                Return System.Windows.Application.Current.Properties
+            End Get
+        End Property
+
+#Region "プログラム起動"
+        ''' <summary>
+        ''' The program's start-up (Application.xaml.vb): loggers, ini file, protection check, program variables,
+        ''' data, then the splash window is created, shown and stored under "SplashScreen" (Sekisan_View closes it).
+        ''' </summary>
+        Public Function Application_Startup() As Boolean
+            If Application_Startup_Global(Props) = False Then Return False
+            Application_Startup_IniFile()
+            If Application_Startup_Protect() = False Then
+                ReportFailure()
+                Return False
+            End If
+            If Application_Startup_Variable() = False Then
+                ReportFailure()
+                Return False
+            End If
+            If Application_Startup_Data(Props) = False Then
+                ReportFailure()
+                Return False
+            End If
+
+            'スプラッシュ画面を表示する
+            Dim splash As New Sekisan_View_SplashScreen
+            Props("SplashScreen") = splash
+            splash.Show()
+            Return True
+        End Function
+
+        Private Sub ReportFailure()
+            Dim eventlog = TryCast(Props("eventlog"), SKEventLog)
+            Dim filelog = TryCast(Props("filelog"), SKFileLog)
+            If eventlog IsNot Nothing Then eventlog.WriteEntry(StartupMessage, EventLogEntryType.Warning, Global_Const.CT_EVENTID)
+            If filelog IsNot Nothing Then filelog.Append(StartupMessage, EventLogEntryType.Warning, Global_Const.CT_EVENTID)
+            System.Windows.MessageBox.Show(StartupMessage, "起動", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error)
+        End Sub
+#End Region
+
+#Region "段階"
+        ''' <summary>
+        ''' Loggers, program variables and protection into the given properties. Entries already there (a COM
+        ''' host calling again) are kept, so every window of the process shares one instance of each.
+        ''' </summary>
+        Public Function Application_Startup_Global(ByVal properties As IDictionary) As Boolean
+            Try
+                If TypeOf properties("eventlog") IsNot SKEventLog Then properties("eventlog") = New SKEventLog
+                If TypeOf properties("filelog") IsNot SKFileLog Then
+                    Dim filelog As New SKFileLog
+                    filelog.strLogFile = Global_Variable.GetLogFilePath()
+                    Dim folder = IO.Path.GetDirectoryName(filelog.strLogFile)
+                    If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
+                    properties("filelog") = filelog
+                End If
+                If TypeOf properties("messagelog") IsNot SKMessageLog Then properties("messagelog") = New SKMessageLog
+                If TypeOf properties("variable") IsNot Global_Variable Then properties("variable") = New Global_Variable
+                If TypeOf properties("protect") IsNot SkProtection.SkProtection.SkProtection_GI Then
+                    properties("protect") = SkProtection.SkProtection.SkProtection_GI.Instance
+                End If
+                Return True
+            Catch ex As Exception
+                StartupMessage = ex.Message
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>COM side: a WPF Application is made when the host has none (as Show_SekoPackageSettei does).</summary>
+        Public Function VB6_Application_Startup_Global() As Boolean
+            If System.Windows.Application.Current Is Nothing Then
+                Dim app As New System.Windows.Application()
+                app.ShutdownMode = System.Windows.ShutdownMode.OnExplicitShutdown
+            End If
+            Return Application_Startup_Global(Props)
+        End Function
+
+        ''' <summary>The program folder's ct.ini: [設定] レジストリ names the registry key of this installation.</summary>
+        Public Sub Application_Startup_IniFile()
+            Try
+                Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
+                If protect Is Nothing Then Return
+                protect.Registry_Name = ReadRegistryName(IniFilePath())
+            Catch ex As Exception
+                StartupMessage = ex.Message
+            End Try
+        End Sub
+
+        ''' <summary>ct.ini beside the program.</summary>
+        Public Shared Function IniFilePath() As String
+            Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ct.ini")
+        End Function
+
+        ''' <summary>[設定] レジストリ of the ini file; "" when the file or the entry is missing.</summary>
+        Public Shared Function ReadRegistryName(ByVal iniFile As String) As String
+            If Not IO.File.Exists(iniFile) Then Return ""
+            Dim skFile As New SkClasses.Common.SkFile.SkFile
+            Dim value As String = skFile.IniFile_Get("設定", "レジストリ", "", iniFile)
+            If String.IsNullOrWhiteSpace(value) Then Return ""
+            Return value
+        End Function
+
+        ''' <summary>
+        ''' The licence check of the program: it passes only when the protection holds a protector that was read
+        ''' (protection code and user ID). Nothing here makes or accepts a key.
+        ''' </summary>
+        Public Function Application_Startup_Protect() As Boolean
+            Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
+            Dim msg As String = ""
+            If Check_Protect(protect, msg) = False Then
+                StartupMessage = msg
+                Return False
+            End If
+            Return True
+        End Function
+
+        ''' <summary>The protection state a licensed start needs; msg gives the reason of a refusal.</summary>
+        Public Shared Function Check_Protect(ByVal protect As SkProtection.SkProtection.SkProtection_GI, ByRef msg As String) As Boolean
+            If protect Is Nothing Then
+                msg = "プロテクト情報がありません。"
+                Return False
+            End If
+            If protect.Protection_Code = 0 OrElse protect.User_ID = 0 Then
+                msg = "プロテクトが確認できません。ライセンスを確認してください。"
+                Return False
+            End If
+            msg = ""
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' COM side: the VB6 host has passed its own licence check; its program kind (ProKubu) is taken over,
+        ''' as the callers also do after this call.
+        ''' </summary>
+        Public Function VB6_Application_Startup_Protect(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
+            Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
+            If protect Is Nothing Then Return False
+            Dim kubu As Integer
+            If gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
+                protect.ProKubu = kubu
+            End If
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Folders and connection strings: the system folder "sys" under the program folder holds the workgroup
+        ''' file ctsys.mdw and the system database ctsys.mdb, whose table S000 names the database file of each
+        ''' link table (Global_Const.CT_*_TBL.KIJUN_TABLE).
+        ''' </summary>
+        Public Function Application_Startup_Variable() As Boolean
+            Try
+                Dim sysFolder = IO.Path.Combine(Global_Variable.System_Path, "sys")
+                Dim mdw = IO.Path.Combine(sysFolder, "ctsys.mdw")
+                Dim sysMdb = IO.Path.Combine(sysFolder, "ctsys.mdb")
+                If Not IO.File.Exists(sysMdb) Then
+                    StartupMessage = "システムファイルがありません。" & sysMdb
+                    Return False
+                End If
+                Global_Variable.Workgroup_FilePath = mdw
+
+                Dim access As New SkClasses.Common.Access
+                Dim csSys As String = access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", sysMdb, mdw, Global_Const.CT_SYS_TBL.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
+                Dim files As Dictionary(Of String, String) = ReadLinkFiles(csSys)
+
+                Dim cs = Function(tbl As Global_Const_TableTaiouhyou) As String
+                             Dim file As String = Nothing
+                             If Not files.TryGetValue(tbl.KIJUN_TABLE, file) Then Return ""
+                             Return access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", file, mdw, tbl.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
+                         End Function
+                Global_Variable.CS_Sekkeisyo = cs(Global_Const.CT_SEKKEISYO_TBL)
+                Global_Variable.CS_Sagyo = cs(Global_Const.CT_SAGYO_TBL)
+                Global_Variable.CS_Hyoujyun = cs(Global_Const.CT_HYOUJYUN_TBL)
+                Global_Variable.CS_User = cs(Global_Const.CT_USER_TBL)
+                Global_Variable.CS_Gakusyu = cs(Global_Const.CT_GAKUSYU_TBL)
+                Global_Variable.CS_Sonota = cs(Global_Const.CT_SONOTA_TBL)
+                Dim sekkeisyoFile As String = Nothing
+                If files.TryGetValue(Global_Const.CT_SEKKEISYO_TBL.KIJUN_TABLE, sekkeisyoFile) Then
+                    Global_Variable.Sekkeisyo_FilesPath = IO.Path.GetDirectoryName(sekkeisyoFile)
+                End If
+                Return True
+            Catch ex As Exception
+                StartupMessage = ex.Message
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>S000: link table name (A000) to its database file (A011).</summary>
+        Private Shared Function ReadLinkFiles(ByVal csSys As String) As Dictionary(Of String, String)
+            Dim files As New Dictionary(Of String, String)
+            Using cn As New OleDbConnection(csSys)
+                cn.Open()
+                Using cmd As New OleDbCommand("SELECT A000_リンクテーブル名, A011_ファイル_MDB FROM S000", cn)
+                    Using rd = cmd.ExecuteReader()
+                        While rd.Read()
+                            If rd.IsDBNull(0) OrElse rd.IsDBNull(1) Then Continue While
+                            files(CStr(rd.GetValue(0))) = CStr(rd.GetValue(1))
+                        End While
+                    End Using
+                End Using
+            End Using
+            Return files
+        End Function
+
+        ''' <summary>
+        ''' Data sets and lists every window shares: stored once and kept on later (COM) calls.
+        ''' </summary>
+        Public Function Application_Startup_Data(ByVal properties As IDictionary) As Boolean
+            Try
+                If properties("dataset_sekkeisyo") Is Nothing Then properties("dataset_sekkeisyo") = New DataSet_Sekkeisyo
+                If properties("dataset_sagyo") Is Nothing Then properties("dataset_sagyo") = New DataSet_Sagyo
+                If properties("dataset_hyoujyun") Is Nothing Then properties("dataset_hyoujyun") = New DataSet_Hyoujyun
+                If properties("dataset_user") Is Nothing Then properties("dataset_user") = New DataSet_User
+                If properties("dataset_gakusyu") Is Nothing Then properties("dataset_gakusyu") = New DataSet_Gakusyu
+                Application_Startup_Lists(properties)
+                If properties("dic_calc_data") Is Nothing Then properties("dic_calc_data") = New Dictionary(Of String, Integer)
+                Return True
+            Catch ex As Exception
+                StartupMessage = ex.Message
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>The unit-price kind and name lists ("lst_tankasyurui", "lst_tankaname"): ApplicationSub.Lists.vb.</summary>
+        Partial Private Sub Application_Startup_Lists(ByVal properties As IDictionary)
+        End Sub
+
+        ''' <summary>COM side: the data stage; the caller's "data" path is set by the callers themselves.</summary>
+        Public Function VB6_Application_Startup_Data(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
+            Return Application_Startup_Data(Props)
+        End Function
+
+        ''' <summary>COM side, all stages at once (VB6_Kihon.Show_MeisaiProperty*): the host's licence stands.</summary>
+        Public Function VB6_Application_Startup() As Boolean
+            If VB6_Application_Startup_Global() = False Then Return False
+            Application_Startup_IniFile()
+            If Application_Startup_Variable() = False Then
+                ' The host passes its database paths itself ("data"); the system folder may lie elsewhere.
+                StartupMessage = ""
+            End If
+            Return VB6_Application_Startup_Data(Nothing)
+        End Function
+#End Region
+
+#Region "VB6 データ"
+        ''' <summary>
+        ''' Reads the design document (表題 and 積算) the host works on into the shared data set before a print
+        ''' window opens: from the design database when the host's data is a working copy (.tmp), else from the
+        ''' work database.
+        ''' </summary>
+        Public Function VB6_DataFill(ByVal 設計書No As Integer, ByVal 積算No As Integer) As Boolean
+            Try
+                Dim ds = TryCast(Props("dataset_sekkeisyo"), DataSet_Sekkeisyo)
+                If ds Is Nothing Then
+                    ds = New DataSet_Sekkeisyo
+                    Props("dataset_sekkeisyo") = ds
+                End If
+                Dim cs As String = If(Global_Variable.Sekkeisyo_Data, Global_Variable.CS_Sekkeisyo, Global_Variable.CS_Sagyo)
+                Dim dm As New DataManager_Sekkeisyo(cs)
+                If dm.T030_FillBy_L000(ds, 設計書No) = False Then Return False
+                Return dm.T031_FillBy_L000(ds, 設計書No)
+            Catch ex As Exception
+                StartupMessage = ex.Message
+                Dim filelog = TryCast(Props("filelog"), SKFileLog)
+                If filelog IsNot Nothing Then filelog.Append(ex.ToString, EventLogEntryType.Warning, Global_Const.CT_EVENTID)
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>Writes the design document's 表題 back after a print window returned True.</summary>
+        Public Function VB6_DataUpdate(ByVal 設計書No As Integer, ByVal 積算No As Integer) As Boolean
+            Try
+                Dim ds = TryCast(Props("dataset_sekkeisyo"), DataSet_Sekkeisyo)
+                If ds Is Nothing Then Return False
+                Dim cs As String = If(Global_Variable.Sekkeisyo_Data, Global_Variable.CS_Sekkeisyo, Global_Variable.CS_Sagyo)
+                Dim dm As New DataManager_Sekkeisyo(cs)
+                Return dm.T030_Update(ds)
+            Catch ex As Exception
+                StartupMessage = ex.Message
+                Dim filelog = TryCast(Props("filelog"), SKFileLog)
+                If filelog IsNot Nothing Then filelog.Append(ex.ToString, EventLogEntryType.Warning, Global_Const.CT_EVENTID)
+                Return False
+            End Try
+        End Function
+#End Region
+
+    End Class
+End Namespace

@@ -1,0 +1,136 @@
+Imports H2Classes.Model
+
+Namespace Global.H2.Kiniri
+    ''' <summary>
+    ''' The search engine over past (金入り) design documents of the larger H2 program, which no file of the first
+    ''' commit holds: plainest working form with the members its callers use (006 Select_ViewModel_Kensaku, 005
+    ''' VB6_Innsatu / VB6_Kihon). The caller hands in its settings (dic設定: A011 名称・規格, A014 単位, A004 コード)
+    ''' and the candidate lists it keeps between calls; the Yobidashi_* calls narrow those candidates to the
+    ''' matching rows (lstTankahyoItiran_Hyoji_All) and hand the state back. It lives here, in the search part,
+    ''' because both 006 and 005 use it (005 references 006).
+    ''' </summary>
+    Public Class Kiniri_ViewModel
+        Implements IDisposable
+
+        Public Property dic設定 As New Dictionary(Of String, Object)
+        Public Property dic自動計上設定 As New Dictionary(Of String, Object)
+        Public Property A004 As String = ""
+        Public Property A011 As String = ""
+        Public Property A012 As String = ""
+        Public Property A014 As String = ""
+        Public Property M900 As String = ""
+
+        ''' <summary>The candidates of the past design documents (金入りDB) and of the master.</summary>
+        Public Property lstTankahyoItiran_金入DB As New List(Of KensakuTaisyoMeisai_Model)
+        Public Property lstTankahyoItiran_Master As New List(Of KensakuTaisyoMeisai_Model)
+        ''' <summary>The rows the last call found, best first.</summary>
+        Public Property lstTankahyoItiran_Hyoji_All As New List(Of KensakuTaisyoMeisai_Model)
+
+        Public Property str発注者 As String = ""
+        Public Property str発注者_Master As String = ""
+        Public Property str発注者_表示用 As String = ""
+        Public Property dic工種 As New Dictionary(Of String, Boolean)
+        Public Property DicKaisoAll As New Dictionary(Of String, Object)
+        Public Property DicHyoAll As New Dictionary(Of String, Object)
+        Public Property dic検索 As New Dictionary(Of String, Object)
+        Public Property dic設計書情報 As New Dictionary(Of String, Object)
+        Public Property dicTankahyoItiran_Taio As New Dictionary(Of String, Integer)
+        Public Property _gOpenPDFInfo As String = ""
+        ''' <summary>The PDF of the design document last opened (shared by every engine of the process).</summary>
+        Public Shared Property gOpenPDFInfo As String = ""
+        Public Property intProgram_Mode As Integer
+
+        Private Function 設定(ByVal key As String, ByVal value As String) As String
+            If dic設定 IsNot Nothing AndAlso dic設定.ContainsKey(key) AndAlso dic設定(key) IsNot Nothing Then
+                Return CStr(dic設定(key))
+            End If
+            Return value
+        End Function
+
+        ''' <summary>
+        ''' The candidates (past documents first, then the master) whose 名称・規格 (A011) holds every word of the
+        ''' keyword (A011, split on blanks) and, when a unit (A014) is given, whose unit is that unit. Each row is
+        ''' kept once; the 単価表 index (dicTankahyoItiran_Taio) counts the rows found per 名称・規格.
+        ''' </summary>
+        Public Function Yobidashi_Shiborikomi() As Boolean
+            Dim keyword As String = 設定("A011", A011)
+            Dim unit As String = 設定("A014", A014)
+            Dim words() As String = If(keyword, "").Split(New Char() {" "c, "　"c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim found As New List(Of KensakuTaisyoMeisai_Model)
+            For Each lst In {lstTankahyoItiran_金入DB, lstTankahyoItiran_Master}
+                If lst Is Nothing Then Continue For
+                For Each row In lst
+                    If found.Contains(row) Then Continue For
+                    Dim text As String = If(row.A011, "")
+                    If Not words.All(Function(w) text.IndexOf(w, StringComparison.OrdinalIgnoreCase) >= 0) Then Continue For
+                    If Not String.IsNullOrEmpty(unit) AndAlso If(row.A014, "") <> unit Then Continue For
+                    found.Add(row)
+                Next
+            Next
+            lstTankahyoItiran_Hyoji_All = found
+            dicTankahyoItiran_Taio = found.GroupBy(Function(r) If(r.A011, "")).ToDictionary(Function(g) g.Key, Function(g) g.Count)
+            Return True
+        End Function
+
+        ''' <summary>The search of the COM host (検索): the same narrowing; the rows go back in dic設定("検索結果").</summary>
+        Public Function Yobidashi_Kensaku() As Boolean
+            Dim ok = Yobidashi_Shiborikomi()
+            dic設定("検索結果") = String.Join("[改行]", lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A011))
+            Return ok
+        End Function
+
+        ''' <summary>詳細表示: the found rows' details (A011 and unit) go back in dic設定("詳細").</summary>
+        Public Function Yobidashi_Syosai_Disp() As Boolean
+            If lstTankahyoItiran_Hyoji_All.Count = 0 Then Yobidashi_Shiborikomi()
+            dic設定("詳細") = String.Join("[改行]", lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A011 & vbTab & r.A014))
+            Return lstTankahyoItiran_Hyoji_All.Count > 0
+        End Function
+
+        ''' <summary>PDF表示: opens the design document's PDF named by dic設定("PDF") (remembered in gOpenPDFInfo).</summary>
+        Public Function Yobidashi_SekeisyoPdf_Disp() As Boolean
+            Dim pdf As String = 設定("PDF", _gOpenPDFInfo)
+            If String.IsNullOrEmpty(pdf) OrElse Not IO.File.Exists(pdf) Then Return False
+            gOpenPDFInfo = pdf
+            _gOpenPDFInfo = pdf
+            Process.Start(pdf)
+            Return True
+        End Function
+
+        ''' <summary>過去の設計書: the past design documents known (dic設計書情報) go back in dic設定("過去の設計書").</summary>
+        Public Function Yobidashi_KakoSekkeisyo() As Boolean
+            dic設定("過去の設計書") = String.Join("[改行]", dic設計書情報.Keys)
+            Return dic設計書情報.Count > 0
+        End Function
+
+        ''' <summary>既積算設計書_* / 既存設計書キー作成_*: the narrowing over every past document of the mode.</summary>
+        Public Function Yobidashi_全設計書検索(ByVal strMode As String) As Boolean
+            dic設定("モード") = strMode
+            Return Yobidashi_Kensaku()
+        End Function
+
+        ''' <summary>一覧定義検索: the narrowing, with the list definition name (一覧定義名) as keyword when given.</summary>
+        Public Function Yobidashi_一覧定義検索実行() As Boolean
+            Dim name As String = 設定("一覧定義名", "")
+            If name <> "" Then dic設定("A011") = name
+            Return Yobidashi_Kensaku()
+        End Function
+
+        ''' <summary>The candidates whose code (A001) is strCode.</summary>
+        Public Function コード検索(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object)) As List(Of KensakuTaisyoMeisai_Model)
+            Return 候補().Where(Function(r) r.A001 = strCode).ToList
+        End Function
+
+        ''' <summary>The candidates whose code (A001) is strCode among the direct-cost details (対象区分 in A006 when given).</summary>
+        Public Function コード検索_直工明細(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object), ByVal str対象区分 As String) As List(Of KensakuTaisyoMeisai_Model)
+            Return 候補().Where(Function(r) r.A001 = strCode AndAlso (String.IsNullOrEmpty(str対象区分) OrElse r.A006 = str対象区分)).ToList
+        End Function
+
+        Private Function 候補() As IEnumerable(Of KensakuTaisyoMeisai_Model)
+            Return If(lstTankahyoItiran_金入DB, New List(Of KensakuTaisyoMeisai_Model)).Concat(If(lstTankahyoItiran_Master, New List(Of KensakuTaisyoMeisai_Model)))
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            lstTankahyoItiran_Hyoji_All = New List(Of KensakuTaisyoMeisai_Model)
+        End Sub
+    End Class
+End Namespace

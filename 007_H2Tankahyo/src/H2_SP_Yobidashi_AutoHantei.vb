@@ -1,0 +1,120 @@
+Option Strict Off
+Option Explicit On
+
+Imports H2Classes.Model
+
+Partial Public Class H2_SP_Yobidashi
+
+    ''' <summary>
+    ''' Mode 自動積上_積上単価表_判定: settles the value of one condition of a unit-price table without opening the
+    ''' condition window. The outside program hands the condition in dicNet under the names the per-orderer rules take
+    ''' (条件_発注者, 区分, 条件タイトル, 条件タイトル_全, 歩掛年月, 条件項目リスト, 労務一括割増, 明細数量による確定, M900_表題,
+    ''' 一覧のリスト, 一覧の基準, 一覧の指定コード, 単価表コード, 単価表名, 夜間割増引継, PDF条件, 数値入力値, 発注者条件,
+    ''' 条件番号, 週休補正区分, and the serialized dictionaries Pdf明細一覧 and パラメータセンタ設定).
+    ''' The orderer's rule (自動積上_積上単価表_判定_広島, _東京都, _東京その他, _東京都水道, _大阪, _枚方市, _神奈川, _川崎市,
+    ''' _横浜市) decides first: "完了" means dicNet already holds "strJyokenti". On "継続" the remaining choices go
+    ''' through the general matcher H2_SP_JyokenJIdo.GetHacyuJyokenValue, and the result is stored as the 東京都 rule
+    ''' stores it: "strJyokenti", "PDF条件_work" and "条件番号". Returns False when a rule failed ("").
+    ''' </summary>
+    Private Function 自動積上_積上単価表_判定(ByRef dicNet As Dictionary(Of String, Object)) As Boolean
+        Dim skdic As New SkClasses.Common.Dictionary
+        Try
+            Dim str区分 As String = skdic.ValueGet(dicNet, "区分", "")
+            Dim str条件_発注者 As String = skdic.ValueGet(dicNet, "条件_発注者", "")
+            Dim str条件タイトル As String = skdic.ValueGet(dicNet, "条件タイトル", "")
+            Dim str条件タイトル_全 As String = skdic.ValueGet(dicNet, "条件タイトル_全", "")
+            Dim str歩掛年月 As String = skdic.ValueGet(dicNet, "歩掛年月", "")
+            Dim str条件項目リスト As String = skdic.ValueGet(dicNet, "条件項目リスト", "")
+            Dim str労務一括割増 As String = skdic.ValueGet(dicNet, "労務一括割増", "")
+            Dim str明細数量による確定 As String = skdic.ValueGet(dicNet, "明細数量による確定", "")
+            Dim strM900_表題 As String = skdic.ValueGet(dicNet, "M900_表題", "")
+            Dim str一覧のリスト As String = skdic.ValueGet(dicNet, "一覧のリスト", "")
+            Dim str一覧の基準 As String = skdic.ValueGet(dicNet, "一覧の基準", "")
+            Dim str一覧の指定コード As String = skdic.ValueGet(dicNet, "一覧の指定コード", "")
+            Dim str単価表コード As String = skdic.ValueGet(dicNet, "単価表コード", "")
+            Dim str単価表名 As String = skdic.ValueGet(dicNet, "単価表名", "")
+            Dim str夜間割増引継 As String = skdic.ValueGet(dicNet, "夜間割増引継", "")
+            Dim strpdf条件 As String = skdic.ValueGet(dicNet, "PDF条件", "")
+            Dim str数値入力値 As String = skdic.ValueGet(dicNet, "数値入力値", "")
+            Dim str発注者条件 As String = skdic.ValueGet(dicNet, "発注者条件", "")
+            Dim str週休補正区分 As String = skdic.ValueGet(dicNet, "週休補正区分", "")
+            Dim intGyo_Jyoken As Integer = CInt(Val(skdic.ValueGet(dicNet, "条件番号", "0")))
+            Dim strGakusyuvalue As String = ""
+
+            Dim DicPdf明細一覧 As New Dictionary(Of String, Object)
+            If dicNet.ContainsKey("Pdf明細一覧") Then
+                Call skdic.dicserializeReverce(0, DicPdf明細一覧, dicNet("Pdf明細一覧"))
+            End If
+            Dim dicパラメータセンタ設定 As New Dictionary(Of String, Object)
+            If dicNet.ContainsKey("パラメータセンタ設定") Then
+                Call skdic.dicserializeReverce(0, dicパラメータセンタ設定, dicNet("パラメータセンタ設定"))
+            End If
+
+            ' The shared state the rules and the matcher read.
+            gstr条件_発注者 = str条件_発注者
+            gstrM900_表題 = strM900_表題
+            gstr単価表コード = str単価表コード
+            gstr単価表名 = str単価表名
+            gstrPDF条件_Work = strpdf条件
+
+            ' The choices of the condition, one a line, as the 東京都 rule builds them: Disp without the leading "*".
+            Dim lst As New List(Of ListClass)
+            Dim intID As Integer = 0
+            For Each str条件項目 In Split(str条件項目リスト, "[改行]")
+                Dim strName As String = skData.PrmGet(str条件項目, "リスト名", "[タブ]").Trim()
+                If String.IsNullOrWhiteSpace(strName) Then Continue For
+                Dim lc As New ListClass
+                lc.ID = intID
+                lc.Name = strName
+                lc.Disp = If(strName.Length > 1 AndAlso strName.StartsWith("*"), strName.Substring(1), strName)
+                lst.Add(lc)
+                intID += 1
+            Next
+            Dim intLstCnt As Integer = lst.Count
+            Dim lstJyokenMeisai As New List(Of Jyoken_Meisai)
+
+            Dim strRet As String = "継続"
+            Select Case True
+                Case str条件_発注者.Contains("広島")
+                    strRet = 自動積上_積上単価表_判定_広島(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst)
+                Case str条件_発注者.Trim = "東京都水道"
+                    strRet = 自動積上_積上単価表_判定_東京都水道(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, str週休補正区分, lst)
+                Case str条件_発注者.Trim = "東京都"
+                    ' The 東京都 rule settles the value itself and stores it in dicNet.
+                    Call 自動積上_積上単価表_判定_東京都(str条件項目リスト, str条件タイトル, lst, intGyo_Jyoken, intGyo_Jyoken, gdic設定, lstJyokenMeisai, dicNet)
+                    Return True
+                Case str条件_発注者.Contains("東京")
+                    strRet = 自動積上_積上単価表_判定_東京その他(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, str週休補正区分, lst)
+                Case str条件_発注者.Trim = "大阪府"
+                    strRet = 自動積上_積上単価表_判定_大阪(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str一覧の指定コード, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst, lstJyokenMeisai, str区分)
+                Case str条件_発注者.StartsWith("枚方市")
+                    strRet = 自動積上_積上単価表_判定_枚方市(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str一覧の指定コード, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst, lstJyokenMeisai, str区分)
+                Case str条件_発注者.Contains("神奈川")
+                    strRet = 自動積上_積上単価表_判定_神奈川(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst)
+                Case str条件_発注者.Contains("川崎市")
+                    strRet = 自動積上_積上単価表_判定_川崎市(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str一覧の指定コード, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst)
+                Case str条件_発注者.Contains("横浜市")
+                    strRet = 自動積上_積上単価表_判定_横浜市(dicNet, str条件_発注者, str条件タイトル, str歩掛年月, str条件項目リスト, str労務一括割増, str明細数量による確定, strM900_表題, str一覧のリスト, str一覧の基準, str一覧の指定コード, str単価表コード, str夜間割増引継, strpdf条件, str数値入力値, str発注者条件, str条件タイトル_全, strGakusyuvalue, intGyo_Jyoken, intLstCnt, DicPdf明細一覧, dicパラメータセンタ設定, lst)
+            End Select
+
+            If strRet = "完了" Then Return True
+            If strRet = "" Then Return False
+
+            ' 継続: the remaining choices go through the general matcher.
+            Dim jsd As New H2_SP_JyokenJIdo
+            Dim j As String = jsd.GetHacyuJyokenValue(gstr条件_発注者, gstr単価表名, gstrPDF条件_Work, gstrM900_表題, lst, intGyo_Jyoken, intGyo_Jyoken, str条件タイトル, gdic設定, lstJyokenMeisai)
+            dicNet.Clear()
+            dicNet.Add("strJyokenti", j)
+            dicNet.Add("PDF条件_work", gstrPDF条件_Work)
+            dicNet.Add("条件番号", intGyo_Jyoken)
+            If Not String.IsNullOrWhiteSpace(str数値入力値) Then dicNet.Add("数値入力値", str数値入力値)
+            Return True
+
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            Return False
+        End Try
+    End Function
+
+End Class

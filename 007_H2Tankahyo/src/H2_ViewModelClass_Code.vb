@@ -1,0 +1,44 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Code helpers of H2_ViewModelClass that its callers use and no file held. A unit-price code is a three-character
+''' prefix (区分, ユーザー, タイプ; an empty part is a space, see MakeKisoCode) followed by the code A001.
+''' </summary>
+Partial Public Class H2_ViewModelClass
+
+    ''' <summary>The code without its three-character prefix; "" when the code is not longer than the prefix.</summary>
+    Public Function コード_先頭3バイト削除(ByVal strCode As String) As String
+        If String.IsNullOrEmpty(strCode) OrElse strCode.Length <= 3 Then Return ""
+        Return strCode.Substring(3)
+    End Function
+
+    ''' <summary>
+    ''' The code with a three-character prefix made of the given 区分/タイプ letter (ユーザー and タイプ blank, as
+    ''' MakeKisoCode writes an empty part). A code that already carries a prefix (third character a space, the test
+    ''' MakeKisoCode uses) is returned unchanged.
+    ''' </summary>
+    Public Function コード_先頭3バイト付加(ByVal strタイプ区分 As String, ByVal strCode As String) As String
+        If strCode Is Nothing Then strCode = ""
+        If strCode.Length > 3 AndAlso strCode.Substring(2, 1) = " " Then Return strCode
+        Return Mid(strタイプ区分 & "   ", 1, 3) & strCode
+    End Function
+
+    ''' <summary>
+    ''' The replacement code for strCode from a replacement table such as gdicT041 (values holding A001 = code
+    ''' replaced and A011 = code to use, tab-separated): the A011 of the first entry whose A001 is the same code
+    ''' (prefix ignored, see CompareKisoCode). A code with no entry is returned unchanged.
+    ''' </summary>
+    Public Function CodeOkikae(ByVal dic As Dictionary(Of String, String), ByVal strCode As String) As String
+        If dic Is Nothing OrElse String.IsNullOrEmpty(strCode) Then Return strCode
+        Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+        For Each kvp As KeyValuePair(Of String, String) In dic
+            If CompareKisoCode(strCode, sk.PrmGet(kvp.Value, "A001", vbTab)) Then
+                Dim strA011 As String = sk.PrmGet(kvp.Value, "A011", vbTab)
+                If Not String.IsNullOrWhiteSpace(strA011) Then Return strA011
+            End If
+        Next
+        Return strCode
+    End Function
+
+End Class

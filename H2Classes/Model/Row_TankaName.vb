@@ -1,0 +1,20 @@
+Namespace H2Classes.Model
+
+    ''' <summary>One unit-price table (単価名): the table file and name of a price list by kind, region and month.</summary>
+    <Global.System.Serializable()>
+    Public Class Row_TankaName
+
+        Public Property TankaName As String
+        Public Property TankaSyuruiNo As String
+        Public Property TankaKijyunTable As String
+        Public Property ChikuName As String
+        Public Property TableName As String
+        Public Property FileName As String
+        Public Property TableName_地区コード As String
+        Public Property TableName_単価区分_文字 As String
+        Public Property TableName_年月 As Integer
+        Public Property 権限 As Boolean
+
+    End Class
+
+End Namespace

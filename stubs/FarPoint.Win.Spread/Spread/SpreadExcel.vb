@@ -1,0 +1,74 @@
+' Part of the FarPoint Spread stand-in: FpSpread.OpenExcel / SaveExcel hand the sheets' values on to ClosedXML.
+Imports ClosedXML.Excel
+
+Namespace FarPoint.Win.Spread
+
+    Friend Module SpreadExcel
+
+        Public Sub Open(spread As FpSpread, fileName As String)
+            spread.Sheets.Clear()
+            Using wb As New XLWorkbook(fileName)
+                For Each ws In wb.Worksheets
+                    Dim sv As New SheetView(ws.Name)
+                    Dim used = ws.RangeUsed()
+                    If used IsNot Nothing Then
+                        sv.RowCount = used.LastRow().RowNumber()
+                        sv.ColumnCount = used.LastColumn().ColumnNumber()
+                        For Each xc In used.CellsUsed()
+                            Dim c = sv.Cells(xc.Address.RowNumber - 1, xc.Address.ColumnNumber - 1)
+                            If xc.HasFormula Then c.Formula = xc.FormulaA1
+                            Dim v = xc.Value
+                            If v.IsBoolean Then
+                                c.Value = v.GetBoolean()
+                            ElseIf v.IsNumber Then
+                                c.Value = v.GetNumber()
+                            ElseIf v.IsDateTime Then
+                                c.Value = v.GetDateTime()
+                            ElseIf Not v.IsBlank Then
+                                c.Value = v.ToString()
+                            End If
+                        Next
+                        For r = 1 To sv.RowCount
+                            sv.Rows(r - 1).Height = CSng(ws.Row(r).Height * 96 / 72)
+                        Next
+                        For cI = 1 To sv.ColumnCount
+                            sv.Columns(cI - 1).Width = CSng(ws.Column(cI).Width * 7)
+                        Next
+                    End If
+                    spread.Sheets.Add(sv)
+                Next
+            End Using
+        End Sub
+
+        Public Sub Save(spread As FpSpread, fileName As String)
+            Using wb As New XLWorkbook()
+                Dim n = 0
+                For Each sv In spread.Sheets
+                    n += 1
+                    Dim ws = wb.Worksheets.Add(If(String.IsNullOrEmpty(sv.SheetName), "Sheet" & n, sv.SheetName))
+                    For Each c In sv.CellMap.Values
+                        Dim xc = ws.Cell(c.Row.Index + 1, c.Column.Index + 1)
+                        If Not String.IsNullOrEmpty(c.Formula) Then
+                            xc.FormulaA1 = c.Formula
+                        ElseIf c.Value IsNot Nothing Then
+                            xc.Value = XLCellValue.FromObject(c.Value)
+                        End If
+                        If c.RowSpan > 1 OrElse c.ColumnSpan > 1 Then ws.Range(c.Row.Index + 1, c.Column.Index + 1, c.Row.Index + c.RowSpan, c.Column.Index + c.ColumnSpan).Merge()
+                    Next
+                    For r = 0 To sv.RowCount - 1
+                        ws.Row(r + 1).Height = sv.Rows(r).Height * 72 / 96
+                        If Not sv.Rows(r).Visible Then ws.Row(r + 1).Hide()
+                    Next
+                    For c = 0 To sv.ColumnCount - 1
+                        ws.Column(c + 1).Width = sv.Columns(c).Width / 7
+                        If Not sv.Columns(c).Visible Then ws.Column(c + 1).Hide()
+                    Next
+                Next
+                If n = 0 Then wb.Worksheets.Add("Sheet1")
+                wb.SaveAs(fileName)
+            End Using
+        End Sub
+
+    End Module
+
+End Namespace

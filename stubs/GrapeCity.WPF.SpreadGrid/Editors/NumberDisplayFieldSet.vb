@@ -1,0 +1,17 @@
+' Stand-in for GrapeCity SpreadGrid for WPF: NumberDisplayFieldSet, the display format of a number cell given as a pattern string (kept as given).
+Namespace GrapeCity.Windows.SpreadGrid.Editors
+
+    Public Class NumberDisplayFieldSet
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(pattern As String)
+            Me.Pattern = pattern
+        End Sub
+
+        Public Property Pattern As String
+
+    End Class
+
+End Namespace

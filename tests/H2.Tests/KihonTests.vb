@@ -1,0 +1,144 @@
+Imports System.Runtime.Serialization
+Imports H2.Kihon
+Imports H2Classes.Model
+Imports Xunit
+
+''' <summary>
+''' Rules of part 002 (H2.Kihon) that need no WPF type. KeisanSettei_LoadAndSave's constructor reads
+''' Application.Current (WPF), so its instance is made without running the constructor.
+''' </summary>
+Public Class KihonTests
+
+    Private Shared Function NewLoadAndSave() As KeisanSettei_LoadAndSave
+        Return DirectCast(FormatterServices.GetUninitializedObject(GetType(KeisanSettei_LoadAndSave)), KeisanSettei_LoadAndSave)
+    End Function
+
+    <Fact>
+    Public Sub 計算設定_XmlRoundTrip_KeepsHeaderAndRows()
+        Dim header As New Row_KeisanSettei_Header With {.設計書No = 12, .積算No = 2, .計算設定ID = "K01"}
+        header.Row_KeisanSettei_Meisai1.Add(New Row_KeisanSettei_Meisai With {.名称_ID = "労務費_配管工_補正率", .分類１ = "配管工の労務単価補正", .分類２ = "補正率", .設定値 = "0.04"})
+        header.Row_KeisanSettei_Meisai1.Add(New Row_KeisanSettei_Meisai With {.名称_ID = "マイナス金額端数処理", .設定区分 = "端数処理_明細_単価", .設定値 = "-1"})
+
+        Dim sut = NewLoadAndSave()
+        Dim xml As String = Nothing
+        Assert.True(sut.Keisansetei_Hozon_Main(xml, header))
+
+        Dim back As Row_KeisanSettei_Header = Nothing
+        Assert.True(sut.Keisansetei_Read_Main(xml, back))
+        Assert.Equal(12, back.設計書No)
+        Assert.Equal(2, back.積算No)
+        Assert.Equal("K01", back.計算設定ID)
+        Assert.Equal(2, back.Row_KeisanSettei_Meisai1.Count)
+        Assert.Equal("0.04", back.Row_KeisanSettei_Meisai1(0).設定値)
+        Assert.Equal("配管工の労務単価補正", back.Row_KeisanSettei_Meisai1(0).分類１)
+        Assert.Equal(-1, back.Row_KeisanSettei_Meisai1(1).Get設定値ToInteger())
+    End Sub
+
+    <Fact>
+    Public Sub 計算設定_ReadOfBrokenXml_ReturnsFalse()
+        Dim back As Row_KeisanSettei_Header = Nothing
+        Assert.False(NewLoadAndSave().Keisansetei_Read_Main("<Row_KeisanSettei_Header><", back))
+    End Sub
+
+    <Fact>
+    Public Sub Get設定値_WithoutData_FailsWithMessage()
+        Dim prm As New Dictionary(Of String, Object) From {{"設定項目ID", "マイナス金額端数処理"}}
+        Assert.False(NewLoadAndSave().Get設定値(prm))
+        Assert.Equal("計算設定データが存在しません。", prm("ErrorMessage"))
+        Assert.Equal("", prm("結果"))
+    End Sub
+
+    <Fact>
+    Public Sub 明細数量端数処理with有効桁_AddsSignificantDigitItems()
+        Dim items As New 明細数量端数処理with有効桁ItemsList
+        Dim base As New 明細数量端数処理ItemsList
+        ' 有効４桁 to 有効１桁, each with 切り上げ / 切り捨て / 四捨五入.
+        Assert.Equal(base.Count + 12, items.Count)
+        Dim p = items.Single(Function(x) x.名称 = "有効４桁切り上げ")
+        Assert.Equal(4, p.端数処理有効桁)
+        Assert.Equal(4, p.端数処理丸め桁)
+        Assert.Equal(10004, p.丸め有効桁)
+        Assert.True(p.自動位下げ)
+        Assert.Equal(1, items.Where(Function(x) x.名称 = "有効１桁四捨五入").Count)
+    End Sub
+
+    <Fact>
+    Public Sub 計算設定明細_設定値Conversions()
+        Dim row As New Row_KeisanSettei_Meisai With {.設定値 = "1"}
+        Assert.Equal(1, row.Get設定値ToVB6Boolean())
+        row.設定値 = "True"
+        Assert.Equal(1, row.Get設定値ToVB6Boolean())
+        row.設定値 = "2.5"
+        Assert.Equal(2.5F, row.Get設定値ToSingle())
+        Assert.Equal(0, row.Get設定値ToInteger())
+        row.設定値 = Nothing
+        Assert.Equal(0D, row.Get設定値ToDecimal())
+    End Sub
+
+    ' ---- HasuKeisan (端数処理): the setting-name form 端数処理計算(値, 設定値, マイナス数量端数処理, 結果, エラー) ----
+    ' マイナス数量端数処理: 0 = VB6 位下げ path, 1 = rounding on the absolute value, 2 = on the signed value.
+
+    Private Shared Function Hasu(ByVal value As Decimal, ByVal setting As String, ByVal minusMode As Integer) As Decimal
+        Dim result As Decimal
+        Dim message As String = Nothing
+        Assert.True(New HasuKeisan().端数処理計算(value, setting, minusMode, result, message), message)
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub HasuKeisan_ByDigit_EachMethod()
+        Dim sut As New HasuKeisan
+        ' Get端数処理計算結果(値, 方法, 丸め桁, 有効桁, マイナス数量端数処理)
+        Assert.Equal(12.35D, sut.Get端数処理計算結果(12.345D, "四捨五入", 2, 0, True))
+        Assert.Equal(12.4D, sut.Get端数処理計算結果(12.31D, "切り上げ", 1, 0, True))
+        Assert.Equal(12.3D, sut.Get端数処理計算結果(12.39D, "切り捨て", 1, 0, True))
+        Assert.Equal(12340D, sut.Get端数処理計算結果(12345D, "切り捨て", -1, 0, True))
+        Assert.Equal(2D, sut.Get端数処理計算結果(2.5D, "JIS四捨五入", 0, 0, True))
+        Assert.Equal(12.345D, sut.Get端数処理計算結果(12.345D, "処理しない", 1, 0, True))
+        ' 自動位下げ False first cuts one digit below, so 12.349 rounds as 12.34.
+        Assert.Equal(12.3D, sut.Get端数処理計算結果(12.349D, "四捨五入", 1, 0, True, False))
+        Assert.Equal(12.3D, sut.Get端数処理計算結果(12.349D, "四捨五入", 1, 0, True, True))
+        Assert.Equal(12.4D, sut.Get端数処理計算結果(12.35D, "四捨五入", 1, 0, True, False))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_NegativeValues_ByMode()
+        Dim sut As New HasuKeisan
+        ' On the absolute value: -12.35 -> -12.4. VB6 form: +0.05 then 切り捨て -> -12.3.
+        Assert.Equal(-12.4D, sut.Get端数処理計算結果(-12.35D, "四捨五入", 1, 0, True))
+        Assert.Equal(-12.3D, sut.Get端数処理計算結果VB6(-12.35D, "四捨五入", 1, 0))
+        Assert.Equal(-12300D, Hasu(-12345D, "10000円以上は100円止め,10000円未満は10円止め", 2))
+        Assert.Equal(-9870D, Hasu(-9876D, "10000円以上は100円止め,10000円未満は10円止め", 1))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_SpecialRules()
+        Assert.Equal(12300D, Hasu(12345D, "10000円以上は100円止め,10000円未満は10円止め", 1))
+        Assert.Equal(9870D, Hasu(9876D, "10000円以上は100円止め,10000円未満は10円止め", 1))
+        Assert.Equal(123000D, Hasu(123456D, "10万円以上1000円止め,1万円以上有効3桁", 1))
+        Assert.Equal(12D, Hasu(12.7D, "率あり・率なし", 0))
+        Assert.Equal(1235000D, Hasu(1234001D, "100万円以上は1000円未満切り上げ,10万円以上は100円未満切り上げ,1万円以上は10円未満切り上げ", 1))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_BlankOrUnknownSetting_Fails()
+        Dim sut As New HasuKeisan
+        Dim result As Decimal
+        Dim message As String = Nothing
+        Assert.False(sut.端数処理計算(5.5D, "", 1, result, message))
+        Assert.Equal(5.5D, result)
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_SignificantDigits()
+        Dim sut As New HasuKeisan
+        ' 有効桁 3: 123456 -> 123000 (切り捨て), 0 keeps 0.
+        Assert.Equal(123000D, sut.Get端数処理計算結果(123456D, "切り捨て", 0, 3, True))
+        Assert.Equal(124000D, sut.Get端数処理計算結果(123456D, "切り上げ", 0, 3, True))
+        Assert.Equal(0D, sut.Get端数処理計算結果(0D, "切り上げ", 0, 3, True))
+        ' VB6 form: 四捨五入 adds half a unit, then cuts.
+        Assert.Equal(1.01D, sut.Get端数処理計算結果VB6(1.005D, "四捨五入", 2, 0))
+        Assert.Equal(1D, sut.Get端数処理計算結果VB6(1.004D, "四捨五入", 2, 0))
+    End Sub
+
+End Class

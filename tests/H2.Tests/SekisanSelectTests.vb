@@ -1,0 +1,60 @@
+Imports System.Collections
+Imports Xunit
+Imports H2.Sekisan
+
+''' <summary>
+''' The start chain of the program (005 ApplicationSub) and the search / selection rules (006) that need no
+''' WPF type.
+''' </summary>
+Public Class SekisanSelectTests
+
+    ''' <summary>The start-up check refuses a protection on which no protector was read (no licence).</summary>
+    <Fact>
+    Public Sub StartupRefusesWithoutLicence()
+        Dim msg As String = Nothing
+        Dim protect = SkProtection.SkProtection.SkProtection_GI.Instance
+        Assert.Equal(0L, protect.Protection_Code)
+        Assert.False(ApplicationSub.Check_Protect(protect, msg))
+        Assert.False(String.IsNullOrEmpty(msg))
+        Assert.False(ApplicationSub.Check_Protect(Nothing, msg))
+    End Sub
+
+    ''' <summary>
+    ''' The global stage stores loggers, variables and protection once; a second call (a COM host calling again)
+    ''' keeps the instances the windows already hold.
+    ''' </summary>
+    <Fact>
+    Public Sub GlobalStageKeepsSharedInstances()
+        Dim props As New Hashtable
+        Dim app As New ApplicationSub
+        Assert.True(app.Application_Startup_Global(props))
+        Dim filelog = TryCast(props("filelog"), SkClasses.Common.SkLog.SKFileLog)
+        Assert.NotNull(filelog)
+        Assert.False(String.IsNullOrEmpty(filelog.strLogFile))
+        Assert.IsType(Of SkClasses.Common.SkLog.SKEventLog)(props("eventlog"))
+        Assert.IsType(Of SkClasses.Common.SkLog.SKMessageLog)(props("messagelog"))
+        Assert.IsType(Of H2Classes.Model.Global_Variable)(props("variable"))
+        Assert.Same(SkProtection.SkProtection.SkProtection_GI.Instance, props("protect"))
+
+        Dim variable = props("variable")
+        Assert.True(New ApplicationSub().Application_Startup_Global(props))
+        Assert.Same(filelog, props("filelog"))
+        Assert.Same(variable, props("variable"))
+    End Sub
+
+    ''' <summary>The data stage makes the shared data sets and dic_calc_data once and keeps them on later calls.</summary>
+    <Fact>
+    Public Sub DataStageKeepsSharedDataSets()
+        Dim props As New Hashtable
+        Dim app As New ApplicationSub
+        Assert.True(app.Application_Startup_Data(props))
+        Dim ds = props("dataset_sekkeisyo")
+        Assert.IsType(Of H2Classes.Model.DataSet_Sekkeisyo)(ds)
+        Assert.IsType(Of Dictionary(Of String, Integer))(props("dic_calc_data"))
+        CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No") = 3
+        Assert.True(app.Application_Startup_Data(props))
+        Assert.Same(ds, props("dataset_sekkeisyo"))
+        Assert.Equal(3, CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No"))
+    End Sub
+
+End Class
