@@ -27,3 +27,33 @@ Partial Public Class H2_Insatu_ViewModel
     End Sub
 
 End Class
+
+Partial Public Class H2_Insatu_ViewModel
+
+    ''' <summary>
+    ''' One entry of the page dictionary (_dicPageKomokuAll: item key → its per-page dictionary),
+    ''' or the caller's dictionary when the key is missing or holds another kind.
+    ''' </summary>
+    Public Function dicPageKomokuAll_get(Of TKey, TValue)(dicPageKomokuAll As Dictionary(Of String, Object), strKey As String, dicDefault As Dictionary(Of TKey, TValue)) As Dictionary(Of TKey, TValue)
+        If dicPageKomokuAll IsNot Nothing AndAlso strKey IsNot Nothing AndAlso dicPageKomokuAll.ContainsKey(strKey) Then
+            Dim found = TryCast(dicPageKomokuAll(strKey), Dictionary(Of TKey, TValue))
+            If found IsNot Nothing Then Return found
+        End If
+        Return dicDefault
+    End Function
+
+    ''' <summary>
+    ''' The in-house (社内) options are offered only in Program_Mode 1; in every other mode the
+    ''' check box is hidden and cleared.
+    ''' </summary>
+    Public Sub KengenCheck(intProgram_Mode As Integer, chk As CheckBox)
+        If chk Is Nothing Then Exit Sub
+        If intProgram_Mode = 1 Then
+            chk.Visibility = Visibility.Visible
+        Else
+            chk.IsChecked = False
+            chk.Visibility = Visibility.Collapsed
+        End If
+    End Sub
+
+End Class

@@ -12,6 +12,7 @@ Imports SkClasses.WPF.Common
 Imports System.Windows
 Imports System.Windows.Controls.Primitives
 Imports GrapeCity.Windows.SpreadGrid
+Imports H2.Innsatu.d
 
 Partial Public Class H2_Insatu_ViewModelHyoji
     Implements IDisposable, System.ComponentModel.INotifyPropertyChanged

@@ -21,7 +21,6 @@ Imports SkClasses.WPF.Resources
 Imports SkClasses.WPF.Windows.Controls
 Imports SkClasses.WPF.Windows.SpreadGrid
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class H2_insatu_Hikaku
     Inherits System.Windows.Window
     Implements IDisposable
@@ -86,30 +85,9 @@ Partial Public Class H2_insatu_Hikaku
     Private _ProgressBarValueText As String
     Private disposedValue As Boolean
 
-    Friend WithEvents CheckBox_発注図書_1 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBlock_発注図書1 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_工事名1 As System.Windows.Controls.TextBlock
     ''' <summary>
     ''' Both grids share one type, and each is paired with its own tree view and header controls
     ''' by its suffix. A change made to one side usually needs the matching change on the other.
     ''' </summary>
-    Friend WithEvents GcSS_00 As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents GridSplitter03 As System.Windows.Controls.GridSplitter
-    Friend WithEvents Grid_表2 As System.Windows.Controls.Grid
-    Friend WithEvents Grid_工事名_2 As System.Windows.Controls.Grid
-    Friend WithEvents CheckBox_発注図書_2 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBlock_発注図書2 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_工事名2 As System.Windows.Controls.TextBlock
-    Friend WithEvents GcSS_01 As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
-    Friend WithEvents Grid_基本_経費比較 As System.Windows.Controls.Grid
-    Friend WithEvents RowDefinitions_基本_経費比較 As System.Windows.Controls.RowDefinition
-    Friend WithEvents CheckBox_基本情報_経費の比較 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBlock_基本_経費比較 As System.Windows.Controls.TextBlock
-    Friend WithEvents ExDataGrid_基本情報_経費_1 As SkClasses.WPF.Windows.Controls.ExDataGrid
-    Friend WithEvents StackPanel_Statusbar As System.Windows.Controls.StackPanel
-    Friend WithEvents StackPanel_progress As System.Windows.Controls.StackPanel
-    Friend WithEvents TextBlock_ProgressEscText As System.Windows.Controls.TextBlock
-    Friend WithEvents ProgressBar1 As System.Windows.Controls.ProgressBar
-    Friend WithEvents TextBlock_ProgressText As System.Windows.Controls.TextBlock
 
 End Class

@@ -21,7 +21,6 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 Imports SkProtection.SkProtection
 Imports System.IO.Path
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
 Partial Public Class d
     Inherits System.Windows.Window
     Implements System.IDisposable

@@ -20,7 +20,7 @@ Partial Public Class d
     ''' attach to them.
     ''' </summary>
 
-    Private Sub BukakariSyosaiOpenCommandExecute(sender As Object, e As Windows.Input.ExecutedRoutedEventArgs)
+    Private Sub BukakariSyosaiOpenCommandExecute(sender As Object, e As System.Windows.Input.ExecutedRoutedEventArgs)
         Try
             ' This guard is required. Later steps read Selected_歩掛年月日.歩掛年月日 without a check,
             ' so they assume a date has been chosen.
@@ -187,7 +187,7 @@ Partial Public Class d
     ''' <summary>
     ''' The command needs a selected 発注者 and 単価適用日, and 工種別歩掛 must be in use for this ViewModel.
     ''' </summary>
-    Private Sub CanBukakariSyosaiOpenExecute(sender As Object, e As Windows.Input.CanExecuteRoutedEventArgs)
+    Private Sub CanBukakariSyosaiOpenExecute(sender As Object, e As System.Windows.Input.CanExecuteRoutedEventArgs)
         If Me.Select_View_ComboBox_Haccyuusya.SelectedItem Is Nothing Then
             e.CanExecute = False
         ElseIf Me.ComboBox_TankaTekiyoubi.SelectedValue Is Nothing Then

@@ -220,4 +220,84 @@ Partial Public Class d
     End Sub
 #End Region
 
+#Region "単価詳細設定・積算ボタン・帳票パターン"
+    ''' <summary>
+    ''' Binds the two 単価詳細設定 grids to the view model's 基礎 and 損料 collections.
+    ''' </summary>
+    Private Sub ExGcSpreadGrid_TankaSyusaiSettei_SetItemsSource()
+        ExGcSpreadGrid_TankaSyusaiSettei_Kiso.ItemsSource = _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎
+        ExGcSpreadGrid_TankaSyusaiSettei_Sonryou.ItemsSource = _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料
+    End Sub
+
+    ''' <summary>
+    ''' Shows a 積算 button (0 to 3) for each 積算 the document holds, captioned with its title.
+    ''' </summary>
+    Private Sub change積算1_4ButtonUpdate()
+        Dim lst = _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.lstT031_設計書_積算
+        Dim buttons As Button() = {Button_積算0, Button_積算1, Button_積算2, Button_積算3}
+        Dim texts As TextBlock() = {TextBlock_積算0, TextBlock_積算1, TextBlock_積算2, TextBlock_積算3}
+        Dim tips As TextBlock() = {TextBlock_積算0_ToolTip, TextBlock_積算1_ToolTip, TextBlock_積算2_ToolTip, TextBlock_積算3_ToolTip}
+        For 積算ID As Integer = 0 To 3
+            Dim id As Integer = 積算ID
+            If lst.Any(Function(c) c.T031_L001_積算ID = id) Then
+                Dim title As String = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.get積算タイトル(id)
+                texts(id).Text = title
+                tips(id).Text = title
+                buttons(id).Visibility = Visibility.Visible
+            Else
+                buttons(id).Visibility = Visibility.Collapsed
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A pattern picked by the user is applied as ComboBox_帳票パターン_filter_and_Select applies one:
+    ''' stored in Selected_帳票パターン and shown through Update帳票画面.
+    ''' </summary>
+    Private Sub Select_View_ComboBox_CyouhyouPattern_SelectionChanged(sender As Object, e As EventArgs)
+        Dim row As Row_CyouhyouPatternMaster = TryCast(Select_View_ComboBox_CyouhyouPattern.SelectedItem, Row_CyouhyouPatternMaster)
+        If row Is Nothing Then Exit Sub
+        ComboBox_帳票パターン_filter_and_Select("", row, False)
+    End Sub
+#End Region
+
+#Region "工事情報の入力シート"
+    ''' <summary>
+    ''' The automatic fit queued after a template is opened (d.8, through the parameterless
+    ''' Delegete1) shows the whole sheet.
+    ''' </summary>
+    Private Sub xlViewFitToViewer()
+        xlViewFitToViewer("ShowEntire")
+    End Sub
+
+    ''' <summary>
+    ''' Rows whose 表示 check box is off are hidden (rows without the column stay visible).
+    ''' </summary>
+    Private Sub InputSheet_RowsVisibilityChange()
+        If GcSpreadGrid_工事情報.Columns("表示") Is Nothing Then Exit Sub
+        Dim col As Integer = GcSpreadGrid_工事情報.Columns("表示").Index
+        For i As Integer = 0 To GcSpreadGrid_工事情報.RowCount - 1
+            Dim value As Object = GcSpreadGrid_工事情報.Cells(i, col).Value
+            GcSpreadGrid_工事情報.Rows(i).IsVisible = (value Is Nothing OrElse CBool(value))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 表示編集: while the caption reads 表示編集 the hidden rows are shown so their 表示 box can be
+    ''' ticked again (GcSpreadGrid_工事情報_CellEditEnded hides a row at once only under that caption);
+    ''' the second click hides the unticked rows again.
+    ''' </summary>
+    Private Sub Button_ShowAllRows_Click(sender As Object, e As RoutedEventArgs)
+        If CStr(Button_表示編集.Content) = "表示編集" Then
+            For i As Integer = 0 To GcSpreadGrid_工事情報.RowCount - 1
+                GcSpreadGrid_工事情報.Rows(i).IsVisible = True
+            Next
+            Button_表示編集.Content = "表示編集終了"
+        Else
+            Button_表示編集.Content = "表示編集"
+            InputSheet_RowsVisibilityChange()
+        End If
+    End Sub
+#End Region
+
 End Class

@@ -85,7 +85,7 @@ Partial Public Class Master_View_KeisanSettei
 
                 ' Saving happens only when every cell passes validation. Otherwise the close is
                 ' cancelled and the first failing cell is made active.
-                If (res Is Nothing) OrElse (res.Length = 0) Then
+                If (res Is Nothing) OrElse (res.Count() = 0) Then
                     If _vm計算設定.UpdateDatabase() = False Then
                         MessageBox.Show("データの保存中にエラーが発生しました。")
                         e.Cancel = True
@@ -242,6 +242,22 @@ Partial Public Class Master_View_KeisanSettei
     Public Event SyosaiViewIDSelected As SyosaiViewIDSelectedEventHandler
 
     ''' <summary>
+    ''' The 詳細 button of a row (SyosaiButtonCellType): raises SyosaiViewIDSelected with that row,
+    ''' the view model and this window as owner; when the handler changed the setting, the grid
+    ''' shows the new values.
+    ''' </summary>
+    Private Sub GcSpreadGrid_KeisanSetteiMaster_ButtonBase_Click(sender As Object, e As RoutedEventArgs)
+        Dim btn = TryCast(e.OriginalSource, System.Windows.Controls.Primitives.ButtonBase)
+        If btn Is Nothing Then Return
+        Dim row = TryCast(btn.DataContext, Row_KeisanSetteiMaster)
+        If row Is Nothing Then row = TryCast(Me.GcSpreadGrid_KeisanSetteiMaster.SelectedItem, Row_KeisanSetteiMaster)
+        If row Is Nothing Then Return
+        Dim args As New KeisanSetteiMasterSelectedEventArgs(row, Me._vm計算設定) With {.OwnerWindow = Me}
+        RaiseEvent SyosaiViewIDSelected(Me, args)
+        If args.計算設定更新 Then Me.GcSpreadGrid_KeisanSetteiMaster.RefreshCellValue()
+    End Sub
+
+    ''' <summary>
     ''' Rows remembered by the last copy. The list is replaced on each copy and kept across pastes,
     ''' so one copy can be pasted several times.
     ''' </summary>
@@ -388,7 +404,7 @@ Partial Public Class Master_View_KeisanSettei
                 rowcount = e.Count
                 If Me.GcSpreadGrid_KeisanSetteiMaster.RowCount > 0 Then
                     For i As Integer = rowindex To rowindex + rowcount - 1
-                        If TypeOf Me.GcSpreadGrid_KeisanSetteiMaster.ItemsSource.Cast(Of Object)(i) Is Row_KeisanSetteiMaster Then
+                        If TypeOf Me.GcSpreadGrid_KeisanSetteiMaster.ItemsSource.Cast(Of Object)()(i) Is Row_KeisanSetteiMaster Then
                             Me.GcSpreadGrid_KeisanSetteiMaster.Rows(i).Locked = False 'コンボボックスが反応しないことに対する応急処置
                         End If
                     Next
@@ -404,7 +420,7 @@ Partial Public Class Master_View_KeisanSettei
         Dim rowcount As Integer = Me.GcSpreadGrid_KeisanSetteiMaster.RowCount
         For i = rowindex To rowindex + rowcount - 1
 
-            Dim m = TryCast(Me.GcSpreadGrid_KeisanSetteiMaster.ItemsSource.Cast(Of Object)(i), Row_KeisanSetteiMaster)
+            Dim m = TryCast(Me.GcSpreadGrid_KeisanSetteiMaster.ItemsSource.Cast(Of Object)()(i), Row_KeisanSetteiMaster)
             If m Is Nothing = False Then
                 ' The standard check comes before the agency check, so force-edit mode never
                 ' unlocks standard rows. Only agency rows respond to Ctrl+F11.

@@ -119,14 +119,17 @@ Partial Public Class Select_View_UserControl
 #End Region
 
 #Region "選択結果"
+    ''' <summary>The confirmed row; before a confirmation, the row selected in the inner Select_View_Base.</summary>
     Public Property SelectedItem As Row_Select_Base
         Get
+            If _SelectedItem IsNot Nothing Then Return _SelectedItem
             Return Select_View_Base1.SelectedItem
         End Get
         Set(value As Row_Select_Base)
             Select_View_Base1.SelectedItem = value
         End Set
     End Property
+    Private _SelectedItem As Row_Select_Base
     ''' <summary>The rows chosen when the panel was confirmed; Nothing until then.</summary>
     Public Property SelectedItems As List(Of Row_Select_Base)
     ''' <summary>The button that confirmed the panel (OK, 確定, 明細, 階層を検索); "" when it was closed.</summary>
@@ -322,6 +325,7 @@ Partial Public Class Select_View_UserControl
             Next
         End If
         If Not lst.Contains(row) Then lst.Insert(0, row)
+        _SelectedItem = row
         SelectedItems = lst
         If String.IsNullOrEmpty(SelectedButton) Then SelectedButton = "OK"
         RaiseEvent 画面閉じる()

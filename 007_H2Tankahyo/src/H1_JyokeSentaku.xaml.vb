@@ -283,8 +283,8 @@ Partial Public Class H2_JyokeSentaku
 
     Private Sub Atai_cbx_Mouse(Combobox1 As System.Windows.Controls.ComboBox)
 
-        Dim intX As Integer = Windows.Forms.Cursor.Position.X
-        Dim intY As Integer = Windows.Forms.Cursor.Position.Y
+        Dim intX As Integer = System.Windows.Forms.Cursor.Position.X
+        Dim intY As Integer = System.Windows.Forms.Cursor.Position.Y
         ' If the screen cursor has not moved, as after a wheel scroll, recolouring waits until
         ' SystemIdle so it runs after pending layout and rendering.
         If _intX_old = intX And _intY_old = intY Then

@@ -57,7 +57,7 @@ Partial Public Class H2_JyokeSentaku
                     ' katakana in the title match alike.
                     If StrConv(_lstJyokenMeisai(intGyou).タイトル, VbStrConv.Wide).Contains(StrConv("生ｺﾝ", vbWide)) = True _
                         Or StrConv(_lstJyokenMeisai(intGyou).タイトル, VbStrConv.Wide).Contains(StrConv("アスファルト", vbWide)) = True Then
-                        lst_詳細な指定 = Me.get_List小型車割増(dgrJyoken.Items(intGyou).タイトル, dgrJyoken.Items(intGyou).選択条件)
+                        lst_詳細な指定 = Me.List小型車割増(dgrJyoken.Items(intGyou).タイトル, dgrJyoken.Items(intGyou).選択条件)
                     Else
                         ' Leaves ItemsSource untouched, so the previous list stays on the box.
                         Exit Sub
@@ -68,11 +68,11 @@ Partial Public Class H2_JyokeSentaku
             End If
             ' Conditions with fewer than four fields have no detail choice, so the box is hidden.
             If Split(dgrJyoken.Items(intGyou).選択条件, "[,]").Count < 4 Then
-                CType(sender, ComboBox).Visibility = Windows.Visibility.Collapsed
+                CType(sender, ComboBox).Visibility = System.Windows.Visibility.Collapsed
                 CType(sender, ComboBox).IsEditable = False  'falseにしないとCombobox内のTextboxがフォーカスを取りnullになる。
                 Exit Sub
             Else
-                CType(sender, ComboBox).Visibility = Windows.Visibility.Visible
+                CType(sender, ComboBox).Visibility = System.Windows.Visibility.Visible
                 CType(sender, ComboBox).IsEditable = True
             End If
             Dim strKijyun = Split(dgrJyoken.Items(intGyou).選択条件, "[,]")(4)

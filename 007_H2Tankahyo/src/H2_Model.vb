@@ -83,6 +83,15 @@ End Class
 ''' Selectable list item. Name may carry encoded limits, which GetJogenKagen reads.
 ''' </summary>
 Public Class ListClass
+    ''' <summary>
+    ''' Sort group of a choice in the unit-price list (the list is ordered by ID): plain rows keep 0, registered
+    ''' prices (●) follow, then the 各種 rows (★); the fixed entries 99 to 102 come last.
+    ''' </summary>
+    Public Enum ListOrder
+        登録単価 = 1
+        各種 = 2
+    End Enum
+
     Private _ID As Integer
     Private _Name As String
     Private _Disp As String

@@ -344,8 +344,8 @@ Partial Public Class H2_SP_Yobidashi
 
             Return "継続"
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
         ' This line is reached only after an exception.
         Return ""

@@ -191,7 +191,7 @@ Partial Public Class H2_ViewModelClass
 
                     Else
                         '既存の基礎単価を読込
-                        Dim 上書き対象 As List(Of KisoTanka) = lstKisoTanka.Where(Function(n) n.名称_規格 = Kisotanka.名称_規格 And n.規格 = Kisotanka.規格 And n.単位 = Kisotanka.単位 And n.C011 = Kisotanka.C011).ToList()
+                        Dim 上書き対象 As List(Of KisoTanka) = lstKisoTanka.Where(Function(n) n.名称_規格 = Kisotanka.名称_規格 And n.規格 = Kisotanka.規格 And n.単位 = Kisotanka.単位 And n.比較単価 = Kisotanka.比較単価).ToList()
                         If 上書き対象.Count = 1 Then
                             lstKisoTanka.Remove(上書き対象(0))
                             lstKisoTanka.Add(Kisotanka)

@@ -13,7 +13,7 @@ Public Class H2_setumei
     Private Sub Button_ＩＣＴ活用_Click(sender As Object, e As RoutedEventArgs)
         ' On .NET Framework this call goes through the shell, so the PDF opens in the default
         ' browser or viewer.
-        Diagnostics.Process.Start("http://www.mlit.go.jp/common/001146585.pdf")
+        System.Diagnostics.Process.Start("http://www.mlit.go.jp/common/001146585.pdf")
     End Sub
 
     ' IDisposable

@@ -91,7 +91,7 @@ Partial Public Class View_Hosyu_Jyoken
             Dim strパラメータ As String = GcSpreadGrid_CsvPlus.Cells(GcSpreadGrid_CsvPlus.ActiveRowIndex, "パラメータ").Value
             If GcSpreadGrid_CsvPlus.ActiveRowIndex > -1 AndAlso GcSpreadGrid_CsvPlus.ActiveColumn.Name = "パラメータ" Then
                 TextBlock_編集.Text = strパラメータ
-                補正 = TextBlock_編集.Text        '2021-05-23
+                Dim 補正 As String = TextBlock_編集.Text        '2021-05-23
             Else
                 TextBlock_編集.Text = ""
             End If

@@ -2485,8 +2485,6 @@ Namespace H2Classes.Model
             Implements Global.System.Collections.Generic.IEnumerable(Of T130Row)
 
             Private column行No As Global.System.Data.DataColumn
-            Private columnL000_ID As Global.System.Data.DataColumn
-            Private columnL001_ID As Global.System.Data.DataColumn
             Private columnM015_M_予備1 As Global.System.Data.DataColumn
             Private columnL000_設計書No As Global.System.Data.DataColumn
             Private columnA008_初期値名称 As Global.System.Data.DataColumn
@@ -2494,6 +2492,8 @@ Namespace H2Classes.Model
             Private columnA020_事業名 As Global.System.Data.DataColumn
             Private columnD016_更新日 As Global.System.Data.DataColumn
             Private columnL001_初期値設定_元設計書No As Global.System.Data.DataColumn
+            Private columnL000_ID As Global.System.Data.DataColumn
+            Private columnL001_ID As Global.System.Data.DataColumn
 
             Public Sub New()
                 MyBase.New()
@@ -2511,18 +2511,6 @@ Namespace H2Classes.Model
             Public ReadOnly Property 行NoColumn() As Global.System.Data.DataColumn
                 Get
                     Return Me.column行No
-                End Get
-            End Property
-
-            Public ReadOnly Property L000_IDColumn() As Global.System.Data.DataColumn
-                Get
-                    Return Me.columnL000_ID
-                End Get
-            End Property
-
-            Public ReadOnly Property L001_IDColumn() As Global.System.Data.DataColumn
-                Get
-                    Return Me.columnL001_ID
                 End Get
             End Property
 
@@ -2565,6 +2553,18 @@ Namespace H2Classes.Model
             Public ReadOnly Property L001_初期値設定_元設計書NoColumn() As Global.System.Data.DataColumn
                 Get
                     Return Me.columnL001_初期値設定_元設計書No
+                End Get
+            End Property
+
+            Public ReadOnly Property L000_IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnL000_ID
+                End Get
+            End Property
+
+            Public ReadOnly Property L001_IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnL001_ID
                 End Get
             End Property
 
@@ -2617,8 +2617,6 @@ Namespace H2Classes.Model
 
             Friend Sub InitVars()
                 Me.column行No = MyBase.Columns("行No")
-                Me.columnL000_ID = MyBase.Columns("L000_ID")
-                Me.columnL001_ID = MyBase.Columns("L001_ID")
                 Me.columnM015_M_予備1 = MyBase.Columns("M015_M_予備1")
                 Me.columnL000_設計書No = MyBase.Columns("L000_設計書No")
                 Me.columnA008_初期値名称 = MyBase.Columns("A008_初期値名称")
@@ -2626,15 +2624,13 @@ Namespace H2Classes.Model
                 Me.columnA020_事業名 = MyBase.Columns("A020_事業名")
                 Me.columnD016_更新日 = MyBase.Columns("D016_更新日")
                 Me.columnL001_初期値設定_元設計書No = MyBase.Columns("L001_初期値設定_元設計書No")
+                Me.columnL000_ID = MyBase.Columns("L000_ID")
+                Me.columnL001_ID = MyBase.Columns("L001_ID")
             End Sub
 
             Private Sub InitClass()
                 Me.column行No = New Global.System.Data.DataColumn("行No", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.column行No)
-                Me.columnL000_ID = New Global.System.Data.DataColumn("L000_ID", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
-                MyBase.Columns.Add(Me.columnL000_ID)
-                Me.columnL001_ID = New Global.System.Data.DataColumn("L001_ID", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
-                MyBase.Columns.Add(Me.columnL001_ID)
                 Me.columnM015_M_予備1 = New Global.System.Data.DataColumn("M015_M_予備1", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnM015_M_予備1)
                 Me.columnL000_設計書No = New Global.System.Data.DataColumn("L000_設計書No", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
@@ -2649,6 +2645,10 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnD016_更新日)
                 Me.columnL001_初期値設定_元設計書No = New Global.System.Data.DataColumn("L001_初期値設定_元設計書No", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnL001_初期値設定_元設計書No)
+                Me.columnL000_ID = New Global.System.Data.DataColumn("L000_ID", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnL000_ID)
+                Me.columnL001_ID = New Global.System.Data.DataColumn("L001_ID", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnL001_ID)
             End Sub
 
             Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
@@ -2701,32 +2701,6 @@ Namespace H2Classes.Model
                 End Get
                 Set(ByVal value As Integer)
                     Me(Me.tableT130.行NoColumn) = value
-                End Set
-            End Property
-
-            Public Property L000_ID() As Integer
-                Get
-                    Try
-                        Return CType(Me(Me.tableT130.L000_IDColumn), Integer)
-                    Catch e As Global.System.InvalidCastException
-                        Throw New Global.System.Data.StrongTypingException("テーブル 'T130' にある列 'L000_ID' の値は DBNull です。", e)
-                    End Try
-                End Get
-                Set(ByVal value As Integer)
-                    Me(Me.tableT130.L000_IDColumn) = value
-                End Set
-            End Property
-
-            Public Property L001_ID() As Integer
-                Get
-                    Try
-                        Return CType(Me(Me.tableT130.L001_IDColumn), Integer)
-                    Catch e As Global.System.InvalidCastException
-                        Throw New Global.System.Data.StrongTypingException("テーブル 'T130' にある列 'L001_ID' の値は DBNull です。", e)
-                    End Try
-                End Get
-                Set(ByVal value As Integer)
-                    Me(Me.tableT130.L001_IDColumn) = value
                 End Set
             End Property
 
@@ -2821,28 +2795,38 @@ Namespace H2Classes.Model
                 End Set
             End Property
 
+            Public Property L000_ID() As Integer
+                Get
+                    Try
+                        Return CType(Me(Me.tableT130.L000_IDColumn), Integer)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T130' にある列 'L000_ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Integer)
+                    Me(Me.tableT130.L000_IDColumn) = value
+                End Set
+            End Property
+
+            Public Property L001_ID() As Integer
+                Get
+                    Try
+                        Return CType(Me(Me.tableT130.L001_IDColumn), Integer)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T130' にある列 'L001_ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Integer)
+                    Me(Me.tableT130.L001_IDColumn) = value
+                End Set
+            End Property
+
             Public Function Is行NoNull() As Boolean
                 Return Me.IsNull(Me.tableT130.行NoColumn)
             End Function
 
             Public Sub Set行NoNull()
                 Me(Me.tableT130.行NoColumn) = Global.System.Convert.DBNull
-            End Sub
-
-            Public Function IsL000_IDNull() As Boolean
-                Return Me.IsNull(Me.tableT130.L000_IDColumn)
-            End Function
-
-            Public Sub SetL000_IDNull()
-                Me(Me.tableT130.L000_IDColumn) = Global.System.Convert.DBNull
-            End Sub
-
-            Public Function IsL001_IDNull() As Boolean
-                Return Me.IsNull(Me.tableT130.L001_IDColumn)
-            End Function
-
-            Public Sub SetL001_IDNull()
-                Me(Me.tableT130.L001_IDColumn) = Global.System.Convert.DBNull
             End Sub
 
             Public Function IsM015_M_予備1Null() As Boolean
@@ -2901,6 +2885,22 @@ Namespace H2Classes.Model
                 Me(Me.tableT130.L001_初期値設定_元設計書NoColumn) = Global.System.Convert.DBNull
             End Sub
 
+            Public Function IsL000_IDNull() As Boolean
+                Return Me.IsNull(Me.tableT130.L000_IDColumn)
+            End Function
+
+            Public Sub SetL000_IDNull()
+                Me(Me.tableT130.L000_IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsL001_IDNull() As Boolean
+                Return Me.IsNull(Me.tableT130.L001_IDColumn)
+            End Function
+
+            Public Sub SetL001_IDNull()
+                Me(Me.tableT130.L001_IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
         End Class
 
         Public Class T130RowChangeEvent
@@ -2930,6 +2930,7 @@ Namespace H2Classes.Model
             Inherits Global.System.Data.DataTable
             Implements Global.System.Collections.Generic.IEnumerable(Of T131Row)
 
+            Private columnL001_積算No As Global.System.Data.DataColumn
             Private columnA001_経費区分ID As Global.System.Data.DataColumn
             Private columnA006_経費区分区分 As Global.System.Data.DataColumn
             Private columnA007_経費区分標準ユーザー As Global.System.Data.DataColumn
@@ -2985,6 +2986,12 @@ Namespace H2Classes.Model
                 MyBase.New(info, context)
                 Me.InitVars()
             End Sub
+
+            Public ReadOnly Property L001_積算NoColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnL001_積算No
+                End Get
+            End Property
 
             Public ReadOnly Property A001_経費区分IDColumn() As Global.System.Data.DataColumn
                 Get
@@ -3286,6 +3293,7 @@ Namespace H2Classes.Model
             End Function
 
             Friend Sub InitVars()
+                Me.columnL001_積算No = MyBase.Columns("L001_積算No")
                 Me.columnA001_経費区分ID = MyBase.Columns("A001_経費区分ID")
                 Me.columnA006_経費区分区分 = MyBase.Columns("A006_経費区分区分")
                 Me.columnA007_経費区分標準ユーザー = MyBase.Columns("A007_経費区分標準ユーザー")
@@ -3331,6 +3339,8 @@ Namespace H2Classes.Model
             End Sub
 
             Private Sub InitClass()
+                Me.columnL001_積算No = New Global.System.Data.DataColumn("L001_積算No", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnL001_積算No)
                 Me.columnA001_経費区分ID = New Global.System.Data.DataColumn("A001_経費区分ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnA001_経費区分ID)
                 Me.columnA006_経費区分区分 = New Global.System.Data.DataColumn("A006_経費区分区分", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
@@ -3456,6 +3466,19 @@ Namespace H2Classes.Model
                 MyBase.New(rb)
                 Me.tableT131 = CType(Me.Table, T131DataTable)
             End Sub
+
+            Public Property L001_積算No() As Integer
+                Get
+                    Try
+                        Return CType(Me(Me.tableT131.L001_積算NoColumn), Integer)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T131' にある列 'L001_積算No' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Integer)
+                    Me(Me.tableT131.L001_積算NoColumn) = value
+                End Set
+            End Property
 
             Public Property A001_経費区分ID() As String
                 Get
@@ -4002,6 +4025,14 @@ Namespace H2Classes.Model
                     Me(Me.tableT131.L000_設計書NoColumn) = value
                 End Set
             End Property
+
+            Public Function IsL001_積算NoNull() As Boolean
+                Return Me.IsNull(Me.tableT131.L001_積算NoColumn)
+            End Function
+
+            Public Sub SetL001_積算NoNull()
+                Me(Me.tableT131.L001_積算NoColumn) = Global.System.Convert.DBNull
+            End Sub
 
             Public Function IsA001_経費区分IDNull() As Boolean
                 Return Me.IsNull(Me.tableT131.A001_経費区分IDColumn)

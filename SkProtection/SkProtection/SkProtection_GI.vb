@@ -64,6 +64,51 @@ Namespace SkProtection.SkProtection
         Public Property WebKenID As String = ""
 #End Region
 
+#Region "チェック"
+        ''' <summary>The kind of protector found (0 none, 1 HASP4; part 003's Hard_Type numbering).</summary>
+        Public Property Protection_Type As Short = 0
+
+        ''' <summary>
+        ''' Looks for a protector (HASP key on LPT1-3 or USB). True when one is found; otherwise False with the
+        ''' reason in strMessage.
+        ''' </summary>
+        Public Function Hard_Check(ByRef strMessage As String) As Boolean
+            strMessage = ""
+            For lptNum As Integer = 0 To 3
+                Dim keys As Integer = 0
+                Dim status As Integer = 0
+                Aladdin.Hasp.HaspKey.Hasp(Aladdin.Hasp.HaspService.GetNumOfKeys, 0, lptNum, 0, 0, keys, Nothing, status, Nothing)
+                If status <> Aladdin.Hasp.HaspError.HASP_STATUS_OK Then
+                    strMessage = "HASP Error: " & status.ToString
+                ElseIf keys > 0 Then
+                    Protection_Type = 1
+                    strMessage = ""
+                    Return True
+                End If
+            Next
+            Protection_Type = 0
+            If strMessage = "" Then strMessage = "プロテクタが見つかりません。"
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' The licence check: a protector must be present and its licence must have been read (serial and
+        ''' user count, Protection_Code / Protection_Use_Same); False with the reason in strMessage.
+        ''' </summary>
+        Public Function CheckLicense(ByRef strMessage As String) As Boolean
+            If Not Hard_Check(strMessage) Then Return False
+            If Protection_Code = 0 Then
+                strMessage = "プロテクタのシリアル番号が読めません。"
+                Return False
+            End If
+            If Protection_Use_Same = 0 Then
+                strMessage = "使用最大ユーザー数が０です。"
+                Return False
+            End If
+            Return True
+        End Function
+#End Region
+
     End Class
 
 End Namespace

@@ -60,6 +60,8 @@ Public Class LibraryTests
         Dim found = records.Split("|"c).Select(Function(r) sd.ParameterCenter値取出("2021/05/01", r, names, "設定値")).Where(Function(v) v <> "").ToList
         Assert.Equal(New String() {"2"}, found)
         Assert.Equal("B3K1", sd.ParameterCenter値取出("", records.Split("|"c)(0), names, "コード"))
+        Assert.Equal("1", sd.ParameterCenter値取出(records, "単価表", "設定値"))
+        Assert.Equal("", sd.ParameterCenter値取出(records, "端数処理"))
     End Sub
 
 #End Region
@@ -251,6 +253,16 @@ Public Class LibraryTests
         Assert.Equal("C:\d\a.mdw", CStr(b("Jet OLEDB:System database")))
         Assert.Equal("dbpw", CStr(b("Jet OLEDB:Database Password")))
         Assert.Equal("user", CStr(b("User ID")))
+    End Sub
+
+    <Fact>
+    Public Sub ProtectionCheck_FindsNoProtector_SoTheLicenceIsRefused()
+        Dim p = Global.SkProtection.SkProtection.SkProtection_GI.Instance
+        Dim msg As String = ""
+        Assert.False(p.Hard_Check(msg))
+        Assert.NotEqual("", msg)
+        Assert.False(p.CheckLicense(msg))
+        Assert.Equal(0, p.ProKubu)
     End Sub
 
     <Fact>

@@ -57,4 +57,26 @@ Public Class SekisanSelectTests
         Assert.Equal(3, CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No"))
     End Sub
 
+    ''' <summary>自動読込定義自動選択: the definition of the caller's prefecture (characters 6-7), else none.</summary>
+    <Fact>
+    Public Sub PdfDefinitionFollowsPrefecture()
+        Dim names = {"自動読込_1301A01", "その他", "自動読込_2701B02", "自動読込_27短"}
+        Assert.Equal("自動読込_2701B02", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, "27"))
+        Assert.Equal("自動読込_1301A01", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, ""))
+        Assert.Equal("", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, "40"))
+    End Sub
+
+    ''' <summary>The build-up is carried over unless the parameter center's flag says otherwise.</summary>
+    <Fact>
+    Public Sub JidouTumiageCarryOverFlag()
+        Dim vm As New H2.Kiniri.Kiniri_ViewModel_JidouTumiage
+        Dim prm As New Dictionary(Of String, Object)
+        Assert.True(vm.JidouTumiage_Jyouken(prm))
+        Assert.Equal("1", CType(prm("自動計上設定"), Dictionary(Of String, Object))("引継ぎによる自動計上フラグ"))
+        Assert.True(vm.JidouTumiage_Hikitugi(prm))
+        CType(prm("自動計上設定"), Dictionary(Of String, Object))("引継ぎによる自動計上フラグ") = "0"
+        Assert.False(vm.JidouTumiage_Hikitugi(prm))
+        Assert.False(vm.JidouKeihiJyoken_Hikitugi(prm))
+    End Sub
+
 End Class

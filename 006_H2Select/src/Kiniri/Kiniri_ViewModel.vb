@@ -37,7 +37,15 @@ Namespace Global.H2.Kiniri
         Public Property dicTankahyoItiran_Taio As New Dictionary(Of String, Integer)
         Public Property _gOpenPDFInfo As String = ""
         ''' <summary>The PDF of the design document last opened (shared by every engine of the process).</summary>
-        Public Shared Property gOpenPDFInfo As String = ""
+        Public Shared Property gOpenPDFInfo As String
+            Get
+                Return s_gOpenPDFInfo
+            End Get
+            Set(value As String)
+                s_gOpenPDFInfo = value
+            End Set
+        End Property
+        Private Shared s_gOpenPDFInfo As String = ""
         Public Property intProgram_Mode As Integer
 
         Private Function 設定(ByVal key As String, ByVal value As String) As String

@@ -191,9 +191,14 @@ Namespace SkClasses.WPF.Gakusyu
 
         ''' <summary>The values the control's state gives (without adding them).</summary>
         Public Function GetEnumControlPropertyConfig(ByVal strFormName As String, ByVal strConfigName As String, ByVal ctrl As Object) As IEnumerable(Of ControlPropertyConfig)
+            Return GetEnumControlPropertyConfig(strFormName, strConfigName, Nothing, ctrl)
+        End Function
+
+        ''' <summary>As above for a control inside the user control strParentName (kept as "parent.control").</summary>
+        Public Function GetEnumControlPropertyConfig(ByVal strFormName As String, ByVal strConfigName As String, ByVal strParentName As String, ByVal ctrl As Object) As IEnumerable(Of ControlPropertyConfig)
             Dim lst As New List(Of ControlPropertyConfig)
             If ctrl Is Nothing Then Return lst
-            Dim name As String = NameOf_(ctrl)
+            Dim name As String = Qualified(strParentName, NameOf_(ctrl))
             Dim add = Sub(p As String, v As String) lst.Add(New ControlPropertyConfig(strFormName, strConfigName, name, p, v))
             If TypeOf ctrl Is Window Then
                 Dim w = DirectCast(ctrl, Window)
@@ -246,16 +251,30 @@ Namespace SkClasses.WPF.Gakusyu
 
         ''' <summary>Adds the control's present state to the values held (replacing its earlier values).</summary>
         Public Sub ConfigAdd(ByVal strFormName As String, ByVal strConfigName As String, ByVal ctrl As Object, Optional ByVal blnColumns As Boolean = True)
+            ConfigAdd(strFormName, strConfigName, Nothing, ctrl, blnColumns)
+        End Sub
+
+        ''' <summary>As ConfigAdd for a control inside the user control strParentName.</summary>
+        Public Sub ConfigAdd(ByVal strFormName As String, ByVal strConfigName As String, ByVal strParentName As String, ByVal ctrl As Object, ByVal blnColumns As Boolean)
             Dim lst = Items()
-            For Each c In GetEnumControlPropertyConfig(strFormName, strConfigName, ctrl)
+            For Each c In GetEnumControlPropertyConfig(strFormName, strConfigName, strParentName, ctrl)
                 If blnColumns OrElse Not c.PropertyName.StartsWith("Columns[") Then Put(lst, c)
             Next
         End Sub
 
         ''' <summary>Takes the control's present state into the values held (as ConfigAdd).</summary>
         Public Sub ConfigUpdate(ByVal strFormName As String, ByVal strConfigName As String, ByVal ctrl As Object, Optional ByVal blnColumns As Boolean = True)
-            ConfigAdd(strFormName, strConfigName, ctrl, blnColumns)
+            ConfigAdd(strFormName, strConfigName, Nothing, ctrl, blnColumns)
         End Sub
+
+        Public Sub ConfigUpdate(ByVal strFormName As String, ByVal strConfigName As String, ByVal strParentName As String, ByVal ctrl As Object, ByVal blnColumns As Boolean)
+            ConfigAdd(strFormName, strConfigName, strParentName, ctrl, blnColumns)
+        End Sub
+
+        Private Shared Function Qualified(ByVal strParentName As String, ByVal name As String) As String
+            If String.IsNullOrEmpty(strParentName) Then Return name
+            Return strParentName & "." & name
+        End Function
 
 #End Region
 
@@ -267,8 +286,13 @@ Namespace SkClasses.WPF.Gakusyu
 
         ''' <summary>Gives the control the values held for it; values that don't fit are passed over.</summary>
         Public Sub ControlPropertySet(ByVal strFormName As String, ByVal strConfigName As String, ByVal ctrl As Object)
+            ControlPropertySet(strFormName, strConfigName, Nothing, ctrl)
+        End Sub
+
+        ''' <summary>As ControlPropertySet for a control inside the user control strParentName.</summary>
+        Public Sub ControlPropertySet(ByVal strFormName As String, ByVal strConfigName As String, ByVal strParentName As String, ByVal ctrl As Object)
             If ctrl Is Nothing Then Return
-            Dim name As String = NameOf_(ctrl)
+            Dim name As String = Qualified(strParentName, NameOf_(ctrl))
             Dim mine = Items.Where(Function(x) x.FormName = strFormName AndAlso x.ConfigName = If(strConfigName, "") AndAlso x.ControlName = name).ToList
             If mine.Count = 0 Then Return
             For Each c In mine
@@ -339,11 +363,19 @@ Namespace SkClasses.WPF.Gakusyu
 
         ''' <summary>Gives the element and every named element inside it the values held for them.</summary>
         Public Sub PropertySet(ByVal strFormName As String, ByVal strConfigName As String, ByVal root As DependencyObject)
+            PropertySet(strFormName, strConfigName, root, Nothing)
+        End Sub
+
+        ' Controls inside a named user control are also looked up as "usercontrol.control".
+        Private Sub PropertySet(ByVal strFormName As String, ByVal strConfigName As String, ByVal root As DependencyObject, ByVal strParentName As String)
             If root Is Nothing Then Return
             ControlPropertySet(strFormName, strConfigName, root)
+            If Not String.IsNullOrEmpty(strParentName) Then ControlPropertySet(strFormName, strConfigName, strParentName, root)
+            Dim uc = TryCast(root, UserControl)
+            If uc IsNot Nothing AndAlso Not String.IsNullOrEmpty(uc.Name) Then strParentName = uc.Name
             For Each child In LogicalTreeHelper.GetChildren(root)
                 Dim d = TryCast(child, DependencyObject)
-                If d IsNot Nothing Then PropertySet(strFormName, strConfigName, d)
+                If d IsNot Nothing Then PropertySet(strFormName, strConfigName, d, strParentName)
             Next
         End Sub
 

@@ -210,6 +210,23 @@ Namespace SkClasses.Common.SkStringMath
             Return True
         End Function
 
+        ''' <summary>The record named strRecordName (the text before its first "[") among the "|"-records of strValue; "" when none.</summary>
+        Public Function ParameterCenter値取出(ByVal strValue As String, ByVal strRecordName As String) As String
+            If String.IsNullOrEmpty(strValue) OrElse strRecordName Is Nothing Then Return ""
+            For Each rec As String In strValue.Split("|"c)
+                Dim p As Integer = rec.IndexOf("["c)
+                Dim name As String = If(p < 0, rec, rec.Substring(0, p))
+                If name.Trim = strRecordName.Trim Then Return rec
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>The attribute str取出属性名 of the record named strRecordName among the "|"-records of strValue.</summary>
+        Public Function ParameterCenter値取出(ByVal strValue As String, ByVal strRecordName As String, ByVal str取出属性名 As String) As String
+            Dim rec As String = ParameterCenter値取出(strValue, strRecordName)
+            Return 属性値(rec, ParameterCenter属性名配列(rec), str取出属性名)
+        End Function
+
         ''' <summary>
         ''' The value of attribute str取出属性名 in the record, or "" when the record is out of its period for
         ''' str歩掛年月 (a blank str歩掛年月 skips that check).

@@ -6,11 +6,23 @@ Namespace FarPoint.Win.Spread
 
     Public Class FpSpread
         Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
 
         Public Sub New()
         End Sub
 
         Public Sub New(behaviors As LegacyBehaviors)
+        End Sub
+
+        ' The form designer's constructor: the second argument is the designer's saved sheet state, which the stand-in
+        ' does not read; sheets are made as GetSheet asks for them.
+        Public Sub New(behaviors As LegacyBehaviors, designerState As Object)
+        End Sub
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
         End Sub
 
         Public ReadOnly Property Sheets As New SheetViewCollection()
@@ -27,7 +39,11 @@ Namespace FarPoint.Win.Spread
         Public Property ShowBorder As Boolean
         Public Property ZoomFactor As Single = 1
 
+        ' The sheet at index; sheets up to it are made when missing (as the form designer's code expects).
         Public Function GetSheet(index As Integer) As SheetView
+            While Sheets.Count <= index
+                Sheets.Add(New SheetView("Sheet" & (Sheets.Count + 1)))
+            End While
             Return Sheets(index)
         End Function
 

@@ -41,13 +41,14 @@ Namespace GrapeCity.Windows.SpreadGrid
                 Return _value
             End Get
             Set(value As Object)
+                Dim old = Me.Value
                 Dim path = _column.BindingPath()
                 If path IsNot Nothing AndAlso _row.DataItem IsNot Nothing Then
                     BoundValue.Write(_row.DataItem, path, value)
                 Else
                     _value = value
                 End If
-                If _row.Owner IsNot Nothing Then _row.Owner.OnCellValueChanged(Me)
+                If _row.Owner IsNot Nothing Then _row.Owner.OnCellValueChanged(Me, old)
             End Set
         End Property
 
@@ -88,8 +89,10 @@ Namespace GrapeCity.Windows.SpreadGrid
         ' The style in effect for the cell (its own font settings; unset ones fall back to the grid's).
         Public ReadOnly Property InheritedStyle As StyleInfo
             Get
-                Return New StyleInfo() With {.FontFamily = FontFamily, .FontSize = If(FontSize > 0, FontSize, CType(Nothing, Double?)),
-                    .FontWeight = FontWeight, .Background = Background, .Foreground = Foreground,
+                Dim d = If(_row.Owner?.DefaultStyle, New StyleInfo())
+                Return New StyleInfo() With {.FontFamily = If(FontFamily, d.FontFamily), .FontSize = If(FontSize > 0, FontSize, d.FontSize),
+                    .FontStretch = d.FontStretch, .FontStyle = d.FontStyle, .FontWeight = If(FontWeight <> FontWeights.Normal, FontWeight, If(d.FontWeight, FontWeight)),
+                    .Background = If(Background, d.Background), .Foreground = If(Foreground, d.Foreground),
                     .BorderLeft = BorderLeft, .BorderTop = BorderTop, .BorderRight = BorderRight, .BorderBottom = BorderBottom}
             End Get
         End Property
@@ -114,7 +117,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         ' The element that shows the cell.
         Public ReadOnly Property Element As SpreadGridCellElement
             Get
-                If _element Is Nothing Then _element = New SpreadGridCellElement()
+                If _element Is Nothing Then _element = New SpreadGridCellElement() With {.Row = RowIndex, .Column = ColumnIndex}
                 Return _element
             End Get
         End Property

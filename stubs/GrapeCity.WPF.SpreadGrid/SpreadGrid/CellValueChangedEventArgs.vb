@@ -10,6 +10,8 @@ Namespace GrapeCity.Windows.SpreadGrid
             Me.Column = column
         End Sub
 
+        Public Property OldValue As Object
+        Public Property NewValue As Object
         Public Property Row As Integer
         Public Property Column As Integer
 

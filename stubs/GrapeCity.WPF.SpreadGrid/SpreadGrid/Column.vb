@@ -57,7 +57,8 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public ReadOnly Property ActualWidth As Double
             Get
-                If Not IsVisible Then Return 0
+                If Not IsVisible OrElse Visibility <> Visibility.Visible Then Return 0
+                If Double.IsNaN(Width) Then Return If(Owner Is Nothing, 64, Owner.DefaultColumnWidth)
                 Return Width
             End Get
         End Property

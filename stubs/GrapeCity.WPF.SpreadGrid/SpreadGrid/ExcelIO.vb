@@ -5,8 +5,8 @@ Namespace GrapeCity.Windows.SpreadGrid
 
     Friend Module ExcelIO
 
-        Public Sub Open(grid As GcSpreadGrid, fileName As String, settings As ExcelOpenSettings)
-            Using wb As New XLWorkbook(fileName)
+        Public Sub Open(grid As GcSpreadGrid, stream As System.IO.Stream, settings As ExcelOpenSettings)
+            Using wb As New XLWorkbook(stream)
                 Dim index = If(settings Is Nothing, 0, settings.SheetIndex)
                 Dim ws = wb.Worksheet(index + 1)
                 Dim used = ws.RangeUsed()

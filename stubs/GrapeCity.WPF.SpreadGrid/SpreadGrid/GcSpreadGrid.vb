@@ -14,8 +14,9 @@ Namespace GrapeCity.Windows.SpreadGrid
         Private ReadOnly _rows As RowCollection
         Private ReadOnly _columns As ColumnCollection
         Private ReadOnly _cells As CellCollection
-        Private _activeRow As Integer = -1
-        Private _activeColumn As Integer = -1
+        ' The active cell starts at the top left cell.
+        Private _activeRow As Integer = 0
+        Private _activeColumn As Integer = 0
         Private _observed As INotifyCollectionChanged
 
         Public Sub New()
@@ -39,14 +40,15 @@ Namespace GrapeCity.Windows.SpreadGrid
             Dim ordered = list.Select(Function(r, i) New With {.Row = r, .Index = i}).ToList()
             ordered.Sort(Function(a, b)
                              For Each k In keys
-                                 Dim va = _cells(list.IndexOf(a.Row), k.Item1.Index).Value
-                                 Dim vb = _cells(list.IndexOf(b.Row), k.Item1.Index).Value
+                                 Dim va = _cells(a.Index, k.Item1.Index).Value
+                                 Dim vb = _cells(b.Index, k.Item1.Index).Value
                                  Dim c = System.Collections.Comparer.Default.Compare(va, vb)
                                  If c <> 0 Then Return If(k.Item2 = System.ComponentModel.ListSortDirection.Descending, -c, c)
                              Next
                              Return a.Index.CompareTo(b.Index)
                          End Function)
             _rows.Reorder(ordered.Select(Function(o) o.Row).ToList())
+            RaiseEvent Sorted(Me, EventArgs.Empty)
         End Sub
 
         Public ReadOnly Property Rows As RowCollection
@@ -87,8 +89,8 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Property ActiveRowIndex As Integer
             Get
-                If _activeRow >= _rows.Count Then Return _rows.Count - 1
-                Return _activeRow
+                If _rows.Count = 0 Then Return -1
+                Return Math.Min(_activeRow, _rows.Count - 1)
             End Get
             Set(value As Integer)
                 _activeRow = value
@@ -97,8 +99,8 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Property ActiveColumnIndex As Integer
             Get
-                If _activeColumn >= _columns.Count Then Return _columns.Count - 1
-                Return _activeColumn
+                If _columns.Count = 0 Then Return -1
+                Return Math.Min(_activeColumn, _columns.Count - 1)
             End Get
             Set(value As Integer)
                 _activeColumn = value
@@ -150,6 +152,11 @@ Namespace GrapeCity.Windows.SpreadGrid
             If _observed IsNot Nothing Then RemoveHandler _observed.CollectionChanged, AddressOf OnSourceCollectionChanged
             _observed = TryCast(ItemsSource, INotifyCollectionChanged)
             If _observed IsNot Nothing Then AddHandler _observed.CollectionChanged, AddressOf OnSourceCollectionChanged
+            ' Rows of items still in the source keep their own cell values and settings.
+            Dim keep As New Dictionary(Of Object, Row)(New ReferenceComparer())
+            For Each r In _rows
+                If r.DataItem IsNot Nothing AndAlso Not keep.ContainsKey(r.DataItem) Then keep(r.DataItem) = r
+            Next
             _rows.ClearRows()
             If ItemsSource Is Nothing Then Return
             Dim items As New List(Of Object)
@@ -164,7 +171,10 @@ Namespace GrapeCity.Windows.SpreadGrid
                 Next
             End If
             For Each it In items
-                _rows.Add(New Row() With {.DataItem = it})
+                Dim r As Row = Nothing
+                If it Is Nothing OrElse Not keep.TryGetValue(it, r) Then r = New Row() With {.DataItem = it}
+                keep.Remove(If(it, New Object()))
+                _rows.Add(r)
             Next
         End Sub
 
@@ -177,8 +187,21 @@ Namespace GrapeCity.Windows.SpreadGrid
             RaiseEvent RowCollectionChanged(Me, New SpreadCollectionChangedEventArgs(action))
         End Sub
 
-        Friend Sub OnCellValueChanged(cell As Cell)
-            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(cell.RowIndex, cell.ColumnIndex))
+        Friend Sub OnInitializingNewItem(e As InitializingNewItemEventArgs)
+            RaiseEvent InitializingNewItem(Me, e)
+        End Sub
+
+        Private _inValueChanged As Boolean
+
+        ' Raised for every value written to a cell; a value written by a handler of the event raises no new event.
+        Friend Sub OnCellValueChanged(cell As Cell, oldValue As Object)
+            If _inValueChanged Then Return
+            _inValueChanged = True
+            Try
+                RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(cell.RowIndex, cell.ColumnIndex) With {.OldValue = oldValue, .NewValue = cell.Value})
+            Finally
+                _inValueChanged = False
+            End Try
         End Sub
 
         ' Cells by row and column (the grid's default property).
@@ -191,6 +214,12 @@ Namespace GrapeCity.Windows.SpreadGrid
         Default Public ReadOnly Property Item(row As Integer, columnName As String) As Cell
             Get
                 Return _cells(row, columnName)
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(position As CellPosition) As Cell
+            Get
+                Return _cells(position)
             End Get
         End Property
 
@@ -213,13 +242,23 @@ Namespace GrapeCity.Windows.SpreadGrid
             End Set
         End Property
 
-        ' The bound item of the active row.
-        Public ReadOnly Property SelectedItem As Object
+        ' The bound item of the active row; setting it makes that item's row the active one.
+        Public Property SelectedItem As Object
             Get
                 Dim r = ActiveRow
                 If r Is Nothing Then Return Nothing
                 Return r.DataItem
             End Get
+            Set(value As Object)
+                For i = 0 To _rows.Count - 1
+                    If _rows(i).DataItem Is value Then
+                        _activeRow = i
+                        If _activeColumn < 0 AndAlso _columns.Count > 0 Then _activeColumn = 0
+                        RaiseEvent SelectionChanged(Me, EventArgs.Empty)
+                        Return
+                    End If
+                Next
+            End Set
         End Property
 
         ' The bound items of the rows the selected ranges touch.
@@ -270,7 +309,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         End Sub
 
         Public Sub [Select](range As CellRange, type As SelectionType)
-            If type = SelectionType.[New] Then _selected.Clear()
+            If type <> SelectionType.Add Then _selected.Clear()
             _selected.Add(range)
             If range.Row >= 0 Then _activeRow = range.Row
             If range.Column >= 0 Then _activeColumn = range.Column
@@ -287,6 +326,8 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public ReadOnly Property GroupDescriptions As New System.Collections.ObjectModel.ObservableCollection(Of SpreadGroupDescription)
         Public ReadOnly Property SortDescriptions As New System.Collections.ObjectModel.ObservableCollection(Of SpreadSortDescription)
 
+        ' The style cells take when they set none of their own (font settings).
+        Public ReadOnly Property DefaultStyle As New StyleInfo()
         Public Property HorizontalGridLine As BorderLine
         Public Property VerticalGridLine As BorderLine
         Public Property SelectionBorder As BorderLine
@@ -296,6 +337,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Property DefaultRowHeight As Double = 20
         Public Property DefaultColumnWidth As Double = 64
         Public Property DefaultHeaderColumnWidth As Double = 40
+        Public Property RowHeaderWidth As Double = 40
         Public Property ColumnHeaderHeight As Double = 20
         Public Property ReferenceStyle As ReferenceStyle
         Public Property CanCellOverflow As Boolean
@@ -306,15 +348,16 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Property ClipboardCopyOptions As ClipboardCopyOptions = ClipboardCopyOptions.All
         Public Property ClipboardPasteOptions As ClipboardPasteOptions = ClipboardPasteOptions.All
         Public Property RowDragMode As DragMode
-        Public Property ScrollBars As ScrollBars = ScrollBars.Both
+        ' Settings the XAML of older versions gives as text (kept as given).
+        Public Property ScrollBars As String = "Both"
         Public Property HorizontalScrollBar As ScrollBarVisibility = ScrollBarVisibility.Auto
         Public Property VerticalScrollBar As ScrollBarVisibility = ScrollBarVisibility.Auto
         Public Property HorizontalScrollBarVisibility As ScrollBarVisibility = ScrollBarVisibility.Auto
         Public Property VerticalScrollBarVisibility As ScrollBarVisibility = ScrollBarVisibility.Auto
         Public Property SelectionPolicy As SelectionPolicy = SelectionPolicy.MultiRange
         Public Property SelectionUnit As SelectionUnit
-        Public Property SelectionMode As SelectionMode
-        Public Property BorderStyle As BorderStyle
+        Public Property SelectionMode As String
+        Public Property BorderStyle As String
         Public Property AllowDragDrop As Boolean
         Public Property AllowUserZoom As Boolean = True
         Public Property CanUserFilter As Boolean
@@ -410,16 +453,44 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Sub ShowCell(row As Integer, column As Integer, vertical As VerticalPosition, horizontal As HorizontalPosition)
         End Sub
 
-        Public Sub AutoFitColumns(ParamArray columns As Integer())
+        ' Fitting sizes to the texts needs drawing, which the plain stand-in does not do: the kept sizes stay.
+        Public Sub AutoFitColumns(Optional columns As IEnumerable(Of Integer) = Nothing)
         End Sub
 
-        Public Sub AutoFitRows(ParamArray rows As Integer())
+        Public Sub AutoFitRows(Optional rows As IEnumerable(Of Integer) = Nothing)
         End Sub
 
         ' Ends the cell edit; the plain stand-in edits values directly, so nothing is pending.
         Public Function CommitCellEdit(Optional exitEditMode As Boolean = True) As Boolean
             Return True
         End Function
+
+        ' Ends the row edit; the plain stand-in writes values at once, so nothing is pending.
+        Public Function CommitRowEdit(Optional exitEditMode As Boolean = True) As Boolean
+            Return True
+        End Function
+
+        ' Re-reads the shown values from the bound items; values are read on demand here, so nothing is cached.
+        Public Sub RefreshCellValue()
+        End Sub
+
+        Public Property EditModePermanent As Boolean
+        Public Property DocumentUri As Uri
+
+        ' Pastes a block of values at row/column. The stand-in reads the data as text: rows on lines, cells split by tabs
+        ' (the grid's own drag formats are not made here, since the plain grid starts no drags).
+        Public Sub SetClipSpecial(row As Integer, column As Integer, rowCount As Integer, columnCount As Integer, data As Object,
+                                  pasteOptions As ClipboardPasteOptions, options As ClipboardOptions, flag As Boolean)
+            Dim text = TryCast(data, String)
+            If text Is Nothing Then Return
+            Dim lines = text.Replace(vbCrLf, vbLf).Split(ChrW(10))
+            For i = 0 To Math.Min(rowCount, lines.Length) - 1
+                Dim vals = lines(i).Split(ControlChars.Tab)
+                For j = 0 To Math.Min(columnCount, vals.Length) - 1
+                    If row + i < _rows.Count AndAlso column + j < _columns.Count Then _cells(row + i, column + j).Value = vals(j)
+                Next
+            Next
+        End Sub
 
         ' Runs every column's CellValidator on its cells and returns the failures.
         Public Function ValidateAll() As List(Of SpreadValidationError)
@@ -447,12 +518,18 @@ Namespace GrapeCity.Windows.SpreadGrid
             FilterDescriptions.Clear()
             SortDescriptions.Clear()
             GroupDescriptions.Clear()
-            _activeRow = -1
-            _activeColumn = -1
+            _activeRow = 0
+            _activeColumn = 0
         End Sub
 
         Public Sub OpenExcel(fileName As String, Optional settings As ExcelOpenSettings = Nothing)
-            ExcelIO.Open(Me, fileName, settings)
+            Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                ExcelIO.Open(Me, fs, settings)
+            End Using
+        End Sub
+
+        Public Sub OpenExcel(stream As System.IO.Stream, Optional settings As ExcelOpenSettings = Nothing)
+            ExcelIO.Open(Me, stream, settings)
         End Sub
 
         Public Sub SaveExcel(fileName As String, Optional settings As ExcelSaveSettings = Nothing)
@@ -478,9 +555,9 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Event CellLeave As EventHandler(Of SpreadCellLeaveEventArgs)
         Public Event EditElementShowing As EventHandler(Of EditElementShowingEventArgs)
         Public Event SelectionChanged As EventHandler
-        Public Event ItemPropertyChanged As EventHandler(Of ItemPropertyChangedEventArgs)
         Public Event InitializingNewItem As EventHandler(Of InitializingNewItemEventArgs)
         Public Event DragEnded As EventHandler(Of DragEventArgs)
+        Public Event Sorted As EventHandler
         Public Event RowEditEnding As EventHandler(Of SpreadRowEditEndingEventArgs)
 
     End Class

@@ -4,6 +4,7 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class PaperSize
 
         Public Property PaperName As String
+        Public Property Kind As System.Drawing.Printing.PaperKind
         Public Property Width As Double
         Public Property Height As Double
 

@@ -1,4 +1,5 @@
 ' Stand-in for GrapeCity SpreadGrid for WPF: RowCollection, the grid's rows (Add/Insert/Remove by index and count).
+Imports System.Collections
 Imports System.Collections.ObjectModel
 Imports System.Collections.Specialized
 
@@ -65,6 +66,31 @@ Namespace GrapeCity.Windows.SpreadGrid
                 If index < Me.Count Then RemoveItem(index)
             Next
             _owner.OnRowsChanged(NotifyCollectionChangedAction.Remove)
+        End Sub
+
+        ' Adds a row: a new item of the bound list when the grid is bound (the item type's parameterless constructor),
+        ' else an empty row. Returns the new row's index.
+        Public Function AddNew() As Integer
+            Dim list = TryCast(_owner.ItemsSource, IList)
+            If list IsNot Nothing AndAlso Not list.IsFixedSize Then
+                Dim itemType = list.GetType().GetGenericArguments().FirstOrDefault()
+                If itemType IsNot Nothing AndAlso itemType.GetConstructor(Type.EmptyTypes) IsNot Nothing Then
+                    Dim item = Activator.CreateInstance(itemType)
+                    Dim args As New InitializingNewItemEventArgs(New CellPosition(Count, -1)) With {.NewItem = item}
+                    _owner.OnInitializingNewItem(args)
+                    list.Add(item)
+                    If TypeOf list Is System.Collections.Specialized.INotifyCollectionChanged Then Return Count - 1
+                    _owner.BindItems()
+                    Return Count - 1
+                End If
+            End If
+            Add(1)
+            Return Count - 1
+        End Function
+
+        ' Inserts count rows that belong to no bound item at index.
+        Public Sub InsertUnboundRow(index As Integer, Optional count As Integer = 1)
+            Insert(index, count)
         End Sub
 
         ' Adds count rows that belong to no bound item.

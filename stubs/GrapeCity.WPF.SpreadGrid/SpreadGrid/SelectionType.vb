@@ -7,6 +7,10 @@ Namespace GrapeCity.Windows.SpreadGrid
         Cell
         Row
         Column
+        DotOnActiveCell
+        Replace
+        RowRange
+        Normal
         All
     End Enum
 

@@ -4,13 +4,26 @@ Namespace GrapeCity.Windows.SpreadGrid
 
     Public Class SpreadGridArea
 
-        Private ReadOnly _grid As GcSpreadGrid
+        Private _inner As GcSpreadGrid
+        Private ReadOnly _rowCount As Integer
+        Private ReadOnly _columnCount As Integer
 
         Friend Sub New(rowCount As Integer, columnCount As Integer)
-            _grid = New GcSpreadGrid()
-            _grid.RowCount = rowCount
-            _grid.ColumnCount = columnCount
+            _rowCount = rowCount
+            _columnCount = columnCount
         End Sub
+
+        ' The area's cells are kept in a grid of their own, made on first use (a grid has header areas itself).
+        Private ReadOnly Property _grid As GcSpreadGrid
+            Get
+                If _inner Is Nothing Then
+                    _inner = New GcSpreadGrid()
+                    _inner.RowCount = _rowCount
+                    _inner.ColumnCount = _columnCount
+                End If
+                Return _inner
+            End Get
+        End Property
 
         Public Property IsVisible As Boolean = True
         Public Property AutoText As HeaderAutoText = HeaderAutoText.Numbers

@@ -4,6 +4,9 @@ Namespace GrapeCity.Windows.SpreadGrid
     Public Class SpreadGridCellElement
         Inherits Control
 
+        Public Property Row As Integer
+        Public Property Column As Integer
+
     End Class
 
 End Namespace

@@ -173,6 +173,21 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Activate()
         End Sub
 
+        ' Copies the values to the destination range (its top left cell).
+        Public Function Copy(Optional Destination As Object = Nothing) As Object
+            Dim dest = TryCast(Destination, Range)
+            If dest Is Nothing Then Return True
+            Dim vals As New List(Of Tuple(Of Integer, Integer, Object))
+            For Each kv In _sheet.Values
+                Dim r = CInt(kv.Key \ 100000L) - Row, c = CInt(kv.Key Mod 100000L) - Column
+                If r >= 0 AndAlso r < RowCount AndAlso c >= 0 AndAlso c < ColumnCount Then vals.Add(Tuple.Create(r, c, kv.Value))
+            Next
+            For Each t In vals
+                dest._sheet.Values(Key(dest.Row + t.Item1, dest.Column + t.Item2)) = t.Item3
+            Next
+            Return True
+        End Function
+
         Public Sub ClearContents()
             Value = Nothing
         End Sub
@@ -209,7 +224,9 @@ Namespace Microsoft.Office.Interop.Excel
             Next
         End Sub
 
-        Public Sub PrintOut(ParamArray args As Object())
+        Public Sub PrintOut(Optional [From] As Object = Nothing, Optional [To] As Object = Nothing, Optional Copies As Object = Nothing,
+                            Optional Preview As Object = Nothing, Optional ActivePrinter As Object = Nothing, Optional PrintToFile As Object = Nothing,
+                            Optional Collate As Object = Nothing, Optional PrToFileName As Object = Nothing, Optional IgnorePrintAreas As Object = Nothing)
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

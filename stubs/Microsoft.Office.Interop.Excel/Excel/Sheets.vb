@@ -47,7 +47,9 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub [Select](Optional replace As Object = Nothing)
         End Sub
 
-        Public Sub PrintOut(ParamArray args As Object())
+        Public Sub PrintOut(Optional [From] As Object = Nothing, Optional [To] As Object = Nothing, Optional Copies As Object = Nothing,
+                            Optional Preview As Object = Nothing, Optional ActivePrinter As Object = Nothing, Optional PrintToFile As Object = Nothing,
+                            Optional Collate As Object = Nothing, Optional PrToFileName As Object = Nothing, Optional IgnorePrintAreas As Object = Nothing)
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

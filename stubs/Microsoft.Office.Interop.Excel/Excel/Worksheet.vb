@@ -82,7 +82,9 @@ Namespace Microsoft.Office.Interop.Excel
             _owner?.Remove(Me)
         End Sub
 
-        Public Sub PrintOut(ParamArray args As Object())
+        Public Sub PrintOut(Optional [From] As Object = Nothing, Optional [To] As Object = Nothing, Optional Copies As Object = Nothing,
+                            Optional Preview As Object = Nothing, Optional ActivePrinter As Object = Nothing, Optional PrintToFile As Object = Nothing,
+                            Optional Collate As Object = Nothing, Optional PrToFileName As Object = Nothing, Optional IgnorePrintAreas As Object = Nothing)
         End Sub
 
     End Class

@@ -45,10 +45,15 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Activate()
         End Sub
 
-        Public Sub PrintOut(ParamArray args As Object())
+        Public Sub PrintOut(Optional [From] As Object = Nothing, Optional [To] As Object = Nothing, Optional Copies As Object = Nothing,
+                            Optional Preview As Object = Nothing, Optional ActivePrinter As Object = Nothing, Optional PrintToFile As Object = Nothing,
+                            Optional Collate As Object = Nothing, Optional PrToFileName As Object = Nothing, Optional IgnorePrintAreas As Object = Nothing)
         End Sub
 
-        Public Sub ExportAsFixedFormat(type As XlFixedFormatType, ParamArray args As Object())
+        Public Sub ExportAsFixedFormat(Type As XlFixedFormatType, Optional Filename As Object = Nothing, Optional Quality As Object = Nothing,
+                                       Optional IncludeDocProperties As Object = Nothing, Optional IgnorePrintAreas As Object = Nothing,
+                                       Optional [From] As Object = Nothing, Optional [To] As Object = Nothing, Optional OpenAfterPublish As Object = Nothing,
+                                       Optional FixedFormatExtClassPtr As Object = Nothing)
         End Sub
 
     End Class

@@ -154,7 +154,7 @@ Namespace H2.Maintenance
 
         Private Sub dl__ProgressChanged(sender As Object, param As Object, ProgressPercentage As Integer, YosokuZanTime As Double) Handles dl._ProgressChanged
             ProgressBar_DownLoad.Value = dl._DownLoadList_ProgressPercentage_ResumeInclude
-            TextBlock_Progress.Text = String.Format("{0:0.0}%  残り約{1}", dl._DownLoadList_ProgressPercentage_ResumeInclude, stringConverter.convNumericToTime(dl._DownLoadList_YosokuTime))
+            TextBlock_Progress.Text = String.Format("{0:0.0}%  残り約{1}", dl._DownLoadList_ProgressPercentage_ResumeInclude, DORVEVIA.Maintenance.stringConverter.convNumericToTime(dl._DownLoadList_YosokuTime))
         End Sub
 
         Private Sub dl__OpenReadCompleted(sender As Object, param As Object, flgError As Boolean) Handles dl._OpenReadCompleted

@@ -531,7 +531,7 @@ Partial Public Class VB6_Innsatu
 
     Private Sub backgroundworker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim backgroundworker As System.ComponentModel.BackgroundWorker = DirectCast(sender, System.ComponentModel.BackgroundWorker)
-        Dim cInmemory As New DORVEVIA.Innsatu.H2_Insatu
+        Dim cInmemory As New H2.Innsatu.H2_Insatu
 
         ' kaishi runs to completion before cancellation is looked at. A cancel request never
         ' interrupts it and only marks the result as cancelled.

@@ -163,10 +163,9 @@ Public Class Sekisan_ViewModel
             Dim l001_index As Integer
             For Each dataT031 In _dataset.T031
                 l001 = dataT031.L001_積算No.ToString
-                ' The key is the 積算No as text and the value is the 積算No itself. The lookups below
-                ' use that value as a row position in T031, so they only reach the right row while
-                ' 積算No equals the row's position, e.g. 積算No 2 at T031.Item(2).
-                dic_EventID_積算No_Index_L001.Add(l001, dataT031.L001_積算No)
+                ' The key is the 積算No as text and the value the row's position in T031, which the
+                ' lookups below use (T031.Item(position)).
+                dic_EventID_積算No_Index_L001.Add(l001, l001_index)
                 l001_index += 1
             Next
             'UIスレッドのdic_calc_dataに(Sekkeisyo_Sekisan_Dataset_No,select_dataset_index)及び(Sekkeisyo_Sekisan_Data_Index,0)をセットして積算画面を表示

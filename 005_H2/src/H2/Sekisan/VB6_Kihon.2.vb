@@ -47,7 +47,7 @@ Partial Public Class VB6_Kihon
 
                     ' Both branches divide the parent values by 15; for example, a left of 1500
                     ' becomes 100. A missing width or height has already been set to 0 above.
-                    If ownerHeight = 0 AndAlso ownerHeight = 0 Then
+                    If ownerWidth = 0 AndAlso ownerHeight = 0 Then
                         Return SkClasses.WPF.Windows.ExSize.GetOwnerCenter(ownerLeft / 15, ownerTop / 15, 0, 0)
                     Else
                         Return SkClasses.WPF.Windows.ExSize.GetOwnerCenter(ownerLeft / 15, ownerTop / 15, ownerWidth / 15, ownerHeight / 15)

@@ -160,7 +160,7 @@ Partial Public Class VB6_Kihon
                 Application.Current.Properties("dataset_sagyo") = dataset_Sagyo
                 Show_MeisaiProperty = Show_MeisaiPropertySub(gdicPrm)
             Else
-                sc_Dic.ValueSet(gdicPrm, "errormessage", "ex.Message")
+                sc_Dic.ValueSet(gdicPrm, "errormessage", dsExcelApp.StartupMessage)
             End If
             ' The converted dictionary is handed back only on this path. If an exception occurs,
             ' the caller's dictionary keeps its input keys and no errormessage is added.
@@ -232,7 +232,7 @@ Partial Public Class VB6_Kihon
                 Application.Current.Properties("dataset_sagyo") = dataset_Sagyo
                 Show_MeisaiPropertyPopUp = Show_MeisaiPropertyPopUpSub(gdicPrm)
             Else
-                sc_Dic.ValueSet(gdicPrm, "errormessage", "ex.Message")
+                sc_Dic.ValueSet(gdicPrm, "errormessage", dsExcelApp.StartupMessage)
             End If
             sdicPrm = sc_Dic.ConvertToScriptingDictionary(gdicPrm)
         Catch ex As Exception

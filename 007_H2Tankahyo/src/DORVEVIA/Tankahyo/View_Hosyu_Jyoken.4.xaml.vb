@@ -153,7 +153,7 @@ Partial Public Class View_Hosyu_Jyoken
                 If .ActiveColumn.Header = "一覧定義" Then
                     Dim Wind_一覧定義 As New View_Hosyu_kisoItiran With {
                                 .lstKensakuTaisyoMeisai = _lstKensakuTaisyoMeisai, '検索画面からコピー
-                                .str一覧定義名 = .ActiveCell.Value,
+                                .str一覧定義名 = Me.GcSpreadGrid_CsvPlus.ActiveCell.Value,
                                 .dic設定 = Me.dic設定,
                                 .str一覧定義_全 = _str一覧定義_全
                             }

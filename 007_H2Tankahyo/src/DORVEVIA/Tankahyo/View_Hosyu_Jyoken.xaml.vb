@@ -23,7 +23,6 @@ Imports SkClasses.WPF.Windows.Controls
 Imports SkClasses.WPF.Windows.SpreadGrid
 Imports SkProtection.SkProtection
 
-    <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class View_Hosyu_Jyoken
         Inherits Window
         Implements IDisposable

@@ -38,7 +38,8 @@ Namespace DORVEVIA.Maintenance.Net
     ''' for the bytes after those already in the file (Range) and appends them; a server that
     ''' answers with the whole file (200) overwrites it. CancelAsync stops it and keeps the part
     ''' received, so ResumeAsync goes on from there. Events come on the thread that started it
-    ''' when that has a synchronization context (the WPF dispatcher), else on the worker.
+    ''' when that has a synchronization context (the WPF dispatcher), else on the worker, one
+    ''' at a time.
     ''' </summary>
     Public Class DownloadFileAsyncExtended
 
@@ -89,11 +90,16 @@ Namespace DORVEVIA.Maintenance.Net
             _cancel = True
         End Sub
 
+        ''' <summary>Without a synchronization context the handlers of all downloads run one at a time.</summary>
+        Private Shared ReadOnly EventLock As New Object
+
         Private Sub Raise(action As Action)
             If _context IsNot Nothing Then
                 _context.Post(Sub(s) action(), Nothing)
             Else
-                action()
+                SyncLock EventLock
+                    action()
+                End SyncLock
             End If
         End Sub
 

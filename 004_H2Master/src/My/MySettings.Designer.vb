@@ -1,0 +1,20 @@
+Option Strict On
+Option Explicit On
+
+Namespace My
+
+    ''' <summary>The project's settings class that MySettingsProperty (My.Settings) names; 004 keeps no settings.</summary>
+    <Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),
+     Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>
+    Partial Friend NotInheritable Class MySettings
+        Inherits Global.System.Configuration.ApplicationSettingsBase
+
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()), MySettings)
+
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,108 @@
+Namespace H2Classes.Model
+
+    ''' <summary>One orderer master (発注者マスター): the orderer and the rules it gives (labour-estimate year, calculation settings, overhead classification, unit-price tables, report pattern).</summary>
+    <Global.System.Serializable()>
+    Partial Public Class row_HaccyuusyaMaster
+        Inherits Row_Select_Base
+
+        Public Property KeisanSetteiRule As String
+        Public Property パラメータセンタ設定 As String
+        Public Property KeihiKubunRule As String
+        Public Property 帳票パターン_ルール As String
+        Public Property 表示設定 As String
+        Public Property KeisanSetteiHyoujyunUser As String
+        Public Property Comments_KeisanSettei As String
+        Public Property 表示設定_ルール As String
+        Public Property 歩掛年度 As String
+        Public Property 歩掛年度ルール As String
+        Public Property 歩掛年月ルール As String
+        Public Property Comments_BugakariNengetu As String
+        Public Property Comments_KeihiKubun As String
+        Public Property Comments_CyouhyouPattern As String
+        Public Property Comments_TankaSyousaiSettei As String
+        Public Property 部局名 As String
+        Public Property 単価パターン名称_設計書保存用 As String
+        Public Property 単価パターン更新日_設計書保存用 As Decimal
+        Public Property 発注者名_施工Ｐ様式 As String
+        Public Property 発注者名_施工Ｐ計算 As String
+        Public Property 発注者名_発注データ As String
+        Public Property 工事情報_発注者名 As String
+        Public Property PDF読込定義_標準ユーザー As String
+        Public Property PDF読込定義_名称 As String
+        Public Property PDF読込定義_ID As String
+        Public Property 事業区分_L023 As String
+        Public Property 事業区分_L024 As String
+        Public Property 地区コード As String
+        Public Property 基準優先順 As String
+        Public Property get基準_単価種類No As String
+        Public Property 表示するフラグ As String
+        Public Property 経費区分_絞込キーワード_ルール As String
+        Public Property 基準_単価名 As String
+        Public Property Kiso01TankaKijyunTable As String
+        Public Property Kiso01TankaName As String
+        Public Property Kiso02TankaKijyunTable As String
+        Public Property Kiso02TankaName As String
+        Public Property Kiso03TankaKijyunTable As String
+        Public Property Kiso03TankaName As String
+        Public Property Kiso04TankaKijyunTable As String
+        Public Property Kiso04TankaName As String
+        Public Property Kiso05TankaKijyunTable As String
+        Public Property Kiso05TankaName As String
+        Public Property Kiso06TankaKijyunTable As String
+        Public Property Kiso06TankaName As String
+        Public Property Kiso07TankaKijyunTable As String
+        Public Property Kiso07TankaName As String
+        Public Property Kiso08TankaKijyunTable As String
+        Public Property Kiso08TankaName As String
+        Public Property Kiso09TankaKijyunTable As String
+        Public Property Kiso09TankaName As String
+        Public Property Kiso10TankaKijyunTable As String
+        Public Property Kiso10TankaName As String
+        Public Property Kiso11TankaKijyunTable As String
+        Public Property Kiso11TankaName As String
+        Public Property Kiso12TankaKijyunTable As String
+        Public Property Kiso12TankaName As String
+        Public Property Kiso13TankaKijyunTable As String
+        Public Property Kiso13TankaName As String
+        Public Property Kiso14TankaKijyunTable As String
+        Public Property Kiso14TankaName As String
+        Public Property Kiso15TankaKijyunTable As String
+        Public Property Kiso15TankaName As String
+        Public Property Kiso16TankaKijyunTable As String
+        Public Property Kiso16TankaName As String
+        Public Property Kiso17TankaKijyunTable As String
+        Public Property Kiso17TankaName As String
+        Public Property Kiso18TankaKijyunTable As String
+        Public Property Kiso18TankaName As String
+        Public Property Kiso19TankaKijyunTable As String
+        Public Property Kiso19TankaName As String
+        Public Property Kiso20TankaKijyunTable As String
+        Public Property Kiso20TankaName As String
+        Public Property Sonryou01TankaKijyunTable As String
+        Public Property Sonryou01TankaName As String
+        Public Property Sonryou02TankaKijyunTable As String
+        Public Property Sonryou02TankaName As String
+        Public Property Sonryou03TankaKijyunTable As String
+        Public Property Sonryou03TankaName As String
+        Public Property Sonryou04TankaKijyunTable As String
+        Public Property Sonryou04TankaName As String
+        Public Property Sonryou05TankaKijyunTable As String
+        Public Property Sonryou05TankaName As String
+        Public Property Sonryou06TankaKijyunTable As String
+        Public Property Sonryou06TankaName As String
+        Public Property Sonryou07TankaKijyunTable As String
+        Public Property Sonryou07TankaName As String
+        Public Property Sonryou08TankaKijyunTable As String
+        Public Property Sonryou08TankaName As String
+        Public Property Sonryou09TankaKijyunTable As String
+        Public Property Sonryou09TankaName As String
+        Public Property Sonryou10TankaKijyunTable As String
+        Public Property Sonryou10TankaName As String
+        Public Property 単価パターンID As String
+        Public Property TankaChikuName1 As String
+        Public Property TankaChikuName2 As String
+        Public Property 明細表示する As String
+
+    End Class
+
+End Namespace

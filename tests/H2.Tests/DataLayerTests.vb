@@ -1,0 +1,265 @@
+Imports H2Classes.Model
+Imports H2Classes.ViewModel
+Imports Xunit
+
+''' <summary>
+''' Rules of the H2Classes data layer that work on in-memory DataSets (the Access engine is not
+''' available here): unit-price priority tables, code and level lookups over the work-data detail
+''' rows, and changes to the calculation-settings masters.
+''' </summary>
+Public Class DataLayerTests
+
+#Region "単価の優先順 (基礎単価 / 損料単価)"
+
+    Private Shared Function TankaNames() As List(Of Row_TankaName)
+        Return New List(Of Row_TankaName) From {
+            New Row_TankaName With {.TankaKijyunTable = "T110_A", .TankaName = "建設物価", .TableName = "T110_A"},
+            New Row_TankaName With {.TankaKijyunTable = "T110_B", .TankaName = "積算資料", .TableName = "T110_B"},
+            New Row_TankaName With {.TankaKijyunTable = "T120_S", .TankaName = "損料標準", .TableName = "T120_S"}}
+    End Function
+
+    ''' <summary>A basic-price DataSet with the given codes and prices, as a loaded price table.</summary>
+    Private Shared Function KisoTable(ParamArray codePrice As Object()) As DataSet
+        Dim ds As New DataSet_Hyoujyun_KisoTanka
+        For i As Integer = 0 To codePrice.Length - 1 Step 2
+            Dim r = ds.T110.NewT110Row()
+            r.A000_基礎単価標準ID = CStr(codePrice(i))
+            r.C010_単価 = CDec(codePrice(i + 1))
+            ds.T110.AddT110Row(r)
+        Next
+        Return ds
+    End Function
+
+    Private Shared Function NewKiso(ByVal store As Dictionary(Of String, DataSet), ByVal loads As List(Of String)) As ViewModel_KisoTanka
+        Dim vm As New ViewModel_KisoTanka With {.lstTankaName = TankaNames()}
+        vm.StoreDataSet = Sub(k, ds) store(k) = ds
+        vm.FindDataSet = Function(k) If(store.ContainsKey(k), store(k), Nothing)
+        vm.TableLoader = Function(n)
+                             loads.Add(n.TableName)
+                             Return If(n.TableName = "T110_A", KisoTable("K1", 100D), KisoTable("K1", 90D, "K2", 50D))
+                         End Function
+        Return vm
+    End Function
+
+    Private Shared Function T031With(ByVal ParamArray ranks As String()) As DataSet_Sekkeisyo.T031Row
+        Dim ds As New DataSet_Sekkeisyo
+        Dim r = ds.T031.NewT031Row()
+        If ranks.Length > 0 Then r.M100_基礎単価01位 = ranks(0)
+        If ranks.Length > 1 Then r.M101_基礎単価02位 = ranks(1)
+        If ranks.Length > 2 Then r.M102_基礎単価03位 = ranks(2)
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub KisoTanka_PriorityTable_LoadsEachTableOnce_AndKeysByEstimateAndRank()
+        Dim store As New Dictionary(Of String, DataSet)
+        Dim loads As New List(Of String)
+        Dim vm = NewKiso(store, loads)
+        Dim dicDataSet As New Dictionary(Of String, Integer)
+        Dim dicName As New Dictionary(Of String, Integer)
+        Dim count As Integer = 0
+
+        ' Estimate 0: A first, B second; "設定しない" and an unknown table are left out.
+        Assert.True(vm.Add_KisoTanka_DataSet_Yuusenjyun_Tanka(0, T031With("T110_A:建設物価", "T110_B:積算資料", "設定しない"), dicDataSet, dicName, count))
+        ' Estimate 1: B first, then a table nobody knows.
+        Assert.True(vm.Add_KisoTanka_DataSet_Yuusenjyun_Tanka(1, T031With("T110_B:積算資料", "T110_X:不明"), dicDataSet, dicName, count))
+
+        Assert.Equal(New String() {"T110_A", "T110_B"}, loads.ToArray())
+        Assert.Equal(2, count)
+        Assert.Equal(0, dicDataSet("0" & vbCr & "01"))
+        Assert.Equal(1, dicDataSet("0" & vbCr & "02"))
+        Assert.Equal(1, dicDataSet("1" & vbCr & "01"))
+        Assert.False(dicDataSet.ContainsKey("0" & vbCr & "03"))
+        Assert.False(dicDataSet.ContainsKey("1" & vbCr & "02"))
+        ' The name table points into the list of unit-price names.
+        Assert.Equal(1, dicName("1" & vbCr & "01"))
+        Assert.True(store.ContainsKey("dataset_hyoujyun_kisotanka1"))
+    End Sub
+
+    <Fact>
+    Public Sub KisoTanka_Lookup_TakesTheFirstRankedTableHoldingTheCode()
+        Dim store As New Dictionary(Of String, DataSet)
+        Dim vm = NewKiso(store, New List(Of String))
+        Dim dicDataSet As New Dictionary(Of String, Integer)
+        Dim count As Integer = 0
+        vm.Add_KisoTanka_DataSet_Yuusenjyun_Tanka(0, T031With("T110_A:建設物価", "T110_B:積算資料"), dicDataSet, New Dictionary(Of String, Integer), count)
+
+        Dim rank, no, idx As Integer
+        ' K1 is in both tables: rank 1 (table A) wins.
+        Assert.True(vm.Find_Yuusenjyun_Tanka(dicDataSet, 0, "K1", rank, no, idx))
+        Assert.Equal(1, rank)
+        Assert.Equal(100D, CType(store("dataset_hyoujyun_kisotanka" & no.ToString()), DataSet_Hyoujyun_KisoTanka).T110(idx).C010_単価)
+        ' K2 only in table B: rank 2, its second row.
+        Assert.True(vm.Find_Yuusenjyun_Tanka(dicDataSet, 0, "K2", rank, no, idx))
+        Assert.Equal(2, rank)
+        Assert.Equal(1, idx)
+        ' Unknown code, or an estimate without a priority table.
+        Assert.False(vm.Find_Yuusenjyun_Tanka(dicDataSet, 0, "K9", rank, no, idx))
+        Assert.False(vm.Find_Yuusenjyun_Tanka(dicDataSet, 3, "K1", rank, no, idx))
+    End Sub
+
+    <Fact>
+    Public Sub SonryouTanka_ReadsTheTenRentalRanks_M150ToM159()
+        Dim vm As New ViewModel_SonryouTanka With {.lstTankaName = TankaNames()}
+        Dim ds As New DataSet_Sekkeisyo
+        Dim r = ds.T031.NewT031Row()
+        r.M100_基礎単価01位 = "T110_A:建設物価"
+        r.M159_損料単価10位 = "T120_S:損料標準"
+        Dim ranks = vm.Get順位設定(r)
+        Assert.Equal(10, ranks.Count)
+        Assert.Equal("", ranks(0))
+        Assert.Equal("T120_S:損料標準", ranks(9))
+    End Sub
+
+#End Region
+
+#Region "U040/U042 のコード・階層の参照"
+
+    Private Shared Function SagyoWithConditions() As DataSet_Sagyo
+        Dim ds As New DataSet_Sagyo
+        For Each x In {New Object() {1, 1, 20, 0S, "2_______", "B"}, New Object() {1, 1, 20, 0S, "1_______", "A"},
+                       New Object() {1, 1, 10, 0S, "1_______", "C"}, New Object() {1, 1, 10, 1S, "1_______", "D"},
+                       New Object() {1, 2, 10, 0S, "1_______", "E"}}
+            Dim r = ds.U042.NewU042Row()
+            r.L000_設計書No = CInt(x(0))
+            r.L001_積算No = CInt(x(1))
+            r.L002_階層ID = CInt(x(2))
+            r("I000_区分_0_定数変数_1_一覧_2_規格_3_条件_10_引継変数_13_引継条件_20_単価表_30_集計区分_40_ユーザー集計_50_特殊_60_経費_70_歩掛集計分類_80_市場単価労務歩掛_90_外注_100_水替え_110_明細ユーザー集計区分_120_主たる工種_130_ユニットプライス経費") = x(3)
+            r.A001_Key_変数名_一覧名_規格順序_選択順 = CStr(x(4))
+            r.A011_データ_条件ID = CStr(x(5))
+            ds.U042.AddU042Row(r)
+        Next
+        Return ds
+    End Function
+
+    <Fact>
+    Public Sub U042_RowLookup_IsFalseAtTheFirstMissingItem_SoNumberedLoopsEnd()
+        Dim ds = SagyoWithConditions()
+        Dim dm As New DataManager_Sagyo("")
+        Dim row As DataSet_Sagyo.U042Row = Nothing
+        Dim found As New List(Of String)
+        Dim c As Integer = 1
+        ' The items of a detail are numbered 1_______, 2_______ ... ; the loop stops at the first gap.
+        Do While dm.GetRow_U042_L000_L001_L002_I000_A001(ds, row, 1, 1, 20, 0S, (Hex(c) & New String("_"c, 8)).Substring(0, 8))
+            found.Add(row.A011_データ_条件ID)
+            c += 1
+        Loop
+        Assert.Equal(New String() {"A", "B"}, found.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub U042_Lists_AreOrderedByItem_AndByLevelThenItem()
+        Dim ds = SagyoWithConditions()
+        Dim dm As New DataManager_Sagyo("")
+        Dim lst As New List(Of DataSet_Sagyo.U042Row)
+        Assert.True(dm.GetList_U042_L000_L001_L002_I000_ORDERBY_A001(ds, lst, 1, 1, 20, 0S))
+        Assert.Equal(New String() {"A", "B"}, lst.Select(Function(r) r.A011_データ_条件ID).ToArray())
+
+        Dim all As List(Of DataSet_Sagyo.U042Row) = Nothing
+        Assert.True(dm.Getlst_U042_L000_L001_I000(ds, all, 1, 1, 0S))
+        ' Level 10 before level 20; state 1 (D) and estimate 2 (E) are not taken.
+        Assert.Equal(New String() {"C", "A", "B"}, all.Select(Function(r) r.A011_データ_条件ID).ToArray())
+        Assert.False(dm.Getlst_U042_L000_L001_I000(ds, all, 1, 3, 0S))
+    End Sub
+
+    <Fact>
+    Public Sub U040_RowLookup_FindsTheDetailOfALevel_InTheDataSet()
+        Dim ds As New DataSet_Sagyo
+        For Each id In {5, 7}
+            Dim r = ds.U040.NewU040Row()
+            r.L000_設計書No = 1
+            r.L001_積算No = 1
+            r.L002_階層ID = id
+            r.A011_名称 = "明細" & id.ToString()
+            ds.U040.AddU040Row(r)
+        Next
+        Dim dm As New DataManager_Sagyo("")
+        Dim row As DataSet_Sagyo.U040Row = Nothing
+        Assert.True(dm.GetRow_U040_L000_L001_L002(ds, row, 1, 1, 7))
+        Assert.Equal("明細7", row.A011_名称)
+        Assert.False(dm.GetRow_U040_L000_L001_L002(ds, row, 1, 1, 6))
+        Assert.Null(row)
+    End Sub
+
+#End Region
+
+#Region "計算設定マスタの変更"
+
+    Private Shared Function MasterViewModel() As ViewModel_KeisanSettei
+        Dim dsH As New DataSet_Hyoujyun
+        For Each x In {New Object() {1, "国交省"}, New Object() {2, "県"}}
+            Dim t = dsH.T130.NewT130Row()
+            t.L000_設計書No = CInt(x(0))
+            t.A008_初期値名称 = CStr(x(1))
+            dsH.T130.AddT130Row(t)
+            Dim s = dsH.T131.NewT131Row()
+            s.L000_設計書No = CInt(x(0))
+            s.L001_積算No = 0
+            s.A043_A_予備10 = "KW" & x(0).ToString()
+            dsH.T131.AddT131Row(s)
+        Next
+        dsH.AcceptChanges()
+        Dim vm As New ViewModel_KeisanSettei(dsH, New DataSet_User, New DataManager_Hyoujyun(""), New DataManager_User(""))
+        vm.SetCollection(vm.GetMaster())
+        Return vm
+    End Function
+
+    <Fact>
+    Public Sub KeisanSettei_NewLinkedRow_CopiesTheSourceUnderTheNextNumber()
+        Dim vm = MasterViewModel()
+        Assert.Equal(New String() {"国交省", "県"}, vm.Collection計算設定マスタ.Select(Function(m) m.Name).ToArray())
+        Assert.False(vm.DataSetChangeState())
+
+        Dim src = vm.Collection計算設定マスタ(0)
+        vm.Collection計算設定マスタ.Add(New Row_KeisanSetteiMaster With {.Name = "国交省 改", .HyoujyunUser = "0", .元HyoujyunUser = "0",
+                                         .IsNewKeisanSetteiMaster = True, .L000_設計書No = src.L000_設計書No, .元L000_設計書No = src.L000_設計書No,
+                                         .リンク元計算設定名 = src.Name})
+        Assert.True(vm.DataSetChangeState())
+        Assert.True(vm.ApplyChanges())
+
+        Dim added = vm._dsHyoujyun.T130.Single(Function(r) r.L000_設計書No = 3)
+        Assert.Equal("国交省 改", added.A008_初期値名称)
+        Assert.Equal(1, added.L001_初期値設定_元設計書No)
+        Assert.Contains("リンク元計算設定名=国交省", added.M900_M_予備2)
+        Assert.Equal("KW1", vm._dsHyoujyun.T131.Single(Function(r) r.L000_設計書No = 3).A043_A_予備10)
+        Assert.False(vm.DataSetChangeState())
+    End Sub
+
+    <Fact>
+    Public Sub KeisanSettei_Rename_IsAChange_AndRejectBringsTheNameBack()
+        Dim vm = MasterViewModel()
+        vm.Collection計算設定マスタ(1).Name = "県 2024"
+        Assert.True(vm.DataSetChangeState())
+        vm.RejectChanges()
+        Assert.Equal("県", vm.Collection計算設定マスタ(1).Name)
+        Assert.False(vm.DataSetChangeState())
+
+        vm.Collection計算設定マスタ(1).Name = "県 2024"
+        Assert.True(vm.ApplyChanges())
+        Assert.Equal("県 2024", vm._dsHyoujyun.T130.Single(Function(r) r.L000_設計書No = 2).A008_初期値名称)
+    End Sub
+
+    <Fact>
+    Public Sub KeisanSettei_LinkChecks_RejectLinksToLinksMissingNamesAndDuplicates()
+        Dim vm = MasterViewModel()
+        Dim a = vm.Collection計算設定マスタ(0)
+        Dim b = vm.Collection計算設定マスタ(1)
+        b.リンク元計算設定名 = a.Name
+        Assert.Equal("", vm.Check計算設定マスタ())
+        ' Only roots can be chosen: not the master itself, not a link.
+        Assert.Equal(New String() {"", "国交省"}, vm.Getリンク計算設定名称リスト(b).ToArray())
+        Assert.Equal(New String() {""}, vm.Getリンク計算設定名称リスト(a).ToArray())
+
+        a.リンク元計算設定名 = b.Name
+        Assert.NotEqual("", vm.Check計算設定マスタ())
+        Assert.False(vm.ApplyChanges())
+        a.リンク元計算設定名 = "ない"
+        Assert.NotEqual("", vm.Check計算設定マスタ())
+        a.リンク元計算設定名 = ""
+        b.Name = a.Name
+        Assert.Contains("重複", vm.Check計算設定マスタ())
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,252 @@
+Imports System.IO
+Imports System.Net
+Imports System.Threading
+Imports Xunit
+Imports DORVEVIA.Maintenance
+Imports DORVEVIA.Maintenance.NorsaVik
+Imports DORVEVIA.Maintenance.Net
+Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
+
+    ''' <summary>Part 003: licence check without a dongle, protection file, resumable download.</summary>
+    <Collection("NorsaVik")>
+    Public Class MaintenanceMasterTests
+
+        ' ---- 003: licence check ----
+
+        <Fact>
+        Public Sub HardCheck_WithoutDongle_Refuses()
+            Dim p = NorsaVik_GI.Instance
+            Dim msg As String = ""
+            Assert.False(p.Hard_Check(msg))
+            Assert.Equal(H2.Maintenance.LicenseType.None, p.Protection_Type)
+            Assert.Contains("プロテクタが見つかりません", msg)
+        End Sub
+
+        <Fact>
+        Public Sub HardCheck_WithNetworkServerSettings_StillRefuses()
+            ' The Sentinel server settings of the .ini do not stand for a key.
+            Dim p = NorsaVik_GI.Instance
+            Dim msg As String = ""
+            p.SP_ServerName = 3
+            p.IPAddress = "127.0.0.1"
+            Try
+                Assert.False(p.Hard_Check(msg))
+            Finally
+                p.SP_ServerName = 0
+                p.IPAddress = ""
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub CheckLicense_ProtectorNotInProgramList_Refuses()
+            Dim p = NorsaVik_GI.Instance
+            Dim msg As String = ""
+            p.Protection_Program = "6656,7000"
+            p.Protection_Code = 1234
+            Try
+                Assert.False(p.CheckLicense(msg, "True"))
+                Assert.Contains("プロテクタIDが異なる", msg)
+            Finally
+                p.Protection_Program = ""
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub SetAndCheckLicenseInfo_WithoutLicence_Refuses()
+            Dim p = NorsaVik_GI.Instance
+            Dim msg As String = ""
+            p.License = Nothing
+            Assert.False(p.SetAndCheckLicenseInfo(msg, True))
+        End Sub
+
+        ' ---- 003: protection file ----
+
+        Private Shared Function WriteProtectionFile(dir As String, code As Long) As NorsaVik_GI
+            Dim p = NorsaVik_GI.Instance
+            p.Protection_FilePath = dir
+            p.Encryption_key0 = "1F"
+            Dim msg As String = ""
+            Dim t000 As New List(Of T000) From {New T000 With {.L000 = 6656, .L001 = 77, .A000 = "テスト利用者", .N000 = 13, .I000 = 6, .I001 = 2 Or 4}}
+            Dim t010 As New List(Of T010) From {New T010 With {.L000 = 6656, .L010 = 2024, .L011 = 4, .A010 = "土木"}}
+            Dim t020 As New List(Of T020) From {New T020 With {.L000 = 6656, .L010 = 2024, .L011 = 4, .L012 = 1, .L013 = 13, .L014 = 1}}
+            Assert.True(p.Set_Structure(t000, t010, t020, msg), msg)
+            Dim fileName = dir & "\" & p.project_id & "p" & code.ToString("000000") & ".dat"
+            Dim n = FreeFile()
+            FileOpen(n, fileName, OpenMode.Binary, OpenAccess.Write)
+            FilePut(n, p.Pro)
+            FileClose(n)
+            Return p
+        End Function
+
+        <Fact>
+        Public Sub ProtectionFile_WrittenFromTables_IsReadBack()
+            Dim dir = Path.Combine(Path.GetTempPath(), "h34pf" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(dir)
+            Dim p = WriteProtectionFile(dir, 6656)
+            p.Protection_Code = 6656
+            p.User_Name = ""
+            Dim msg As String = ""
+            Assert.True(p.File_Get(msg), msg)
+            Assert.Equal("テスト利用者", p.User_Name)
+            Assert.Equal(77, p.User_Code)
+            Assert.Equal(6, p.ProKubu)
+            Assert.Equal(1, p.ProYomi)
+            Assert.Equal(1, p.ProDobokuTanka)
+            Assert.Equal(0, p.ProSekou)
+            Assert.Equal("202404", p.BukaNen(0))
+            Assert.Equal("土木", p.BukaKou(0))
+        End Sub
+
+        <Fact>
+        Public Sub ProtectionFile_OfAnotherProtector_IsRefused()
+            Dim dir = Path.Combine(Path.GetTempPath(), "h34pf" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(dir)
+            Dim p = WriteProtectionFile(dir, 6657)  ' the record holds 6656
+            p.Protection_Code = 6657
+            Dim msg As String = ""
+            Assert.False(p.File_Get(msg))
+            Assert.Contains("違います", msg)
+        End Sub
+
+        <Fact>
+        Public Sub ProtectionText_EncodedThenDecoded_IsUnchanged()
+            Dim s = "テスト ABC 2024"
+            Assert.Equal(s, DORVEVIA.Maintenance.NorsaVik.NorsaVik.DH(9, 31, DORVEVIA.Maintenance.NorsaVik.NorsaVik.EH(9, 31, s)))
+            Assert.NotEqual(s, DORVEVIA.Maintenance.NorsaVik.NorsaVik.DH(9, 32, DORVEVIA.Maintenance.NorsaVik.NorsaVik.EH(9, 31, s)))
+        End Sub
+
+        ' ---- 003: download from a local server ----
+
+        ''' <summary>Serves files from memory on 127.0.0.1, with byte ranges (206) when asked.</summary>
+        Private Class LocalFileServer
+            Implements IDisposable
+            Private ReadOnly _listener As New HttpListener
+            Public ReadOnly Files As New Dictionary(Of String, Byte())
+            Public ReadOnly RangeRequests As New List(Of String)
+            Public ReadOnly Prefix As String
+
+            Public Sub New()
+                Dim port = New Random().Next(20000, 40000)
+                Prefix = "http://127.0.0.1:" & port & "/"
+                _listener.Prefixes.Add(Prefix)
+                _listener.Start()
+                Dim t As New Thread(AddressOf Serve) With {.IsBackground = True}
+                t.Start()
+            End Sub
+
+            Private Sub Serve()
+                While _listener.IsListening
+                    Dim ctx As HttpListenerContext
+                    Try
+                        ctx = _listener.GetContext()
+                    Catch
+                        Return
+                    End Try
+                    Try
+                        Dim name = ctx.Request.Url.AbsolutePath.TrimStart("/"c)
+                        Dim data As Byte() = Nothing
+                        If Not Files.TryGetValue(name, data) Then
+                            ctx.Response.StatusCode = 404
+                        Else
+                            Dim start As Integer = 0
+                            Dim range = ctx.Request.Headers("Range")
+                            If Not String.IsNullOrEmpty(range) Then
+                                SyncLock RangeRequests
+                                    RangeRequests.Add(name & ":" & range)
+                                End SyncLock
+                                start = Integer.Parse(range.Replace("bytes=", "").Split("-"c)(0))
+                                ctx.Response.StatusCode = 206
+                                ctx.Response.AddHeader("Content-Range", String.Format("bytes {0}-{1}/{2}", start, data.Length - 1, data.Length))
+                            End If
+                            ctx.Response.ContentLength64 = data.Length - start
+                            ctx.Response.OutputStream.Write(data, start, data.Length - start)
+                        End If
+                        ctx.Response.Close()
+                    Catch
+                    End Try
+                End While
+            End Sub
+
+            Public Sub Dispose() Implements IDisposable.Dispose
+                _listener.Close()
+            End Sub
+        End Class
+
+        <Fact>
+        Public Sub DownLoad_SeveralFiles_OneResumedAfterCut_LandWhole()
+            SynchronizationContext.SetSynchronizationContext(Nothing)
+            Dim dir = Path.Combine(Path.GetTempPath(), "h34dl" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(dir)
+            Using server As New LocalFileServer
+                Dim rnd As New Random(1)
+                Dim list As New List(Of DownLoadData)
+                For i = 1 To 3
+                    Dim data(200000 + i * 1000 - 1) As Byte
+                    rnd.NextBytes(data)
+                    server.Files("f" & i & ".bin") = data
+                    list.Add(New DownLoadData With {.uri = server.Prefix & "f" & i & ".bin", .destPath = Path.Combine(dir, "sub", "f" & i & ".bin"), .TotalBytesToReceive = data.Length})
+                Next
+                ' f2 was cut after 50000 bytes.
+                Directory.CreateDirectory(Path.Combine(dir, "sub"))
+                File.WriteAllBytes(list(1).destPath, server.Files("f2.bin").Take(50000).ToArray)
+                list(1).BytesReceivedResumeOnly = 50000
+
+                Dim dl As New DownLoad(2)
+                dl._DownLoadList = list
+                dl.StartTime = Now
+                dl.downloadParallelFile()
+                Dim until = DateTime.Now.AddSeconds(60)
+                While dl.activeDownloadExist AndAlso DateTime.Now < until
+                    Thread.Sleep(100)
+                End While
+
+                Assert.False(dl.activeDownloadExist)
+                For i = 1 To 3
+                    Assert.False(list(i - 1).flgError)
+                    Assert.Equal(server.Files("f" & i & ".bin"), File.ReadAllBytes(list(i - 1).destPath))
+                Next
+                Assert.Contains("f2.bin:bytes=50000-", server.RangeRequests)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub DownloadFile_Cancelled_ThenResumed_LandsWhole()
+            SynchronizationContext.SetSynchronizationContext(Nothing)
+            Dim dest = Path.Combine(Path.GetTempPath(), "h34dl" & Guid.NewGuid.ToString("N") & ".bin")
+            Using server As New LocalFileServer
+                Dim data(3000000 - 1) As Byte
+                Call New Random(2).NextBytes(data)
+                server.Files("big.bin") = data
+                Dim done As New ManualResetEventSlim
+                Dim last As FileDownloadCompletedEventArgs = Nothing
+                Dim wc As New DownloadFileAsyncExtended
+                AddHandler wc.DownloadCompleted, Sub(s, e)
+                                                      last = e
+                                                      done.Set()
+                                                  End Sub
+                Dim cutOnce As Boolean = True
+                AddHandler wc.DownloadProgressChanged, Sub(s, e)
+                                                            If cutOnce AndAlso e.BytesReceived > 0 Then
+                                                                cutOnce = False
+                                                                wc.CancelAsync()
+                                                            End If
+                                                        End Sub
+                wc.DowloadFileAsync(server.Prefix & "big.bin", dest, "token", False)
+                Assert.True(done.Wait(30000))
+                Assert.True(last.Cancelled)
+                Assert.Equal("token", last.userToken)
+                Dim cut = New FileInfo(dest).Length
+                Assert.True(cut < data.Length)
+
+                done.Reset()
+                wc.ResumeAsync()
+                Assert.True(done.Wait(30000))
+                Assert.False(last.Cancelled)
+                Assert.Null(last.ErrorMessage)
+                Assert.Equal(data, File.ReadAllBytes(dest))
+            End Using
+        End Sub
+
+        ' 004's rules (validators, copy/paste/link) sit on GrapeCity grid and WPF window types,
+        ' which do not load under Mono (TypeLoadException on PresentationFramework), so they have no test here.
+    End Class
