@@ -64,30 +64,51 @@ Partial Public Class H2_HiroshimaUtiwake
         Return CStr(intLevel)
     End Function
 
-    ''' <summary>The expense part of the template for the kind (the Get帳票Template経費情報_* builders).</summary>
-    Public Function Get帳票Template(kind As 広島県内訳書種類) As String
+    ''' <summary>
+    ''' The special template of the breakdown (d.13 GetTemplateHiroshimaUtiwake, when the breakdown data
+    ''' exists): the fixed identity of the new-form template as d.13 builds it, with the expense-line
+    ''' list (経費明細情報) of the kind from the Get帳票Template経費情報_* builders.
+    ''' </summary>
+    Public Function Get帳票Template(kind As 広島県内訳書種類) As TemplateProperty
         _bln帳票TemplateSet = True
-        If Is広島市経費区分出力 Then Return Get帳票Template経費情報_広島市()
-        Select Case kind
-            Case 広島県内訳書種類.農林
-                Return Get帳票Template経費情報_農林()
-            Case 広島県内訳書種類.治山林道
-                Return Get帳票Template経費情報_治山林道()
-            Case 広島県内訳書種類.電気通信
-                Return Get帳票Template経費情報_土木電気通信()
-            Case 広島県内訳書種類.土木災害簡略版, 広島県内訳書種類.土木災害簡略版越戸ダムあり, 広島県内訳書種類.土木災害簡略版越戸ダムなし
-                Return Get帳票Template経費情報_土木災害簡略版()
-            Case 広島県内訳書種類.業務委託土木
-                Return Get帳票Template経費情報_業務委託土木()
-            Case 広島県内訳書種類.業務委託建築営繕
-                Return Get帳票Template経費情報_業務委託建築()
-            Case 広島県内訳書種類.福山市土木
-                Return Get帳票Template経費情報_福山市_土木()
-            Case 広島県内訳書種類.福山市水道
-                Return Get帳票Template経費情報_福山市_水道2020()
-            Case Else
-                Return Get帳票Template経費情報_土木()
-        End Select
+        Dim str経費 As String
+        If Is広島市経費区分出力 Then
+            str経費 = Get帳票Template経費情報_広島市()
+        Else
+            Select Case kind
+                Case 広島県内訳書種類.農林
+                    str経費 = Get帳票Template経費情報_農林()
+                Case 広島県内訳書種類.治山林道
+                    str経費 = Get帳票Template経費情報_治山林道()
+                Case 広島県内訳書種類.電気通信
+                    str経費 = Get帳票Template経費情報_土木電気通信()
+                Case 広島県内訳書種類.土木災害簡略版, 広島県内訳書種類.土木災害簡略版越戸ダムあり, 広島県内訳書種類.土木災害簡略版越戸ダムなし
+                    str経費 = Get帳票Template経費情報_土木災害簡略版()
+                Case 広島県内訳書種類.業務委託土木
+                    str経費 = Get帳票Template経費情報_業務委託土木()
+                Case 広島県内訳書種類.業務委託建築営繕
+                    str経費 = Get帳票Template経費情報_業務委託建築()
+                Case 広島県内訳書種類.福山市土木
+                    str経費 = Get帳票Template経費情報_福山市_土木()
+                Case 広島県内訳書種類.福山市水道
+                    str経費 = Get帳票Template経費情報_福山市_水道2020()
+                Case Else
+                    str経費 = Get帳票Template経費情報_土木()
+            End Select
+        End If
+        Dim myTemplate As New TemplateProperty
+        With myTemplate
+            .テンプレートID = "標準0234広島新様式内訳書"
+            .テンプレート名 = "広島新様式内訳書"
+            .管理区分 = "標準"
+            .帳票種類 = CStr(1)
+            .対象表 = ""
+            .出力 = "True"
+            .備考 = ""
+            .社内備考 = ""
+            .経費明細情報 = str経費
+        End With
+        Return myTemplate
     End Function
 
 End Class

@@ -57,3 +57,50 @@ Partial Public Class H2_Insatu_ViewModel
     End Sub
 
 End Class
+
+Partial Public Class H2_Insatu_ViewModel
+
+    ''' <summary>
+    ''' A saved subcontractor (下請負人) text of the new-form breakdown, kept in the learning table
+    ''' T330 under its key name (S005_キー名 / M010_値, as Innsatu_ViewModel.Update_T330_表示幅 keeps the
+    ''' output settings); "" when there is none.
+    ''' </summary>
+    Public Function Get下請負人データ(ds_Gakusyu As H2Classes.Model.DataSet_Gakusyu, strKey As String) As String
+        If ds_Gakusyu Is Nothing Then Return ""
+        Dim query = From row As H2Classes.Model.DataSet_Gakusyu.T330Row In ds_Gakusyu.T330
+                    Where row.S005_キー名 = strKey
+        If query.Count > 0 Then Return CStr(query.First.M010_値)
+        Return ""
+    End Function
+
+    ''' <summary>Stores a subcontractor text under its key name in T330 (saved with DataManager_Gakusyu.T330_Update).</summary>
+    Public Function Update下請負人データ(ds_Gakusyu As H2Classes.Model.DataSet_Gakusyu, strValue As String, strKey As String) As Boolean
+        If ds_Gakusyu Is Nothing Then Return False
+        Dim query = From row As H2Classes.Model.DataSet_Gakusyu.T330Row In ds_Gakusyu.T330
+                    Where row.S005_キー名 = strKey
+        If query.Count > 0 Then
+            query.First.M010_値 = strValue
+        Else
+            Dim newRow = ds_Gakusyu.T330.NewT330Row()
+            newRow.S005_キー名 = strKey
+            newRow.M010_値 = strValue
+            ds_Gakusyu.T330.AddT330Row(newRow)
+        End If
+        Return True
+    End Function
+
+End Class
+
+Partial Public Class H2_Insatu_ViewModel
+
+    ''' <summary>
+    ''' 帳票定義を変更する (RibbonCheckBox_PaternHenkoCheck, _________ GcSSTeigi): while it is ticked the
+    ''' definition list can be edited and the Option設定 group is offered; otherwise the list is locked.
+    ''' </summary>
+    Public Sub CheckBox_TeigiHenkoChecked(chk As CheckBox, GcSSTeigi As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, Group01_16 As Microsoft.Windows.Controls.Ribbon.RibbonGroup)
+        Dim blnHenko As Boolean = (chk IsNot Nothing AndAlso chk.IsChecked = True)
+        If GcSSTeigi IsNot Nothing Then GcSSTeigi.Locked = Not blnHenko
+        If Group01_16 IsNot Nothing Then Group01_16.Visibility = If(blnHenko, Visibility.Visible, Visibility.Collapsed)
+    End Sub
+
+End Class

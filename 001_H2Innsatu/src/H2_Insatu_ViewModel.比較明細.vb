@@ -66,4 +66,17 @@ Partial Public Class H2_Insatu_ViewModel
         End Try
     End Function
 
+    ''' <summary>
+    ''' Marks one differing item of the design-document comparison (H2_Insatu_ViewModel.18
+    ''' 設計書比較_先_sub): when the two values differ, the row gets "item=×:A⇔B" and strChk "×",
+    ''' the way the 明細数 check there writes it.
+    ''' </summary>
+    Private Sub 設計書比較_先_sub_相違箇所(strMode As String, ByRef recTreeview_00 As TreeView_Model, ByRef oChild_01 As TreeView_Model,
+                                      str項目 As String, strValue00 As String, strValue01 As String, ByRef strChk As String)
+        If If(strValue00, "").Trim = If(strValue01, "").Trim Then Exit Sub
+        Dim oP As New SkClasses.Common.SkStringMath.SkStringData
+        recTreeview_00.Item = oP.PrmSet(oChild_01.Item, str項目 & "=×:" & strValue00 & "⇔" & strValue01)
+        strChk = "×"
+    End Sub
+
 End Class

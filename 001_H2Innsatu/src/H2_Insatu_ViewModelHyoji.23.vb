@@ -603,7 +603,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     (lstU000_U040_Kijyun(CInt(nkaiso)) IsNot Nothing) AndAlso
                     (lstU000_U040_Kijyun(CInt(nkaiso)).U040_A040_明細ユーザー集計区分 = "工場製作費") Then
 
-                    広島内訳設計書Data.Item(intKeihiDispSetteiNo) = True
+                    広島内訳設計書Data.Has明細ユーザー集計区分工場製作費(intKeihiDispSetteiNo) = True
                     広島内訳設計書Data.Add明細ユーザー集計区分工場製作費明細(CInt(nkaiso))
 
                 End If

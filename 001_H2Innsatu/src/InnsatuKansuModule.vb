@@ -1,5 +1,3 @@
-Imports H2Classes.Model
-
 ''' <summary>
 ''' Module-level helpers, constants and enums that the printing classes use unqualified and no file
 ''' declared. Each is written from its callers (named in its summary).
@@ -32,7 +30,7 @@ Public Module InnsatuKansuModule
     End Function
 
     ''' <summary>The LineStyle of one border of an Excel cell (-4142 xlLineStyleNone when there is none).</summary>
-    Public Function GetBorderLineStyle(FromSheet As Object, intRow As Integer, intCol As Integer, index As Microsoft.Office.Interop.Excel.XlBordersIndex) As Integer
+    Public Function GetBorderLineStyle(FromSheet As Object, intRow As Integer, intCol As Integer, index As Integer) As Integer
         Dim cell As Object = FromSheet.Cells(intRow, intCol)
         Return CInt(cell.Borders(index).LineStyle)
     End Function
@@ -77,18 +75,6 @@ Public Module InnsatuKansuModule
         r1 = If(String.IsNullOrEmpty(r1), aryStr(1), r1 & "、" & aryStr(1))
     End Sub
 
-    ''' <summary>
-    ''' Marks one differing item of the design-document comparison (H2_Insatu_ViewModel.18
-    ''' 設計書比較_先_sub): when the two values differ, the row gets "item=×:A⇔B" and strChk "×",
-    ''' the way the 明細数 check there writes it.
-    ''' </summary>
-    Public Sub 設計書比較_先_sub_相違箇所(strMode As String, ByRef recTreeview_00 As TreeView_Model, ByRef oChild_01 As TreeView_Model,
-                                      str項目 As String, strValue00 As String, strValue01 As String, ByRef strChk As String)
-        If If(strValue00, "").Trim = If(strValue01, "").Trim Then Exit Sub
-        Dim oP As New SkClasses.Common.SkStringMath.SkStringData
-        recTreeview_00.Item = oP.PrmSet(oChild_01.Item, str項目 & "=×:" & strValue00 & "⇔" & strValue01)
-        strChk = "×"
-    End Sub
 
 End Module
 

@@ -142,9 +142,11 @@ Partial Public Class d
         Ribbon.IsMinimized = (RibbonToggleButton_RibbonMini.IsChecked = True)
     End Sub
 
-    ''' <summary>Shows or hides the 帳票定義を変更する panel of the pattern area.</summary>
+    ''' <summary>帳票変更 (open / close the pattern-change area): H2_Insatu_ViewModel.RibbonCheckBox_PaternHenkoCheck does the work.</summary>
     Private Sub RibbonToggleButton_PaternHenko_Click(sender As Object, e As RoutedEventArgs)
-        Grid_ChyohyoPaternHenko.Visibility = If(RibbonToggleButton_PaternHenko.IsChecked = True, Visibility.Visible, Visibility.Collapsed)
+        _H2_Insatu_ViewModel1.RibbonCheckBox_PaternHenkoCheck(GridSplitter11, RowDefinition_TeigiItiran, RibbonToggleButton_PaternHenko, CheckBox_TeigiHenko,
+                                                             StackPanel_ChyohyoPatern, Grid_ChyohyoPaternHenko, GcSSTeigi, Group01_16, RibbonButton_PaternHosyu,
+                                                             Grid_CyohyoPatan, Label_ChyohyoPatern, _lstTemplateProperty, _dic帳票, _パターンID)
     End Sub
 
     ''' <summary>詳細設定 of the template selected in the definition list (as GcSSTeigi_Click does).</summary>

@@ -592,12 +592,12 @@ Partial Public Class h2_innsatu_ExecelOutPut
                             Dim myB As Integer = 0
 
                             If Not String.IsNullOrWhiteSpace(str文字色) Then '
-                                If _H2_Insatu_ViewModel1.RGB_変数変換(str文字色, myR, myG, myB) Then
+                                If RGB_変数変換(str文字色, myR, myG, myB) Then
                                     mySheetView.Cells(intColumn, intCellCol).ForeColor = System.Drawing.Color.FromArgb(255, myR, myG, myB)
                                 End If
                             End If
                             If Not String.IsNullOrWhiteSpace(str背景色) Then '
-                                If _H2_Insatu_ViewModel1.RGB_変数変換(str背景色, myR, myG, myB) Then
+                                If RGB_変数変換(str背景色, myR, myG, myB) Then
                                     mySheetView.Cells(intColumn, intCellCol).BackColor = System.Drawing.Color.FromArgb(255, myR, myG, myB)
                                 End If
                             End If

@@ -109,10 +109,8 @@ Partial Public Class d
             If _Kihon_ViewModel._ViewModel_環境設定 IsNot Nothing Then
                 _Kihon_ViewModel._ViewModel_環境設定.IH_PDFYomikomiValueVisble = (Checkbox_YomikomiVisible2.IsChecked = True)
             End If
+            ' In the IH layout this sets the row to 70 when the values are to be shown, else 0.
             自動読込み結果表示切替(True)
-            If Checkbox_YomikomiVisible2.IsChecked <> True Then
-                RowDefinition_設定内容.Height = New GridLength(0)
-            End If
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -297,6 +295,57 @@ Partial Public Class d
             Button_表示編集.Content = "表示編集"
             InputSheet_RowsVisibilityChange()
         End If
+    End Sub
+#End Region
+
+#Region "単価詳細設定の検証表示"
+    ''' <summary>
+    ''' Handler of 単価詳細設定の変更_セル単位: marks one cell of the 基礎 or 損料 grid with the
+    ''' validation message (pink background and the cell's tool tip), or clears the mark when the
+    ''' message is empty; the warning image shows while a message stands.
+    ''' </summary>
+    Private Sub 単価詳細設定_Validation_Info_Row(ByVal 変更されたSS As String, ByVal 変更された行 As Integer, ByVal 変更されたカラム名 As String, ByVal Message As String)
+        Try
+            Dim grid As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid
+            Select Case 変更されたSS
+                Case "基礎"
+                    grid = ExGcSpreadGrid_TankaSyusaiSettei_Kiso
+                Case "損料"
+                    grid = ExGcSpreadGrid_TankaSyusaiSettei_Sonryou
+                Case Else
+                    Exit Sub
+            End Select
+            If 変更された行 < 0 OrElse 変更された行 >= grid.RowCount OrElse grid.Columns(変更されたカラム名) Is Nothing Then Exit Sub
+
+            Dim col As Integer = grid.Columns(変更されたカラム名).Index
+            If String.IsNullOrEmpty(Message) Then
+                grid.Cells(変更された行, col).Background = New SolidColorBrush(Colors.White)
+            Else
+                grid.Cells(変更された行, col).Background = New SolidColorBrush(Colors.LightPink)
+                Image_単価詳細設定.Visibility = Visibility.Visible
+            End If
+            grid.ToolTip_Update対応表(変更された行, 変更されたカラム名, Message)
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Clears every mark and validates all rows again; the view model reports each cell through
+    ''' 単価詳細設定の変更_セル単位. (The callers pass False.)
+    ''' </summary>
+    Private Sub 単価詳細設定_Validation_Info_ALL(ByVal blnMessage As Boolean)
+        単価詳細設定_Validation_Clear()
+        _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_Validation_ALL()
+    End Sub
+
+    ''' <summary>
+    ''' Handler of 単価詳細設定の変更_行の追加: a row added to or removed from a grid shifts the rows
+    ''' below, so all marks are made again.
+    ''' </summary>
+    Private Sub 単価詳細設定の変更_行の追加(ByVal 変更されたSS As String, ByVal Message As String, ByVal 追加or削除 As Boolean)
+        単価詳細設定_Validation_Info_ALL(False)
     End Sub
 #End Region
 

@@ -128,7 +128,7 @@ Public Class Master_ViewModel_Haccyuusya
                 Dim _lst歩掛年月対応表 = New H2Classes.ViewModel.ViewModel_Haccyuusya().Get_lst歩掛年月対応表("")
                 ' Distinct only folds duplicates among the table names. A table name equal to one
                 ' of the fixed entries still appears twice.
-                For Each str In (From a As H2Classes.Model.Global_Const_発注者マスター.歩掛年月対応表 In _lst歩掛年月対応表
+                For Each str As String In (From a As H2Classes.Model.Global_Const_発注者マスター.歩掛年月対応表 In _lst歩掛年月対応表
                                  Select a.対応表名).Distinct
                     lst.Add(str)
                 Next
@@ -252,7 +252,7 @@ Public Class Master_ViewModel_Haccyuusya
                 ' Names from the price-date mapping table come last, after the three loss-rate
                 ' entries.
                 Dim _lst単価適用日対応表 = New H2Classes.ViewModel.ViewModel_Haccyuusya().Get_lst単価適用日対応表("")
-                For Each str In (From a As H2Classes.Model.Global_Const_発注者マスター.単価適用日対応表 In _lst単価適用日対応表
+                For Each str As String In (From a As H2Classes.Model.Global_Const_発注者マスター.単価適用日対応表 In _lst単価適用日対応表
                                  Select a.対応表名).Distinct
                     lst.Add(str)
                 Next
@@ -279,7 +279,7 @@ Public Class Master_ViewModel_Haccyuusya
 
                 ' Table names follow the blank entry and the three fixed district choices.
                 Dim _lst地区対応表 = New H2Classes.ViewModel.ViewModel_Haccyuusya().Get_lst地区対応表("")
-                For Each str In (From a As H2Classes.Model.Global_Const_発注者マスター.地区対応表 In _lst地区対応表
+                For Each str As String In (From a As H2Classes.Model.Global_Const_発注者マスター.地区対応表 In _lst地区対応表
                                  Select a.対応表名).Distinct
                     lst.Add(str)
                 Next

@@ -22,7 +22,7 @@ Partial Public Class Select_View_UserControl
     Protected Global_Protect As SkProtection.SkProtection.SkProtection_GI = TryCast(Application.Current.Properties("protect"), SkProtection.SkProtection.SkProtection_GI)
 
     Private _GakusyuPath As String
-    Private _ConfigSource As List(Of ControlPropertyConfig)
+    Private _ConfigSource As IEnumerable(Of ControlPropertyConfig)
     Private _defultConfigSource As List(Of ControlPropertyConfig)
     Private _lstAutoCompleteText As New List(Of String)
     Private _ContextMenu As ContextMenu

@@ -243,7 +243,7 @@ loop_end:
         Dim vm As New H2_ViewModelClass
 
         _lstJyoken = vm.Jyoken_Shiborikomi(0, _strJyoken, H2_SP_Yobidashi.glstsp_Keisu, lstJyokenMeisai, _dic設定)
-        Dim strJyokenName As String = vm.JyokenName(0, _lstJyoken, lstJyokenMeisai)
+        Dim strJyokenName As String = vm.get_JyokenName(0, _lstJyoken, lstJyokenMeisai)
         ' Or does not short-circuit, so _lstJyoken(0) is always read. An empty result from
         ' Jyoken_Shiborikomi throws here.
         If _lstJyoken.Count = 1 Or _lstJyoken(0).J1_name = "" Then
@@ -287,7 +287,7 @@ loop_end:
 
                 _lstJyoken = vm.Jyoken_Shiborikomi(10, _strJyoken, H2_SP_Yobidashi.glstsp_Keisu, _lstJyokenMeisai, _dic設定)
 
-                Dim strJyokenName As String = vm.JyokenName(0, _lstJyoken, _lstJyokenMeisai)
+                Dim strJyokenName As String = vm.get_JyokenName(0, _lstJyoken, _lstJyokenMeisai)
                 _lstJyokenMeisai.Add(New Jyoken_Meisai(0, strJyokenName, "", "", "", "", "Visible", "", ""))
                 For i = 1 To _intMaxRow_Jyoken - 1
                     _lstJyokenMeisai.Add(New Jyoken_Meisai(i, "", "", "", "", "", "Collapsed", "", ""))

@@ -1,4 +1,4 @@
-Option Strict Off
+﻿Option Strict Off
 Option Explicit On
 
 Imports H2Classes.Model
@@ -10,7 +10,7 @@ Partial Public Class H2_SP_Yobidashi
     ''' condition window. The outside program hands the condition in dicNet under the names the per-orderer rules take
     ''' (条件_発注者, 区分, 条件タイトル, 条件タイトル_全, 歩掛年月, 条件項目リスト, 労務一括割増, 明細数量による確定, M900_表題,
     ''' 一覧のリスト, 一覧の基準, 一覧の指定コード, 単価表コード, 単価表名, 夜間割増引継, PDF条件, 数値入力値, 発注者条件,
-    ''' 条件番号, 週休補正区分, and the serialized dictionaries Pdf明細一覧 and パラメータセンタ設定).
+    ''' 条件番号, 週休補正区分 and the serialized パラメータセンタ設定_優先順; pdf明細一覧 and pdf条件 come from M900_表題).
     ''' The orderer's rule (自動積上_積上単価表_判定_広島, _東京都, _東京その他, _東京都水道, _大阪, _枚方市, _神奈川, _川崎市,
     ''' _横浜市) decides first: "完了" means dicNet already holds "strJyokenti". On "継続" the remaining choices go
     ''' through the general matcher H2_SP_JyokenJIdo.GetHacyuJyokenValue, and the result is stored as the 東京都 rule
@@ -41,14 +41,16 @@ Partial Public Class H2_SP_Yobidashi
             Dim intGyo_Jyoken As Integer = CInt(Val(skdic.ValueGet(dicNet, "条件番号", "0")))
             Dim strGakusyuvalue As String = ""
 
+            ' As 自動積上_引継判定_明細一覧参照 reads them: the 明細一覧 and the PDF conditions stand in the title's M900.
+            If String.IsNullOrWhiteSpace(strpdf条件) Then strpdf条件 = skData.PrmGet(strM900_表題, "pdf条件")
             Dim DicPdf明細一覧 As New Dictionary(Of String, Object)
-            If dicNet.ContainsKey("Pdf明細一覧") Then
-                Call skdic.dicserializeReverce(0, DicPdf明細一覧, dicNet("Pdf明細一覧"))
+            Dim str明細一覧 As String = skData.PrmGet(strM900_表題, "pdf明細一覧")
+            If Not String.IsNullOrWhiteSpace(str明細一覧) Then
+                Call skdic.dicserializeReverce(0, DicPdf明細一覧, str明細一覧)
             End If
+            ' The caller hands the parameter-center settings as the other 自動積上 modes read them.
             Dim dicパラメータセンタ設定 As New Dictionary(Of String, Object)
-            If dicNet.ContainsKey("パラメータセンタ設定") Then
-                Call skdic.dicserializeReverce(0, dicパラメータセンタ設定, dicNet("パラメータセンタ設定"))
-            End If
+            Call skdic.dicserializeReverce(0, dicパラメータセンタ設定, skdic.ValueGet(dicNet, "パラメータセンタ設定_優先順", ""))
 
             ' The shared state the rules and the matcher read.
             gstr条件_発注者 = str条件_発注者

@@ -1,6 +1,8 @@
 Option Strict Off
 Option Explicit On
 
+Imports H2Classes.Model
+
 ''' <summary>
 ''' Code helpers of H2_ViewModelClass that its callers use and no file held. A unit-price code is a three-character
 ''' prefix (区分, ユーザー, タイプ; an empty part is a space, see MakeKisoCode) followed by the code A001.
@@ -39,6 +41,22 @@ Partial Public Class H2_ViewModelClass
             End If
         Next
         Return strCode
+    End Function
+
+    ''' <summary>
+    ''' The form of 割増_損耗費引継ぎ its window callers use (no list mode, no 地区 values): runs 割増_損耗費引継ぎ with
+    ''' strItiranMode "" and a 地区 value dictionary of its own.
+    ''' </summary>
+    Public Function 割増_損耗費引継ぎ_sub(ByRef dicHosei As Dictionary(Of String, Decimal), ByVal strHacyusya As String, ByVal lstJyoken As List(Of JyokenClass),
+                                ByRef lstTankahyoShiki As List(Of Tankahyou_Shiki), ByRef lstTankahyoHyodai As List(Of Tankahyou_Hyodai), ByRef lstTankahyoMeisai As List(Of Tankahyou_Meisai),
+                                ByRef lstTnkahyoHensu As List(Of Tankahyou_Hensu), ByVal lstKisoTanka As List(Of KisoTanka), ByVal lstJyokenMeisai As List(Of Jyoken_Meisai),
+                                ByVal IsEnableItiranSentakuGakysyu As Boolean, ByVal strJyoken() As String, ByVal intMaxRow_Jyoken As Integer,
+                                ByRef dicSelectedJoken As Dictionary(Of String, String), ByRef dicShiki_Hosei_Moji As Dictionary(Of String, String),
+                                ByRef dicAtaiKijyun As Dictionary(Of String, Decimal), ByVal dic設定 As Dictionary(Of String, Object),
+                                ByVal dic発注者別_基準単価 As Dictionary(Of String, String)) As Boolean
+        Dim dicAtaiTiku As New Dictionary(Of String, Decimal)
+        Return 割増_損耗費引継ぎ("", dicHosei, strHacyusya, lstJyoken, lstTankahyoShiki, lstTankahyoHyodai, lstTankahyoMeisai, lstTnkahyoHensu, lstKisoTanka, lstJyokenMeisai,
+                             IsEnableItiranSentakuGakysyu, strJyoken, intMaxRow_Jyoken, dicSelectedJoken, dicShiki_Hosei_Moji, dicAtaiKijyun, dicAtaiTiku, dic設定, dic発注者別_基準単価)
     End Function
 
 End Class

@@ -279,6 +279,52 @@ Namespace H2Classes.Model
 
 #End Region
 
+
+        ''' <summary>
+        ''' The T116 rows of (L000, L004) read in connected mode (a data reader, no DataSet) into
+        ''' structures, in parent / line order.
+        ''' </summary>
+        Public Function T116_接続型_Structure_L000_L004(ByVal L000 As Integer, ByVal L004 As Integer, ByRef lst As List(Of KensakuTaisyoMeisai_Model_Structure)) As Boolean
+            If lst Is Nothing Then lst = New List(Of KensakuTaisyoMeisai_Model_Structure)
+            Dim result As List(Of KensakuTaisyoMeisai_Model_Structure) = lst
+            Return Run(Function()
+                           Dim t As DataTable = (New DataSet_Hyoujyun()).T116
+                           Dim sql As String = "SELECT * FROM [T116] WHERE " & WhereOf(t, "L000", "L004") & " ORDER BY [" & Col(t, "L002") & "], [" & Col(t, "L003") & "]"
+                           Using cn As System.Data.OleDb.OleDbConnection = NewConnection()
+                               cn.Open()
+                               Using cmd As System.Data.OleDb.OleDbCommand = NewCommand(sql, cn, New Object() {L000, L004})
+                                   Using rd As System.Data.OleDb.OleDbDataReader = cmd.ExecuteReader()
+                                       Dim names As New List(Of String)
+                                       For i As Integer = 0 To rd.FieldCount - 1
+                                           names.Add(rd.GetName(i))
+                                       Next
+                                       Dim get_ = Function(code As String) As Object
+                                                      Dim n As String = names.FirstOrDefault(Function(x) x = code OrElse x.StartsWith(code & "_"))
+                                                      If n Is Nothing OrElse rd.IsDBNull(rd.GetOrdinal(n)) Then Return Nothing
+                                                      Return rd(n)
+                                                  End Function
+                                       Do While rd.Read()
+                                           Dim s As New KensakuTaisyoMeisai_Model_Structure
+                                           s.L000 = CInt(If(get_("L000"), 0))
+                                           s.L001 = CInt(If(get_("L001"), 0))
+                                           s.L002 = CInt(If(get_("L002"), 0))
+                                           s.L003 = CInt(If(get_("L003"), 0))
+                                           s.L004 = CInt(If(get_("L004"), 0))
+                                           s.A006 = CStr(If(get_("A006"), ""))
+                                           s.A007 = CStr(If(get_("A007"), ""))
+                                           s.A008 = CStr(If(get_("A008"), ""))
+                                           s.A010 = CStr(If(get_("A010"), ""))
+                                           s.M010 = CStr(If(get_("M010"), ""))
+                                           s.M900 = CStr(If(get_("M900"), ""))
+                                           result.Add(s)
+                                       Loop
+                                   End Using
+                               End Using
+                           End Using
+                           Return True
+                       End Function)
+        End Function
+
     End Class
 
 End Namespace

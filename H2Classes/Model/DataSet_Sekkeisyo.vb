@@ -1173,13 +1173,13 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnL013_リンク設計書ID)
                 Me.columnM900_M_予備2 = New Global.System.Data.DataColumn("M900_M_予備2", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnM900_M_予備2)
-                Me.columnY010_積算1 = New Global.System.Data.DataColumn("Y010_積算1", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                Me.columnY010_積算1 = New Global.System.Data.DataColumn("Y010_積算1", GetType(Global.System.Boolean), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnY010_積算1)
-                Me.columnY011_積算2 = New Global.System.Data.DataColumn("Y011_積算2", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                Me.columnY011_積算2 = New Global.System.Data.DataColumn("Y011_積算2", GetType(Global.System.Boolean), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnY011_積算2)
-                Me.columnY012_積算3 = New Global.System.Data.DataColumn("Y012_積算3", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                Me.columnY012_積算3 = New Global.System.Data.DataColumn("Y012_積算3", GetType(Global.System.Boolean), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnY012_積算3)
-                Me.columnY013_積算4 = New Global.System.Data.DataColumn("Y013_積算4", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                Me.columnY013_積算4 = New Global.System.Data.DataColumn("Y013_積算4", GetType(Global.System.Boolean), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnY013_積算4)
                 Me.columnA008_初期値名称 = New Global.System.Data.DataColumn("A008_初期値名称", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnA008_初期値名称)
@@ -1415,54 +1415,54 @@ Namespace H2Classes.Model
                 End Set
             End Property
 
-            Public Property Y010_積算1() As String
+            Public Property Y010_積算1() As Boolean
                 Get
                     Try
-                        Return CType(Me(Me.tableT030.Y010_積算1Column), String)
+                        Return CType(Me(Me.tableT030.Y010_積算1Column), Boolean)
                     Catch e As Global.System.InvalidCastException
                         Throw New Global.System.Data.StrongTypingException("テーブル 'T030' にある列 'Y010_積算1' の値は DBNull です。", e)
                     End Try
                 End Get
-                Set(ByVal value As String)
+                Set(ByVal value As Boolean)
                     Me(Me.tableT030.Y010_積算1Column) = value
                 End Set
             End Property
 
-            Public Property Y011_積算2() As String
+            Public Property Y011_積算2() As Boolean
                 Get
                     Try
-                        Return CType(Me(Me.tableT030.Y011_積算2Column), String)
+                        Return CType(Me(Me.tableT030.Y011_積算2Column), Boolean)
                     Catch e As Global.System.InvalidCastException
                         Throw New Global.System.Data.StrongTypingException("テーブル 'T030' にある列 'Y011_積算2' の値は DBNull です。", e)
                     End Try
                 End Get
-                Set(ByVal value As String)
+                Set(ByVal value As Boolean)
                     Me(Me.tableT030.Y011_積算2Column) = value
                 End Set
             End Property
 
-            Public Property Y012_積算3() As String
+            Public Property Y012_積算3() As Boolean
                 Get
                     Try
-                        Return CType(Me(Me.tableT030.Y012_積算3Column), String)
+                        Return CType(Me(Me.tableT030.Y012_積算3Column), Boolean)
                     Catch e As Global.System.InvalidCastException
                         Throw New Global.System.Data.StrongTypingException("テーブル 'T030' にある列 'Y012_積算3' の値は DBNull です。", e)
                     End Try
                 End Get
-                Set(ByVal value As String)
+                Set(ByVal value As Boolean)
                     Me(Me.tableT030.Y012_積算3Column) = value
                 End Set
             End Property
 
-            Public Property Y013_積算4() As String
+            Public Property Y013_積算4() As Boolean
                 Get
                     Try
-                        Return CType(Me(Me.tableT030.Y013_積算4Column), String)
+                        Return CType(Me(Me.tableT030.Y013_積算4Column), Boolean)
                     Catch e As Global.System.InvalidCastException
                         Throw New Global.System.Data.StrongTypingException("テーブル 'T030' にある列 'Y013_積算4' の値は DBNull です。", e)
                     End Try
                 End Get
-                Set(ByVal value As String)
+                Set(ByVal value As Boolean)
                     Me(Me.tableT030.Y013_積算4Column) = value
                 End Set
             End Property
@@ -11138,6 +11138,8 @@ Namespace H2Classes.Model
             Private columnL002_親No As Global.System.Data.DataColumn
             Private columnL003_行 As Global.System.Data.DataColumn
             Private columnL004_区分 As Global.System.Data.DataColumn
+            Private columnB000_制御 As Global.System.Data.DataColumn
+            Private columnM010_棚名 As Global.System.Data.DataColumn
 
             Public Sub New()
                 MyBase.New()
@@ -11179,6 +11181,18 @@ Namespace H2Classes.Model
             Public ReadOnly Property L004_区分Column() As Global.System.Data.DataColumn
                 Get
                     Return Me.columnL004_区分
+                End Get
+            End Property
+
+            Public ReadOnly Property B000_制御Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnB000_制御
+                End Get
+            End Property
+
+            Public ReadOnly Property M010_棚名Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnM010_棚名
                 End Get
             End Property
 
@@ -11235,6 +11249,8 @@ Namespace H2Classes.Model
                 Me.columnL002_親No = MyBase.Columns("L002_親No")
                 Me.columnL003_行 = MyBase.Columns("L003_行")
                 Me.columnL004_区分 = MyBase.Columns("L004_区分")
+                Me.columnB000_制御 = MyBase.Columns("B000_制御")
+                Me.columnM010_棚名 = MyBase.Columns("M010_棚名")
             End Sub
 
             Private Sub InitClass()
@@ -11248,6 +11264,10 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnL003_行)
                 Me.columnL004_区分 = New Global.System.Data.DataColumn("L004_区分", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnL004_区分)
+                Me.columnB000_制御 = New Global.System.Data.DataColumn("B000_制御", GetType(Global.System.Byte), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnB000_制御)
+                Me.columnM010_棚名 = New Global.System.Data.DataColumn("M010_棚名", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnM010_棚名)
             End Sub
 
             Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
@@ -11355,6 +11375,32 @@ Namespace H2Classes.Model
                 End Set
             End Property
 
+            Public Property B000_制御() As Byte
+                Get
+                    Try
+                        Return CType(Me(Me.tableT090.B000_制御Column), Byte)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T090' にある列 'B000_制御' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Byte)
+                    Me(Me.tableT090.B000_制御Column) = value
+                End Set
+            End Property
+
+            Public Property M010_棚名() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT090.M010_棚名Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T090' にある列 'M010_棚名' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT090.M010_棚名Column) = value
+                End Set
+            End Property
+
             Public Function IsL010_設計書NoNull() As Boolean
                 Return Me.IsNull(Me.tableT090.L010_設計書NoColumn)
             End Function
@@ -11393,6 +11439,22 @@ Namespace H2Classes.Model
 
             Public Sub SetL004_区分Null()
                 Me(Me.tableT090.L004_区分Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsB000_制御Null() As Boolean
+                Return Me.IsNull(Me.tableT090.B000_制御Column)
+            End Function
+
+            Public Sub SetB000_制御Null()
+                Me(Me.tableT090.B000_制御Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsM010_棚名Null() As Boolean
+                Return Me.IsNull(Me.tableT090.M010_棚名Column)
+            End Function
+
+            Public Sub SetM010_棚名Null()
+                Me(Me.tableT090.M010_棚名Column) = Global.System.Convert.DBNull
             End Sub
 
         End Class

@@ -107,6 +107,18 @@ Namespace H2Classes.Model
         Public Property S2_name As String
         Public Property S3_name As String
 
+        ''' <summary>A copy of the condition set (all its values).</summary>
+        Public Function JyokenClassClone(ByVal src As JyokenClass) As JyokenClass
+            If src Is Nothing Then Return Nothing
+            Return CType(src.MemberwiseClone(), JyokenClass)
+        End Function
+
+        ''' <summary>Copies of every condition set of the list.</summary>
+        Public Function JyokenClassClone_list(ByVal lst As IEnumerable(Of JyokenClass)) As List(Of JyokenClass)
+            If lst Is Nothing Then Return New List(Of JyokenClass)
+            Return lst.Select(Function(j) JyokenClassClone(j)).ToList()
+        End Function
+
     End Class
 
 End Namespace

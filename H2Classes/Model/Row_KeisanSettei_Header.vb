@@ -11,6 +11,7 @@ Namespace H2Classes.Model
         Public Property 積算No As Integer
         Public Property 階層ID As Integer
         Public Property 計算設定ID As String
+        Public Property 備考 As String
 
         Public Property Row_KeisanSettei_Meisai1 As New List(Of Row_KeisanSettei_Meisai)
 

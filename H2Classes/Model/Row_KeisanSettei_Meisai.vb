@@ -36,6 +36,11 @@ Namespace H2Classes.Model
         Public Property 設計書No As Integer
         Public Property 積算No As Integer
         Public Property 階層ID As Integer
+        Public Property 設定ID As String
+        Public Property 分類 As String
+        Public Property 親区分 As String
+        Public Property データ型 As String
+        Public Property 端数処理設定項目 As String
         Public Property 計算設定ID As String
 
         Public Property 設定値 As String

@@ -61,6 +61,21 @@ Namespace H2Classes.Model
         Public Property T030_M900_表示設定_手動更新 As String
         Public Property T030_O020_単価詳細設定_週休補正 As Decimal
 
+        ''' <summary>The raw M015 text (its items are the T030_M015_* properties).</summary>
+        Public Property T030_M015 As String
+
+        ''' <summary>The titles of the estimates by index (0-3).</summary>
+        Public Property 積算タイトル As New Dictionary(Of Integer, String)
+
+        Public Function get積算タイトル(ByVal index As Integer) As String
+            Return If(積算タイトル.ContainsKey(index), 積算タイトル(index), "")
+        End Function
+
+        ''' <summary>The report pattern the document names (M015 帳票パターン_ID).</summary>
+        Public Function get帳票パターン() As Row_CyouhyouPatternMaster
+            Return New Row_CyouhyouPatternMaster With {.ID = T030_M015_帳票パターン_ID}
+        End Function
+
     End Class
 
 End Namespace

@@ -5,7 +5,7 @@ Namespace H2Classes.Model
     <Global.System.Serializable()>
     Public Class Row_U000_U040
 
-        Public Property U000_B000_制御 As Byte
+        Public Property U000_B000_制御 As Nullable(Of Byte)
         Public Property U000_L000_設計書No As Nullable(Of Integer)
         Public Property U000_L001_設計書階層積算No As Nullable(Of Integer)
         Public Property U000_L002_設計書階層カウントNo As Nullable(Of Integer)
@@ -23,7 +23,7 @@ Namespace H2Classes.Model
         Public Property U000_I011_設計書新積算ﾌﾛｰ図の有無_0_なし_1_あり As Nullable(Of Short)
         Public Property U000_L010_設計書新積算階層条件の明細行 As Nullable(Of Integer)
         Public Property U000_M900_M_予備1 As String
-        Public Property U040_B000_制御 As Byte
+        Public Property U040_B000_制御 As Nullable(Of Byte)
         Public Property U040_L000_設計書No As Nullable(Of Integer)
         Public Property U040_L001_積算No As Nullable(Of Integer)
         Public Property U040_L002_階層ID As Nullable(Of Integer)

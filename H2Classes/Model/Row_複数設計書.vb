@@ -20,6 +20,11 @@ Namespace H2Classes.Model
         Public Property 計算設定_標準ユーザー As String
         Public Property 計算設定_ID As String
 
+        ''' <summary>The calculation-settings master of this line.</summary>
+        Public Function get計算設定マスター() As Row_KeisanSetteiMaster
+            Return New Row_KeisanSetteiMaster With {.ID = 計算設定_ID, .Name = 計算設定_ID, .HyoujyunUser = 計算設定_標準ユーザー}
+        End Function
+
     End Class
 
 End Namespace

@@ -103,6 +103,41 @@ Namespace H2Classes.Model
         Public Property TankaChikuName2 As String
         Public Property 明細表示する As String
 
+        ''' <summary>The calculation-settings master the orderer's rule names.</summary>
+        Public Function get計算設定() As Row_KeisanSetteiMaster
+            Return New Row_KeisanSetteiMaster With {.ID = KeisanSetteiRule, .Name = KeisanSetteiRule, .HyoujyunUser = KeisanSetteiHyoujyunUser, .Comments = Comments_KeisanSettei}
+        End Function
+
+        ''' <summary>The overhead-classification master the orderer's rule names.</summary>
+        Public Function get経費区分() As Row_KeihikubunMaster
+            Return New Row_KeihikubunMaster With {.ID = KeihiKubunRule, .Rule = KeihiKubunRule, .KeyWord = 経費区分_絞込キーワード_ルール, .Comments = Comments_KeihiKubun}
+        End Function
+
+        ''' <summary>The report pattern the orderer's rule names.</summary>
+        Public Function get帳票パターン() As Row_CyouhyouPatternMaster
+            Return New Row_CyouhyouPatternMaster With {.ID = 帳票パターン_ルール, .Rule = 帳票パターン_ルール, .Comments = Comments_CyouhyouPattern}
+        End Function
+
+        ''' <summary>The unit-price name of the reference rank (基準優先順, 1-20), or 基準_単価名 when no rank is set.</summary>
+        Public Function get基準_単価名() As String
+            Dim rank As Integer
+            If Integer.TryParse(基準優先順, rank) AndAlso rank >= 1 AndAlso rank <= 20 Then
+                Return CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaName", CallType.Get))
+            End If
+            Return 基準_単価名
+        End Function
+
+        ''' <summary>The price tables of the orderer by rank, as "基準テーブル:単価名" (basic prices 1-20).</summary>
+        Public Function Get基礎単価設定() As Dictionary(Of Integer, String)
+            Dim dic As New Dictionary(Of Integer, String)
+            For i As Integer = 1 To 20
+                Dim t As String = CStr(CallByName(Me, "Kiso" & i.ToString("00") & "TankaKijyunTable", CallType.Get))
+                Dim n As String = CStr(CallByName(Me, "Kiso" & i.ToString("00") & "TankaName", CallType.Get))
+                dic(i) = If(String.IsNullOrEmpty(t) AndAlso String.IsNullOrEmpty(n), "", t & ":" & n)
+            Next
+            Return dic
+        End Function
+
     End Class
 
 End Namespace

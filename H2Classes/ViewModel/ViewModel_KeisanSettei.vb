@@ -117,6 +117,20 @@ Namespace H2Classes.ViewModel
         End Function
 #End Region
 
+        ''' <summary>
+        ''' Reads the master's estimate settings (its T131/T231 row) into Row_T031_設計書_積算 once and keeps
+        ''' them on the master. False when the master has no title row to read from.
+        ''' </summary>
+        Public Function getKeisanSetteiSyosai(ByVal rowKeisanSetteiMaster As Row_KeisanSetteiMaster) As Boolean
+            If rowKeisanSetteiMaster.Row_T031_設計書_積算 IsNot Nothing Then Return True
+            If rowKeisanSetteiMaster.Row_T030_設計書 Is Nothing Then Return False
+            Dim row As Row_T031_設計書_積算 = Nothing
+            Dim vm As New ViewModel_T031_設計書_積算_Master_標準(rowKeisanSetteiMaster.L000_設計書No) With {._dsHyoujyun = _dsHyoujyun, ._dsUser = _dsUser}
+            If Not vm.SetT031_設計書_積算From計算設定マスタ(rowKeisanSetteiMaster, row) Then Return False
+            rowKeisanSetteiMaster.Row_T031_設計書_積算 = row
+            Return True
+        End Function
+
 #Region "Changes"
         ''' <summary>True when a master was added, removed, renamed, relinked or given another keyword.</summary>
         Public Function DataSetChangeState() As Boolean

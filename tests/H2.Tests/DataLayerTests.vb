@@ -262,4 +262,38 @@ Public Class DataLayerTests
 
 #End Region
 
+#Region "積算 (T031) の行とモデル"
+
+    <Fact>
+    Public Sub T031Row_ToModelAndBack_KeepsRankedTablesAndM900Parameters()
+        Dim ds As New DataSet_Sekkeisyo
+        Dim r = ds.T031.NewT031Row()
+        r.L000_設計書No = 5
+        r.L001_積算No = 1
+        r.M101_基礎単価02位 = "T110_B:積算資料"
+        r.M150_損料単価01位 = "T120_S:損料標準"
+        r.M900_M_予備8 = "週休補正区分=国交省;週休補正係数_労務=1.05;"
+        ds.T031.AddT031Row(r)
+        ds.AcceptChanges()
+
+        Dim vm As New ViewModel_T031_設計書_積算
+        vm.SetT031_設計書_積算From_DataTable(ds.T031, 5)
+        Dim m = vm.activeT031_設計書_積算
+        Assert.Equal(1, m.T031_L001_積算ID)
+        Assert.Equal("T110_B:積算資料", m.T031_単価詳細設定_基礎01_20(2))
+        Assert.Equal("", m.T031_単価詳細設定_基礎01_20(1))
+        Assert.Equal("T120_S:損料標準", m.T031_単価詳細設定_損料01_10(1))
+        Assert.Equal("国交省", m.T031_M900_週休補正区分)
+
+        m.T031_単価詳細設定_基礎01_20(1) = "T110_A:建設物価"
+        m.Set週休補正係数(New Dictionary(Of String, String) From {{"週休補正係数_機械", "1.02"}})
+        Assert.True(vm.save_DataSet())
+        Assert.Equal("T110_A:建設物価", r.M100_基礎単価01位)
+        Assert.Contains("週休補正区分=国交省", r.M900_M_予備8)
+        Assert.Contains("週休補正係数_機械=1.02", r.M900_M_予備8)
+        Assert.DoesNotContain("週休補正係数_労務", r.M900_M_予備8)
+    End Sub
+
+#End Region
+
 End Class

@@ -1,11 +1,39 @@
+Imports System.Runtime.Serialization
 Imports H2.Innsatu
 Imports Xunit
 
 ''' <summary>
 ''' Printing rules of part 001 (H2.Innsatu) that need no WPF type: the Excel range and colour
-''' helpers the Excel writer uses, the unit-price text of the cover sheet and the comparison marker.
+''' helpers the Excel writer uses, the unit-price text of the cover sheet, and the Hiroshima
+''' new-form breakdown's wording and output levels. H2_HiroshimaUtiwake's constructor reads
+''' Application.Current (WPF), so its instance is made without running the constructor.
 ''' </summary>
 Public Class InnsatuTests
+
+    Private Shared Function NewUtiwake(kind As 広島県内訳書種類) As H2_HiroshimaUtiwake
+        Dim u = DirectCast(FormatterServices.GetUninitializedObject(GetType(H2_HiroshimaUtiwake)), H2_HiroshimaUtiwake)
+        u.帳票種類 = kind
+        Return u
+    End Function
+
+    <Fact>
+    Public Sub HiroshimaForm_ItemNamesFollowTheFormKind()
+        Dim shokusai = NewUtiwake(広島県内訳書種類.植栽管理業務)
+        Assert.Equal("業務名", shokusai.Get項目名表示値("工事名"))
+        Assert.Equal("業務費内訳書.xlsx", shokusai.Get項目名表示値("工事費内訳書.xlsx"))
+        Assert.Equal("工事名", NewUtiwake(広島県内訳書種類.福山市土木).Get項目名表示値("工事名"))
+    End Sub
+
+    <Fact>
+    Public Sub HiroshimaForm_OutputLevel_SplitsDirectAndExpenseSides()
+        Dim u = NewUtiwake(広島県内訳書種類.土木)
+        u.Default帳票出力レベル = 104
+        Assert.Equal("1", u.Get帳票出力レベル表示(False))
+        Assert.Equal("4", u.Get帳票出力レベル表示(True))
+        u.Default帳票出力レベル = 3
+        Assert.Equal("3", u.Get帳票出力レベル表示(False))
+        Assert.Equal("3", u.Get帳票出力レベル表示(True))
+    End Sub
 
     <Fact>
     Public Sub ExcelRange_FromOneBasedIndices()

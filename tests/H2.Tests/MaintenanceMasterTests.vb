@@ -247,6 +247,35 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
             End Using
         End Sub
 
+        <Fact>
+        Public Sub DownLoadList_SavedThenChecked_KeepsDoneFilesAndResumesCutOnes()
+            Dim dir = Path.Combine(Path.GetTempPath(), "h34xml" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(dir)
+            Dim product = "h34test" & Guid.NewGuid.ToString("N")
+            File.WriteAllBytes(Path.Combine(dir, "done.bin"), New Byte(999) {})
+            File.WriteAllBytes(Path.Combine(dir, "cut.bin"), New Byte(399) {})
+            Dim make = Function() New List(Of DownLoadData) From {
+                New DownLoadData With {.uri = "http://127.0.0.1/done.bin", .destPath = Path.Combine(dir, "done.bin"), .version = "2024010101", .TotalBytesToReceive = 1000},
+                New DownLoadData With {.uri = "http://127.0.0.1/cut.bin", .destPath = Path.Combine(dir, "cut.bin"), .version = "2024010101", .TotalBytesToReceive = 1000}}
+            Dim first As New DownLoad(1)
+            first._DownLoadList = make()
+            Assert.True(first.saveDownLoadList(product, ""))
+
+            Dim second As New DownLoad(1)
+            Dim list = make()
+            Assert.Equal(1, second.checkTotalBytesToReceive(list, product, ""))
+            Assert.Equal("cut.bin", Path.GetFileName(second._DownLoadList.Single.destPath))
+            Assert.Equal(400, second._DownLoadList.Single.BytesReceivedResumeOnly)
+            Assert.True(second._DownLoadList_Complete.Single.flgComplate)
+
+            ' A file of another version is fetched again from the start.
+            Dim third As New DownLoad(1)
+            Dim other = make()
+            other(0).version = "2024020101"
+            Assert.Equal(2, third.checkTotalBytesToReceive(other, product, ""))
+            Directory.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "CalvaNor", product), True)
+        End Sub
+
         ' 004's rules (validators, copy/paste/link) sit on GrapeCity grid and WPF window types,
         ' which do not load under Mono (TypeLoadException on PresentationFramework), so they have no test here.
     End Class

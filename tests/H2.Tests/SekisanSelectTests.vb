@@ -51,6 +51,8 @@ Public Class SekisanSelectTests
         Dim ds = props("dataset_sekkeisyo")
         Assert.IsType(Of H2Classes.Model.DataSet_Sekkeisyo)(ds)
         Assert.IsType(Of Dictionary(Of String, Integer))(props("dic_calc_data"))
+        Assert.IsType(Of List(Of H2Classes.Model.Row_TankaSyurui))(props("lst_tankasyurui"))
+        Assert.IsType(Of List(Of H2Classes.Model.Row_TankaName))(props("lst_tankaname"))
         CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No") = 3
         Assert.True(app.Application_Startup_Data(props))
         Assert.Same(ds, props("dataset_sekkeisyo"))

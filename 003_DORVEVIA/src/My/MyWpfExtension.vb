@@ -12,7 +12,10 @@ Namespace My
         ''' </summary>
         Private s_Computer As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.Devices.Computer)
         Private s_User As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.ApplicationServices.User)
-        Private s_Windows As New ThreadSafeObjectProvider(Of MyWindows)
+        ' s_Windows is made on first use (WindowsHolder), so My.Computer/User/Log work where WPF types cannot load.
+        Private NotInheritable Class WindowsHolder
+            Friend Shared ReadOnly s_Windows As New ThreadSafeObjectProvider(Of MyWindows)
+        End Class
         Private s_Log As New ThreadSafeObjectProvider(Of Global.Microsoft.VisualBasic.Logging.Log)
 
 
@@ -65,7 +68,7 @@ Namespace My
         Friend ReadOnly Property Windows() As MyWindows
             <Global.System.Diagnostics.DebuggerHidden()>
             Get
-                Return s_Windows.GetInstance()
+                Return WindowsHolder.s_Windows.GetInstance()
             End Get
         End Property
 

@@ -14,7 +14,7 @@ Namespace GrapeCity.Windows.SpreadGrid
             Dim y = 0.0
             Const margin = 36.0
             For r = 0 To grid.RowCount - 1
-                If Not grid.Rows(r).IsVisible Then Continue For
+                If Not grid.Rows(r).IsVisible OrElse grid.Rows(r).FilteredOut Then Continue For
                 Dim h = Math.Max(grid.Rows(r).Height * 72 / 96, 10)
                 If page Is Nothing OrElse y + h > page.Height.Point - margin Then
                     If gfx IsNot Nothing Then gfx.Dispose()

@@ -21,6 +21,8 @@ Namespace GrapeCity.Windows.SpreadGrid
             End Get
         End Property
 
+        Friend FilteredOut As Boolean
+
         Public Property Height As Double = 20
         Public Property IsVisible As Boolean = True
         Public Property IsReadOnly As Boolean

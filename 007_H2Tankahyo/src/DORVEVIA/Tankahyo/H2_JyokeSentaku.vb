@@ -19,7 +19,7 @@ Imports SkClasses.Common
             ' 文字設定
             Dim vml As New H2_ViewModelClass
             Dim cmn As New Dictionary
-            Dim str２段 As String = vml.フォントサイズ選択メニュー(_dic設定)
+            Dim str２段 As String = vml.get_フォントサイズ選択メニュー(_dic設定)
             Dim ContextMenu As MenuItem
             '２段表示グリッド＋コンボリスト
             '１段表示グリッドのみ

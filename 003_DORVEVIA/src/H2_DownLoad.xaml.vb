@@ -10,7 +10,7 @@ Namespace H2.Maintenance
     ''' updates on start and then every My.Settings.タイマー間隔 seconds (ct_Renkei
     ''' .Maintenance_Execute_Check) and shows the pending files; while the estimating program
     ''' runs it pops up ExTaskbarNotifier. ダウンロード fetches the server's file list
-    ''' (Get_DownLoadFileList_forClient) and downloads it with progress (Net.DownLoad), recording
+    ''' (Get_DownLoadFileList_forClient), after the protection file (H2_ProtectFile.Create), and downloads it with progress (Net.DownLoad), recording
     ''' each file in the list database (H2_ListAccdb.Update). 更新実行 hands over to the updater
     ''' (ct_Renkei.Maintenance_Execute). In the mode CD作成 it shows the startup-CD settings
     ''' (JDFSetteiView) only.
@@ -129,6 +129,8 @@ Namespace H2.Maintenance
 
         Private Sub Button_DownLoad_Click(sender As Object, e As RoutedEventArgs)
             Try
+                ' The rights of this protector are fetched again with the data (protection file).
+                Call New H2_ProtectFile().Create(CStr(App_Properties.Protect.Protection_Code))
                 Dim list = GetDownLoadList()
                 dl = New DownLoad(ConnectionCount)
                 errorList.Clear()

@@ -1,0 +1,105 @@
+''' <summary>
+''' Loaded of the print-settings control g: nothing joined it. It does the set-up the other pieces
+''' of g expect to have happened (the item lists read by the cell editors, the tooltip timer, the
+''' template grid's mouse handler and the display properties the host sets before showing it).
+''' </summary>
+Partial Public Class g
+
+    Private Sub H2_InsatuSttei_UC_Loaded(sender As Object, e As RoutedEventArgs)
+        Try
+            ' The item lists are read by GcSS_CellEnter (print functions of T400).
+            If _lstT400 Is Nothing OrElse _lstT400.Count = 0 Then
+                Dim lst = H2_Insatu_ViewModel1.get_lstT400("印刷関数_")
+                If lst IsNot Nothing Then _lstT400 = lst
+            End If
+
+            ' OpenPopup shows the tooltip of the template cell one tick after the mouse stops.
+            RemoveHandler _dtToolTip.Tick, AddressOf OpenPopup
+            AddHandler _dtToolTip.Tick, AddressOf OpenPopup
+            RemoveHandler GcSSImage_01.MouseMove, AddressOf GcSSImage_01_MouseMove
+            AddHandler GcSSImage_01.MouseMove, AddressOf GcSSImage_01_MouseMove
+
+            ' Display properties set by the host before the control is shown.
+            GcSSImage_01.HorizontalScrollBarVisibility = If(_ImageScrollBarVisible, ScrollBarVisibility.Auto, ScrollBarVisibility.Hidden)
+            GcSSImage_01.VerticalScrollBarVisibility = If(_ImageScrollBarVisible, ScrollBarVisibility.Auto, ScrollBarVisibility.Hidden)
+            If _UCBackgroundColor IsNot Nothing Then Me.Background = _UCBackgroundColor
+            If _ImageScale > 0 Then ScaleSlider.Value = _ImageScale
+
+            ' GcSpread_SizeChanged reads the template once the control has a real size.
+            _InitTemplateReadFlg = 1
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the settings of the template handed over in the properties (_dic帳票定義, _dic設定値,
+    ''' _dic定数, _dic基本項目, _dic追加項目, the design-document lists) in the given mode
+    ''' ("表紙形式", "保守", "保守共通_..."). Called by H2_InsatuSttei_Frame (Loaded) and by
+    ''' H2_Insatu_ViewModelHyoji (cover sheet) after they set the properties.
+    ''' </summary>
+    Public Sub Kaishi(strMode As String)
+        _strMode = strMode
+        _InitFlg = 1
+        Try
+            H2_Insatu_ViewModel1.set帳票パターン同期(_dic帳票定義, _recTemplateProperty)
+            Syosai_Disp(1, _strExcelFilePath, _recTemplateProperty, _dic設定値, _dic定数, _dic基本項目, _dic追加項目, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo)
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        Finally
+            _InitFlg = 0
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The row of an item grid (GcSSFiledKomoku / GcSSNiniKomoku) whose 座標 is the template cell
+    ''' (zero-based column and row; 座標 is 1-based "column:row", optionally followed by ",merge").
+    ''' </summary>
+    Private Function get_CellPosition(gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, intCol As Integer, intRow As Integer, ByRef intFoundRow As Integer) As Boolean
+        Dim s座標 As String = String.Format("{0}:{1}", intCol + 1, intRow + 1)
+        For i As Integer = 0 To gcss.RowCount - 1
+            Dim z As String = CStr(gcss(i, "座標").Text)
+            If z = s座標 OrElse (z IsNot Nothing AndAlso z.StartsWith(s座標 & ",")) Then
+                intFoundRow = i
+                Return True
+            End If
+        Next
+        intFoundRow = -1
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Stores the edited settings of one template (OK of H2_InsatuSttei_Frame in mode 保守): the
+    ''' field names must be unique, then H2_Insatu_ViewModelSettei.Set_HozenData writes the header
+    ''' (GcSSFiledKomokuH), field (GcSSFiledKomoku) and free items (GcSSNiniKomoku) into the
+    ''' template definition and the settings. Returns "" when done, otherwise the message shown.
+    ''' </summary>
+    Public Function Set_HozenData(ByRef dic帳票定義 As Dictionary(Of String, Object), ByRef dic設定値 As Dictionary(Of String, Object)) As String
+        GcSSFiledKomokuH.CommitCellEdit(True)
+        GcSSFiledKomoku.CommitCellEdit(True)
+        GcSSNiniKomoku.CommitCellEdit(True)
+        Dim vm As New H2_Insatu_ViewModelSettei
+        Dim strDup As String = vm.CheckFiledName(GcSSFiledKomoku, GcSSNiniKomoku)
+        If strDup <> "" Then
+            Dim strMes As String = "フィールド名が重複しています⇒" & strDup
+            MessageBox.Show(strMes)
+            Return strMes
+        End If
+        If Not vm.Set_HozenData(_strMode, dic帳票定義, dic設定値, GcSSFiledKomoku, GcSSFiledKomokuH, GcSSNiniKomoku, _recTemplateProperty) Then
+            Dim strMes As String = "設定の保存データ作成に失敗しました"
+            MessageBox.Show(strMes)
+            Return strMes
+        End If
+        Return ""
+    End Function
+
+    ''' <summary>Stores the pattern-wide settings (mode 保守共通) from the header grid into the pattern.</summary>
+    Public Sub Set_HozenData_Kyotu(ByRef dic帳票パターン As Dictionary(Of String, Object))
+        GcSSFiledKomokuH.CommitCellEdit(True)
+        Dim vm As New H2_Insatu_ViewModelSettei
+        vm.Set_HozenData_kyotu(dic帳票パターン, GcSSFiledKomokuH)
+    End Sub
+
+End Class
