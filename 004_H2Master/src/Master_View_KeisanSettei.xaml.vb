@@ -216,6 +216,11 @@ Partial Public Class Master_View_KeisanSettei
             End If
 
             Dim syosaitemplate = Me.Resources("SyosaiButtonCellType")
+            ' The 詳細 button column (last, so the column indexes used below stay as they are).
+            If Not Me.GcSpreadGrid_KeisanSetteiMaster.Columns.Any(Function(c) c.Name = "詳細") Then
+                Me.GcSpreadGrid_KeisanSetteiMaster.Columns.Add(New Column With {.Name = "詳細", .Header = "詳細",
+                    .CellType = New DataTemplateCellType With {.DisplayElementTemplate = TryCast(syosaitemplate, DataTemplate)}})
+            End If
             ' Remove before add so the handler stays attached only once if Loaded runs again.
             RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
             AddHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click

@@ -10,12 +10,17 @@ Imports SkClasses.Common.SkStringMath
 ''' </summary>
 Partial Public Class H2_ViewModelClass
 
-    ''' <summary>True when strCode (with or without its three-character prefix) is one of strTables.</summary>
-    Private Shared Function 単価表コード一致(ByVal strCode As String, ByVal ParamArray strTables() As String) As Boolean
+    ''' <summary>
+    ''' True when strCode is one of strTables, compared from the fifth character on as H2_ViewModelClass.17 and
+    ''' Hosei施工量補正_hantei compare table codes (a code carrying the three-character prefix is taken without it).
+    ''' </summary>
+    Private Function 単価表コード一致(ByVal strCode As String, ByVal ParamArray strTables() As String) As Boolean
         If String.IsNullOrWhiteSpace(strCode) Then Return False
         Dim str As String = strCode.Trim
+        If str.Length > 3 AndAlso str.Substring(2, 1) = " " Then str = コード_先頭3バイト削除(str)
+        If str.Length <= 4 Then Return False
         For Each t As String In strTables
-            If str = t OrElse str.EndsWith(t) Then Return True
+            If str.Substring(4) = t.Substring(4) Then Return True
         Next
         Return False
     End Function

@@ -67,7 +67,6 @@ Partial Public Class H2_ViewModelClass
             If lstJyoken Is Nothing Then Return lst
             ' The chosen value of each condition level before intGyo.
             Dim lstChosen As New List(Of String)
-            Dim intLevel As Integer = 0
             For i As Integer = 0 To intGyo - 1
                 If lstJyokenMeisai IsNot Nothing AndAlso i < lstJyokenMeisai.Count AndAlso 補正挿入行(lstJyokenMeisai(i)) Then Continue For
                 Dim strChosen As String = ""
@@ -76,7 +75,6 @@ Partial Public Class H2_ViewModelClass
                     strChosen = lstJyokenMeisai(i).選択条件
                 End If
                 lstChosen.Add(strChosen)
-                intLevel += 1
             Next
             For Each rec As JyokenClass In lstJyoken
                 Dim blnOK As Boolean = True
@@ -158,6 +156,25 @@ Partial Public Class H2_ViewModelClass
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' A detail amount rounded as the calculation settings say (gdicKeisan): keisan_3 (施工パッケージ_明細端数処理) at
+    ''' keisan_2 (明細丸め桁) decimal places; a negative amount by keisan_6 (マイナス金額端数処理) when that names a method.
+    ''' An unknown method leaves the amount as it is.
+    ''' </summary>
+    Public Function Meisaikinngaku_Hasuusyori(ByVal dec金額 As Decimal) As Decimal
+        Dim dic As Dictionary(Of String, String) = H2_SP_Yobidashi.gdicKeisan
+        Dim str端数処理 As String = ""
+        Dim int桁 As Integer = 0
+        If dic IsNot Nothing Then
+            If dic.ContainsKey("keisan_3") Then str端数処理 = dic("keisan_3")
+            If dic.ContainsKey("keisan_2") AndAlso IsNumeric(dic("keisan_2")) Then int桁 = CInt(dic("keisan_2"))
+            If dec金額 < 0 AndAlso dic.ContainsKey("keisan_6") AndAlso Not String.IsNullOrWhiteSpace(dic("keisan_6")) AndAlso Not IsNumeric(dic("keisan_6")) Then
+                str端数処理 = dic("keisan_6")
+            End If
+        End If
+        Return New SkStringMath().HasuSyori(str端数処理, int桁, dec金額)
     End Function
 
 End Class

@@ -41,7 +41,7 @@ Namespace H2Classes.Model
         Public Property T031_A035_発注者マスター_階層標準ユーザー As String
         Public Property T031_A036_発注者マスター_ID As String
         Public Property T031_A036_発注者マスター_標準ユーザー As String
-        Public Property T031_A037_単価適用日 As String
+        Public Property T031_A037_単価適用日 As Nullable(Of Integer)
         Public Property T031_A038_労務補正の端数処理 As String
         Public Property T031_A039_単価地区 As String
         Public Property T031_A042_計算設定マスター_ID As String

@@ -50,6 +50,40 @@ Namespace H2Classes.ViewModel
             End Try
         End Function
 
+        ''' <summary>
+        ''' The prices of the unit-price table with the table name: its Row_TankaName (from the list of
+        ''' unit-price names) and one Row_Select_検索結果_基礎単価 per row (ID = A000 code, 単価 = C010).
+        ''' False when the table is not in the list.
+        ''' </summary>
+        Public Function GetLst単価取得_テーブル名指定(ByVal strTableName As String, ByRef lst As List(Of Row_Select_検索結果), ByRef rowTankaName As Row_TankaName) As Boolean
+            Try
+                lst = New List(Of Row_Select_検索結果)
+                Dim names As List(Of Row_TankaName) = If(lstTankaName, TankaNamesOfApplication())
+                rowTankaName = If(names, New List(Of Row_TankaName)).FirstOrDefault(Function(n) n.TableName = strTableName)
+                If rowTankaName Is Nothing Then Return False
+                Dim ds As DataSet = TableLoader.Invoke(rowTankaName)
+                If ds Is Nothing OrElse ds.Tables.Count = 0 Then Return False
+                For Each r As DataRow In ds.Tables(0).Rows
+                    Dim k As New Row_Select_検索結果_基礎単価
+                    For Each c As DataColumn In r.Table.Columns
+                        If r.IsNull(c) Then Continue For
+                        If c.ColumnName.StartsWith("A000_") Then k.ID = CStr(r(c)) : k.単価コード = k.ID
+                        If c.ColumnName.StartsWith("C010_") Then k.単価 = CDec(r(c))
+                        If c.ColumnName.StartsWith("A011_") Then k.Name = CStr(r(c))
+                        If c.ColumnName.StartsWith("A012_") Then k.Kikaku = CStr(r(c))
+                        If c.ColumnName.StartsWith("A014_") Then k.単位 = CStr(r(c))
+                    Next
+                    k.採用単価名 = rowTankaName.TankaName
+                    k.単価地区 = rowTankaName.ChikuName
+                    lst.Add(k)
+                Next
+                Return True
+            Catch ex As Exception
+                Trace.WriteLine(ex.ToString())
+                Return False
+            End Try
+        End Function
+
     End Class
 
 End Namespace

@@ -37,13 +37,13 @@ Namespace H2Classes.ViewModel
         End Sub
 
         Private Function TankaNames() As List(Of Row_TankaName)
-            If lstTankaName Is Nothing Then lstTankaName = AppTankaNames()
+            If lstTankaName Is Nothing Then lstTankaName = TankaNamesOfApplication()
             Return lstTankaName
         End Function
 
         ' Kept apart (not inlined) so that the WPF application is only touched when no list was given.
         <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
-        Private Shared Function AppTankaNames() As List(Of Row_TankaName)
+        Protected Shared Function TankaNamesOfApplication() As List(Of Row_TankaName)
             Return TryCast(System.Windows.Application.Current.Properties("lst_tankaname"), List(Of Row_TankaName))
         End Function
 

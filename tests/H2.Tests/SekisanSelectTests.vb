@@ -81,4 +81,26 @@ Public Class SekisanSelectTests
         Assert.False(vm.JidouKeihiJyoken_Hikitugi(prm))
     End Sub
 
+    ''' <summary>
+    ''' The search over the past design documents keeps the candidates whose 名称・規格 hold every keyword word
+    ''' (full- or half-width blank between words) and whose unit is the asked one, past documents first.
+    ''' </summary>
+    <Fact>
+    Public Sub KiniriNarrowsByKeywordWordsAndUnit()
+        Dim vm As New H2.Kiniri.Kiniri_ViewModel
+        Dim a = New H2Classes.Model.KensakuTaisyoMeisai_Model With {.A001 = "1", .A011 = "生コンクリート 18-8-40", .A014 = "m3"}
+        Dim b = New H2Classes.Model.KensakuTaisyoMeisai_Model With {.A001 = "2", .A011 = "生コンクリート 21-8-40", .A014 = "m3"}
+        Dim c = New H2Classes.Model.KensakuTaisyoMeisai_Model With {.A001 = "3", .A011 = "生コンクリート 18-8-40", .A014 = "t"}
+        vm.lstTankahyoItiran_金入DB = New List(Of H2Classes.Model.KensakuTaisyoMeisai_Model) From {c, a}
+        vm.lstTankahyoItiran_Master = New List(Of H2Classes.Model.KensakuTaisyoMeisai_Model) From {a, b}
+        vm.dic設定("A011") = "コンクリート　18-8"
+        vm.dic設定("A014") = "m3"
+        Assert.True(vm.Yobidashi_Shiborikomi())
+        Assert.Equal({"1"}, vm.lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A001).ToArray)
+        vm.dic設定("A014") = ""
+        vm.Yobidashi_Shiborikomi()
+        Assert.Equal({"3", "1"}, vm.lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A001).ToArray)
+        Assert.Equal({"1", "3"}, vm.コード検索("1", Nothing).Concat(vm.コード検索("3", Nothing)).Select(Function(r) r.A001).ToArray)
+    End Sub
+
 End Class

@@ -134,7 +134,8 @@ Namespace Global.H2.Kiniri
         End Function
 
         Private Function 候補() As IEnumerable(Of KensakuTaisyoMeisai_Model)
-            Return If(lstTankahyoItiran_金入DB, New List(Of KensakuTaisyoMeisai_Model)).Concat(If(lstTankahyoItiran_Master, New List(Of KensakuTaisyoMeisai_Model)))
+            ' A row held by both lists is a candidate once.
+            Return If(lstTankahyoItiran_金入DB, New List(Of KensakuTaisyoMeisai_Model)).Concat(If(lstTankahyoItiran_Master, New List(Of KensakuTaisyoMeisai_Model))).Distinct
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

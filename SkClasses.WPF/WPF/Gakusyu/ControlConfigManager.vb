@@ -418,6 +418,26 @@ Namespace SkClasses.WPF.Gakusyu
             Return True
         End Function
 
+        ''' <summary>
+        ''' A name for a DataGrid column (DataGridColumn has no Name of its own), set in XAML as
+        ''' DataGridColumnUI.ColumnName="…" and read by the screens that fix up column widths; "" when none is set.
+        ''' </summary>
+        Public Class DataGridColumnUI
+
+            Public Shared ReadOnly ColumnNameProperty As DependencyProperty =
+                DependencyProperty.RegisterAttached("ColumnName", GetType(String), GetType(DataGridColumnUI), New PropertyMetadata(""))
+
+            Public Shared Function GetColumnName(ByVal obj As DependencyObject) As String
+                If obj Is Nothing Then Return ""
+                Return If(CStr(obj.GetValue(ColumnNameProperty)), "")
+            End Function
+
+            Public Shared Sub SetColumnName(ByVal obj As DependencyObject, ByVal value As String)
+                obj.SetValue(ColumnNameProperty, value)
+            End Sub
+
+        End Class
+
     End Class
 
 End Namespace

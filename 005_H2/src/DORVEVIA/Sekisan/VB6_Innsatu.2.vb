@@ -13,6 +13,8 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports H2Classes.View
 
+Imports H2.Innsatu
+Imports H2.Kiniri
 Namespace H2.Sekisan
 Partial Public Class VB6_Innsatu
 

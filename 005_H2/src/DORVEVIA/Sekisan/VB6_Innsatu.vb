@@ -10,6 +10,7 @@ Imports System.Windows.Threading
 
 Imports DORVEVIA.Innsatu
 
+Imports H2.Innsatu
 Namespace H2.Sekisan
 <ComClass(VB6_Innsatu.ClassId, VB6_Innsatu.InterfaceId, VB6_Innsatu.EventsId)>
 Partial Public Class VB6_Innsatu

@@ -20,6 +20,10 @@ Imports H2Classes.WPF.Design
 Imports GrapeCity.Windows.SpreadGrid.Data
 Imports Microsoft.VisualBasic.CompilerServices
 
+Imports H2.Kiniri
+Imports H2.PDFConv
+Imports H2.Cyokkou
+Imports H2.Innsatu
 Namespace H2.Sekisan
 
     <ComClass(VB6_Kihon.ClassId, VB6_Kihon.InterfaceId, VB6_Kihon.EventsId)>
