@@ -4,6 +4,7 @@ Option Explicit On
 Imports SkClasses
 Imports SkClasses.Common
 Imports SkClasses.Common.SkStringMath
+Imports SkStringMath = SkClasses.Common.SkStringMath
 Imports SkClasses.Common.SkLog
 Imports SkClasses.WPF.Design
 Imports H2.Kihon.Kansu

@@ -5,6 +5,7 @@ Imports H2Classes.ViewModel
 Imports SkClasses.Common
 Imports SkClasses.Common.RoundOff
 Imports SkClasses.Common.SkStringMath
+Imports SkStringMath = SkClasses.Common.SkStringMath
 Imports SkClasses.Common.SkLog
 Imports SkClasses.WPF
 

@@ -14,6 +14,7 @@ Imports H2Classes.Model
 Imports H2Classes
 
 Imports SkClasses.Common
+Imports SkClasses.Common.SkStringMath
 
 Imports H2.Select.Hyouji
 

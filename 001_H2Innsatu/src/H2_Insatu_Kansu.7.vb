@@ -534,7 +534,7 @@ Partial Public Class H2_Insatu_Kansu
 						System.Windows.MessageBox.Show("項目計算式のエラーです " + str項目計算式キーワード)
 					End If
 				Case LCase(StrConv("広島市上水_明細コード_枠", VbStrConv.Wide))
-					If Not 項目計算_広島市上水_明細コード_枠(recU000_U040_Waku_1, recU000_U040_Waku_2, strValue, strAtai) Then
+					If Not 項目計算_quaradex_明細コード_枠(recU000_U040_Waku_1, recU000_U040_Waku_2, strValue, strAtai) Then
 						System.Windows.MessageBox.Show("項目計算式のエラーです " + str項目計算式キーワード)
 					End If
 

@@ -141,7 +141,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 			GcSp.Cells(6, 5).Text = str工事名1
 		End If
 		Dim cell_type_text_multi As New GrapeCity.Windows.SpreadGrid.TextCellType
-		cell_type_text_multi.TextWrapping = Windows.TextWrapping.Wrap
+		cell_type_text_multi.TextWrapping = System.Windows.TextWrapping.Wrap
 		cell_type_text_multi.Multiline = True
 		' The work name spans two columns and wraps. It spans two rows unless the simplified
 		' header is used.

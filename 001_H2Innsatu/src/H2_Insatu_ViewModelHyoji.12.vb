@@ -156,7 +156,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             GcSp.ColumnHeader.IsVisible = False
         End If
         GcSp.RowHeader.IsVisible = False
-        GcSp.FontFamily = New Windows.Media.FontFamily("ＭＳ Ｐ明朝")
+        GcSp.FontFamily = New System.Windows.Media.FontFamily("ＭＳ Ｐ明朝")
         GcSp.Cells(0, 1).Text = "様式３"
         ' This form type uses a different form number label.
         If Hirosimautiwake.帳票種類 = 広島県内訳書種類.地域維持業務 Then GcSp.Cells(0, 1).Text = "様式3の1"
@@ -166,7 +166,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         With GcSp.Cells(1, 6)
             .Text = "労務賃金調書"
             .FontSize = 26
-            .FontFamily = New Windows.Media.FontFamily("ＭＳ Ｐゴシック")
+            .FontFamily = New System.Windows.Media.FontFamily("ＭＳ Ｐゴシック")
             .ColumnSpan = 6
             .HorizontalAlignment = CellHorizontalAlignment.Center
         End With

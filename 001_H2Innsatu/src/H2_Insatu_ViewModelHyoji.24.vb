@@ -95,9 +95,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 ' Removes every key that any category's replacement info defines, so values
                 ' from a previously printed category do not carry over into this one.
                 For Each item In dic定数.Item("dic経費置換情報")
-                    For Each data In dic定数.Item("dic経費置換情報")(item.key)
-                        If dic定数.ContainsKey(data.key) Then
-                            dic定数.remove(data.key)
+                    For Each data1 In dic定数.Item("dic経費置換情報")(item.key)
+                        If dic定数.ContainsKey(data1.key) Then
+                            dic定数.remove(data1.key)
                         End If
                     Next
                 Next
@@ -117,8 +117,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             End If
 
             '経費設計書帳票の置換情報の上書き
-            For Each data In dic置換情報_設定値
-                dicData.ValueSet(dic定数, data.Key, data.Value)
+            For Each data1 In dic置換情報_設定値
+                dicData.ValueSet(dic定数, data1.Key, data1.Value)
             Next
 
             '経費設計書置換変数の前で定義しなくてはいけない「レベル情報」定数を更新する
@@ -127,9 +127,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 ' Runs after the replacement values are set, so a key that appears in both
                 ' maps is removed even if the replacement values just set it.
                 For Each item In dic定数.Item("dicレベル情報")
-                    For Each data In dic定数.Item("dicレベル情報")(item.key)
-                        If dic定数.ContainsKey(data.key) Then
-                            dic定数.remove(data.key)
+                    For Each data1 In dic定数.Item("dicレベル情報")(item.key)
+                        If dic定数.ContainsKey(data1.key) Then
+                            dic定数.remove(data1.key)
                         End If
                     Next
                 Next
@@ -141,8 +141,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 dicレベル情報 = dic定数.Item("dicレベル情報")("帳票テンプレート")
             End If
 
-            For Each data In dicレベル情報
-                dicData.ValueSet(dic定数, data.Key, data.Value)
+            For Each data1 In dicレベル情報
+                dicData.ValueSet(dic定数, data1.Key, data1.Value)
             Next
 
             Return True

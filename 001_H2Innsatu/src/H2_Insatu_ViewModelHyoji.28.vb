@@ -287,7 +287,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                 ' Only the text before the first ";" is used as the field key. For
                                 ' example, "名称;補足" gives "名称".
                                 Dim strKeyAndName = Split(strOyaAtai, ";")(0)
-                                Dim ValTemp As String = TblU000_U040(0)(kan.FieldNameHenkan(strKeyAndName, RecTemplateKomokuProperty.テーブルID)).ToString
+                                Dim ValTemp As String = TblU000_U040.Rows(0)(kan.FieldNameHenkan(strKeyAndName, RecTemplateKomokuProperty.テーブルID)).ToString
 
                                 If ValTemp Is Nothing Then
                                     strAtai = ""

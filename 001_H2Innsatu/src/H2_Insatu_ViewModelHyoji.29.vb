@@ -210,7 +210,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                 ByRef Grid_ColumnDefinition_TabContorl0_Width As GridLength
                                 ) As Boolean
         Try
-            Dim c1_CtrlTemplateHyouhi As New CtrlTemplateHyouhi
+            Dim c1_CtrlTemplateHyouhi As New g
             Dim scr1 As New ScrollViewer
 
 
@@ -218,15 +218,15 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             ' overwritten below rather than rebuilt.
             scr1 = TryCast(TabControl1.FindName("ScrollViewer_" & strNo), ScrollViewer)
             If scr1.Content IsNot Nothing Then
-                c1_CtrlTemplateHyouhi = CType(scr1.Content, CtrlTemplateHyouhi)
+                c1_CtrlTemplateHyouhi = CType(scr1.Content, g)
             Else
                 scr1.Content = c1_CtrlTemplateHyouhi
             End If
 
 
-            TryCast(TabControl1.FindName("TabItem_" & strNo), TabItem).Visibility = Windows.Visibility.Visible
+            TryCast(TabControl1.FindName("TabItem_" & strNo), TabItem).Visibility = System.Windows.Visibility.Visible
 
-            scr1.Visibility = Windows.Visibility.Visible
+            scr1.Visibility = System.Windows.Visibility.Visible
 
             ' strNo is the 1-based tab number, so the template index is strNo − 1. For example,
             ' "2" reads strTemplateID(1).
@@ -247,7 +247,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             c1_CtrlTemplateHyouhi._lstU000_U040_Taisyo = lstU000_U040_Taisyo
             c1_CtrlTemplateHyouhi._UCBackgroundColor = New SolidColorBrush(Colors.White)
 
-            c1_CtrlTemplateHyouhi.Visibility = Windows.Visibility.Visible
+            c1_CtrlTemplateHyouhi.Visibility = System.Windows.Visibility.Visible
 
             c1_CtrlTemplateHyouhi._ImageScrollBarVisible = False
             ' The plain grid is hidden so that only the cover control is visible on this tab.
@@ -256,7 +256,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             ' Kaishi must run before _strExcelFilePath is read, because the path is taken from the
             ' control afterwards.
             c1_CtrlTemplateHyouhi.Kaishi("表紙形式")
-            c1_CtrlTemplateHyouhi.Visibility = Windows.Visibility.Visible
+            c1_CtrlTemplateHyouhi.Visibility = System.Windows.Visibility.Visible
             strExcelFilePath = c1_CtrlTemplateHyouhi._strExcelFilePath
             CType(TabControl1.FindName("TabItem_" & strNo), TabItem).Header = recTemplateProperty.テンプレート名
             ' The tab index equals strNo itself, while the template index is strNo − 1.

@@ -9,6 +9,7 @@ Imports FenleTra.Common.SkLog
 Imports FenleTra.Common.SkStringMath
 Imports NorsaVik.NorsaVik
 Imports SkClasses.Common.SkLog
+Imports SkClasses.Common.SkStringMath
 Partial Public Class H2_Insatu_ViewModelHyoji
     Implements System.IDisposable
     Implements INotifyPropertyChanged

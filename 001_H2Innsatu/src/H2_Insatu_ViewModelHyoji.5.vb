@@ -119,8 +119,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji : Implements IDisposable, INotifyP
             Return True
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning)
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Throw
         End Try
     End Function
@@ -212,8 +212,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji : Implements IDisposable, INotifyP
             Return True
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning)
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             ' Returns False instead of rethrowing, so a caller that ignores the result carries on
             ' after a failed layout.
             Return False
@@ -316,8 +316,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji : Implements IDisposable, INotifyP
             Return True
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning)
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Return False
         End Try
 

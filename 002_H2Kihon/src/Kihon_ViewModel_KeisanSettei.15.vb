@@ -220,7 +220,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
                     ElseIf tv計算設定.親明細区分 = "明細種類別" Then
                         明細種類ColumnVisible = True
-                        row明細サンプル = 明細サンプル.Where(Function(a) a.明細種類 = tv計算設定.明細種類).FirstOrDefault
+                        row明細サンプル = 明細サンプル.Where(Function(a) a.明細種類 = tv計算設定.内訳種類).FirstOrDefault
 
                     ElseIf tv計算設定.親明細区分 = "数量率端数処理" Then   ' 項目が代価表の場合は明細種類別のカラムを表示する
                         明細種類ColumnVisible = True

@@ -248,6 +248,16 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     End Function
 
     ''' <summary>
+    ''' The form GetKeisanSettei_Sagyo (.21) calls: the first setting whose 名称_ID matches; when an
+    ''' item ID is given, its 端数処理設定項目 (the part before "@") must match too. Nothing when none.
+    ''' </summary>
+    Protected Function Get計算設定明細(ByVal lst計算設定明細 As List(Of Row_KeisanSettei_Meisai), ByVal str端数処理設定項目ID As String, ByVal str名称_ID As String) As Row_KeisanSettei_Meisai
+        If lst計算設定明細 Is Nothing Then Return Nothing
+        Return lst計算設定明細.FirstOrDefault(Function(a) a.名称_ID = str名称_ID AndAlso
+            (String.IsNullOrEmpty(str端数処理設定項目ID) OrElse (a.端数処理設定項目 IsNot Nothing AndAlso a.端数処理設定項目.Split("@"c)(0) = str端数処理設定項目ID)))
+    End Function
+
+    ''' <summary>
     ''' Picks the save target by _Mode. マスタ needs _計算設定マスタ to be a Row_KeisanSetteiMaster, or
     ''' TryCast gives Nothing and the next line throws.
     ''' </summary>

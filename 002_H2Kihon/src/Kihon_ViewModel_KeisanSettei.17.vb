@@ -308,7 +308,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 						' The first match wins, and no match stores "".
 						Dim hasusyoriAliadList As Dictionary(Of String, String) = _vm明細種類別端数処理.Get端数処理関数一覧
 						st = ""
-						For Each data In hasusyoriAliadList
+						For Each data As KeyValuePair(Of String, String) In hasusyoriAliadList
 							If data.Value = rKeisansettei.設定値 Then
 								st = data.Key
 								Exit For

@@ -373,7 +373,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         ' The value is 5 minus the place index. For example "小数第２位切り捨て" gives 2, "１四捨五入" gives
         ' 0 and "１００００切り上げ" gives -4. Keys use full-width digits exactly as listed.
         For iKey = 0 To lstKurai.Length - 1
-            For Each str In lstHasuSyori
+            For Each str As String In lstHasuSyori
                 dicHasuKeta.Add(lstKurai(iKey) & str, 5 - iKey)
             Next
         Next
@@ -381,7 +381,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         ' The "※"-prefixed forms map to the same digit values as the plain forms, so the match
         ' does not depend on the lowering mark.
         For iKey = 0 To lstKurai.Length - 1
-            For Each str In lstHasuSyori
+            For Each str As String In lstHasuSyori
                 dicHasuKeta.Add("※" & lstKurai(iKey) & str, 5 - iKey)
             Next
         Next

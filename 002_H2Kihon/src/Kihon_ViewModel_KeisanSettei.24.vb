@@ -323,7 +323,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             ' are checked in order, so "A1" together with "B0C" gives 2.
             For i = 65 To 74     ' A〜J
                 For j = 65 To 74     ' A〜J
-                    Err_Code1 = Chr$(i) & "0" & Chr$(j)     ' A0A A0B … J0J
+                    Err_Code1 = Chr(i) & "0" & Chr(j)     ' A0A A0B … J0J
                     If InStr(1, Keta1, Err_Code1) > 0 Then
                         iErrNo = 1
                         Call Code0097_Output()
@@ -331,17 +331,17 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                     End If
                 Next j
                 If i < 74 Then
-                    Err_Code1 = Chr$(i) & "1"     ' A1
+                    Err_Code1 = Chr(i) & "1"     ' A1
                     If InStr(1, Keta1, Err_Code1) > 0 Then
                         iErrNo = 2
                         Exit For
                     End If
-                    Err_Code1 = "2" & Chr$(i)     ' 2A
+                    Err_Code1 = "2" & Chr(i)     ' 2A
                     If InStr(1, Keta1, Err_Code1) > 0 Then
                         iErrNo = 3
                         Exit For
                     End If
-                    Err_Code1 = "4" & Chr$(i)     ' 4A
+                    Err_Code1 = "4" & Chr(i)     ' 4A
                     If InStr(1, Keta1, Err_Code1) > 0 Then
                         iErrNo = 4
                         Exit For

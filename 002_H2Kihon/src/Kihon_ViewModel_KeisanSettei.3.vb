@@ -127,7 +127,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     ''' </summary>
     Private Function Get_選択リストFromT430(ByVal A000_区分 As String, L000_No As Integer, I000_Type As Short,
                                         L003Min As Integer, L003Max As Integer,
-                                        ID列 As String, Name列 As String, 表示P区分 As String, リスト区分 As リスト表示区分) As List(Of combo)
+                                        ID列 As String, Name列 As String, Optional 表示P区分 As String = "", Optional リスト区分 As リスト表示区分 = リスト表示区分.すべて) As List(Of combo)
 
         Dim lstValue As New List(Of combo)
         Dim dmSK As New H2Classes.Model.DataManager_Sonota(Global_Variable.CS_Sonota)
@@ -212,14 +212,14 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
     End Function
     Private Function Get_選択リストFromT430(ByVal A000_区分 As String, L000_No As Integer, I000_Type As Short,
-                                        ID列 As String, Name列 As String, 表示P区分 As String, リスト区分 As リスト表示区分) As List(Of combo)
+                                        ID列 As String, Name列 As String, Optional 表示P区分 As String = "", Optional リスト区分 As リスト表示区分 = リスト表示区分.すべて) As List(Of combo)
 
         Return Get_選択リストFromT430(A000_区分, L000_No, I000_Type,
                                       -1, -1, ID列, Name列, 表示P区分, リスト区分)
 
     End Function
     Private Function Get_選択リストFromT400(strKubun As String,
-                                        ID列 As String, Name列 As String, 表示P区分 As String, リスト区分 As リスト表示区分) As List(Of combo)
+                                        ID列 As String, Name列 As String, Optional 表示P区分 As String = "", Optional リスト区分 As リスト表示区分 = リスト表示区分.すべて) As List(Of combo)
 
         Dim lstValue As New List(Of combo)
         Dim dmSK As New H2Classes.Model.DataManager_Sonota(Global_Variable.CS_Sonota)

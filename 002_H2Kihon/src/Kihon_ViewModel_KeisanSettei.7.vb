@@ -93,7 +93,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
 
             ' Insert(0) puts this node ahead of the root in the flat list, so index 0 is not the
-            ' root. The tree is unaffected because linking goes by _Parent_Line and _Line only,
+            ' root. The tree is unaffected because linking goes by _ParentID and _ID only,
             ' and node "12" still lands under "1".
             .Insert(0, New TreeViewModel_計算設定_端数処理("", "12", "1", 1, 1, False, "◆内訳レベル設定", Nothing, "A", False, "直工_内訳表", "", "", "内訳レベル設定", "直工_内訳表_階層数", "A"))
 
@@ -248,13 +248,14 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     End Sub
 
     ''' <summary>
-    ''' Links every node whose _Parent_Line equals StartID._Line under StartID, then recurses.
-    ''' Siblings are ordered by _Line, not by their position in lst or by the fourth constructor
-    ''' argument. Each _Line must be unique: a duplicate would get the same children attached twice.
+    ''' Links every node whose _ParentID equals StartID._ID under StartID, then recurses (the nodes
+    ''' carry their parent as the ParentID text; no node holds a parent line number).
+    ''' Siblings are ordered by _Line (the fourth constructor argument). Each _ID must be unique: a
+    ''' duplicate would get the same children attached twice.
     ''' A parent chain that loops back on itself would recurse without end.
     ''' </summary>
     Private Sub CreatTreeViewModel計算設定端数処理Kaiso(StartID As TreeViewModel_計算設定_端数処理, lst As List(Of TreeViewModel_計算設定_端数処理))
-        Dim fc = From p As TreeViewModel_計算設定_端数処理 In lst Where p._Parent_Line = StartID._Line Order By p._Line
+        Dim fc = From p As TreeViewModel_計算設定_端数処理 In lst Where p._ParentID = StartID._ID Order By p._Line
         For Each tvme As TreeViewModel_計算設定_端数処理 In fc
 
             StartID.Children.Add(tvme)

@@ -40,7 +40,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                                 "単位数量が1000の場合は、　1000円単位となるよう500～1499円の端数を計上する。"
 
         Try
-            Dim db = New DataManager_Sonota(CS_Sonota)
+            Dim db = New DataManager_Sonota(Global_Variable.CS_Sonota)
 
             ' The query runs only when the For Each enumerates it. If no T400 row has this
             ' category, every key gets the built-in text below.

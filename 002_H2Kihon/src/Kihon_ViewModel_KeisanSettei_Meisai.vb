@@ -60,7 +60,7 @@ Public Class Kihon_ViewModel_KeisanSettei_Meisai
 
     Private Function GetKeisanSetteiMeisai_Sagyo(SekkeisyoNo As Integer, SekisanNo As Integer, MeisaiID As Integer) As Boolean
 
-        Dim sdm As New DataManager_Sagyo(CS_Sagyo)
+        Dim sdm As New DataManager_Sagyo(Global_Variable.CS_Sagyo)
 
         Dim U041List_L004_0 As New List(Of DataSet_Sagyo.U041Row)
         Dim U041List_L004_1 As New List(Of DataSet_Sagyo.U041Row)

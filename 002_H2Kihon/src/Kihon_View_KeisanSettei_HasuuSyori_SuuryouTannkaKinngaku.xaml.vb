@@ -525,6 +525,14 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_SuuryouTannkaKinngaku
 
     End Sub
 
+    ''' <summary>
+    ''' The 設定 button of the NumberAndButtonCellType cells (数量 of a non-内訳 row, 単位当たり金額 of
+    ''' a 内訳 heading): opens the same 内訳レベル dialog as Button_UtiwakeLevelChange.
+    ''' </summary>
+    Private Sub 設定Button_Click(sender As Object, e As RoutedEventArgs)
+        Button_UtiwakeLevelChange_Click(sender, e)
+    End Sub
+
 #Region "IDisposable Support"
     Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 

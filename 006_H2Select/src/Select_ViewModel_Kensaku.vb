@@ -407,7 +407,8 @@ Start2:
                         For Each row In (From a In lst検索結果 Order By a.ポイント Descending)
                             Dim row_基礎 As H2Classes.Model.Row_Select_検索結果_基礎単価 = TryCast(row, H2Classes.Model.Row_Select_検索結果_基礎単価)
 
-                            If row_検索キーワード.単価 Is Nothing Then
+                            ' Row_Select_検索キーワード.単価 is a Decimal: 0 means no price was given.
+                            If row_検索キーワード.単価 = 0 Then
                                 '単価情報なし
                                 If ViewModel_Kensaku1.単位チェック(row_基礎.単位, row_検索キーワード.単位) Then
                                     If intポイント確定値 > 0 Then

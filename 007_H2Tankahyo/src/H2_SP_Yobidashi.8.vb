@@ -620,7 +620,8 @@ Partial Public Class H2_SP_Yobidashi
             ' line.
             CreatHikitugiFromGakusyuData(str思考条件)
 
-            更新パラメータ = strhiki
+            ' The update parameters are applied as the dictionary path (Read_renkeiData) applies them.
+            set_更新パラメータ(strhiki)
             ' Values are rewritten from a copy because assigning through the indexer of a
             ' Dictionary while enumerating that same Dictionary throws InvalidOperationException
             ' on .NET Framework. Values from t420, t423, t424, t427 and GAKU-derived entries were

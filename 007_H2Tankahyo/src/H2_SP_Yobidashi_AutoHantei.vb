@@ -5,6 +5,10 @@ Imports H2Classes.Model
 
 Partial Public Class H2_SP_Yobidashi
 
+    ''' <summary>The choices of the condition at hand, kept by the 東京都 rule for its night-work checks (H2_SP_Yobidashi.13).</summary>
+    Private Property 条件_追加_new As List(Of ListClass)
+
+
     ''' <summary>
     ''' Mode 自動積上_積上単価表_判定: settles the value of one condition of a unit-price table without opening the
     ''' condition window. The outside program hands the condition in dicNet under the names the per-orderer rules take

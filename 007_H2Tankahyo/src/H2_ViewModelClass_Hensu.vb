@@ -31,20 +31,23 @@ Partial Public Class H2_ViewModelClass
         Return ""
     End Function
 
-    ''' <summary>The value part of a chosen condition: the first "[,]" field, before a ":" or "[:]" (実数入力:値(説明)).</summary>
+    ''' <summary>The value part of a chosen condition or of condition data: its first "[,]" field, before a "[:]".</summary>
     Private Shared Function 条件値(ByVal str As String) As String
         If str Is Nothing Then Return ""
-        Dim s As String = Split(str, "[,]")(0)
-        s = Split(s, "[:]")(0)
-        s = Split(s, ":")(0)
-        Return s.Trim
+        Return Split(Split(str, "[,]")(0), "[:]")(0).Trim
     End Function
 
-    ''' <summary>True when the condition data of a set is the chosen value (a 実数入力 level takes any entered number).</summary>
+    ''' <summary>
+    ''' True when the condition data of a set is the chosen value: the same text, the same text before a "[_]" suffix (the
+    ''' part Jyoken_set compares), or a 実数入力 level, which takes any entered number (実数入力:値(説明)).
+    ''' </summary>
     Private Shared Function 条件一致(ByVal strData As String, ByVal strChosen As String) As Boolean
         Dim d As String = 条件値(strData)
         Dim c As String = 条件値(strChosen)
         If d = c Then Return True
+        Dim d0 As String = Split(d, "[_]")(0).Trim
+        Dim c0 As String = Split(c, "[_]")(0).Trim
+        If d0 <> "" AndAlso d0 = c0 Then Return True
         If d.StartsWith("実数入力") AndAlso c.StartsWith("実数入力") Then Return True
         Return False
     End Function
@@ -56,18 +59,21 @@ Partial Public Class H2_ViewModelClass
     End Function
 
     ''' <summary>
-    ''' The condition sets of lstJyoken that fit the values chosen in the rows before intGyo: a set stays when, for every
-    ''' condition level chosen so far, its J data is the chosen value (strJyoken, else the row's 選択条件). With intGyo 0
-    ''' every set stays. The list returned is new; lstJyoken is not changed.
+    ''' The condition sets of lstJyoken that fit the values chosen in rows 0 to intGyo: a set stays when, for every
+    ''' condition level chosen so far, its J data is the chosen value (strJyoken, which Jyoken_set fills with the rows'
+    ''' 選択条件 (T423 A012), else the row's 選択条件). Rows without a choice do not narrow, so a new table keeps every
+    ''' set, and narrowing row by row (Jyoken_set) ends with the same sets as narrowing at once. The list returned is
+    ''' new; lstJyoken is not changed.
     ''' </summary>
     Public Function Jyoken_Shiborikomi(ByVal intGyo As Integer, ByVal strJyoken As String(), ByVal lstJyoken As List(Of JyokenClass),
                                        ByVal lstJyokenMeisai As List(Of Jyoken_Meisai), ByVal dic設定 As Dictionary(Of String, Object)) As List(Of JyokenClass)
         Dim lst As New List(Of JyokenClass)
         Try
             If lstJyoken Is Nothing Then Return lst
-            ' The chosen value of each condition level before intGyo.
+            ' The chosen value of each condition level up to row intGyo.
             Dim lstChosen As New List(Of String)
-            For i As Integer = 0 To intGyo - 1
+            Dim intRows As Integer = Math.Max(If(strJyoken Is Nothing, 0, strJyoken.Length), If(lstJyokenMeisai Is Nothing, 0, lstJyokenMeisai.Count))
+            For i As Integer = 0 To Math.Min(intGyo, intRows - 1)
                 If lstJyokenMeisai IsNot Nothing AndAlso i < lstJyokenMeisai.Count AndAlso 補正挿入行(lstJyokenMeisai(i)) Then Continue For
                 Dim strChosen As String = ""
                 If strJyoken IsNot Nothing AndAlso i < strJyoken.Length Then strChosen = strJyoken(i)

@@ -87,4 +87,56 @@ Partial Public Class H2_ViewModelClass
         Next
     End Sub
 
+    ''' <summary>
+    ''' For recalculation: the detail price (C011) the existing table holds for the item strSPkubun (a T040 record whose M900
+    ''' SPkubun is strSPkubun, as getT040_SPKubun finds it); Nothing when no record has it or its price is no number.
+    ''' </summary>
+    Public Function Get明細単価FromT040(ByVal strSPkubun As String, ByVal dicT040 As Dictionary(Of String, String)) As Decimal?
+        If dicT040 Is Nothing OrElse String.IsNullOrWhiteSpace(strSPkubun) Then Return Nothing
+        Dim sd As New SkStringData
+        For Each kvp As KeyValuePair(Of String, String) In dicT040
+            If kvp.Key = "T040_0" Then Continue For
+            If sd.PrmGet(sd.PrmGet(kvp.Value, "M900", vbTab), "SPkubun") <> strSPkubun Then Continue For
+            Dim strC011 As String = sd.PrmGet(kvp.Value, "C011", vbTab)
+            If IsNumeric(strC011) Then Return CDec(strC011)
+            Return Nothing
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The M900 without the manual edits of name, spec, code and unit (their keys left blank, as H2_ViewModelClass.11 does).</summary>
+    Private Function 編集キー削除(ByVal strM900 As String) As String
+        Dim sd As New SkStringData
+        For Each strKey As String In {"名称_編集", "規格_編集", "ｺｰﾄﾞ_編集", "単位_編集"}
+            If strM900 IsNot Nothing AndAlso strM900.Contains(strKey) Then strM900 = sd.PrmSet(strM900, strKey & "=")
+        Next
+        Return strM900
+    End Function
+
+    ''' <summary>
+    ''' Takes the manual name/spec/code/unit edits off one detail row: from its M900 and from the T040 record of the same
+    ''' item (M900 SPkubun) in gdicT040.
+    ''' </summary>
+    Public Sub T040_編集_削除_sub(ByVal Meisai As Tankahyou_Meisai)
+        If Meisai Is Nothing Then Return
+        Dim sd As New SkStringData
+        Meisai.M900 = 編集キー削除(Meisai.M900)
+        Dim strSPkubun As String = sd.PrmGet(Meisai.M900, "SPkubun")
+        If String.IsNullOrWhiteSpace(strSPkubun) OrElse H2_SP_Yobidashi.gdicT040 Is Nothing Then Return
+        For Each strKey As String In H2_SP_Yobidashi.gdicT040.Keys.ToList
+            Dim strRec As String = H2_SP_Yobidashi.gdicT040(strKey)
+            Dim strM900 As String = sd.PrmGet(strRec, "M900", vbTab)
+            If sd.PrmGet(strM900, "SPkubun") <> strSPkubun Then Continue For
+            H2_SP_Yobidashi.gdicT040(strKey) = sd.PrmSet(strRec, "M900=" & 編集キー削除(strM900), vbTab)
+        Next
+    End Sub
+
+    ''' <summary>Takes the manual edits off every detail row (T040_編集_削除_sub).</summary>
+    Public Sub T040_編集_削除(ByVal lstTankahyoMeisai As List(Of Tankahyou_Meisai))
+        If lstTankahyoMeisai Is Nothing Then Return
+        For Each Meisai As Tankahyou_Meisai In lstTankahyoMeisai
+            T040_編集_削除_sub(Meisai)
+        Next
+    End Sub
+
 End Class

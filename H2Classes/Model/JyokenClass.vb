@@ -119,6 +119,81 @@ Namespace H2Classes.Model
             Return lst.Select(Function(j) JyokenClassClone(j)).ToList()
         End Function
 
+        ''' <summary>
+        ''' The columns of one condition line of a construction-package table in its tab-separated form:
+        ''' header (鏡: code, branch, name, list, price), the conditions J1-J13 (name, value), the package
+        ''' codes and names K/R/Z/S and the percentages. Get_SP_keisu reads and JyokenClassToCsv_Tab_改訂 writes this order.
+        ''' </summary>
+        Public Shared Function CsvColumns() As String()
+            Dim lst As New List(Of String) From {"C_code", "C_code_branch", "C_Name", "Itiran", "Tanka", "Standard_price", "Rem2"}
+            For i = 1 To 13 : lst.Add("J" & i & "_name") : lst.Add("J" & i & "_data") : Next
+            For Each k In {"K", "R", "Z"}
+                For i = 1 To 10 : lst.Add(k & i & "_SP_code") : Next
+                For i = 1 To 5 : lst.Add(k & i & "_name") : Next
+            Next
+            For i = 1 To 3 : lst.Add("S" & i & "_SP_code") : lst.Add("S" & i & "_name") : Next
+            lst.AddRange({"k1_Percentage", "k2_Percentage", "k3_Percentage", "kikai_Percentage", "R1_Percentage", "R2_Percentage", "R3_Percentage", "R4_Percentage", "Roumu_Percentage",
+                          "Z1_Percentage", "Z2_Percentage", "Z3_Percentage", "Z4_Percentage", "Zairyou_Percentage", "S1_Percentage", "S2_Percentage", "S3_Percentage", "Shijou_Percentage"})
+            Return lst.ToArray
+        End Function
+
+        Private Shared Sub CopyColumns(ByVal src As JyokenClass, ByVal dst As JyokenClass, ByVal pred As Func(Of String, Boolean))
+            For Each c In CsvColumns()
+                If Not pred(c) Then Continue For
+                Dim p = GetType(JyokenClass).GetProperty(c)
+                p.SetValue(dst, p.GetValue(src, Nothing), Nothing)
+            Next
+        End Sub
+
+        Private Shared Function Is鏡(ByVal c As String) As Boolean
+            Return c = "C_code" OrElse c = "C_Name" OrElse c = "Itiran" OrElse c = "Tanka" OrElse c = "Standard_price" OrElse c = "Rem2"
+        End Function
+
+        Private Shared Function Is条件(ByVal c As String) As Boolean
+            Return c.StartsWith("J") AndAlso (c.EndsWith("_name") OrElse c.EndsWith("_data"))
+        End Function
+
+        Private Shared Function Is構成(ByVal c As String) As Boolean
+            Return c.EndsWith("_SP_code") OrElse (Not c.StartsWith("J") AndAlso c.EndsWith("_name"))
+        End Function
+
+        ''' <summary>Year revision: a copy of the new condition set with the header (鏡) of the old one.</summary>
+        Public Function JyokenClassClone_年度改訂＿鏡(ByVal 新 As JyokenClass, ByVal 旧 As JyokenClass) As JyokenClass
+            Dim ret = JyokenClassClone(新)
+            If 旧 IsNot Nothing Then CopyColumns(旧, ret, AddressOf Is鏡)
+            Return ret
+        End Function
+
+        ''' <summary>Year revision: a copy of the new condition set with the conditions (J1-J13) of the old one.</summary>
+        Public Function JyokenClassClone_年度改訂_条件(ByVal 新 As JyokenClass, ByVal 旧 As JyokenClass) As JyokenClass
+            Dim ret = JyokenClassClone(新)
+            If 旧 IsNot Nothing Then CopyColumns(旧, ret, AddressOf Is条件)
+            Return ret
+        End Function
+
+        ''' <summary>Year revision: a copy of the new condition set with the package codes and names (構成) of the old one.</summary>
+        Public Function JyokenClassClone_年度改訂＿構成(ByVal 新 As JyokenClass, ByVal 旧 As JyokenClass) As JyokenClass
+            Dim ret = JyokenClassClone(新)
+            If 旧 IsNot Nothing Then CopyColumns(旧, ret, AddressOf Is構成)
+            Return ret
+        End Function
+
+        ''' <summary>Year revision of the ratios only: a copy of the old condition set with the percentages and the standard price of the new one.</summary>
+        Public Function JyokenClassClone_年度改訂＿構成比(ByVal 旧 As JyokenClass, ByVal 新 As JyokenClass) As JyokenClass
+            Dim ret = JyokenClassClone(旧)
+            If 新 IsNot Nothing Then CopyColumns(新, ret, Function(c) c.EndsWith("_Percentage") OrElse c = "Standard_price")
+            Return ret
+        End Function
+
+        ''' <summary>The condition set as one tab-separated line in the order of CsvColumns.</summary>
+        Public Function JyokenClassToCsv_Tab_改訂(ByVal j As JyokenClass) As String
+            If j Is Nothing Then Return ""
+            Return String.Join(vbTab, CsvColumns().Select(Function(c)
+                                                              Dim v = GetType(JyokenClass).GetProperty(c).GetValue(j, Nothing)
+                                                              Return If(v Is Nothing, "", v.ToString)
+                                                          End Function))
+        End Function
+
     End Class
 
 End Namespace

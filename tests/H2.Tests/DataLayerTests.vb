@@ -296,4 +296,49 @@ Public Class DataLayerTests
 
 #End Region
 
+#Region "検索 (ViewModel_Kensaku)"
+
+    Private Shared Function Taisyo(ByVal code As String, ByVal name As String, ByVal spec As String, ByVal unit As String, ByVal kaisou As Integer) As 検索対象
+        Return New 検索対象 With {.A001 = code, .名称 = name, .規格 = spec, .単位 = unit, .階層No = kaisou}
+    End Function
+
+    <Fact>
+    Public Sub Kensaku_一覧定義_keywords_exclusion_hierarchy_and_unit()
+        Dim vm As New ViewModel_Kensaku
+        Dim lst As New List(Of 検索対象) From {
+            Taisyo("A1", "生コンクリート", "18-8-40 BB", "m3", 1),
+            Taisyo("A2", "生コンクリート", "24-8-25 N 高炉", "m3", 1),
+            Taisyo("B1", "鉄筋", "D13", "t", 2)}
+        Dim dic階層 As New Dictionary(Of Integer, String) From {{1, "材料/コンクリート"}, {2, "材料/鋼材"}}
+        Dim used = "", took = "", target = ""
+        Dim r = vm.一覧定義検索実行(lst, "区分=;階層=コンクリート;キーワード=生コン BB;除外キーワード=高炉;単位=ｍ３", target, used, took, Nothing, dic階層)
+        Assert.Equal({"A1"}, r.Select(Function(m) m.A001).ToArray)
+        Assert.Equal("材料/コンクリート", r(0).階層名)
+        r = vm.一覧定義検索実行(lst, "区分=コード;階層=;キーワード=B1;除外キーワード=;単位=", target, used, took, Nothing, dic階層)
+        Assert.Equal({"B1"}, r.Select(Function(m) m.A001).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub Kensaku_二分探索_returns_every_line_of_the_code()
+        Dim vm As New ViewModel_Kensaku
+        Dim lst As New List(Of 検索対象) From {Taisyo("C", "x", "", "", 0), Taisyo("A", "y", "", "", 0), Taisyo("B", "z1", "", "", 0), Taisyo("B", "z2", "", "", 0)}
+        Dim r = vm.二分探索による検索("B", lst, Nothing, Nothing, Nothing)
+        Assert.Equal({"z1", "z2"}, r.Select(Function(m) m.名称).OrderBy(Function(n) n).ToArray)
+        Assert.Empty(vm.二分探索による検索("D", lst, Nothing, Nothing, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub Kensaku_数値比較_ranges_of_order_conditions()
+        Dim vm As New ViewModel_Kensaku
+        Assert.True(vm.GetHacyuJyokenValue_数値比較("１５ｍ", "１０ｍ以上２０ｍ未満"))
+        Assert.False(vm.GetHacyuJyokenValue_数値比較("２０", "１０以上２０未満"))
+        Assert.True(vm.GetHacyuJyokenValue_数値比較("2.5", "1～3"))
+        Assert.False(vm.GetHacyuJyokenValue_数値比較("5", "1～3"))
+        Assert.Equal("１０以上", vm.MojiSeiri_Itigenka_単位削除("１０ｍ以上"))
+        Assert.Equal("ｍ３", vm.MojiSeiri_Itigenka_単位抽出("コンクリート 5m3"))
+        Assert.Equal("生コン", vm.名称_カッコ内文字削除("生コン（普通(BB)）", ""))
+    End Sub
+
+#End Region
+
 End Class

@@ -33,6 +33,8 @@ Namespace Kihon_Model
 		Public Property 親ID As Integer
 		Public Property 表示順 As Integer
 		Public Property タブIndex As Integer
+		''' <summary>Search words of the item (the 計算設定 tree's keyword search).</summary>
+		Public Property キーワード As String
 
 		Public Property IsSelected As Boolean
 			Get

@@ -81,6 +81,49 @@ Public Class row_KeisanSettei_HasuSyori
 
     Public Property MaxLevel As Integer
     Public Property MinLevel As Integer
+
+    ' Members the 計算設定 view model uses (Kihon_ViewModel_KeisanSettei.22.vb builds the rows,
+    ' DORVEVIA/Kihon/Kihon_ViewModel.KeisanSettei.vb writes them back before saving).
+    Public Property 分類１ As String
+    Public Property 分類２ As String
+    Public Property 分類３ As String
+
+    Protected _端数処理 As String
+    Public Property 端数処理 As String
+        Get
+            Return _端数処理
+        End Get
+        Set(value As String)
+            _端数処理 = value
+            OnPropertyChanged("端数処理")
+        End Set
+    End Property
+
+    ''' <summary>The settings rows the values of this row came from, by the name of the value.</summary>
+    Protected _設定値Rows As New Dictionary(Of String, H2Classes.Model.Row_KeisanSettei_Meisai)
+
+    ''' <summary>Remembers the settings row a value was read from ("強制チェック", "端数処理",
+    ''' "端数処理丸め桁", "端数処理有効桁"); a row of Nothing (no such setting) is not kept.</summary>
+    Public Sub Add設定値(ByVal 値名 As String, ByVal row As H2Classes.Model.Row_KeisanSettei_Meisai)
+        If row Is Nothing Then Return
+        _設定値Rows(値名) = row
+    End Sub
+
+    ''' <summary>Writes the current values back into the settings rows they were read from.</summary>
+    Public Sub 計算設定明細Update()
+        For Each kv In _設定値Rows
+            Select Case kv.Key
+                Case "強制チェック"
+                    kv.Value.設定値 = Me.強制チェック.ToString
+                Case "端数処理"
+                    kv.Value.設定値 = Me.端数処理
+                Case "端数処理丸め桁"
+                    kv.Value.設定値 = Me.端数処理桁数.ToString
+                Case "端数処理有効桁"
+                    kv.Value.設定値 = Me.端数処理有効桁.ToString
+            End Select
+        Next
+    End Sub
 End Class
 
 Public Class row_PDFYomikomiTeigi

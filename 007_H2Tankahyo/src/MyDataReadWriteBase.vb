@@ -1,0 +1,10 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Base class H2_SP_HacyusyabetuData.6 names for the party-specific data (Inherits MyDataReadWriteBase); no file of
+''' the product holds it and none of its members is used, so it has none.
+''' </summary>
+Public Class MyDataReadWriteBase
+
+End Class

@@ -1,0 +1,77 @@
+Imports H2.Kihon
+Imports H2Classes.Model
+Imports Xunit
+
+''' <summary>
+''' 計算設定 (part 002) rules that need no WPF type: HasuKeisan's banded rounding rules not covered
+''' in KihonTests, and the write-back of a rounding row into the settings rows it was read from.
+''' </summary>
+Public Class KeisanSetteiTests
+
+    ' 端数処理計算(値, 設定値, マイナス数量端数処理 1 = on the absolute value, 結果, エラー)
+    Private Shared Function Hasu(ByVal value As Decimal, ByVal setting As String) As Decimal
+        Dim result As Decimal
+        Dim message As String = Nothing
+        Assert.True(New HasuKeisan().端数処理計算(value, setting, 1, result, message), message)
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub HasuKeisan_YenBands_CutToDecimalPlaces()
+        Const rule As String = "百円以上小数第１位切り捨て・百円未満小数第２位切り捨て・十円未満小数第３位切り捨て"
+        Assert.Equal(123D, Hasu(123.456D, rule))
+        Assert.Equal(12.3D, Hasu(12.345D, rule))
+        Assert.Equal(1.23D, Hasu(1.2345D, rule))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_SignificantDigitBands_ByTenThousand()
+        ' 1万円以上は有効4桁, 未満は有効3桁 (四捨五入).
+        Const rule As String = "万円以上有効４桁四捨五入・万円未満有効３桁四捨五入"
+        Assert.Equal(123500D, Hasu(123456D, rule))
+        Assert.Equal(9880D, Hasu(9876D, rule))
+        Assert.Equal(-123500D, Hasu(-123456D, rule))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_ThousandAndHundredYenStops()
+        Const withOneYen As String = "100万円以上1,000円止め,100万円未満100円止め,100円未満1円止め"
+        Assert.Equal(1234000D, Hasu(1234567D, withOneYen))
+        Assert.Equal(12300D, Hasu(12345D, withOneYen))
+        Assert.Equal(99D, Hasu(99.9D, withOneYen))
+        ' Without the 1円 band, amounts under 100 are cut to the hundred as well.
+        Assert.Equal(0D, Hasu(99D, "100万円以上1,000円止め,100万円未満100円止め"))
+    End Sub
+
+    <Fact>
+    Public Sub HasuKeisan_UnsupportedSetting_Fails()
+        Dim result As Decimal = 1D
+        Dim message As String = Nothing
+        Assert.False(New HasuKeisan().端数処理計算(5.5D, "存在しない端数処理", 1, result, message))
+        Assert.Equal(0D, result)
+        Assert.False(String.IsNullOrEmpty(message))
+    End Sub
+
+    <Fact>
+    Public Sub 端数処理Row_Update_WritesValuesBackToTheirSettingRows()
+        Dim row端数処理 As New Row_KeisanSettei_Meisai With {.名称_ID = "代価表_明細_金額_端数処理", .設定値 = "切り捨て"}
+        Dim row丸め桁 As New Row_KeisanSettei_Meisai With {.名称_ID = "代価表_明細_金額_丸め桁", .設定値 = "0"}
+        Dim untouched As New Row_KeisanSettei_Meisai With {.名称_ID = "代価表_明細_金額_端数処理強制", .設定値 = "False"}
+
+        Dim hasu As New H2.Kihon.Kihon_Model.row_KeisanSettei_HasuSyori
+        hasu.Add設定値("端数処理", row端数処理)
+        hasu.Add設定値("端数処理丸め桁", row丸め桁)
+        hasu.Add設定値("強制チェック", Nothing)   ' no such setting: nothing to write back
+
+        hasu.端数処理 = "四捨五入"
+        hasu.端数処理桁数 = -2
+        hasu.強制チェック = True
+        Assert.Equal("切り捨て", row端数処理.設定値)   ' only Update writes
+
+        hasu.計算設定明細Update()
+        Assert.Equal("四捨五入", row端数処理.設定値)
+        Assert.Equal("-2", row丸め桁.設定値)
+        Assert.Equal("False", untouched.設定値)
+    End Sub
+
+End Class
