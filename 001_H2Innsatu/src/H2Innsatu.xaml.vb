@@ -52,7 +52,7 @@ Partial Public Class d
 
         Global_Variable = TryCast(System.Windows.Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
 
-        Dim mySkFile As New SkFile.SkFile
+        Dim mySkFile As New SkClasses.Common.SkFile.SkFile
 
         ' This returns before the Try block, so _intKaishiF is never raised. After KilaKeshikomi
         ' clears _dic定数, every call ends here until the constants are loaded again.
@@ -86,7 +86,7 @@ Partial Public Class d
             sd.ValueSet(_dic定数, "最大工事番号", "30")
 
             Dim myImageFoldername() As String = {"Image"}
-            Dim mySkFile_s As New SkFile.SkFile
+            Dim mySkFile_s As New SkClasses.Common.SkFile.SkFile
 
             Dim myWorkFoldername() As String = {"Work"}
 
@@ -120,7 +120,7 @@ Partial Public Class d
             '''-------------------------------------------------------------------
 
 
-            Dim ss As New SkStringMath.SkStringData
+            Dim ss As New SkClasses.Common.SkStringMath.SkStringData
 
             ' This defaults to "CT" and becomes "EH" for product classes 3, 9, 15 and 18. It is
             ' checked against 適用製品区分 below.
@@ -385,7 +385,7 @@ Partial Public Class d
             TabItemCodeTukekae.Visibility = Windows.Visibility.Collapsed
 
             '内訳書表象をオフに
-            Dim sc As New SkStringMath.SkStringMath
+            Dim sc As New SkClasses.Common.SkStringMath.SkStringMath
 
             For i As Integer = 1 To 10 Step 1
                 Dim strNo As String = sc.StrSuti("D2", i)

@@ -696,7 +696,7 @@ Partial Public Class H2_insatu_Hikaku
         ' Each listed check item is set to an empty value on every node of both trees.
         Dim arrCheck As String() = Split(gdicPrm("チェック_比較項目"), ",")
 
-        For Each str In arrCheck
+        For Each str As String In arrCheck
             For Each mod00 In glstTreeView_Model_00
                 mod00.Item = rc.PrmSet(mod00.Item, str & "=")
             Next

@@ -37,7 +37,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' <returns></returns>
 Public Function set帳票パターン同期(ByRef dic定義 As Dictionary(Of String, Object), recTemplateProperty As TemplateProperty) As Boolean
     Try
-        Dim sm As New SkStringMath.SkStringMath
+        Dim sm As New SkClasses.Common.SkStringMath.SkStringMath
 
         Dim ds As New SkClasses.Common.SkStringMath.SkStringData
 

@@ -130,7 +130,7 @@ Partial Public Class H2_Insatu_ViewModel
             Dim myViewModel002 As New H2Classes.ViewModel.SeKeisyo
             Dim cGmain As New SkClasses.Common.SkStringMath.SkStringData()
             Dim cMb As New SkClasses.Common.Dictionary()
-            Dim cMath As New SkStringMath.SkStringMath()
+            Dim cMath As New SkClasses.Common.SkStringMath.SkStringMath()
             Dim intAction As Integer = intNo
             Dim intCnt As Integer = 0
             ' intAction is the index of the first template of report type 1; if there is none it

@@ -439,7 +439,7 @@ Partial Public Class H2_insatu_Hikaku
 
         Catch ex As Exception
             If myEventlog IsNot Nothing Then
-                myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
+                myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning)
             End If
             myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Return False
@@ -506,7 +506,7 @@ Partial Public Class H2_insatu_Hikaku
                 '取得情報を属性、情報ペアでDictionaryに格納
 
                 intIndex = 0
-                For Each data In strDatas
+                For Each data As String In strDatas
                     intIndex += 1
                     ' Keys are the 1-based entry number, and "number_tag" for each attribute,
                     ' so they cannot collide across entries.
@@ -629,7 +629,7 @@ Partial Public Class H2_insatu_Hikaku
 
         Catch ex As Exception
             If myEventlog IsNot Nothing Then
-                myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
+                myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning)
             End If
             myFilelog.Append(ex.Message, EventLogEntryType.Warning)
         End Try
@@ -670,7 +670,7 @@ Partial Public Class H2_insatu_Hikaku
             Return True
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             System.Windows.MessageBox.Show(ex.Message)
             Return False
@@ -733,7 +733,7 @@ Partial Public Class H2_insatu_Hikaku
             Return True
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Return False
         End Try

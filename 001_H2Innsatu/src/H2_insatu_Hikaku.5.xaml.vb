@@ -31,7 +31,7 @@ Partial Public Class H2_insatu_Hikaku
             If ProgressBar1.Value = valuePercent AndAlso _ProgressBarValueText = ValueText Then Exit Sub
 
             _ProgressBarValueText = ValueText
-            Dim cmbMath = New SkStringMath.SkStringMath
+            Dim cmbMath = New SkClasses.Common.SkStringMath.SkStringMath
             Dim x = TabControl1.SelectedIndex
             cmbMath.StrSuti("D2", x)   'ゼロ編集
 

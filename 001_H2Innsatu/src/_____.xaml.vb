@@ -23,8 +23,8 @@ Partial Public Class d
     ''' <param name="strKomoku">見積シートの1ページ目の表題項目データ</param>
     ''' <param name="intPage数">【表題属性】の[帳票の中の実ページ数]のデータ</param>
     Public Overloads Function dispPage(ByVal intPageNo As Integer, ByVal intTabindex As Integer, ByVal strKomoku As String, ByVal recTemplateProperty As TemplateProperty, ByVal strPageHenkanData As String, ByVal dicRowHeightData As Dictionary(Of Integer, Double), intPageCount As Integer, intPage数 As Integer) As Boolean
-        Dim ｓ As New SkStringMath.SkStringMath
-        Dim sd As New SkStringMath.SkStringData
+        Dim ｓ As New SkClasses.Common.SkStringMath.SkStringMath
+        Dim sd As New SkClasses.Common.SkStringMath.SkStringData
         Dim dic定数 As New Dictionary
         Try
             Dim rowIndex As Integer           'テンプレートの開始行

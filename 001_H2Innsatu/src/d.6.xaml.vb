@@ -49,7 +49,7 @@ Partial Public Class d
                                 ' The file path is wrapped in quote characters so that a path
                                 ' containing spaces reaches Excel as one argument. Shell
                                 ' starts Excel and does not wait for it to close.
-                                Shell(strExeclPath & "\EXCEL.EXE " & Chr(34) & strFilePath & Chr(34), vbNormalFocus)
+                                Interaction.Shell(strExeclPath & "\EXCEL.EXE " & Chr(34) & strFilePath & Chr(34), vbNormalFocus)
                             End If
                         End If
 
@@ -84,7 +84,7 @@ Partial Public Class d
                                             ' This blocks the UI thread for one second before
                                             ' the print viewer reference is dropped in the
                                             ' Finally.
-                                            Threading.Thread.Sleep(1000) '印刷開始を待つ
+                                            System.Threading.Thread.Sleep(1000) '印刷開始を待つ
                                         Else
                                             If Not String.IsNullOrWhiteSpace(strError) Then
                                                 myFilelog.Append(strError, EventLogEntryType.Warning, 2)

@@ -41,8 +41,8 @@ Partial Public Class d
             TabControl1.Visibility = Windows.Visibility.Visible
             StackPanel_PreviewGaido.Visibility = Windows.Visibility.Collapsed
 
-            Dim sm As New SkStringMath.SkStringMath()
-            Dim sd As New SkStringMath.SkStringData()
+            Dim sm As New SkClasses.Common.SkStringMath.SkStringMath()
+            Dim sd As New SkClasses.Common.SkStringMath.SkStringData()
             Dim sno As String = sm.StrSuti("D2", intNo + 5)
             Dim tag As String = "RibbonButton01_" & sno & "_05"
 

@@ -325,13 +325,13 @@ Partial Public Class h2_innsatu_ExecelOutPut
             End If
 
             ' Released child first: sheets, then the workbook collection, then the application.
-            If Not objSheets Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(objSheets)
+            If Not objSheets Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheets)
             objSheets = Nothing
 
-            If Not objBooks Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(objBooks)
+            If Not objBooks Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objBooks)
             objBooks = Nothing
 
-            If Not appExcel Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(appExcel)
+            If Not appExcel Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(appExcel)
             appExcel = Nothing
         End Try
     End Function
@@ -488,13 +488,13 @@ Partial Public Class h2_innsatu_ExecelOutPut
                 objBooks.Close()
             End If
 
-            If Not objSheets Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(objSheets)
+            If Not objSheets Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheets)
             objSheets = Nothing
 
-            If Not objBooks Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(objBooks)
+            If Not objBooks Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objBooks)
             objBooks = Nothing
 
-            If Not appExcel Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(appExcel)
+            If Not appExcel Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(appExcel)
             appExcel = Nothing
         End Try
     End Function

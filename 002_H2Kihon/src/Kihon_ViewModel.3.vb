@@ -197,7 +197,7 @@ Partial Public Class Kihon_ViewModel : Implements IDisposable
             ' This runs after the calculation-setting ID has been written to the row above.
             row.T041_コードの置き換え = row.get計算設定_コード置き換え
             '基礎部分の更新
-            Dim dic基礎設定 As Dictionary(Of Integer, String) = Kihon_ViewModel.clt単価詳細設定_To_Dic単価詳細設定(clt単価詳細設定_基礎)
+            Dim dic基礎設定 As Dictionary(Of Integer, String) = Me.clt単価詳細設定_To_Dic単価詳細設定(clt単価詳細設定_基礎)
             ' The stored settings are only compared while no earlier step has flagged
             ' recalculation. A changed value, or a stored non-empty value whose key is missing
             ' from the new set, flags it. Keys that exist only in the new set do not. For
@@ -225,7 +225,7 @@ Partial Public Class Kihon_ViewModel : Implements IDisposable
             row.T031_単価詳細設定_基礎01_20.Clear()
             row.T031_単価詳細設定_基礎01_20 = dic基礎設定
 
-            Dim dic損料設定 As Dictionary(Of Integer, String) = Kihon_ViewModel.clt単価詳細設定_To_Dic単価詳細設定(clt単価詳細設定_損料)
+            Dim dic損料設定 As Dictionary(Of Integer, String) = Me.clt単価詳細設定_To_Dic単価詳細設定(clt単価詳細設定_損料)
             If r再計算対象 = False Then
                 For Each item In row.T031_単価詳細設定_損料01_10
                     If dic損料設定.ContainsKey(item.Key) Then

@@ -459,7 +459,7 @@ End Class
 ''' One base unit-price row. The full constructor also derives the rate-adjusted price C014. The
 ''' empty constructor leaves every field at its default.
 ''' </summary>
-Public Class KisoTanka
+Partial Public Class KisoTanka
     Private _CellBackColor As String
     Private _CellForColor As String
     Private _A001 As String                 '表示北区分

@@ -123,4 +123,52 @@ Partial Public Class H2_SP_Yobidashi
         End Try
     End Function
 
+    ''' <summary>
+    ''' 東京都 bureau-ordered tables (局別注), condition "夜間作業…補正/有無": settles the night-work choice from the order
+    ''' document's conditions. The line of the document conditions (strpdf条件, lines joined by "[改行]") that names
+    ''' 夜間作業 decides: a "なし" line ("夜間作業（２０時～６時）なし" reads as "補正なし(通常勤務時間帯)") picks the choice
+    ''' of 条件_追加_new that reads なし/通常, any other picks the one that reads あり/夜間. Captionjyokensyo gets the
+    ''' choice; False when the document does not name night work or no choice fits.
+    ''' </summary>
+    Private Function 自動積上_積上単価表判定_東京都局別注夜間条件判定(ByVal stropr As String, ByVal dicNet As Dictionary(Of String, Object),
+                                                          ByRef Captionjyokensyo As String, ByVal str条件タイトル As String,
+                                                          ByVal str条件 As String, ByVal strpdf条件 As String, ByVal str単価表コード As String,
+                                                          ByVal dicパラメータセンタ設定 As Object, ByVal str条件_発注者 As String,
+                                                          ByVal str歩掛年月 As Object) As Boolean
+        Return 東京都局別注_夜間選択(strpdf条件, "夜間作業", Captionjyokensyo)
+    End Function
+
+    ''' <summary>
+    ''' 東京都 bureau-ordered tables, condition "夜間割増…選択/有無": the same choice made from the document line that
+    ''' names 夜間割増 (or 夜割).
+    ''' </summary>
+    Private Function 自動積上_積上単価表判定_東京都局別注夜割夜間割増(ByVal stropr As String, ByVal dicNet As Dictionary(Of String, Object),
+                                                          ByRef Captionjyokensyo As String, ByVal str条件タイトル As String,
+                                                          ByVal str条件 As String, ByVal strpdf条件 As String, ByVal str単価表コード As String,
+                                                          ByVal dicパラメータセンタ設定 As Object, ByVal str歩掛年月 As Object) As Boolean
+        If 東京都局別注_夜間選択(strpdf条件, "夜間割増", Captionjyokensyo) Then Return True
+        Return 東京都局別注_夜間選択(strpdf条件, "夜割", Captionjyokensyo)
+    End Function
+
+    ''' <summary>The choice of 条件_追加_new the document line naming strKey implies (see the two checks above).</summary>
+    Private Function 東京都局別注_夜間選択(ByVal strpdf条件 As String, ByVal strKey As String, ByRef Captionjyokensyo As String) As Boolean
+        If 条件_追加_new Is Nothing OrElse 条件_追加_new.Count = 0 OrElse String.IsNullOrWhiteSpace(strpdf条件) Then Return False
+        Dim f = Function(s As String) StrConv(StrConv(If(s, ""), VbStrConv.Wide), VbStrConv.Uppercase)
+        For Each strLine In Split(strpdf条件, strCellReturn)
+            strLine = Replace(strLine, "夜間作業（２０時～６時）なし", "補正なし(通常勤務時間帯)")
+            Dim strW As String = f(strLine)
+            If Not (strW.Contains(f(strKey)) OrElse strW.Contains(f("補正なし(通常勤務時間帯)"))) Then Continue For
+            Dim blnNashi As Boolean = strW.Contains(f("なし")) OrElse strW.Contains(f("無し")) OrElse strW.Contains(f("通常"))
+            For Each item In 条件_追加_new
+                Dim strD As String = f(item.Disp)
+                Dim blnItemNashi As Boolean = strD.Contains(f("なし")) OrElse strD.Contains(f("無し")) OrElse strD.Contains(f("通常"))
+                If blnNashi = blnItemNashi AndAlso (blnNashi OrElse strD.Contains(f("あり")) OrElse strD.Contains(f("夜間"))) Then
+                    Captionjyokensyo = item.Disp
+                    Return True
+                End If
+            Next
+        Next
+        Return False
+    End Function
+
 End Class

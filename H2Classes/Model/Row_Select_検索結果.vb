@@ -9,6 +9,7 @@ Namespace H2Classes.Model
         Public Property Bikou As String
         Public Property ポイント As Integer
         Public Property 階層名 As String
+        Public Property 工種別歩掛年月日 As String
 
     End Class
 

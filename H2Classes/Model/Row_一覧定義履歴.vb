@@ -11,6 +11,8 @@ Namespace H2Classes.Model
         Public Property 担当者 As String
         Public Property 資料名 As String
         Public Property 資料頁 As String
+        Public Property 備考 As String
+        Public Property 備考_社内 As String
 
     End Class
 

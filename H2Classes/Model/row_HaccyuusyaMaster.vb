@@ -138,6 +138,23 @@ Namespace H2Classes.Model
             Return dic
         End Function
 
+        ''' <summary>
+        ''' The price class (単価区分, e.g. 土木) of the unit-price table of the reference rank (基準優先順) at the unit-price
+        ''' month (yyyyMM): of the tables of the list of unit-price names with that 基準テーブル, the one of that month,
+        ''' else the newest before it, else the newest. "" when the rank names no table in the list.
+        ''' </summary>
+        Public Function get基準_採用単価区分(ByVal int単価適用日 As Integer) As String
+            Dim rank As Integer
+            If Not Integer.TryParse(基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
+            Dim table As String = CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+            If String.IsNullOrEmpty(table) Then Return ""
+            Dim lst = New H2Classes.ViewModel.ViewModel_Tanka()._lstTankaName.Where(Function(n) n.TankaKijyunTable = table).ToList()
+            Dim hit As Row_TankaName = lst.FirstOrDefault(Function(n) n.TableName_年月 = int単価適用日)
+            If hit Is Nothing Then hit = lst.Where(Function(n) n.TableName_年月 <= int単価適用日).OrderByDescending(Function(n) n.TableName_年月).FirstOrDefault()
+            If hit Is Nothing Then hit = lst.OrderByDescending(Function(n) n.TableName_年月).FirstOrDefault()
+            Return If(hit Is Nothing, "", If(hit.TableName_単価区分_文字, ""))
+        End Function
+
     End Class
 
 End Namespace

@@ -55,6 +55,24 @@ Namespace H2Classes.ViewModel
             Return If(r Is Nothing, "", If(r.Chiku, ""))
         End Function
 
+        ''' <summary>
+        ''' The name of the construction-package standard (施工パッケージ基準名) that the estimate's labour-estimate date
+        ''' falls under: the standard's base month in the Japanese era ("令和06年04月基準"), the month of the date.
+        ''' 表示設定 / 表示設定_ルール name the display setting; one that carries a "施工パッケージ基準名" parameter gives the name itself.
+        ''' "" when no date is given.
+        ''' </summary>
+        Public Function get施工パッケージ基準名(ByVal str表示設定 As String, ByVal dat歩掛年月日 As Date, ByVal str表示設定_ルール As String) As String
+            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+            For Each s In {str表示設定, str表示設定_ルール}
+                Dim v As String = sk.PrmGet(s, "施工パッケージ基準名")
+                If Not String.IsNullOrEmpty(v) Then Return v
+            Next
+            If dat歩掛年月日 = Nothing Then Return ""
+            Dim ci As New System.Globalization.CultureInfo("ja-JP", False)
+            ci.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar
+            Return dat歩掛年月日.ToString("ggyy年MM月", ci) & "基準"
+        End Function
+
     End Class
 
 End Namespace

@@ -131,12 +131,13 @@ Namespace H2Classes.ViewModel
 
 #Region "数値"
 
-        ''' <summary>The numbers in a text (half width) in their order; True when at least one is found.</summary>
+        ''' <summary>The numbers in a text (half width) in their order, without the powers of units (m2, m3); True when at least one is found.</summary>
         Public Function 数値取り出し(ByVal str As String, ByRef arr数値 As String()) As Boolean
             Dim lst As New List(Of String)
             If str IsNot Nothing Then
                 Dim s As String = StrConv(str, VbStrConv.Narrow).Replace(",", "")
-                For Each m As Match In Regex.Matches(s, "\d+(\.\d+)?")
+                ' A digit right after "m" is the power of a unit (m2, m3), not a number.
+                For Each m As Match In Regex.Matches(s, "(?<![mM\d\.])\d+(\.\d+)?")
                     lst.Add(m.Value)
                 Next
             End If
@@ -548,10 +549,11 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' Writes one line of the search text: 区分, L000-L003, A001, A006-A008, A010, A011, A014, hierarchy number, 名称, 規格, 単位, 単価, M900, 発注者コード, システムコード, pdfコード, split by tabs.
-        ''' The hierarchy name gets the next number in dic階層All when it has none; intLine counts the lines written.
+        ''' The hierarchy name (key "K_" &amp; name) gets the next number in dic階層All when it has none; intLine counts the lines written.
         ''' </summary>
         Public Sub テキストファイル_行書出し(ByVal sw As StreamWriter, ByVal m As KensakuTaisyoMeisai_Model, ByVal str区分 As String, ByVal dic階層All As Dictionary(Of String, Integer), ByRef intLine As Integer)
-            Dim 階層名 As String = If(m.階層名, "")
+            ' Keys are "K_" & name: the writer of the "_dic階層.txt" file (Select_ViewModel_Base) cuts each key after its first "_".
+            Dim 階層名 As String = "K_" & If(m.階層名, "")
             If Not dic階層All.ContainsKey(階層名) Then dic階層All.Add(階層名, dic階層All.Count)
             Dim f As String() = {str区分, CStr(m.L000), CStr(m.L001), CStr(m.L002), CStr(m.L003), m.A001, m.A006, m.A007, m.A008, m.A010, m.A011, m.A014,
                                  CStr(dic階層All(階層名)), m.名称, m.規格, m.単位, CStr(m.単価), m.M900, m.発注者コード, m.システムコード, m.pdfコード}
@@ -594,10 +596,20 @@ Namespace H2Classes.ViewModel
             Next
         End Sub
 
-        ''' <summary>The search text file of a master kind (rec.マスター区分): "検索対象_明細_&lt;区分&gt;.txt" in the user's application-data folder of H2.</summary>
+        ''' <summary>
+        ''' The search text file of a master kind (rec.マスター区分: D 基礎単価, H 損料単価, B 単価表, J 単価表_機械運転), as the search
+        ''' view models of H2.Select keep it: "&lt;data folder of the program&gt;\Ct標準\&lt;model name&gt;.txt".
+        ''' </summary>
         Private Function テキストファイル名(ByVal strマスター区分 As String) As String
-            Dim dir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "H2")
-            Return Path.Combine(dir, "検索対象_明細_" & strマスター区分 & ".txt")
+            Dim name As String
+            Select Case strマスター区分
+                Case "H" : name = "T124_損料単価_明細"
+                Case "B" : name = "T156_単価表_明細"
+                Case "J" : name = "T154_単価表_機械運転_明細"
+                Case Else : name = "T116_基礎単価_明細"
+            End Select
+            Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.Program_Kubu), "Ct標準")
+            Return Path.Combine(dir, name & ".txt")
         End Function
 
         ''' <summary>Adds to lst検索対象 the lines of the master's search text that come after the first int件数 lines (the lines added after the T116 rows).</summary>

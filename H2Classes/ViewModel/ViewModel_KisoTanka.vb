@@ -84,6 +84,18 @@ Namespace H2Classes.ViewModel
             End Try
         End Function
 
+        ''' <summary>Fills T110 of the DataSet with the basic prices of the unit-price table (its TableName); False when none is given or the read fails.</summary>
+        Public Function Fill_KisoTanka(ByVal ds As DataSet_Hyoujyun_KisoTanka, ByVal rowTankaName As Row_TankaName) As Boolean
+            If ds Is Nothing OrElse rowTankaName Is Nothing OrElse String.IsNullOrEmpty(rowTankaName.TableName) Then Return False
+            Try
+                ds.T110.Clear()
+                Return FillFromDatabase(ds.T110, Global_Variable.CS_Hyoujyun, rowTankaName.TableName)
+            Catch ex As Exception
+                Trace.WriteLine(ex.ToString())
+                Return False
+            End Try
+        End Function
+
     End Class
 
 End Namespace

@@ -61,6 +61,71 @@ Namespace H2Classes.ViewModel
             Return _lstTankaSyurui.ToList()
         End Function
 
+        ''' <summary>The priority table of one ranked price table set by Add_DataSet_Yuusenjyun_Tanka (rank 1 only).</summary>
+        Private _dic優先順 As Dictionary(Of String, Integer)
+        Private _vmKiso As ViewModel_KisoTanka
+
+        ''' <summary>
+        ''' Makes the ranked price table strSpec ("基準テーブル:" or "基準テーブル:単価名", as in T031 M100-M119) the
+        ''' priority table of this view model: its basic prices are loaded into a DataSet
+        ''' ("dataset_hyoujyun_kisotanka" &amp; number) unless loaded already. intDataSetNo gets the DataSet number,
+        ''' intIndex the index of the table in the list of unit-price names. False when the table is not in the list.
+        ''' </summary>
+        Public Function Add_DataSet_Yuusenjyun_Tanka(ByVal strSpec As String, ByVal int使用中DataSetNo As Integer, ByRef intDataSetNo As Integer, ByRef intIndex As Integer) As Boolean
+            If String.IsNullOrEmpty(strSpec) Then Return False
+            intIndex = _lstTankaName.FindIndex(Function(n) (n.TankaKijyunTable & ":" & n.TankaName).StartsWith(strSpec))
+            If intIndex < 0 Then Return False
+            _vmKiso = New ViewModel_KisoTanka With {.lstTankaName = _lstTankaName}
+            ' The next free DataSet number; the numbers in use (int使用中DataSetNo among them) are kept.
+            Dim count As Integer = 0
+            While _vmKiso.FindDataSet.Invoke(_vmKiso.DataSetPropertyPrefix & count.ToString()) IsNot Nothing
+                count += 1
+            End While
+            _dic優先順 = New Dictionary(Of String, Integer)
+            Dim lst As New List(Of String) From {_lstTankaName(intIndex).TankaKijyunTable & ":" & _lstTankaName(intIndex).TankaName}
+            If Not _vmKiso.Add_DataSet_Yuusenjyun_Tanka(0, lst, _dic優先順, New Dictionary(Of String, Integer), count) Then Return False
+            If Not _dic優先順.ContainsKey(ViewModel_Yuusenjyun_Tanka.Key(0, 1)) Then Return False
+            intDataSetNo = _dic優先順(ViewModel_Yuusenjyun_Tanka.Key(0, 1))
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' The basic price of the code in the priority table set by Add_DataSet_Yuusenjyun_Tanka: int種別 1 (standard
+        ''' basic price, T110), the DataSet number and the row index; blnFound tells that the code was found.
+        ''' False when no priority table was set.
+        ''' </summary>
+        Public Function Get_Yuusenjyun_Tanka(ByVal 設計書ID As Integer, ByVal 積算ID As Integer, ByVal strKubun As String, ByVal strCode As String,
+                                             ByRef int種別 As Integer, ByRef intDataSetNo As Integer, ByRef intDataIndex As Integer, ByRef blnFound As Boolean) As Boolean
+            If _vmKiso Is Nothing OrElse _dic優先順 Is Nothing Then Return False
+            Dim rank As Integer
+            blnFound = _vmKiso.Find_Yuusenjyun_Tanka(_dic優先順, 0, strCode, rank, intDataSetNo, intDataIndex)
+            int種別 = If(blnFound, 1, 0)
+            Return True
+        End Function
+
+        ''' <summary>True when a basic-price table of the standard (基準) name is in the list with permission (権限).</summary>
+        Public Function get権限_基礎(ByVal str基準 As String, ByVal str単価名 As String, ByVal blnAll As Boolean) As Boolean
+            Return 権限(str基準, str単価名)
+        End Function
+
+        ''' <summary>True when a rental-price table of the standard (基準) name is in the list with permission (権限).</summary>
+        Public Function get権限_損料(ByVal str基準 As String, ByVal str単価名 As String, ByVal blnAll As Boolean) As Boolean
+            Return 権限(str基準, str単価名)
+        End Function
+
+        Private Function 権限(ByVal str基準 As String, ByVal str単価名 As String) As Boolean
+            If String.IsNullOrEmpty(str基準) Then Return False
+            Return _lstTankaName.Any(Function(n) n.権限 AndAlso If(n.TankaKijyunTable, "").Replace("_", "").Contains(str基準) AndAlso
+                                         (String.IsNullOrEmpty(str単価名) OrElse n.TankaName = str単価名))
+        End Function
+
+
+        ''' <summary>Narrows the unit-price tables to the price class (TableName_単価区分_文字) when one is given; str県コード is kept by the caller's own filter.</summary>
+        Public Sub GetList_TankaName_Where地区対応表(ByRef lst As IEnumerable(Of Row_TankaName), ByVal str単価区分_文字 As String, ByVal str県コード As String)
+            If lst Is Nothing OrElse String.IsNullOrEmpty(str単価区分_文字) Then Return
+            lst = lst.Where(Function(n) n.TableName_単価区分_文字 = str単価区分_文字).ToList
+        End Sub
+
     End Class
 
 End Namespace

@@ -337,6 +337,46 @@ Public Class DataLayerTests
         Assert.Equal("１０以上", vm.MojiSeiri_Itigenka_単位削除("１０ｍ以上"))
         Assert.Equal("ｍ３", vm.MojiSeiri_Itigenka_単位抽出("コンクリート 5m3"))
         Assert.Equal("生コン", vm.名称_カッコ内文字削除("生コン（普通(BB)）", ""))
+        Dim nums As String() = Nothing
+        Assert.True(vm.数値取り出し(vm.MojiSeiri_Itigenka_単位削除("１．９０以上２．００ｔ／ｍ３"), nums))
+        Assert.Equal({"1.90", "2.00"}, nums)
+    End Sub
+
+#End Region
+
+#Region "施工パッケージ (H2_SP_Models / ViewModel_Jacic / JyokenClass)"
+
+    <Fact>
+    Public Sub SP_condition_line_round_trip_and_normalised_form()
+        Dim j As New JyokenClass With {.C_code = "C1", .C_code_branch = "01", .C_Name = "舗装", .J1_name = "厚さ", .J1_data = "5cm", .K1_SP_code = "K100", .k1_Percentage = 12.5D}
+        Dim line = j.JyokenClassToCsv_Tab_改訂(j)
+        Dim back = New H2_SP_Models().Get_SP_keisu(line)
+        Assert.Equal("C1", back.C_code)
+        Assert.Equal("5cm", back.J1_data)
+        Assert.Equal(12.5D, back.k1_Percentage)
+        Dim norm = ""
+        Assert.True(New ViewModel_Jacic().変換物調To正規化(New Sp_Kagami, Nothing, Nothing, Nothing, New List(Of JyokenClass) From {back}, norm))
+        Dim tmp = ""
+        Assert.True(New ViewModel_Jacic().変換正規化To物調_CSV(tmp, norm, Nothing))
+        Assert.Equal(line, tmp)
+    End Sub
+
+    <Fact>
+    Public Sub SP_year_revision_takes_the_old_conditions_only()
+        Dim 新 As New JyokenClass With {.C_code = "N", .J1_data = "new", .K1_SP_code = "KN"}
+        Dim 旧 As New JyokenClass With {.C_code = "O", .J1_data = "old", .K1_SP_code = "KO"}
+        Dim r = 新.JyokenClassClone_年度改訂_条件(新, 旧)
+        Assert.Equal("old", r.J1_data)
+        Assert.Equal("KN", r.K1_SP_code)
+        Assert.Equal("N", r.C_code)
+    End Sub
+
+    <Fact>
+    Public Sub Jacic_judgement_formula()
+        Dim vm As New ViewModel_Jacic
+        Assert.True(vm.Jacic_csv判定式_比較("[絞込&lt;=10]", "８"))
+        Assert.False(vm.Jacic_csv判定式_比較("[絞込&lt;=10]", "12"))
+        Assert.True(vm.Jacic_csv判定式_比較("ABC", "ABC"))
     End Sub
 
 #End Region

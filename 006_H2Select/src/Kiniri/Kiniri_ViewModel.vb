@@ -133,6 +133,33 @@ Namespace Global.H2.Kiniri
             Return 候補().Where(Function(r) r.A001 = strCode AndAlso (String.IsNullOrEmpty(str対象区分) OrElse r.A006 = str対象区分)).ToList
         End Function
 
+        ''' <summary>
+        ''' The details of one code (A001) in a master's cached details ("T116_基礎単価_明細" …, kept by the search
+        ''' view models in the application properties), found by the binary search of ViewModel_Kensaku.
+        ''' </summary>
+        Private Shared Function 二分探索(ByVal cacheName As String, ByVal strCode As String) As List(Of 検索対象)
+            Dim cached = TryCast(System.Windows.Application.Current.Properties(cacheName), IEnumerable(Of KensakuTaisyoMeisai_Model))
+            If cached Is Nothing Then Return New List(Of 検索対象)
+            Dim vm As New H2Classes.ViewModel.ViewModel_Kensaku
+            Dim lst = TryCast(cached, List(Of 検索対象))
+            If lst Is Nothing Then lst = vm.lstKensakuTaisyoMeisai_to_lst検索対象(cached.ToList)
+            Dim dic階層 = TryCast(System.Windows.Application.Current.Properties(cacheName & "_dic階層"), Dictionary(Of Integer, String))
+            Return vm.二分探索による検索(strCode, lst, Nothing, dic階層, New Row_Select_検索キーワード With {.コード = strCode})
+        End Function
+
+        Public Function 二分探索_T116(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object)) As List(Of 検索対象)
+            Return 二分探索("T116_基礎単価_明細", strCode)
+        End Function
+        Public Function 二分探索_T124(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object)) As List(Of 検索対象)
+            Return 二分探索("T124_損料単価_明細", strCode)
+        End Function
+        Public Function 二分探索_T154(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object)) As List(Of 検索対象)
+            Return 二分探索("T154_単価表_機械運転_明細", strCode)
+        End Function
+        Public Function 二分探索_T156(ByVal strCode As String, ByVal dicパラメータセンタ As Dictionary(Of String, Object)) As List(Of 検索対象)
+            Return 二分探索("T156_単価表_明細", strCode)
+        End Function
+
         Private Function 候補() As IEnumerable(Of KensakuTaisyoMeisai_Model)
             ' A row held by both lists is a candidate once.
             Return If(lstTankahyoItiran_金入DB, New List(Of KensakuTaisyoMeisai_Model)).Concat(If(lstTankahyoItiran_Master, New List(Of KensakuTaisyoMeisai_Model))).Distinct

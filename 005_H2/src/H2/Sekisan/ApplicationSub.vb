@@ -125,8 +125,8 @@ Namespace H2.Sekisan
         End Function
 
         ''' <summary>
-        ''' The licence check of the program: it passes only when the protection holds a protector that was read
-        ''' (protection code and user ID). Nothing here makes or accepts a key.
+        ''' The licence check of the program: it passes only when the protection finds a protector (dongle) and has
+        ''' read its licence (SkProtection_GI.CheckLicense). Nothing here makes or accepts a key.
         ''' </summary>
         Public Function Application_Startup_Protect() As Boolean
             Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
@@ -135,6 +135,8 @@ Namespace H2.Sekisan
                 StartupMessage = msg
                 Return False
             End If
+            ' The program kind of the licence names the splash and menu images ("SplashScreen_" & Program_Kubu).
+            Global_Variable.Program_Kubu = protect.ProKubu
             Return True
         End Function
 
@@ -144,12 +146,8 @@ Namespace H2.Sekisan
                 msg = "プロテクト情報がありません。"
                 Return False
             End If
-            If protect.Protection_Code = 0 OrElse protect.User_ID = 0 Then
-                msg = "プロテクトが確認できません。ライセンスを確認してください。"
-                Return False
-            End If
-            msg = ""
-            Return True
+            ' The protection's own check: a protector (dongle) must be found and its licence read.
+            Return protect.CheckLicense(msg)
         End Function
 
         ''' <summary>

@@ -187,7 +187,7 @@ Partial Public Class VB6_Kihon
                                     Dim dic_T156 As Object = Application.Current.Properties("T156_単価表_明細_dic階層")
                                     lst検索結果 = vm_kiniri.二分探索_T156(keyword.コード, _dicパラメータセンタ設定_優先順)
                                 Else
-                                    Windows.MessageBox.Show("この処理は使用しない")
+                                    System.Windows.MessageBox.Show("この処理は使用しない")
                                     ' 通常検索
                                     ret = _Select_ViewModel_Kensaku_Controller.複数コード名称取得(keyword)
                                 End If
@@ -200,7 +200,7 @@ Partial Public Class VB6_Kihon
                                     Dim dic_T116 As Object = Application.Current.Properties("T116_基礎単価_明細_dic階層")
                                     lst検索結果 = vm_kiniri.二分探索_T116(keyword.コード, _dicパラメータセンタ設定_優先順)
                                 Else
-                                    Windows.MessageBox.Show("この処理は使用しない")
+                                    System.Windows.MessageBox.Show("この処理は使用しない")
                                     ' 通常検索
                                     ret = _Select_ViewModel_Kensaku_Controller.複数コード名称取得(keyword)
                                 End If
