@@ -21,7 +21,7 @@ Partial Public Class H2_Insatu_ViewModel
             ' DeclaredOnly means only members declared on ZenhyoList itself become columns, not
             ' inherited ones. Static properties are included too. Column positions follow the
             ' order reflection returns the members in.
-            Dim My_Member As System.Reflection.MemberInfo() = GetType(Model.ZenhyoList).GetMembers(System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.DeclaredOnly Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Static)
+            Dim My_Member As System.Reflection.MemberInfo() = GetType(ZenhyoList).GetMembers(System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.DeclaredOnly Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Static)
             Dim i = 0
             GcSS_00.Reset()
             GcSS_00.AutoGenerateColumns = False

@@ -207,7 +207,7 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                                 For idx = idx To 11 Step -1
                                     If Trim(strFormat(idx)) <> "" Then
                                         intKaishiNo(idx) += intStep(idx)
-                                        If strTateYoko = "A-B-C" And "ABCDEFGHIJ".Contains(Left(strFormat(idx), 1)) Then
+                                        If strTateYoko = "A-B-C" And "ABCDEFGHIJ".Contains(Strings.Left(strFormat(idx), 1)) Then
                                             '20220705　開始NOステップに合わないタイミングの処理をロジックを修正する!
                                             strZenkaiCode = ABCCode(dicZenkaiCode, lngKetaFoldr, strFormat(idx), strCheck(idx), intStep(idx), intKaishiNo(idx), kaisoNO, dic定数, rec.Value, lstU000_U040_Kijyun(CInt(rec.Key)).U040_A006_区分, strGasanCode)
                                             ' An invalid format stops the whole renumbering
@@ -224,7 +224,7 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                                 Next
 
                             Else
-                                If strTateYoko = "A-B-C" And "ABCDEFGHIJ".Contains(Left(strFormat(idx), 1)) Then
+                                If strTateYoko = "A-B-C" And "ABCDEFGHIJ".Contains(Strings.Left(strFormat(idx), 1)) Then
                                     '20220705　開始NOステップに合わないタイミングの処理をロジックを修正する!
                                     strZenkaiCode = ABCCode(dicZenkaiCode, lngKetaFoldr, strFormat(idx), strCheck(idx), intStep(idx), intKaishiNo(idx), kaisoNO, dic定数, rec.Value, lstU000_U040_Kijyun(CInt(rec.Key)).U040_A006_区分, strGasanCode)
                                     If strZenkaiCode = "不正なフォーマット" Then

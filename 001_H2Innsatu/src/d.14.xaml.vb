@@ -50,7 +50,7 @@ Partial Public Class d
                 RemoveHandler ProgressBaer_changed, AddressOf Progress_Change
                 RemoveHandler _H2_Insatu_ViewModel1.Update_ProgressChanged, AddressOf Update_ProgressChanged
                 RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
-                RemoveHandler GcSSCodeTukekaePatern.MouseRightButtonDown, AddressOf GcSSCodeTukekaePatern_MouseRightButtonDown
+                RemoveHandler GcSSCodeTukekaePatern.MouseRightButtonDown, AddressOf GcSSCodeTukekaePatern_PreviewMouseRightButtonDown
 
                 'コードパターン付替えパネルのコンテキストメニュー
                 If IsNothing(GcSSCodeTukekaePatern) = False Then

@@ -437,7 +437,7 @@ Partial Public Class d
             RemoveHandler ProgressBaer_changed, AddressOf Progress_Change
             RemoveHandler _H2_Insatu_ViewModel1.Update_ProgressChanged, AddressOf Update_ProgressChanged '----- 2020/12/4 追加 -----
             RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change '----- 2020/12/20 追加 -----
-            RemoveHandler GcSSCodeTukekaePatern.MouseRightButtonDown, AddressOf GcSSCodeTukekaePatern_MouseRightButtonDown
+            RemoveHandler GcSSCodeTukekaePatern.MouseRightButtonDown, AddressOf GcSSCodeTukekaePatern_PreviewMouseRightButtonDown
             _H2_Insatu_ViewModel1.GamenIsEnable(True, Grid_View, Ribbon, TabControl0, TabControl1, StackPanel_ChyohyoPatern, Grid_ChyohyoPaternHenko)
             gintEsc = 0
         End Try

@@ -18,6 +18,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
+Imports H2Classes.Model.Global_Variable
 
 
 Partial Public Class d

@@ -102,4 +102,49 @@ Partial Public Class g
         vm.Set_HozenData_kyotu(dic帳票パターン, GcSSFiledKomokuH)
     End Sub
 
+    ''' <summary>
+    ''' True when Cells(intRowIndex, intColumnIndex) lies inside the grid (the template image GcSSImage_01), so that
+    ''' ShowCell and Cells may be called with the same two indices.
+    ''' </summary>
+    Private Function CellIsInRangeOf(ByVal gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, ByVal intRowIndex As Integer, ByVal intColumnIndex As Integer) As Boolean
+        If gcss Is Nothing Then Return False
+        Return intRowIndex >= 0 AndAlso intColumnIndex >= 0 AndAlso intRowIndex < gcss.RowCount AndAlso intColumnIndex < gcss.ColumnCount
+    End Function
+
+    ''' <summary>
+    ''' Puts the template cells an item was dropped on (selectedRange of GcSSImage_01) into the 座標 of the item's row
+    ''' intActiveRow: "col:row" (1-based, column first, the form get_CellPosition and Cell_GetPosition read), and for a
+    ''' block of several cells ",lastCol:lastRow" after it. False (nothing changes) when no item row is active.
+    ''' </summary>
+    Private Function set_CellPosition(ByVal gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, ByVal selectedRange As GrapeCity.Windows.SpreadGrid.CellRange, ByVal intActiveRow As Integer) As Boolean
+        If gcss Is Nothing OrElse intActiveRow < 0 OrElse intActiveRow >= gcss.RowCount Then Return False
+        Dim s座標 As String = String.Format("{0}:{1}", selectedRange.Column + 1, selectedRange.Row + 1)
+        If selectedRange.RowCount > 1 OrElse selectedRange.ColumnCount > 1 Then
+            s座標 &= String.Format(",{0}:{1}", selectedRange.Column + selectedRange.ColumnCount, selectedRange.Row + selectedRange.RowCount)
+        End If
+        gcss(intActiveRow, "座標").Value = s座標
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Shows the items' values on the template image: the 項目値 of every row of the field items (GcSSFiledKomoku) and
+    ''' free items (GcSSNiniKomoku) goes into the image cell its 座標 names ("col:row", 1-based, read as
+    ''' Cell_GetPosition reads it). Rows without a 座標 or with one outside the image are passed over.
+    ''' </summary>
+    Private Sub set_ValuesToTemplate()
+        Dim vm As New H2_Insatu_ViewModelSettei
+        For Each gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid In {GcSSFiledKomoku, GcSSNiniKomoku}
+            If gcss Is Nothing Then Continue For
+            For r As Integer = 0 To gcss.RowCount - 1
+                Dim str座標 As String = CStr(gcss(r, "座標").Text)
+                If String.IsNullOrWhiteSpace(str座標) Then Continue For
+                Dim intCol As Integer = -1
+                Dim intRow As Integer = -1
+                If Not vm.Cell_GetPosition(str座標, intCol, intRow) OrElse intCol < 1 OrElse intRow < 1 Then Continue For
+                If Not CellIsInRangeOf(GcSSImage_01, intRow - 1, intCol - 1) Then Continue For
+                GcSSImage_01.Cells(intRow - 1, intCol - 1).Value = gcss(r, "項目値").Value
+            Next
+        Next
+    End Sub
+
 End Class

@@ -34,3 +34,43 @@ End Enum
 Public Enum マイナス金額計算処理 As Integer
     そのまま = 0
 End Enum
+
+' The program modes the 計算設定 code compares with Global_Variable.Program_Mode. The starting program
+' sets Program_Mode only to 1 (Program_Mode_enum.Syanai, the in-house mode) or 2 (Program_Mode_enum.Local,
+' the ordinary mode and default), see 005's VB6_Kihon; the values below tie each name to one of them:
+' - ProgramMode.代理店 = 1: 代理店 data is locked "unless Can強制編集Mode", and force-edit exists only in
+'   mode 1 (004's Master_View_KeisanSettei, Ctrl+F11), so that rule is the in-house mode's.
+' - mdl_Enum.ProgramMode.Kihon = 1: the branch shows the maintenance items (all alias functions, the
+'   Locked column); the other branch is the 設計書 (ordinary) one.
+' - H27定数_Mode.Ver2_積算Mode = 2: the ordinary estimating (積算) mode, the default mode 2.
+' - ProgramMode keeps declaration-order values otherwise (Kihon 0, 県版 2); its 県版 Case is empty.
+
+''' <summary>Program modes named in Kihon_ViewModel_KeisanSettei (values: see above).</summary>
+Public Enum ProgramMode As Integer
+    Kihon = 0
+    代理店 = 1
+    県版_改良_1_14でカスタマイズ = 2
+End Enum
+
+Public Module mdl_Enum
+    ''' <summary>Program mode of the alias-function view (values: see above).</summary>
+    Public Enum ProgramMode As Integer
+        Kihon = 1
+    End Enum
+End Module
+
+''' <summary>Modes of the H27 (2015) constants; Ver2_積算Mode is Program_Mode 2 (values: see above).</summary>
+Public Enum H27定数_Mode As Integer
+    Ver2_積算Mode = 2
+End Enum
+
+''' <summary>
+''' Program kinds (Global_Variable.Program_Kubu, the protection's ProKubu) that Kihon_View_パラメータセンタ設定
+''' colours its selected tab for. The other windows apply the program colours only for Program_Kubu 17
+''' and 19, and where one handler takes only one of them it is 17 (d.6.xaml.vb), as this window's first
+''' handler takes only 積算; hence 積算 = 17 and 内訳書 = 19.
+''' </summary>
+Public Enum Kubun As Integer
+    積算 = 17
+    内訳書 = 19
+End Enum

@@ -36,4 +36,14 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         Public Property 分類３ As String
     End Class
 
+    ''' <summary>
+    ''' Error output of CheckKeisansiki (formula check, error code 0097): called with no arguments
+    ''' right after the check has found a formula error (its number goes back to the caller as
+    ''' ErrNo). It records in the file log that the check stopped on an error.
+    ''' </summary>
+    Private Sub Code0097_Output()
+        If myFilelog Is Nothing Then Return
+        myFilelog.Append("Code0097: CheckKeisansiki", EventLogEntryType.Warning, 0)
+    End Sub
+
 End Class

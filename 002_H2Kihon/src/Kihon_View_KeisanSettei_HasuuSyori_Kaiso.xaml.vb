@@ -851,7 +851,18 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Kaiso
 
 #Region "親子入れ子計算"
     Private Sub 特殊端数処理button_Click(sender As Object, e As System.Windows.RoutedEventArgs)
+        ' 条件付端数処理: the 条件式 of the setting row selected in 個別詳細 is edited in the
+        ' 条件付端数処理設定 dialog (Kihon_View_特殊端数処理設定) and written back on OK.
+        Dim vm = TryCast(Me.DataContext, Kihon_ViewModel_KeisanSettei)
+        If vm Is Nothing OrElse vm.Current端数処理個別詳細設定Collection Is Nothing Then Exit Sub
+        Dim idx As Integer = Me.GcSpreadGrid_端数処理設定_個別詳細.ActiveRowIndex
+        If idx < 0 OrElse idx >= vm.Current端数処理個別詳細設定Collection.Count Then Exit Sub
+        Dim row As Row_KeisanSettei_Meisai = vm.Current端数処理個別詳細設定Collection(idx)
 
+        Dim dlg As New Kihon_View_特殊端数処理設定
+        dlg.Is詳細設定ReadOnly = vm.IsReadOnly
+        dlg.端数処理設定Value = row.条件式
+        If dlg.ShowDialog() = True Then row.条件式 = dlg.端数処理設定Value
     End Sub
 #End Region
 

@@ -30,4 +30,10 @@ Partial Public Class H2_SP_Yobidashi
     ''' <summary>Opening bracket closing the "none" choice's condition marker (the fourth bracket kind the code uses: ( （ [ 【).</summary>
     Friend Const strJyokenKakko4 As String = "【"
 
+    ''' <summary>
+    ''' Edition flag read by the list-definition maintenance window (View_Hosyu_kisoItiran: confirmed-cell colour, and
+    ''' whether the master text is read when it opens). No file sets it, so it keeps its default False (the standard form).
+    ''' </summary>
+    Friend Shared gblnTORLARA As Boolean = False
+
 End Class

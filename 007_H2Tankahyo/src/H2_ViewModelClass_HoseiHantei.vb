@@ -41,8 +41,8 @@ Partial Public Class H2_ViewModelClass
     ''' Which of the asked corrections apply to the detail row of this SP category and base code. strHosei names the
     ''' corrections asked for (space/comma separated; a bare "割増" asks for every surcharge), or is a price formula
     ''' whose correction names are asked for. Returns the applicable names joined by ","; str補正名 and
-    ''' str変更後略称 get the same list, str適用範囲 the "name=value" pairs of the row's M900 and str変更後工種 the
-    ''' value of the first one.
+    ''' str変更後略称 get the same list, str適用範囲 and str変更後工種 the row's value of the first one (e.g. タイヤ損耗費
+    ''' "4t級", which H2_SP_Keisan.7 reads as the class).
     ''' </summary>
     Public Function Hosei_Hantei_Sub(ByVal strHosei As String, ByRef str補正名 As String, ByRef str適用範囲 As String,
                                      ByVal strSPKubun As String, ByVal strSPKijyun_Code As String,
@@ -52,7 +52,6 @@ Partial Public Class H2_ViewModelClass
         Dim strAsk As String = If(strHosei, "")
         Dim m900 As String = 補正対象M900(strSPKubun, strSPKijyun_Code)
         Dim lstHit As New List(Of String)
-        Dim lstVal As New List(Of String)
         Dim strFirst As String = ""
         For Each name In 補正名一覧()
             Dim blnAsk As Boolean = strAsk.Contains(name)
@@ -64,13 +63,11 @@ Partial Public Class H2_ViewModelClass
             If Not blnAsk Then Continue For
             If m900 = "" OrElse Not m900.Contains(name & "=") Then Continue For
             lstHit.Add(name)
-            Dim v As String = sd.PrmGet(m900, name)
-            lstVal.Add(name & "=" & v)
-            If strFirst = "" Then strFirst = v
+            If strFirst = "" Then strFirst = sd.PrmGet(m900, name)
         Next
         Dim strResult As String = String.Join(",", lstHit)
         str補正名 = strResult
-        str適用範囲 = String.Join(",", lstVal)
+        str適用範囲 = strFirst
         str変更後工種 = strFirst
         str変更後略称 = strResult
         Return strResult

@@ -1,6 +1,7 @@
 Imports H2.Tankahyo.H2_SP_Yobidashi
 Imports System.Windows.Controls
 Imports H2Classes.ViewModel.パラメータセンタ
+Imports H2Classes.ViewModel
 Imports SkClasses.Common
 Imports SkClasses.Common.SkStringMath
 Imports H2Classes.Model
@@ -12,6 +13,9 @@ Imports System.IO
 ''' H2Classes' ViewModel_パラメータセンタ設定一覧, and stays out of the build until those two build.
 ''' </summary>
 Partial Public Class H2_ViewModelClass
+
+    ''' <summary>Separator of a combo's item list in the parameter-center settings (the "[item]" list Kihon_View_SekoPackageSettei_UC.SetComboboxCellItem splits).</summary>
+    Private Const 項目切り分け As String = "[item]"
 
     '''<summary>パラメータセンターの設定
     ''' </summary>

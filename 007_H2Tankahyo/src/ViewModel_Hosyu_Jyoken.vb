@@ -204,4 +204,95 @@ Public Class ViewModel_Hosyu_Jyoken
         Spred_列準備(grid, "改訂年度", "改訂区分", "改訂内容_社内", "改訂内容_社外", "担当者", "資料名", "資料頁")
     End Sub
 
+    ''' <summary>The grid row whose row header the mouse is on (0-based); -1 when the mouse is on no row header.</summary>
+    Public Function MouseHitRowHead(ByVal grid As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid, ByVal e As System.Windows.Input.MouseEventArgs) As Integer
+        If grid Is Nothing OrElse e Is Nothing Then Return -1
+        Dim hit = TryCast(grid.HitTest(e.GetPosition(grid)), GrapeCity.Windows.SpreadGrid.CellHitTestInfo)
+        If hit Is Nothing OrElse hit.Area <> GrapeCity.Windows.SpreadGrid.SpreadArea.RowHeader Then Return -1
+        Return hit.RowIndex
+    End Function
+
+    ''' <summary>
+    ''' The additional-data rows as the grid holds them now (cells read by column name, see Spred_準備_CsvPlus), in
+    ''' grid order: List順 is renumbered 1, 2, ... and an empty display order takes the row's place.
+    ''' </summary>
+    Public Function lstSP_CsvPlus_更新(ByVal grid As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid) As List(Of SP_CsvPlus)
+        Dim lst As New List(Of SP_CsvPlus)
+        If grid Is Nothing Then Return lst
+        Dim cell = Function(row As Integer, name As String) As String
+                       Dim v As Object = grid.Cells(row, name).Value
+                       Return If(v Is Nothing, "", v.ToString.Trim)
+                   End Function
+        For i As Integer = 0 To grid.RowCount - 1
+            Dim r As New SP_CsvPlus
+            r.No = cell(i, "No")
+            r.条件番号 = cell(i, "条件番号")
+            r.表示順 = cell(i, "表示順")
+            r.判定式 = cell(i, "判定式")
+            r.表示項目名 = cell(i, "表示項目名")
+            r.基準項目名 = cell(i, "基準項目名")
+            r.基準項目名パス = cell(i, "基準項目名パス")
+            r.パラメータ = cell(i, "パラメータ")
+            r.基準明細コード = cell(i, "基準明細コード")
+            r.置換明細コード = cell(i, "置換明細コード")
+            r.一覧定義 = cell(i, "一覧定義")
+            r.一覧定義_選択列 = cell(i, "一覧定義_選択列")
+            If r.条件番号 = "" AndAlso r.表示項目名 = "" AndAlso r.基準項目名 = "" Then Continue For
+            r.List順 = (lst.Count + 1).ToString
+            If r.表示順 = "" Then r.表示順 = r.List順
+            lst.Add(r)
+        Next
+        Return lst
+    End Function
+
+    ''' <summary>
+    ''' Reads the grid back into lstSP_CsvPlus and checks it: every row needs a condition number 1 to 13 and a display
+    ''' item name. The first faulty row is reported and False returned (the list is then left as it was).
+    ''' </summary>
+    Public Function Set_CsvPlusParameter_Check(ByVal grid As SkClasses.WPF.Windows.SpreadGrid.ExGcSpreadGrid, ByRef lstSP_CsvPlus As List(Of SP_CsvPlus)) As Boolean
+        Dim lst = lstSP_CsvPlus_更新(grid)
+        Dim strErr As String = CsvPlusチェック(lst)
+        If strErr <> "" Then
+            System.Windows.MessageBox.Show(strErr, "追加データ")
+            Return False
+        End If
+        lstSP_CsvPlus = lst
+        Return True
+    End Function
+
+    ''' <summary>The check of Set_CsvPlusParameter_Check on a list: "" when every row is complete, else the first fault.</summary>
+    Public Function CsvPlusチェック(ByVal lst As List(Of SP_CsvPlus)) As String
+        If lst Is Nothing Then Return ""
+        For i As Integer = 0 To lst.Count - 1
+            Dim r = lst(i)
+            If Not IsNumeric(r.条件番号) OrElse CInt(r.条件番号) < 1 OrElse CInt(r.条件番号) > 13 Then
+                Return (i + 1) & "行目: 条件番号は1～13で入力してください。"
+            End If
+            If String.IsNullOrWhiteSpace(r.表示項目名) Then
+                Return (i + 1) & "行目: 表示項目名を入力してください。"
+            End If
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>The explanation shown for a column of the additional-data grid (by its field name); "" for others.</summary>
+    Public Function Disp説明(ByVal strColumn As String) As String
+        Select Case strColumn
+            Case "No" : Return "追加データの行番号。"
+            Case "条件番号" : Return "追加する選択肢の条件の番号(1～13)。"
+            Case "表示順" : Return "条件の選択リストに表示する順番。"
+            Case "List順" : Return "追加データの並び順。"
+            Case "判定式" : Return "この行を選択リストに出す条件(条件選択番号の判定式)。空欄は常に表示。"
+            Case "表示項目名" : Return "選択リストに表示する名称。"
+            Case "基準項目名" : Return "この行が追加される元の選択肢(条件の基準項目名)。"
+            Case "基準項目名パス" : Return "基準項目名に至る各条件の選択肢(/区切り)。"
+            Case "パラメータ" : Return "選択時に設定するパラメータ。"
+            Case "基準明細コード" : Return "置換の対象となる明細のコード。"
+            Case "置換明細コード" : Return "選択時に置き換える明細のコード。"
+            Case "一覧定義" : Return "選択時に表示する一覧定義の名前。"
+            Case "一覧定義_選択列" : Return "一覧定義から値を取り出す列。"
+            Case Else : Return ""
+        End Select
+    End Function
+
 End Class

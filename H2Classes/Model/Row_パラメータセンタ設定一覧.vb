@@ -4,8 +4,8 @@ Namespace H2Classes.Model
     <Global.System.Serializable()>
     Partial Public Class Row_パラメータセンタ設定一覧
 
-        Public Property Based設定テンプレート As String
-        Public Property ユーザー編集不可 As String
+        Public Property Based設定テンプレート As SetteiTemplate
+        Public Property ユーザー編集不可 As Row_SetteiBase_編集モード
         Public Property 初期値 As String
         Public Property 設定Type As String
         Public Property 設定レベル As String

@@ -75,6 +75,54 @@ Namespace H2Classes.ViewModel
             Return r
         End Function
 
+        ''' <summary>The unit-price date (yyyyMM) the settings are for.</summary>
+        Public Property selected単価適用日 As Integer
+
+        ''' <summary>
+        ''' The rule for a unit-price date: each row whose table is named "X_yyyymm_xxRR" takes the newest listed table of
+        ''' the same kind X and region xxRR published by int単価適用日 (yyyyMM). With blnUpdate False the rows are only
+        ''' checked. A row whose table is not listed and has no such table is marked "_lstTankaNameに無い"; a chosen table
+        ''' without permission (権限) is marked "権限の無い単価：" and its name. True when it ran.
+        ''' </summary>
+        Public Function ルールによる単価詳細設定の更新(ByVal blnUpdate As Boolean,
+                                            ByRef clt単価詳細設定_基礎 As System.Collections.ObjectModel.ObservableCollection(Of row_単価詳細設定),
+                                            ByRef clt単価詳細設定_損料 As System.Collections.ObjectModel.ObservableCollection(Of row_単価詳細設定),
+                                            ByVal int単価適用日 As Integer, ByVal str単価適用日_名称 As String,
+                                            ByVal row歩掛年月日 As Row_歩掛年月日, ByVal str単価地区ID As String, ByVal int基準優先順 As Integer) As Boolean
+            Dim vm As ViewModel_Tanka = Tanka()
+            For Each clt In {clt単価詳細設定_基礎, clt単価詳細設定_損料}
+                If clt Is Nothing Then Continue For
+                For Each r In clt
+                    ルールによる単価(vm, r, blnUpdate, int単価適用日)
+                Next
+            Next
+            Return True
+        End Function
+
+        Private Shared Sub ルールによる単価(ByVal vm As ViewModel_Tanka, ByVal r As row_単価詳細設定, ByVal blnUpdate As Boolean, ByVal int単価適用日 As Integer)
+            If String.IsNullOrEmpty(r.TankaKijyunTable) Then Return
+            Dim parts As String() = r.TankaKijyunTable.Split("_"c)
+            If parts.Length < 3 Then Return
+            Dim kind As String = parts(0), region As String = parts(2)
+            Dim found As Row_TankaName = vm._lstTankaName.Where(Function(n)
+                                                                    If n.TankaKijyunTable Is Nothing Then Return False
+                                                                    Dim p = n.TankaKijyunTable.Split("_"c)
+                                                                    Return p.Length >= 3 AndAlso p(0) = kind AndAlso p(2) = region AndAlso
+                                                                           (int単価適用日 <= 0 OrElse n.TableName_年月 <= int単価適用日)
+                                                                End Function).OrderByDescending(Function(n) n.TableName_年月).FirstOrDefault()
+            If found Is Nothing Then
+                If Not vm._lstTankaName.Any(Function(n) n.TankaKijyunTable = r.TankaKijyunTable) Then r.Comments = "_lstTankaNameに無い"
+                Return
+            End If
+            If Not found.権限 Then r.Comments = "権限の無い単価：" & found.TankaName
+            If blnUpdate AndAlso found.TankaKijyunTable <> r.TankaKijyunTable Then
+                r.TankaKijyunTable = found.TankaKijyunTable
+                r.TankaName = found.TankaName
+                r.TekiyouNengetu = found.TableName_年月.ToString()
+                r.TankaSyuruiNo = found.TankaSyuruiNo
+            End If
+        End Sub
+
     End Class
 
 End Namespace

@@ -227,6 +227,42 @@ Namespace H2Classes.ViewModel
             Next
             Return lst
         End Function
+
+        ''' <summary>
+        ''' Another name of a district for a prefecture (T400 entries "地区別名": A010_リストデータ = the name, M900
+        ''' parameters 県コード and 地区コード); "" when there is none.
+        ''' </summary>
+        Public Function Get_地区別名(ByVal str県コード As String, ByVal str地区コード As String) As String
+            Dim sk As New SkStringData
+            For Each r In ListOf("地区別名")
+                Dim prm As String = If(r.IsM900_M_予備1Null, "", r.M900_M_予備1)
+                Dim ken As String = sk.PrmGet(prm, "県コード")
+                If Not String.IsNullOrEmpty(ken) AndAlso ken <> CStr(str県コード) Then Continue For
+                If sk.PrmGet(prm, "地区コード") = CStr(str地区コード) Then Return r.A010_リストデータ
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>
+        ''' The 歩掛年月日 period the orderer's rule gives for a unit-price date (yyyyMM): the licensed 歩掛年月日 in force
+        ''' on that date (ViewModel_歩掛年月日), its start and end, its 歩掛年度 and its place in the list. False when the
+        ''' rule is blank or "画面指定" (chosen on screen) or no licensed date fits.
+        ''' </summary>
+        Public Function Get歩掛年月日_開始日_終了日_Fromルール(ByVal str歩掛年度ルール As String, ByVal str表示設定_ルール As String, ByVal strKeyWord As String,
+                                                     ByVal int単価適用日 As Integer, ByVal str歩掛年度 As String,
+                                                     ByRef dat開始日 As Date, ByRef dat終了日 As Date, ByRef str歩掛年度_表示 As String, ByRef intSortIndex As Integer) As Boolean
+            If String.IsNullOrWhiteSpace(str歩掛年度ルール) OrElse str歩掛年度ルール = "画面指定" Then Return False
+            Dim vm As New ViewModel_歩掛年月日
+            Dim row As Row_歩掛年月日 = Nothing
+            Dim str工種別 As String = ""
+            If Not vm.ルールによる歩掛年月日の取得(row, str歩掛年度, str歩掛年度ルール, "", int単価適用日, str表示設定_ルール,
+                                           Not String.IsNullOrEmpty(str歩掛年度), 0, str工種別, strKeyWord) Then Return False
+            dat開始日 = row.歩掛年月日_開始年月日
+            dat終了日 = row.歩掛年月日_終了年月日
+            str歩掛年度_表示 = row.歩掛年度
+            intSortIndex = vm.lst歩掛年月日全て.FindIndex(Function(r) r.歩掛年月日 = row.歩掛年月日)
+            Return True
+        End Function
 #End Region
 
     End Class

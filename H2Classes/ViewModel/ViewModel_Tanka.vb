@@ -126,6 +126,35 @@ Namespace H2Classes.ViewModel
             lst = lst.Where(Function(n) n.TableName_単価区分_文字 = str単価区分_文字).ToList
         End Sub
 
+        ''' <summary>
+        ''' The standard table name (TankaKijyunTable) of a table kind: that of the newest unit-price table whose name is
+        ''' the kind or starts with it and "_"; the kind itself when no table is listed.
+        ''' </summary>
+        Public Function Convert_TableName_To_KijyunName(ByVal strTableName As String) As String
+            Dim n = _lstTankaName.Where(Function(x) x.TableName = strTableName OrElse (x.TableName IsNot Nothing AndAlso x.TableName.StartsWith(strTableName & "_"))).
+                                  OrderByDescending(Function(x) x.TableName_年月).FirstOrDefault()
+            Return If(n Is Nothing OrElse String.IsNullOrEmpty(n.TankaKijyunTable), strTableName, n.TankaKijyunTable)
+        End Function
+
+        ''' <summary>
+        ''' The unit-price tables of a kind for a combo box: in the district (地区コード starting with str単価地区) when one
+        ''' is given and, with a unit-price date (yyyyMM), published by then; one entry per standard table, newest first.
+        ''' The table the row is set to now stays in the list. str採用 is not used to choose.
+        ''' </summary>
+        Public Function get_TankaName_ComboList(ByVal intTankaSyurui As Integer, ByVal str単価地区 As String, ByVal str採用 As String,
+                                                ByVal int単価適用日 As Integer, ByVal row現在設定 As row_単価詳細設定) As List(Of Row_TankaName)
+            Dim lst = _lstTankaName.Where(Function(x) x.TankaSyuruiNo = CStr(intTankaSyurui))
+            Dim current As Row_TankaName = Nothing
+            If row現在設定 IsNot Nothing AndAlso Not String.IsNullOrEmpty(row現在設定.TankaKijyunTable) Then
+                current = lst.FirstOrDefault(Function(x) x.TankaKijyunTable = row現在設定.TankaKijyunTable)
+            End If
+            If Not String.IsNullOrEmpty(str単価地区) Then lst = lst.Where(Function(x) x.TableName_地区コード IsNot Nothing AndAlso x.TableName_地区コード.StartsWith(str単価地区))
+            If int単価適用日 > 0 Then lst = lst.Where(Function(x) x.TableName_年月 <= int単価適用日)
+            Dim ret = lst.OrderByDescending(Function(x) x.TableName_年月).GroupBy(Function(x) x.TankaKijyunTable).Select(Function(g) g.First()).ToList()
+            If current IsNot Nothing AndAlso Not ret.Any(Function(x) x.TankaKijyunTable = current.TankaKijyunTable) Then ret.Insert(0, current)
+            Return ret
+        End Function
+
     End Class
 
 End Namespace

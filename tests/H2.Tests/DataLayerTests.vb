@@ -381,4 +381,98 @@ Public Class DataLayerTests
 
 #End Region
 
+#Region "歩掛年月日 / 単価詳細設定のルール / 設定テンプレート"
+
+    <Fact>
+    Public Sub BukakariDates_FromLicenceEntries_PeriodsAndYears_AndRulePicksTheDateInForce()
+        Dim vm As New ViewModel_歩掛年月日
+        vm.SetItemsSource({"201610", "201604", "201704", "201631", "bad"})
+        Assert.Equal({#4/1/2016#, #10/1/2016#, #4/1/2017#}, vm.lst歩掛年月日全て.Select(Function(r) r.歩掛年月日).ToArray())
+        Assert.Equal(#9/30/2016#, vm.lst歩掛年月日全て(0).歩掛年月日_終了年月日)
+        Assert.Equal("年度", vm.lst歩掛年月日全て(0).表示区分)
+        Assert.Equal({"2016年度", "2017年度"}, vm.lst歩掛年度のみ.Select(Function(r) r.歩掛年度).ToArray())
+        Assert.Equal(#10/1/2016#, vm.lst歩掛年度のみ(0).歩掛年月日)
+        Dim row As Row_歩掛年月日 = Nothing
+        Dim k As String = ""
+        Assert.True(vm.ルールによる歩掛年月日の取得(row, "", "", "", 201703, "", False, 0, k, ""))
+        Assert.Equal(#10/1/2016#, row.歩掛年月日)
+        Assert.Equal(#3/31/2017#, row.終了年月日)
+        Assert.False(vm.ルールによる歩掛年月日の取得(row, "", "", "", 201503, "", False, 0, k, ""))
+    End Sub
+
+    <Fact>
+    Public Sub KousyuBetsuBukakari_TextRoundTrip_AndComboOnlyWhenAllTypesShareTheDate()
+        Dim vm As New ViewModel_歩掛年月日
+        vm.SetItemsSource({"201604", "201704"})
+        Dim lst As List(Of Row_工種別歩掛年月日) = Nothing
+        vm.SetBukakariNenGetuList("2017/04/01,K1,2016/04/01;2017/04/01,K2,2017/04/01;2016/04/01,K3,2016/04/01", lst, #4/1/2017#, "", 0)
+        Assert.Equal({"K1", "K2"}, lst.Select(Function(r) r.工種).ToArray())
+        Assert.Equal("2016年度", lst(0).歩掛年度)
+        vm.ListKosyubetuBukakari = lst
+        Assert.False(vm.IsBukakariComboEnable())
+        vm.KosyuBetuAllupdate("2017年度", #4/1/2017#)
+        Assert.True(vm.IsBukakariComboEnable())
+        Assert.Equal("2017/04/01,K1,2017/04/01;2017/04/01,K2,2017/04/01", vm.KosyubetuBukakariNendo)
+    End Sub
+
+    <Fact>
+    Public Sub TankaSyousaiRule_TakesTheNewestTableOfKindAndRegion_PublishedByTheDate()
+        Dim names As New List(Of Row_TankaName) From {
+            New Row_TankaName With {.TankaKijyunTable = "K_201604_3401", .TankaName = "16/04", .TankaSyuruiNo = "5", .TableName_年月 = 201604, .権限 = True},
+            New Row_TankaName With {.TankaKijyunTable = "K_201610_3401", .TankaName = "16/10", .TankaSyuruiNo = "5", .TableName_年月 = 201610, .権限 = False},
+            New Row_TankaName With {.TankaKijyunTable = "K_201704_3401", .TankaName = "17/04", .TankaSyuruiNo = "5", .TableName_年月 = 201704, .権限 = True},
+            New Row_TankaName With {.TankaKijyunTable = "K_201610_3402", .TankaName = "other", .TankaSyuruiNo = "5", .TableName_年月 = 201610, .権限 = True}}
+        Dim vm As New Kihon_ViewModel_単価詳細設定 With {.lstTankaName = names, .lstTankaSyurui = New List(Of Row_TankaSyurui)}
+        Dim kiso As New System.Collections.ObjectModel.ObservableCollection(Of row_単価詳細設定) From {
+            New row_単価詳細設定 With {.Order = 1, .TankaKijyunTable = "K_201604_3401"},
+            New row_単価詳細設定 With {.Order = 2, .TankaKijyunTable = "Z_201604_3401"}}
+        Dim sonryou As New System.Collections.ObjectModel.ObservableCollection(Of row_単価詳細設定)
+        Assert.True(vm.ルールによる単価詳細設定の更新(False, kiso, sonryou, 201703, "", Nothing, "", 0))
+        Assert.Equal("K_201604_3401", kiso(0).TankaKijyunTable)
+        Assert.Equal("権限の無い単価：16/10", kiso(0).Comments)
+        Assert.Equal("_lstTankaNameに無い", kiso(1).Comments)
+        Assert.True(vm.ルールによる単価詳細設定の更新(True, kiso, sonryou, 201705, "", Nothing, "", 0))
+        Assert.Equal("K_201704_3401", kiso(0).TankaKijyunTable)
+        Assert.Equal("17/04", kiso(0).TankaName)
+    End Sub
+
+    <Fact>
+    Public Sub SettingValue_SavedAtAnOlderDataVersion_GivesWayToTheInitialValue()
+        Dim t As New SetteiTemplate With {.名称_ID = "A", .初期値 = "既定", .DataVersion = "2020"}
+        Assert.Equal("user", t.GetDataVersionChecked設定値("user", "2021"))
+        Assert.Equal("既定", t.GetDataVersionChecked設定値("user", "2019"))
+        Assert.Equal("user", New SetteiTemplate().GetDataVersionChecked設定値("user", ""))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsGroup_TemplatesFromT400_LoadSaveRoundTrip_KeepsOnlyChangedValues()
+        Dim ds As New DataSet_Sonota
+        For Each t In {({"直工機能設定", "明細種類リスト", "名称=明細種類;初期値=1[:]材料;DataVersion=2020", "1"}),
+                       ({"直工機能設定", "タイヤ損耗費引継", "初期値=なし", "2"}),
+                       ({"経費機能設定", "X", "初期値=x", "1"})}
+            Dim r = ds.T400.NewT400Row()
+            r.A000_名称_区分 = ViewModel_施工パッケージ設定.設定テンプレート区分
+            r.A001_セクション = t(0)
+            r.A010_リストデータ = t(1)
+            r.M900_M_予備1 = t(2)
+            r.L003_行 = CInt(t(3))
+            ds.T400.AddT400Row(r)
+        Next
+        Dim vm As New ViewModel_施工パッケージ設定("直工機能設定")
+        vm.Creat施工パッケージ設定テンプレートCollection(ds)
+        Assert.Equal({"明細種類リスト", "タイヤ損耗費引継"}, vm.施工パッケージ設定テンプレートCollection.Select(Function(t) t.名称_ID).ToArray())
+        vm.Load施工パッケージ設定("{""タイヤ損耗費引継"":""あり"",""別"":""v""}")
+        Assert.Equal("1[:]材料", vm.Get設定("明細種類リスト").設定値)
+        Assert.True(vm.タイヤ損耗費引継)
+        Dim saved = vm.Get施工パッケージ設定値Only設定項目SaveValue(False, True)
+        Dim back As New ViewModel_施工パッケージ設定("直工機能設定")
+        back.Creat施工パッケージ設定テンプレートCollection(ds)
+        back.Load施工パッケージ設定(saved)
+        Assert.Equal("あり", back.Get設定("タイヤ損耗費引継").設定値)
+        Assert.DoesNotContain("明細種類リスト", saved)
+        Assert.Contains("別", saved)
+    End Sub
+
+#End Region
+
 End Class

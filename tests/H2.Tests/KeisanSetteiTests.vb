@@ -52,6 +52,39 @@ Public Class KeisanSetteiTests
         Assert.False(String.IsNullOrEmpty(message))
     End Sub
 
+    ' ---- 条件付端数処理 (Kihon_ViewModel_明細種類別端数処理): the banded formula and its reading ----
+
+    ''' <summary>The alias list depends on the host program's kind (Application.Current, WPF); these rules do not use it.</summary>
+    Private Class 明細種類別端数処理WithoutHost
+        Inherits Kihon_ViewModel_明細種類別端数処理
+        Protected Overrides Sub Creatエイリアス関数()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub 条件付端数処理_Formula_BuildReadAndApply()
+        Dim sut As New 明細種類別端数処理WithoutHost
+        ' Bands 10万円以上 and 1万円以上, 切り捨て, amounts under one yen not kept.
+        Dim formula = sut.Get特殊端数処理関数(False, True, True, False, False, False, "切り捨て")
+        Assert.Equal("iif(ABS(数値) >= 100000, 切り捨て(数値, -3), iif(ABS(数値) >= 10000, 切り捨て(数値, -2), 切り捨て(数値, 0)))", formula)
+        Assert.Equal("", sut.Get特殊端数処理関数(True, True, True, True, True, True, " "))
+
+        Dim b100万, b10万, b1万, b10, b1, bKeep As Boolean
+        Dim method As String = ""
+        Assert.True(sut.GetParaFrom特殊端数処理関数(b100万, b10万, b1万, b10, b1, bKeep, method, formula))
+        Assert.Equal({False, True, True, False, False, False}, {b100万, b10万, b1万, b10, b1, bKeep})
+        Assert.Equal("切り捨て", method)
+
+        ' The first band the absolute value reaches decides: -250000 takes the 10万 band.
+        Dim big = sut.Get端数処理For処理数値(formula, -250000D)
+        Dim mid = sut.Get端数処理For処理数値(formula, 25000D)
+        Dim small = sut.Get端数処理For処理数値(formula, 250D)
+        Assert.Equal(sut.Get端数処理fromエイリアス関数("切り捨て(数値, -3)"), big)
+        Assert.Equal(sut.Get端数処理fromエイリアス関数("切り捨て(数値, -2)"), mid)
+        Assert.Equal(sut.Get端数処理fromエイリアス関数("切り捨て(数値, 0)"), small)
+        Assert.NotEqual(big, mid)
+    End Sub
+
     <Fact>
     Public Sub 端数処理Row_Update_WritesValuesBackToTheirSettingRows()
         Dim row端数処理 As New Row_KeisanSettei_Meisai With {.名称_ID = "代価表_明細_金額_端数処理", .設定値 = "切り捨て"}

@@ -83,4 +83,85 @@ Public Class TankahyoTests
         Assert.Empty(missing)
     End Sub
 
+    ' ---- Additional data ("csv+") of the condition maintenance: H2.Tankahyo.ViewModel_Hosyu_Jyoken ----
+
+    Private Shared Function CsvRow(ByVal no As String, ByVal jyoken As String, ByVal disp As String, ByVal kijyun As String) As H2Classes.Model.SP_CsvPlus
+        Return New H2Classes.Model.SP_CsvPlus With {.No = no, .条件番号 = jyoken, .表示項目名 = disp, .基準項目名 = kijyun, .判定式 = "", .基準明細コード = ""}
+    End Function
+
+    <Fact>
+    Public Sub AdditionalData_WrittenRows_ReadBackTheSame_AndPlainRowsKeepEightFields()
+        Dim vm As New H2.Tankahyo.ViewModel_Hosyu_Jyoken
+        Dim r2 = CsvRow("2", "3", "再生ｸﾗｯｼｬﾗﾝ RC-40", "再生ｸﾗｯｼｬﾗﾝ")
+        r2.パラメータ = "単価係数=1.05"
+        Dim lst As New List(Of H2Classes.Model.SP_CsvPlus) From {CsvRow("1", "1", "人力", "機械"), r2}
+        Dim strCsv As String = ""
+        vm.Set_CsvPlusParameter(lst, strCsv, "B3K00011-422510-00", "歩車道境界ブロック")
+        Dim rows() As String = Split(strCsv, vbCrLf)
+        Assert.Equal(3, rows.Length)
+        ' The header's fifth field is "1"; a row without extras has the eight fields H2_SP_JyokenJIdo.15/.16 read.
+        Assert.Equal("1", Split(rows(0), vbTab)(4))
+        Assert.Equal(8, Split(rows(1), vbTab).Length)
+        Assert.Equal("タイトル1", Split(rows(1), vbTab)(3))
+        Assert.True(Split(rows(2), vbTab).Length > 8)
+
+        Dim back As New List(Of H2Classes.Model.SP_CsvPlus)
+        vm.Get_Parameter(Nothing, Nothing, Nothing, Nothing, back, "", strCsv, "", Nothing)
+        Assert.Equal(2, back.Count)
+        Assert.Equal("B3K00011-422510-00", back(0).単価表コード)
+        Assert.Equal("1", back(0).条件番号)
+        Assert.Equal("人力", back(0).表示項目名)
+        Assert.Equal("機械", back(0).基準項目名)
+        Assert.Equal("3", back(1).条件番号)
+        Assert.Equal("単価係数=1.05", back(1).パラメータ)
+    End Sub
+
+    <Fact>
+    Public Sub AdditionalData_HeaderShortRowsAndNonConditionRows_AreNotRead()
+        Dim vm As New H2.Tankahyo.ViewModel_Hosyu_Jyoken
+        Dim header As String = H2.Tankahyo.ViewModel_Hosyu_Jyoken.CsvPlusHeader
+        Dim lst As New List(Of H2Classes.Model.SP_CsvPlus)
+        Dim no As Integer = 0
+        Dim dics As New Dictionary(Of Integer, String)
+        Dim komoku As String = "前"
+        Assert.False(vm.Get_Parameter_sub(header, header, no, dics, komoku, Nothing, lst, Nothing))
+        Assert.False(vm.Get_Parameter_sub(header, "a" & vbTab & "1" & vbTab & "b", no, dics, komoku, Nothing, lst, Nothing))
+        Assert.False(vm.Get_Parameter_sub(header, String.Join(vbTab, {"a", "1", "b", "単位", "x", "y", "", ""}), no, dics, komoku, Nothing, lst, Nothing))
+        Assert.Empty(lst)
+        Assert.Equal(0, no)
+        ' A condition row is counted, kept under its number and its base item name remembered.
+        Dim row As String = String.Join(vbTab, {"C", "1", "名", "タイトル02", "表示", "基準", "", ""})
+        Assert.True(vm.Get_Parameter_sub(header, row, no, dics, komoku, Nothing, lst, Nothing))
+        Assert.Equal(1, no)
+        Assert.Equal(row, dics(1))
+        Assert.Equal("基準", komoku)
+        Assert.Equal("2", lst(0).条件番号)
+    End Sub
+
+    <Fact>
+    Public Sub AdditionalData_Check_WantsConditionNumber1To13AndADisplayName()
+        Dim vm As New H2.Tankahyo.ViewModel_Hosyu_Jyoken
+        Assert.Equal("", vm.CsvPlusチェック(New List(Of H2Classes.Model.SP_CsvPlus) From {CsvRow("1", "13", "a", "")}))
+        Assert.StartsWith("1行目", vm.CsvPlusチェック(New List(Of H2Classes.Model.SP_CsvPlus) From {CsvRow("1", "14", "a", "")}))
+        Assert.StartsWith("2行目", vm.CsvPlusチェック(New List(Of H2Classes.Model.SP_CsvPlus) From {CsvRow("1", "1", "a", ""), CsvRow("2", "2", " ", "")}))
+    End Sub
+
+    <Fact>
+    Public Sub ConditionChoices_AreTheDistinctValuesOfTheCondition_AndThePathLeadsToTheBaseItem()
+        Dim vm As New H2.Tankahyo.ViewModel_Hosyu_Jyoken
+        Dim lst As New List(Of H2Classes.Model.JyokenClass) From {
+            New H2Classes.Model.JyokenClass With {.J1_data = "機械", .J2_data = "大"},
+            New H2Classes.Model.JyokenClass With {.J1_data = "人力", .J2_data = "小"},
+            New H2Classes.Model.JyokenClass With {.J1_data = "機械", .J2_data = "小"}}
+        Dim strOut As String = ""
+        vm.Make_Dic選択項目(2, "基準項目名", lst, strOut)
+        Assert.Equal("大" & vbCrLf & "小", strOut)
+        Dim str判定式 As String = "", strErr As String = ""
+        Assert.Equal("人力/小", vm.get_条件階層(lst, 2, "小", str判定式, strErr, Nothing, ""))
+        Assert.Equal("条件選択番号=2,2", str判定式)
+        Assert.Equal("", strErr)
+        Assert.Equal("", vm.get_条件階層(lst, 2, "中", str判定式, strErr, Nothing, ""))
+        Assert.NotEqual("", strErr)
+    End Sub
+
 End Class

@@ -385,6 +385,11 @@ Namespace GrapeCity.Windows.SpreadGrid
         Public Property CanUserReorderRows As Boolean
         Public Property CanUserResizeColumns As Boolean = True
         Public Property CanUserResizeRows As Boolean = True
+        Public Property CanUserDragFill As Boolean
+        Public Property CanUserAutoFitColumns As Boolean
+        Public Property CanUserAutoFitRows As Boolean
+        Public Property CanUserEditFormula As Boolean
+        Public Property ColumnDragMode As DragMode
         Public Property CurrentCellBorderThickness As Double = 2
         Public Property FocusBorderThickness As Double = 1
         Public Property ShowColumnHeaders As Boolean

@@ -151,8 +151,9 @@ Namespace H2.Sekisan
         End Function
 
         ''' <summary>
-        ''' COM side: the VB6 host has passed its own licence check; its program kind (ProKubu) is taken over,
-        ''' as the callers also do after this call.
+        ''' COM side: the host's program kind (ProKubu) is taken over, as the callers also do after this call, and the
+        ''' protection is run here, before the work (the callers' note: the protect class must be read first). The
+        ''' licence check's result is returned; the reason of a refusal is in StartupMessage.
         ''' </summary>
         Public Function VB6_Application_Startup_Protect(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
             Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
@@ -160,6 +161,11 @@ Namespace H2.Sekisan
             Dim kubu As Integer
             If gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
                 protect.ProKubu = kubu
+            End If
+            Dim msg As String = ""
+            If Check_Protect(protect, msg) = False Then
+                StartupMessage = msg
+                Return False
             End If
             Return True
         End Function

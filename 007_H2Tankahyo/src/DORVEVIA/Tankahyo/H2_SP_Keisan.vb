@@ -241,7 +241,7 @@ Imports SkClasses.Common.SkStringMath
                 End If
 
 
-                Dim vmCa0 As New ViewModel_Calc
+                Dim vmCa0 As New H2Classes.ViewModel.ViewModel_Calc
                 Dim dicCodeCopy As New Dictionary(Of String, String)
                 _skD.dicCopy(dicCodeCopy, dicCode)
                 ' Iterates a copy because the loop body assigns dicCode(kvp.Key), and changing a
