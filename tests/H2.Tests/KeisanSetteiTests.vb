@@ -107,4 +107,36 @@ Public Class KeisanSetteiTests
         Assert.Equal("False", untouched.設定値)
     End Sub
 
+    ' ---- CheckKeisansiki (計算式チェック): formula checks before a formula is stored ----
+
+    ''' <summary>
+    ''' The view model's fields read the WPF application's properties when it is constructed; the formula
+    ''' check uses none of them, so it runs on an instance made without its constructor.
+    ''' </summary>
+    Private Shared Function NewKeisanSetteiWithoutHost() As Kihon_ViewModel_KeisanSettei
+        Return CType(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Kihon_ViewModel_KeisanSettei)), Kihon_ViewModel_KeisanSettei)
+    End Function
+
+    <Fact>
+    Public Sub CheckKeisansiki_BlankFormula_IsAcceptedUnchanged()
+        Dim sut = NewKeisanSetteiWithoutHost()
+        Dim siki As String = "   "
+        Dim errNo As Integer = 0
+        Dim mes As String = "前"
+        Assert.True(sut.CheckKeisansiki(100, 128, siki, -1, errNo, mes))
+        Assert.Equal(0, errNo)
+        Assert.Equal("前", mes)
+    End Sub
+
+    <Fact>
+    Public Sub CheckKeisansiki_DoubleQuote_IsRefusedWithMessage()
+        Dim sut = NewKeisanSetteiWithoutHost()
+        Dim siki As String = "1+""a"""
+        Dim errNo As Integer = 0
+        Dim mes As String = ""
+        Assert.False(sut.CheckKeisansiki(100, 128, siki, -1, errNo, mes))
+        Assert.Equal(1, errNo)
+        Assert.Contains("ダブルコーテイション", mes)
+    End Sub
+
 End Class

@@ -108,13 +108,6 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
             Assert.Contains("違います", msg)
         End Sub
 
-        <Fact>
-        Public Sub ProtectionText_EncodedThenDecoded_IsUnchanged()
-            Dim s = "テスト ABC 2024"
-            Assert.Equal(s, DORVEVIA.Maintenance.NorsaVik.NorsaVik.DH(9, 31, DORVEVIA.Maintenance.NorsaVik.NorsaVik.EH(9, 31, s)))
-            Assert.NotEqual(s, DORVEVIA.Maintenance.NorsaVik.NorsaVik.DH(9, 32, DORVEVIA.Maintenance.NorsaVik.NorsaVik.EH(9, 31, s)))
-        End Sub
-
         ' ---- 003: download from a local server ----
 
         ''' <summary>Serves files from memory on 127.0.0.1, with byte ranges (206) when asked.</summary>

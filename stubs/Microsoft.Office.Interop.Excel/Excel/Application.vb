@@ -7,6 +7,21 @@ Namespace Microsoft.Office.Interop.Excel
     <ComVisible(True), ProgId("Excel.Application")>
     Public Class Application
 
+        ' Events the code handles: a workbook about to close (Cancel keeps it open), a workbook losing focus,
+        ' a cell change on a sheet. Close raises the first two; nothing edits cells here, so SheetChange stays quiet.
+        Public Event WorkbookBeforeClose(Wb As Workbook, ByRef Cancel As Boolean)
+        Public Event WorkbookDeactivate(Wb As Workbook)
+        Public Event SheetChange(Sh As Object, Target As Range)
+
+        ''' <summary>Raised by Workbook.Close: False when a handler cancels the close.</summary>
+        Friend Function OnWorkbookClosing(wb As Workbook) As Boolean
+            Dim cancel As Boolean = False
+            RaiseEvent WorkbookBeforeClose(wb, cancel)
+            If cancel Then Return False
+            RaiseEvent WorkbookDeactivate(wb)
+            Return True
+        End Function
+
         Public ReadOnly Property Workbooks As New Workbooks(Me)
         Public ReadOnly Property Windows As New Windows()
         Public Property Visible As Boolean

@@ -39,7 +39,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Public Sub Close(Optional saveChanges As Object = Nothing, Optional filename As Object = Nothing, Optional routeWorkbook As Object = Nothing)
-            If App IsNot Nothing Then App.Workbooks.Remove(DirectCast(Me, Workbook))
+            If App IsNot Nothing AndAlso App.OnWorkbookClosing(DirectCast(Me, Workbook)) Then App.Workbooks.Remove(DirectCast(Me, Workbook))
         End Sub
 
         Public Sub Activate()

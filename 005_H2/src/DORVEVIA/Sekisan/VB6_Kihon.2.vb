@@ -442,7 +442,7 @@ Partial Public Class VB6_Kihon
     ''' </summary>
     Private Function select_View_起動時処理(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
         Try
-            Dim tmpselect_View As Select_View_UserControl
+            Dim tmpselect_View As [Select].Select_View_UserControl
             Dim dic As New SkClasses.Common.Dictionary()
             Dim strMeisai As String
             Dim strTani As String

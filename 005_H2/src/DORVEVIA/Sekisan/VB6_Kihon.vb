@@ -24,6 +24,7 @@ Imports H2.Kiniri
 Imports H2.PDFConv
 Imports H2.Cyokkou
 Imports H2.Innsatu
+Imports H2.Select
 Namespace H2.Sekisan
 
     <ComClass(VB6_Kihon.ClassId, VB6_Kihon.InterfaceId, VB6_Kihon.EventsId)>
