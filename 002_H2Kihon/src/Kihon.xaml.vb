@@ -12,10 +12,9 @@ Imports H2.PDFConv
 ''' 基本設定画面のクラス
 ''' </summary>
 ''' <remarks></remarks>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class d
     Inherits System.Windows.Window
-    Implements IDisposable, System.Windows.Markup.IComponentConnector
+    Implements IDisposable
 
 #Region "Property"
 
@@ -278,7 +277,6 @@ Partial Public Class d
     ''' In the standard WPF IComponentConnector pattern, this flag stops InitializeComponent
     ''' from loading the markup a second time on the same instance.
     ''' </summary>
-    Private _contentLoaded As Boolean
 
 #End Region
 End Class
