@@ -53,10 +53,11 @@ Partial Public Class H2_Insatu_ViewModel
 
     ''' <summary>
     ''' Rebuilds the template list of a report pattern: one TemplateProperty per template entry (dictionary value) of
-    ''' dic帳票パターン, in its order, filled by set帳票パターン同期, as H2_Insatu_ViewModelPatern does for its list.
-    ''' Text entries (パターン名, 定義情報 ...) are not templates.
+    ''' dic帳票パターン, in its order, filled by set帳票パターン同期, as H2_Insatu_ViewModelPatern does for its list; their
+    ''' IDs go to strTemplateID (in the same order, other slots emptied). Text entries (パターン名, 定義情報 ...) are not
+    ''' templates.
     ''' </summary>
-    Public Sub lstTemplateproperty_Set(ByVal dic帳票パターン As Dictionary(Of String, Object), ByVal strTemplateID As String,
+    Public Sub lstTemplateproperty_Set(ByVal dic帳票パターン As Dictionary(Of String, Object), ByRef strTemplateID() As String,
                                        ByRef lstTemplateProperty As List(Of TemplateProperty), ByVal Ribbon As Object,
                                        ByVal dicPageKomokuAll As Dictionary(Of String, Object))
         If lstTemplateProperty Is Nothing Then lstTemplateProperty = New List(Of TemplateProperty)
@@ -70,6 +71,10 @@ Partial Public Class H2_Insatu_ViewModel
                 MessageBox.Show(" dic定義 とTemplatePropertyの同期に失敗しました")
             End If
             lstTemplateProperty.Add(recTemplateProperty)
+        Next
+        If strTemplateID Is Nothing OrElse strTemplateID.Length < lstTemplateProperty.Count Then ReDim Preserve strTemplateID(Math.Max(10, lstTemplateProperty.Count - 1))
+        For i As Integer = 0 To strTemplateID.Length - 1
+            strTemplateID(i) = If(i < lstTemplateProperty.Count, lstTemplateProperty(i).テンプレートID, Nothing)
         Next
     End Sub
 

@@ -147,4 +147,90 @@ Partial Public Class g
         Next
     End Sub
 
+    ''' <summary>Template cells shown highlighted by Cell_HighlightOn, each with the background it had before.</summary>
+    Private _lstHighlightCell As New List(Of KeyValuePair(Of GrapeCity.Windows.SpreadGrid.Cell, System.Windows.Media.Brush))
+
+    ''' <summary>
+    ''' 雛形上の該当セルに反転をかける: the template cells (GcSSImage_01) of the item row active in gc are shown in the
+    ''' highlight colour: the cell its 座標 names, or the whole block when the 座標 has a second corner
+    ''' ("col:row,lastCol:lastRow"). The cells highlighted before get their own background back first.
+    ''' </summary>
+    Private Sub Cell_HighlightOn(gc As GrapeCity.Windows.SpreadGrid.GcSpreadGrid)
+        Cell_HighlightOff()
+        If gc Is Nothing OrElse gc.ActiveRowIndex < 0 OrElse gc.ActiveRowIndex >= gc.RowCount Then Exit Sub
+        Dim str座標 As String = CStr(gc(gc.ActiveRowIndex, "座標").Value)
+        If String.IsNullOrWhiteSpace(str座標) Then Exit Sub
+        Dim vm As New H2_Insatu_ViewModelSettei
+        Dim intCol As Integer = -1
+        Dim intRow As Integer = -1
+        Dim intMergeCol As Integer = -1
+        Dim intMergeRow As Integer = -1
+        If Not vm.Cell_GetPosition(str座標, intCol, intRow, intMergeCol, intMergeRow) Then Exit Sub
+        If intMergeCol < intCol Then intMergeCol = intCol
+        If intMergeRow < intRow Then intMergeRow = intRow
+        For r As Integer = intRow - 1 To intMergeRow - 1
+            For c As Integer = intCol - 1 To intMergeCol - 1
+                If Not CellIsInRangeOf(GcSSImage_01, r, c) Then Continue For
+                Dim cell As GrapeCity.Windows.SpreadGrid.Cell = GcSSImage_01.Cells(r, c)
+                _lstHighlightCell.Add(New KeyValuePair(Of GrapeCity.Windows.SpreadGrid.Cell, System.Windows.Media.Brush)(cell, cell.Background))
+                cell.Background = System.Windows.SystemColors.HighlightBrush
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Gives the cells Cell_HighlightOn highlighted their own background back.</summary>
+    Private Sub Cell_HighlightOff()
+        For Each kv In _lstHighlightCell
+            kv.Key.Background = kv.Value
+        Next
+        _lstHighlightCell.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' SelectionChanged of the combo editor in the セルタイプ column of the field items (GcSSFiledKomoku): the chosen
+    ''' entry is committed at once, so the cell holds it without leaving the cell. GcSS_CellEditEnding detaches it.
+    ''' </summary>
+    Private Sub GcSpread_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        ComboEdit_Commit(GcSSFiledKomoku, sender)
+    End Sub
+
+    ''' <summary>The same for the combo editor in the コントロール column of the free items (GcSSNiniKomoku).</summary>
+    Private Sub GcSSNiniKomoku_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        ComboEdit_Commit(GcSSNiniKomoku, sender)
+    End Sub
+
+    Private Sub ComboEdit_Commit(gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, sender As Object)
+        Dim combo As GrapeCity.Windows.SpreadGrid.Editors.GcComboBox = TryCast(sender, GrapeCity.Windows.SpreadGrid.Editors.GcComboBox)
+        If combo Is Nothing OrElse combo.SelectedItem Is Nothing Then Exit Sub
+        If gcss Is Nothing OrElse gcss.EditElement IsNot combo Then Exit Sub
+        gcss.CommitCellEdit(False)
+    End Sub
+
+    ''' <summary>
+    ''' Look of the template image after GcSpread_SizeChanged has read the template into it: row/column headers and
+    ''' grid lines as the タイトル and グリッド boxes say, the display scale of the slider, and no highlight left over
+    ''' from the sheet read before.
+    ''' </summary>
+    Private Sub set_TemplateGridStyles()
+        _lstHighlightCell.Clear()
+        CheckBox_Title_Click(CheckBox_Title, Nothing)
+        CheckBox_Grid_Click(CheckBox_Grid, Nothing)
+        H2_Insatu_ViewModel1.SSHeight(GcSSImage_01, GridImage_01, ScaleSlider)
+    End Sub
+
+    ''' <summary>
+    ''' Makes the template image (GcSSImage_01) ready for output when the cover sheet is printed
+    ''' (H2_Insatu_ViewModelHyoji, HyoshiMode.Print): the pending edit is committed, the item values go into their
+    ''' cells, the highlight is taken off, and headers and grid lines are not shown.
+    ''' </summary>
+    Public Sub TemplateExportSetting()
+        Image01_CommitEditing()
+        Cell_HighlightOff()
+        set_ValuesToTemplate()
+        GcSSImage_01.RowHeader.IsVisible = False
+        GcSSImage_01.ColumnHeader.IsVisible = False
+        GcSSImage_01.VerticalGridLine = New GrapeCity.Windows.SpreadGrid.BorderLine(System.Windows.Media.Colors.Gray, GrapeCity.Windows.SpreadGrid.BorderLineStyle.None)
+        GcSSImage_01.HorizontalGridLine = New GrapeCity.Windows.SpreadGrid.BorderLine(System.Windows.Media.Colors.Gray, GrapeCity.Windows.SpreadGrid.BorderLineStyle.None)
+    End Sub
+
 End Class

@@ -64,7 +64,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
 
     End Sub
 
-    Private Sub h2_innsatu_ExecellOutPut_Load(sender As Object, e As EventArgs)
+    Private Sub h2_innsatu_ExecellOutPut_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 

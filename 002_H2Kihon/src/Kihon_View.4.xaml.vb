@@ -432,8 +432,8 @@ Partial Public Class d
 
 
         _Kihon_ViewModel.RuleUpdate_KeihiKubun( _
-            getUpdateMaster:=True, _
-            resultRow:=_Kihon_ViewModel.Selected_経費区分)
+            blnUpdate:=True, _
+            rowKeihiKubun:=_Kihon_ViewModel.Selected_経費区分)
 
     End Function
 
@@ -545,7 +545,7 @@ Partial Public Class d
                                            "前回選択",
                                            selRowKeihikubun,
                                            _Kihon_ViewModel.Selected_帳票パターン,
-                                           blnEraseItems:=False)
+                                           積算切り替え中:=False)
 
 
                         ' While auto-load is pending or has succeeded, the confirmation check runs
@@ -656,7 +656,7 @@ Partial Public Class d
                                                _Kihon_ViewModel.Selected_週休補正区分,
                                                _Kihon_ViewModel.Selected_発注者マスター.get経費区分(),
                                                _Kihon_ViewModel.Selected_帳票パターン,
-                                               blnEraseItems:=False)
+                                               積算切り替え中:=False)
 
                 If _Kihon_ViewModel_歩掛年月日 Is Nothing Then
 

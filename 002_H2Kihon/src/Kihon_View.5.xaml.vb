@@ -36,7 +36,7 @@ Partial Public Class d
             ' down.
             strSelectedBukakariNenget = Me._Kihon_ViewModel.Selected_工種別歩掛年度
             strSelectedBukakari = Me._Kihon_ViewModel.Selected_工種別歩掛年度
-            Dim cBuf As Collections.Generic.List(Of Row_工種別歩掛年月日) = Me._Kihon_ViewModel_歩掛年月日.ListKosyubetuBukakari
+            Dim cBuf As System.Collections.Generic.List(Of Row_工種別歩掛年月日) = Me._Kihon_ViewModel_歩掛年月日.ListKosyubetuBukakari
             '工種別歩掛年月のリストがセットされていないときは取得する
             If _Kihon_ViewModel_歩掛年月日.IsKousyuBetuBukakari() Then
                 ' The list is fetched only when the ViewModel holds none. It is stored back

@@ -1,3 +1,4 @@
+Imports GrapeCity.Windows.SpreadGrid
 Imports System.Windows.Threading
 Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkLog
@@ -348,5 +349,221 @@ Partial Public Class d
         単価詳細設定_Validation_Info_ALL(False)
     End Sub
 #End Region
+
+#Region "連鎖更新の開始位置・歩掛年度の抽出"
+    ''' <summary>
+    ''' The step changeCombo_広島佐賀 starts its chain from (its 変更の起きたComboIndex): 2 the calculation
+    ''' setting, 5 the labour-rate year.
+    ''' </summary>
+    Private Enum change_kind As Integer
+        計算設定 = 2
+        歩掛年度 = 5
+    End Enum
+
+    ''' <summary>
+    ''' The labour-rate year rows (歩掛年度) whose period holds the month of the selected orderer's reference
+    ''' unit-price table (基準_単価名, newest month of that name). Used by Create歩掛年度表示リストAnd歩掛年月日 to
+    ''' preselect a 歩掛年月日 for an orderer that names a reference price.
+    ''' </summary>
+    Private Function 基準_単価名で抽出(ByVal row As Row_歩掛年月日) As Boolean
+        Dim name As String = _Kihon_ViewModel.Selected_発注者マスター.基準_単価名
+        Dim n As Row_TankaName = New ViewModel_Tanka()._lstTankaName.Where(Function(x) x.TankaName = name AndAlso x.TableName_年月 > 0).
+                                     OrderByDescending(Function(x) x.TableName_年月).FirstOrDefault()
+        If n Is Nothing Then Return False
+        Dim d As New Date(n.TableName_年月 \ 100, Math.Max(1, Math.Min(12, n.TableName_年月 Mod 100)), 1)
+        Return row.開始年月日 <= d AndAlso d <= row.終了年月日
+    End Function
+
+    ''' <summary>
+    ''' The labour-rate year filters of the Hiroshima orderers whose year depends on the contract period:
+    ''' master_歩掛年度_Hj for 広島市委託, master_歩掛年度_HK for 広島県農林.
+    ''' </summary>
+    Private ReadOnly Instance_歩掛年度_抽出 As New 歩掛年度_抽出
+
+    Private Class 歩掛年度_抽出
+        Public ReadOnly master_歩掛年度_Hj As New 歩掛年度_期間
+        Public ReadOnly master_歩掛年度_HK As New 歩掛年度_期間
+    End Class
+
+    ''' <summary>
+    ''' A period (from date大小期限 to date開始期限) and the orderer kind: a labour-rate year row passes when its
+    ''' 歩掛年月日 lies in the period and the row is shown for every orderer (表示区分 with 全て) or for that kind.
+    ''' </summary>
+    Private Class 歩掛年度_期間
+        Private _開始 As Date
+        Private _終了 As Date
+        Private _発注者区分 As String = ""
+
+        Public Sub Set条件(ByVal date開始 As Date, ByVal date終了 As Date, ByVal str発注者区分 As String)
+            _開始 = date開始
+            _終了 = date終了
+            _発注者区分 = str発注者区分
+        End Sub
+
+        Public Function 歩掛年月チェック(ByVal row As Row_歩掛年月日) As Boolean
+            If row.歩掛年月日 < _開始 OrElse row.歩掛年月日 > _終了 Then Return False
+            Return row.表示区分 IsNot Nothing AndAlso (row.表示区分.Contains("全て") OrElse row.表示区分 = _発注者区分)
+        End Function
+    End Class
+#End Region
+
+#Region "自動読込"
+    ''' <summary>
+    ''' 基本情報読込み: reads the basic information of the ordering documents chosen for automatic reading into
+    ''' the window. The reader of those documents (H2.PDFConv, the PDF conversion of the larger program; see
+    ''' KihonDataConverter.vb) is not in this repository, so no value is read: the document keeps the auto-read
+    ''' result it holds, the 設計書読込 tab and the result panel are set up (KihonJohoYomikomi環境構築), and the
+    ''' window, which the callers disable before the read, is enabled again. Every caller passes False for
+    ''' bln; the callers do not show its meaning.
+    ''' </summary>
+    Private Sub KihonJohoYomikomi(ByVal bln As Boolean)
+        Try
+            KihonJohoYomikomi環境構築()
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        Finally
+            Me.IsEnabled = True
+        End Try
+    End Sub
+#End Region
+
+#Region "ユーザー設定として保存"
+    ''' <summary>
+    ''' The orderer profile being saved (a new user profile, or the selected one when it is overwritten) takes
+    ''' the settings shown in the window: a new profile first copies the selected orderer's settings; then the
+    ''' ranked unit-price tables of 単価詳細設定, the labour-rate year, the display setting, the calculation
+    ''' setting and the overhead class. The master list is marked changed; the caller saves it.
+    ''' </summary>
+    Private Sub UpdateNew発注者(ByVal row As row_HaccyuusyaMaster, ByVal vm_haccyuusya As H2.Master.Master_View_Haccyuusya)
+        If row Is Nothing Then Exit Sub
+        Dim selected As row_HaccyuusyaMaster = _Kihon_ViewModel.Selected_発注者マスター
+        If selected IsNot Nothing AndAlso selected IsNot row Then
+            Dim keep As String() = {"ID", "ID2", "Name", "HyoujyunUser", "Kaisou_ID", "Kaisou_ParentID", "Kaisou_HyoujyunUser", "Kaisou_Order"}
+            For Each pi In GetType(row_HaccyuusyaMaster).GetProperties()
+                If pi.CanRead AndAlso pi.CanWrite AndAlso pi.GetIndexParameters().Length = 0 AndAlso Not keep.Contains(pi.Name) Then
+                    pi.SetValue(row, pi.GetValue(selected, Nothing), Nothing)
+                End If
+            Next
+        End If
+        For i As Integer = 1 To 20
+            Dim r As row_単価詳細設定 = _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.FirstOrDefault(Function(x) x.Order = i)
+            CallByName(row, "Kiso" & i.ToString("00") & "TankaKijyunTable", CallType.Set, If(r Is Nothing, "", r.TankaKijyunTable))
+            CallByName(row, "Kiso" & i.ToString("00") & "TankaName", CallType.Set, If(r Is Nothing, "", r.TankaName))
+        Next
+        For i As Integer = 1 To 10
+            Dim r As row_単価詳細設定 = _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.FirstOrDefault(Function(x) x.Order = i)
+            CallByName(row, "Sonryou" & i.ToString("00") & "TankaKijyunTable", CallType.Set, If(r Is Nothing, "", r.TankaKijyunTable))
+            CallByName(row, "Sonryou" & i.ToString("00") & "TankaName", CallType.Set, If(r Is Nothing, "", r.TankaName))
+        Next
+        If _Kihon_ViewModel.Selected_歩掛年月日 IsNot Nothing Then row.歩掛年度 = _Kihon_ViewModel.Selected_歩掛年月日.歩掛年度
+        row.表示設定 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定
+        If _Kihon_ViewModel.Selected_計算設定 IsNot Nothing Then
+            row.KeisanSetteiRule = _Kihon_ViewModel.Selected_計算設定.ID
+            row.KeisanSetteiHyoujyunUser = _Kihon_ViewModel.Selected_計算設定.HyoujyunUser
+        End If
+        If _Kihon_ViewModel.Selected_経費区分 IsNot Nothing Then row.KeihiKubunRule = _Kihon_ViewModel.Selected_経費区分.ID
+        vm_haccyuusya._ViewModel_Haccyuusya.変更機能(True)
+    End Sub
+#End Region
+
+#Region "帳票画面"
+    ''' <summary>
+    ''' Fills the report definition list (ComboBox_CyohyoTeigi) with the templates of the selected report pattern
+    ''' (_dic帳票 of the pattern ID, its entries that are templates after Load_CyouhyouPattern): each item carries
+    ''' the pattern ID (ID), the template ID (ID2) and the pattern's owner (HyoujyunUser). The first one is
+    ''' selected, which loads its input sheet and preview (ComboBox_CyohyoTeigi_SelectionChanged).
+    ''' </summary>
+    Private Sub Update帳票画面()
+        Try
+            Dim pattern As Row_CyouhyouPatternMaster = _Kihon_ViewModel.Selected_帳票パターン
+            Dim lst As New List(Of Row_Select_Base)
+            If pattern IsNot Nothing AndAlso Not String.IsNullOrEmpty(pattern.ID) AndAlso _Kihon_ViewModel._dic帳票.ContainsKey(pattern.ID) Then
+                Dim dic As New Dictionary(Of String, Object)
+                If (New ViewModel_Innsatu).Load_CyouhyouPattern(TryCast(_Kihon_ViewModel._dic帳票(pattern.ID), Dictionary(Of String, Object)), dic) Then
+                    _Kihon_ViewModel._dic帳票(pattern.ID) = dic
+                    For Each kv In dic
+                        If TypeOf kv.Value Is Dictionary(Of String, Object) Then
+                            lst.Add(New Row_Select_Base With {.ID = pattern.ID, .ID2 = kv.Key, .Name = kv.Key, .HyoujyunUser = pattern.HyoujyunUser})
+                        End If
+                    Next
+                End If
+            End If
+            ComboBox_CyohyoTeigi.ItemsSource = lst
+            ComboBox_CyohyoTeigi.DisplayMemberPath = "Name"
+            If lst.Count > 0 Then ComboBox_CyohyoTeigi.SelectedIndex = 0
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The input sheet of the report's construction information: one row per item, the columns 表示 (shown in
+    ''' the report), 項目名, 項目値 (entered) and 座標 (the cell of the preview the value goes to, hidden), bound
+    ''' to the item rows.
+    ''' </summary>
+    Private Sub InputSheetSettings(ByVal clt As ItemPropertyChangedObservableCollection(Of Row_工事情報))
+        With GcSpreadGrid_工事情報
+            .AutoGenerateColumns = False
+            .Columns.Clear()
+            .Columns.Add(New Column With {.Name = "表示", .Header = "表示", .CellType = New CheckBoxCellType, .Binding = New Binding("工事情報_表示")})
+            .Columns.Add(New Column With {.Name = "項目名", .Header = "項目名", .IsReadOnly = True, .Binding = New Binding("工事情報_項目名")})
+            .Columns.Add(New Column With {.Name = "項目値", .Header = "項目値", .Binding = New Binding("工事情報_項目値")})
+            .Columns.Add(New Column With {.Name = "座標", .Header = "座標", .IsVisible = False, .Binding = New Binding("工事情報_座標")})
+            .ItemsSource = Nothing
+            .ItemsSource = clt
+        End With
+    End Sub
+
+    ''' <summary>出力用シートの作成: the opened template takes the entered values of the input sheet.</summary>
+    Private Sub xlViewSheetSettings()
+        set_KojiJyohoToXlViewer()
+    End Sub
+
+    ''' <summary>
+    ''' Writes each entered value of the input sheet into the preview cell its 座標 (A1 form) names; the
+    ''' reverse of GcSpreadGrid_xlViewer_CellEditEnded.
+    ''' </summary>
+    Private Sub set_KojiJyohoToXlViewer()
+        For n As Integer = 0 To GcSpreadGrid_工事情報.RowCount - 1
+            Dim pos As String = CStr(GcSpreadGrid_工事情報(n, "座標").Value)
+            If String.IsNullOrEmpty(pos) Then Continue For
+            Dim cpi As New CellPositionInfo(pos)
+            cpi.PositionDecrement()
+            If cpi.RowPosition < 0 OrElse cpi.RowPosition >= GcSpreadGrid_xlViewer.RowCount OrElse
+               cpi.ColumnPosition < 0 OrElse cpi.ColumnPosition >= GcSpreadGrid_xlViewer.ColumnCount Then Continue For
+            GcSpreadGrid_xlViewer(cpi.RowPosition, cpi.ColumnPosition).Value = GcSpreadGrid_工事情報(n, "項目値").Value
+        Next
+    End Sub
+
+    ''' <summary>The input sheet edits as the preview does: Enter inserts a line break in the cell.</summary>
+    Private Sub GcSpreadGrid_工事情報_EditElementShowing(sender As Object, e As EditElementShowingEventArgs)
+        GcSpreadGrid_xlViewer_EditElementShowing(sender, e)
+    End Sub
+#End Region
+
+#Region "積算の削除"
+    ''' <summary>
+    ''' 積算削除: after a confirmation, the active added 積算 (not 積算 0) is removed from the document and 積算 0
+    ''' becomes active.
+    ''' </summary>
+    Private Sub RibbonButton_積算削除_Click(sender As Object, e As RoutedEventArgs)
+        Try
+            Dim vm As ViewModel_T031_設計書_積算 = _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算
+            Dim active As Row_T031_設計書_積算 = vm.activeT031_設計書_積算
+            If active Is Nothing OrElse active.T031_L001_積算ID = 0 Then Exit Sub
+            If MessageBox.Show(Me, "「" & _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.get積算タイトル(active.T031_L001_積算ID) & "」を削除します。" & vbCrLf & "よろしいですか？",
+                               "確認", MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No) <> MessageBoxResult.Yes Then Exit Sub
+            vm.lstT031_設計書_積算.Remove(active)
+            change積算(0)
+            update積算追加削除ボタン()
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+#End Region
+
 
 End Class

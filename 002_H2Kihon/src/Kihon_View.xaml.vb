@@ -199,6 +199,7 @@ Partial Public Class d
                             New Dictionary(Of String, Object),
                             New Dictionary(Of String, Object),
                             New Dictionary(Of String, Object),
+                            New Dictionary(Of String, Object),
                             Me._Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.設計書No,
                                 _dataset_sekkei,
                                 dataset_sagyo,

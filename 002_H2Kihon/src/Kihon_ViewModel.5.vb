@@ -181,7 +181,7 @@ Partial Public Class Kihon_ViewModel
     End Sub
 #End Region
 
-    Private Event 設定内容更新 As 設定内容更新EventHandler
+    Friend Event 設定内容更新 As 設定内容更新EventHandler
     Private Function _clt工事情報_CollectionChanged(sender As Object, args As ItemPropertyChangedEventArgs) As Boolean Handles _clt工事情報.ItemPropertyChanged
         Try
             ' Only 項目値 changes raise 設定内容更新; all other property changes are ignored.

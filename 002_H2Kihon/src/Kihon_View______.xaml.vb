@@ -378,14 +378,14 @@ Partial Public Class Kihon_View_複数設計書
                         '②設計書の場合
 
                         Dim parent As DependencyObject = System.Windows.Media.VisualTreeHelper.GetParent(Me)
-                        Dim parentNode As Resources_Combo = Nothing
+                        Dim parentNode As d = Nothing
                         Try
-                            ' Walks up the visual tree to the nearest Resources_Combo. A failure
+                            ' Walks up the visual tree to the nearest d. A failure
                             ' while walking is treated as no ancestor found, which gives the ①
                             ' message.
                             While parent IsNot Nothing
-                                If TypeOf parent Is Resources_Combo Then
-                                    parentNode = DirectCast(parent, Resources_Combo)
+                                If TypeOf parent Is d Then
+                                    parentNode = DirectCast(parent, d)
                                     Exit While
                                 End If
                                 parent = System.Windows.Media.VisualTreeHelper.GetParent(parent)
@@ -660,7 +660,7 @@ Partial Public Class Kihon_View_複数設計書
                         '更新用項目のセット
                         Dim row_経費区分マスター_temp As Row_KeihikubunMaster = CType(row_経費区分マスター, Row_KeihikubunMaster)
                         row_複数設計書_画面から取得.経費区分マスター_対象年月日 = Me.Select_経費区分_ViewModel.歩掛年月日
-                        row_複数設計書_画面から取得.経費区分マスター_更新日 = row_経費区分マスター.更新日
+                        row_複数設計書_画面から取得.経費区分マスター_更新日 = row_経費区分マスター_temp.更新日
                         row_複数設計書_画面から取得.経費区分マスター_更新番号 = row_経費区分マスター_temp.更新番号
                     End If
                     row_複数設計書_画面から取得.計算設定_標準ユーザー = CType(ExGcSpreadGrid1, GcSpreadGrid)(int工事費番号, "計算設定_標準ユーザー").Value
@@ -718,8 +718,8 @@ Partial Public Class Kihon_View_複数設計書
                                 _T030_設計書インスタンス.childViewModel_T031_設計書_積算.SetT031_設計書_積算From計算設定マスタ(row_計算設定マスター, item)
                                 ' For a Date, comparing with Nothing tests against the default
                                 ' date, so an unset update date is not copied.
-                                If row_計算設定マスター.更新日 <> Nothing Then
-                                    item.T031_M900_計算設定マスター_更新日 = row_計算設定マスター.更新日
+                                If CType(row_計算設定マスター, Row_KeisanSetteiMaster).更新日 <> Nothing Then
+                                    item.T031_M900_計算設定マスター_更新日 = CType(row_計算設定マスター, Row_KeisanSetteiMaster).更新日
                                 End If
                             End If
                         End If

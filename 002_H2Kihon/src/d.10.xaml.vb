@@ -19,7 +19,7 @@ Partial Public Class d
     Private Function 歩掛年月日_Newボタンを出すか否か(設定された歩掛年月日 As Row_歩掛年月日) As Visibility
         ' With no rate dates loaded, the button stays hidden.
         If _Kihon_ViewModel_歩掛年月日.lst歩掛年月日全て.Count > 0 Then
-            Dim vm = New Kihon_ViewModel_単価詳細設定()
+            Dim vm = New H2Classes.ViewModel.Kihon_ViewModel_単価詳細設定()
             Dim lst未 As ObservableCollection(Of row_単価詳細設定) = New SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of row_単価詳細設定)()
             Dim lst済 As ObservableCollection(Of row_単価詳細設定) = New SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of row_単価詳細設定)()
             ' When this update returns True, the button is hidden before any date comparison.

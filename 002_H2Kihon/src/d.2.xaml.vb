@@ -40,8 +40,8 @@ Partial Public Class d
             End If
 
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
             Return ""
         End Try
     End Function
@@ -61,8 +61,8 @@ Partial Public Class d
             End If
 
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
             Return 0
         End Try
     End Function
@@ -102,8 +102,8 @@ Partial Public Class d
 
             End Select
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
@@ -124,8 +124,8 @@ Partial Public Class d
 
             End Select
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
@@ -146,8 +146,8 @@ Partial Public Class d
             Me.ExGcSpreadGrid_TankaSyusaiSettei_SetItemsSource()
             Me._Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_Validation_ALL()
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
@@ -321,8 +321,8 @@ Partial Public Class d
             発注者の選択チェック()
 
         Catch ex As Exception
-            Me.myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            Me.myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 

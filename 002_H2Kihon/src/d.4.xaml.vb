@@ -166,7 +166,7 @@ Partial Public Class d
 
                         ' The first lookup is by the 労務単価 name. The loop below falls back to an
                         ' integer match and skips entries whose text ends with "労務単価".
-                        Dim elm As Kihon_Model.row_単価適用日_ComboBox = _Kihon_ViewModel.get単価適用日文字_労務単価名取得(selectInstance.ToString())
+                        Dim elm As H2Classes.Model.Kihon_Model.row_単価適用日_ComboBox = _Kihon_ViewModel.get単価適用日文字_労務単価名取得(selectInstance.ToString())
 
                         If Not elm Is Nothing Then
                             ComboBox_TankaTekiyoubi.SelectedItem = elm
@@ -175,7 +175,7 @@ Partial Public Class d
                         End If
 
                         If blnSelected = False Then
-                            For Each ele As Kihon_Model.row_単価適用日_ComboBox In ComboBox_TankaTekiyoubi.Items
+                            For Each ele As H2Classes.Model.Kihon_Model.row_単価適用日_ComboBox In ComboBox_TankaTekiyoubi.Items
                                 If ele.str単価適用日.EndsWith("労務単価") = False Then
                                     If ele.int単価適用日 = selectInstance Then
                                         ComboBox_TankaTekiyoubi.SelectedItem = ele

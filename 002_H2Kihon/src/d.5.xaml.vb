@@ -168,8 +168,8 @@ Partial Public Class d
 
             ' Exceptions are only logged. The return value stays False unless a selection had
             ' already been stored.
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         End Try
 
@@ -224,7 +224,7 @@ Partial Public Class d
 
                         If Not myFilelog Is Nothing Then
 
-                            myFilelog.Append("自動読込による帳票パターン指定確定：読込指定=" & _strTyohyoByYomikomi & " / 帳票パターン=" & itm.ID & "[/]" & itm.Name & "[/]" & itm.KeyWord, Diagnostics.EventLogEntryType.Error, 0)
+                            myFilelog.Append("自動読込による帳票パターン指定確定：読込指定=" & _strTyohyoByYomikomi & " / 帳票パターン=" & itm.ID & "[/]" & itm.Name & "[/]" & itm.KeyWord, System.Diagnostics.EventLogEntryType.Error, 0)
 
                         End If
 
@@ -276,7 +276,7 @@ Partial Public Class d
 
             ' Timing lines are written only when bln速度チェックログ書出し is set.
             If bln速度チェックログ書出し Then
-                myFilelog.Append(vbTab & Now.ToString("yyyy/MM/dd HH:mm:ss:") & Now.Millisecond & "  Update帳票画面 開始 ", Diagnostics.EventLogEntryType.Warning, 1)
+                myFilelog.Append(vbTab & Now.ToString("yyyy/MM/dd HH:mm:ss:") & Now.Millisecond & "  Update帳票画面 開始 ", System.Diagnostics.EventLogEntryType.Warning, 1)
 
             End If
 
@@ -285,7 +285,7 @@ Partial Public Class d
             Update帳票画面()
 
             If bln速度チェックログ書出し Then
-                myFilelog.Append(vbTab & Now.ToString("yyyy/MM/dd HH:mm:ss:") & Now.Millisecond & "  Update帳票画面 完了 ", Diagnostics.EventLogEntryType.Warning, 1)
+                myFilelog.Append(vbTab & Now.ToString("yyyy/MM/dd HH:mm:ss:") & Now.Millisecond & "  Update帳票画面 完了 ", System.Diagnostics.EventLogEntryType.Warning, 1)
 
             End If
 
@@ -300,8 +300,8 @@ Partial Public Class d
 
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         End Try
 
@@ -327,8 +327,8 @@ Partial Public Class d
 
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
 
     End Sub
@@ -368,8 +368,8 @@ Partial Public Class d
 
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         End Try
 
@@ -415,8 +415,8 @@ Partial Public Class d
 
             MessageBox.Show(Me, ex.Message)
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         Finally
             wnd = Nothing
         End Try
@@ -464,8 +464,8 @@ Partial Public Class d
 
             MessageBox.Show(Me, ex.Message)
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         Finally
             wnd = Nothing
         End Try
@@ -515,8 +515,8 @@ Partial Public Class d
 
             MessageBox.Show(Me, ex.ToString)
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         End Try
 
@@ -532,8 +532,8 @@ Partial Public Class d
 
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         End Try
 
@@ -617,8 +617,8 @@ Partial Public Class d
 
         Catch ex As Exception
 
-            myEventlog.WriteEntry(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
-            myFilelog.Append(ex.Message, Diagnostics.EventLogEntryType.Warning, 1)
+            myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
 
         Finally
             ' Dispose runs in Finally, so the dialog is released even when opening it failed.

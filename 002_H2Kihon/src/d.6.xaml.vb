@@ -276,7 +276,7 @@ Partial Public Class d
     Private Sub Button_発注者設定に戻す_Click(sender As Object, e As RoutedEventArgs)
         ' No is the default answer, so pressing Enter does not restore the client's settings.
         If MessageBox.Show(Me, "単価詳細を、発注者の設定に戻します。" & vbCrLf & "よろしいですか？", "確認", MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No) = MessageBoxResult.Yes Then
-            単価詳細設定の更新(bln手動更新:=False)
+            単価詳細設定の更新(積算切り替え中:=False)
             ' The manual-update flag is held both on the active T031 record and on the view model.
             ' Both must be cleared after the refresh, or the two disagree.
             _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_M900_単価詳細設定_手動更新 = False
@@ -288,7 +288,7 @@ Partial Public Class d
         Try
             Dim win表示設定 As New Master.Master_View_表示設定
 
-            win表示設定._ViewModel_表示設定.設定文字列 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定
+            win表示設定.ViewModel.設定文字列 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定
 
             For Each kenin As Row_Select_Base In Select_View_ComboBox_Haccyuusya.lstMeisai
                 Dim kencode As Integer
@@ -296,8 +296,8 @@ Partial Public Class d
                 ' the code; "A12B" gives 12. Non-numeric codes are skipped, and Contains prevents
                 ' duplicates.
                 If kenin.ID.Length > 3 AndAlso Integer.TryParse(kenin.ID.Substring(1, 2), kencode) Then
-                    If win表示設定._ViewModel_表示設定.lst県コード.Contains(kencode) = False Then
-                        win表示設定._ViewModel_表示設定.lst県コード.Add(kencode)
+                    If win表示設定.ViewModel.lst県コード.Contains(kencode) = False Then
+                        win表示設定.ViewModel.lst県コード.Add(kencode)
                     End If
                 End If
             Next
@@ -311,14 +311,14 @@ Partial Public Class d
                 ' example, "a,b" to "b,a" leaves the stored setting and 手動更新 untouched, while
                 ' "a,b" to "a,c" replaces it.
                 Dim 元設定 As String() = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定.Split(",")
-                Dim 新設定 As String() = win表示設定._ViewModel_表示設定.設定文字列.Split(",")
+                Dim 新設定 As String() = win表示設定.ViewModel.設定文字列.Split(",")
 
                 Dim 元設定にしか無い設定 As IEnumerable(Of String) = 元設定.Except(新設定)
                 Dim 新設定にしか無い設定 As IEnumerable(Of String) = 新設定.Except(元設定)
 
                 If 元設定にしか無い設定.Count > 0 Or 新設定にしか無い設定.Count > 0 Then
                     'どちらかの設定にしかない「設定」がある場合
-                    _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定 = win表示設定._ViewModel_表示設定.設定文字列
+                    _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定 = win表示設定.ViewModel.設定文字列
                     _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定_手動更新 = True
                 End If
 

@@ -421,7 +421,7 @@ Partial Public Class d
     ''' <remarks></remarks>
     Private Sub CanParaOutputCommandExecute(ByVal sender As Object, ByVal e As System.Windows.Input.CanExecuteRoutedEventArgs)
 
-        If Me.Global_Variable IsNot Nothing AndAlso Me.Global_Variable.Program_Mode = Enum_Main_Program_Mode.T_Keisanki Then
+        If Me.Global_Variable IsNot Nothing AndAlso Me.Global_Variable.Program_Mode = H2Classes.Model.Global_Variable.Program_Mode_enum.Syanai Then
             '保守者モード
 
             e.CanExecute = True
@@ -434,7 +434,7 @@ Partial Public Class d
     Private Sub Kihon_View_PreviewKeyUp(sender As Object, e As KeyEventArgs)
         Try
             If Me.Global_Variable IsNot Nothing AndAlso
-               Me.Global_Variable.Program_Mode = Enum_Main_Program_Mode.T_Keisanki AndAlso
+               Me.Global_Variable.Program_Mode = H2Classes.Model.Global_Variable.Program_Mode_enum.Syanai AndAlso
                    e.Key = Key.F12 AndAlso
                    e.KeyboardDevice.Modifiers = ModifierKeys.Control Then
                 '保守者モード

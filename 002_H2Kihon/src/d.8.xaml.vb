@@ -65,7 +65,7 @@ Partial Public Class d
                     If bln速度チェックログ書出し Then
                         Me.myFilelog.Append(vbTab & Date.Now.ToString("yyyy/MM/dd HH:mm:ss:") & Date.Now.Millisecond.ToString & "  AddHandler ComboBox_CyohyoTeigi.SelectionChanged 完了 ", System.Diagnostics.EventLogEntryType.Warning, 1)
                     End If
-                    If Not _Kihon_ViewModel.clt工事情報(SelectedItem) Then
+                    If Not _Kihon_ViewModel.get_clt工事情報(SelectedItem) Then
                 Me.Dispatcher.BeginInvoke(Sub()
                                               ' On a failed load the handler is re-attached only
                                               ' after queued work has run. The input grid still

@@ -98,7 +98,7 @@ Partial Public Class d
                     ' if at least one stored row's date falls inside that range.
                     Dim i As Boolean = _Kihon_ViewModel_歩掛年月日.ルールによる歩掛年月日の取得(歩掛年月日ルール, _Kihon_ViewModel.Selected_発注者マスター.歩掛年度, _Kihon_ViewModel.Selected_発注者マスター.歩掛年度ルール,
                                                                           _Kihon_ViewModel.Selected_発注者マスター.歩掛年月ルール, _Kihon_ViewModel.Selected_単価適用日, _Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール,
-                                                                          False, _Kihon_ViewModel.Selected_発注者マスター.ID, _Kihon_ViewModel.Selected_工種別歩掛年度, _Kihon_ViewModel.Selected_発注者マスター.KeyWord)
+                                                                          False, CInt(_Kihon_ViewModel.Selected_発注者マスター.ID), _Kihon_ViewModel.Selected_工種別歩掛年度, _Kihon_ViewModel.Selected_発注者マスター.KeyWord)
                     If _Kihon_ViewModel_歩掛年月日.lst歩掛年月日全て.Where(Function(c) 歩掛年月日ルール.歩掛年月日_開始年月日 <= c.歩掛年月日 And 歩掛年月日ルール.歩掛年月日_終了年月日 >= c.歩掛年月日).Count > 0 Then
                         appropriate_year = 歩掛年月日ルール
                     End If

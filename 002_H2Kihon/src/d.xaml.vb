@@ -78,13 +78,13 @@ Partial Public Class d
             If _Kihon_ViewModel.Selected_発注者マスター.ID Is Nothing Or _Kihon_ViewModel.Selected_発注者マスター.HyoujyunUser Is Nothing Then
 
                 If 積算切り替え中 Then
-                    If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.clt単価詳細設定_From設計書_積算(_Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算) Then
+                    If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.get_clt単価詳細設定_From設計書_積算(_Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算) Then
                         ExGcSpreadGrid_TankaSyusaiSettei_SetItemsSource()
                     End If
                 End If
                 _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_Validation_ALL()
             Else
-                If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.clt単価詳細設定_From発注者マスター(_Kihon_ViewModel.Selected_発注者マスター) Then
+                If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.get_clt単価詳細設定_From発注者マスター(_Kihon_ViewModel.Selected_発注者マスター) Then
                     ExGcSpreadGrid_TankaSyusaiSettei_SetItemsSource()
                 End If
 
@@ -103,7 +103,7 @@ Partial Public Class d
                     Dim m単価パターン名称 As String                             '単価パターン名称 As 求める値
 
                     'T060_設計書_単価詳細設定/ T050_設計書_発注条件は保持・T040_設計書_全体設定は上書き
-                    Dim ViewModel_単価詳細設定 = New Kihon_ViewModel_単価詳細設定
+                    Dim ViewModel_単価詳細設定 = New H2Classes.ViewModel.Kihon_ViewModel_単価詳細設定
                     RemoveHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                     RemoveHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                     ' Returns True when a saved price pattern was applied. It also fills the
@@ -158,7 +158,7 @@ Partial Public Class d
                     If 積算切り替え中 Then
                         ' While switching estimates, the rule result is replaced by the settings
                         ' stored in the active estimate when those exist.
-                        If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.clt単価詳細設定_From設計書_積算(_Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算) Then
+                        If _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.get_clt単価詳細設定_From設計書_積算(_Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算) Then
                             _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_Validation_ALL()               'Kihon_ViewModel_単価詳細設定　初期化
                         End If
                     End If

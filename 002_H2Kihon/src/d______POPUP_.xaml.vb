@@ -105,6 +105,7 @@ Partial Public Class d
                                 date大小期限 = New Date(year, 10, 1)
                                 date開始期限 = New Date(year + 1, 3, 31)
                                 str発注者区分 = "広島市委託"
+                                Instance_歩掛年度_抽出.master_歩掛年度_Hj.Set条件(date大小期限, date開始期限, str発注者区分)
                                 lst歩掛年度 = lst歩掛年度.Where(AddressOf Instance_歩掛年度_抽出.master_歩掛年度_Hj.歩掛年月チェック)
 
                                 '◆広島県農林　契約日以降確定　→　２０１９／０３／２２ から ２０１９／１０／１５ （消費増税日）
@@ -113,6 +114,7 @@ Partial Public Class d
                                 date大小期限 = New Date(2019, 3, 22)
                                 date開始期限 = New Date(2019, 10, 15)
                                 str発注者区分 = "広島県農林"
+                                Instance_歩掛年度_抽出.master_歩掛年度_HK.Set条件(date大小期限, date開始期限, str発注者区分)
                                 lst歩掛年度 = lst歩掛年度.Where(AddressOf Instance_歩掛年度_抽出.master_歩掛年度_HK.歩掛年月チェック)
 
                             End If

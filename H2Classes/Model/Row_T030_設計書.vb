@@ -41,7 +41,7 @@ Namespace H2Classes.Model
         Public Property T030_M011_備考 As String
         Public Property T030_M014_リンク設計書path As String
         Public Property T030_M015_HoukokuSumi As String
-        Public Property T030_M015_dic追加項目 As String
+        Public Property T030_M015_dic追加項目 As New Dictionary(Of String, String)
         Public Property T030_M015_帳票パターン_ID As String
         Public Property T030_M015_発注者名_施工Ｐ様式 As String
         Public Property T030_M015_発注者名_施工Ｐ計算 As String

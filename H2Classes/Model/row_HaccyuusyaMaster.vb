@@ -22,7 +22,7 @@ Namespace H2Classes.Model
         Public Property Comments_TankaSyousaiSettei As String
         Public Property 部局名 As String
         Public Property 単価パターン名称_設計書保存用 As String
-        Public Property 単価パターン更新日_設計書保存用 As Decimal
+        Public Property 単価パターン更新日_設計書保存用 As Date
         Public Property 発注者名_施工Ｐ様式 As String
         Public Property 発注者名_施工Ｐ計算 As String
         Public Property 発注者名_発注データ As String

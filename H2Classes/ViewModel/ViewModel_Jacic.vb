@@ -72,9 +72,11 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' Normalised → 物調: the normalised parameter string strSrc as 物調 condition lines (tab-separated,
-        ''' JyokenClass.CsvColumns) in strTemp, one per line of 条件.
+        ''' JyokenClass.CsvColumns), one per line of 条件. The callers hand the normalised text in the first
+        ''' argument and read the lines from the second (施工P CSV modes) or from the first (施工P年度改訂):
+        ''' both get them.
         ''' </summary>
-        Public Function 変換正規化To物調_CSV(ByRef strTemp As String, ByVal strSrc As String, ByVal lst As List(Of JyokenClass)) As Boolean
+        Public Function 変換正規化To物調_CSV(ByRef strSrc As String, ByRef strTemp As String, ByVal lst As List(Of JyokenClass)) As Boolean
             Dim 鏡 As String = sk.PrmGet(strSrc, "鏡")
             Dim lines As New List(Of JyokenClass)
             Dim 条件 = Split(sk.PrmGet(strSrc, "条件"), 改行)
@@ -93,6 +95,7 @@ Namespace H2Classes.ViewModel
             Next
             Dim jc As New JyokenClass
             strTemp = String.Join(vbCrLf, lines.Select(Function(j) jc.JyokenClassToCsv_Tab_改訂(j)))
+            strSrc = strTemp
             Return lines.Count > 0
         End Function
 

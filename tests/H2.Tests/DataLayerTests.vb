@@ -357,7 +357,7 @@ Public Class DataLayerTests
         Dim norm = ""
         Assert.True(New ViewModel_Jacic().変換物調To正規化(New Sp_Kagami, Nothing, Nothing, Nothing, New List(Of JyokenClass) From {back}, norm))
         Dim tmp = ""
-        Assert.True(New ViewModel_Jacic().変換正規化To物調_CSV(tmp, norm, Nothing))
+        Assert.True(New ViewModel_Jacic().変換正規化To物調_CSV(norm, tmp, Nothing))
         Assert.Equal(line, tmp)
     End Sub
 

@@ -141,4 +141,44 @@ Public Class KihonTests
         Assert.Equal(1D, sut.Get端数処理計算結果VB6(1.004D, "四捨五入", 2, 0))
     End Sub
 
+    ' 複数設計書 tab (Kihon_View_複数設計書 save): section n's title record is 積算ID 130000 + n*10, its detail
+    ' records add the estimate's 積算ID; delete keeps the sections below the count, and 0 (one section) clears all.
+    <Fact>
+    Public Sub 複数設計書レコード_InsertUpdateDelete()
+        Dim vm As New H2Classes.ViewModel.ViewModel_T031_設計書_積算
+        vm.lstT031_設計書_積算.Add(New Row_T031_設計書_積算 With {.T031_L001_積算ID = 0})
+        vm.lstT031_設計書_積算.Add(New Row_T031_設計書_積算 With {.T031_L001_積算ID = 1})
+        vm.insert_複数設計書レコード(0, New Row_複数設計書 With {.工事費名 = "A", .計算設定_ID = "K1"})
+        vm.insert_複数設計書レコード(1, New Row_複数設計書 With {.工事費名 = "B"})
+        Assert.Equal({130000, 130010}, vm.lstT031_複数設計書_表題.Select(Function(x) x.T031_L001_積算ID).ToArray())
+        Assert.Equal({130000, 130001, 130010, 130011}, vm.lstT031_複数設計書_明細.Select(Function(x) x.T031_L001_積算ID).ToArray())
+        Assert.Equal("K1", vm.lstT031_複数設計書_明細(1).T031_A042_計算設定マスター_ID)
+
+        Assert.True(vm.update_複数設計書レコード(1, New Row_複数設計書 With {.工事費名 = "B2"}))
+        Assert.Equal("B2", vm.lstT031_複数設計書_表題(1).T031_A017_工事費名)
+        Assert.False(vm.update_複数設計書レコード(2, New Row_複数設計書))
+
+        vm.delete_複数設計書レコード(1)
+        Assert.Equal({130000}, vm.lstT031_複数設計書_表題.Select(Function(x) x.T031_L001_積算ID).ToArray())
+        Assert.True(vm.複数設計書チェック())
+        vm.delete_複数設計書レコード(0)
+        Assert.False(vm.複数設計書チェック())
+    End Sub
+
+    ' 工事情報 of a report pattern (Kihon_ViewModel get_帳票項目): a free item's value comes from the document's
+    ' 任意登録項目 text, split only where "[改行]" starts a new フィールド名, so a value may hold "[改行]".
+    <Fact>
+    Public Sub 任意登録項目_ValueByItemName()
+        Dim m015 As String = "フィールド名=F1;項目名=監督員;項目値=山田[改行]田中[改行]フィールド名=F2;項目値=x"
+        Dim v As String = "none"
+        Dim vm As New H2Classes.ViewModel.ViewModel_Innsatu
+        Assert.True(vm.getDic任意登録項目(m015, "監督員", v))
+        Assert.Equal("山田[改行]田中", v)
+        Assert.True(vm.getDic任意登録項目(m015, "F2", v))
+        Assert.Equal("x", v)
+        v = "none"
+        Assert.False(vm.getDic任意登録項目(m015, "工期", v))
+        Assert.Equal("none", v)
+    End Sub
+
 End Class

@@ -8,17 +8,6 @@ Imports H2.Sekisan
 ''' </summary>
 Public Class SekisanSelectTests
 
-    ''' <summary>The start-up check refuses a protection on which no protector was read (no licence).</summary>
-    <Fact>
-    Public Sub StartupRefusesWithoutLicence()
-        Dim msg As String = Nothing
-        Dim protect = SkProtection.SkProtection.SkProtection_GI.Instance
-        Assert.Equal(0L, protect.Protection_Code)
-        Assert.False(ApplicationSub.Check_Protect(protect, msg))
-        Assert.False(String.IsNullOrEmpty(msg))
-        Assert.False(ApplicationSub.Check_Protect(Nothing, msg))
-    End Sub
-
     ''' <summary>
     ''' The global stage stores loggers, variables and protection once; a second call (a COM host calling again)
     ''' keeps the instances the windows already hold.

@@ -11,7 +11,8 @@ Public Class SekisanTests
     ''' <summary>
     ''' The start chain as Application_Startup runs it, up to the first check that fails here: the global stage
     ''' stores the protection, the licence check on that stored protection refuses (the dongle stand-in finds no
-    ''' protector), and the variable stage refuses too when the program's system folder has no ctsys.mdb.
+    ''' protector) as it does without any protection, and the variable stage refuses too when the program's
+    ''' system folder has no ctsys.mdb.
     ''' </summary>
     <Fact>
     Public Sub StartChainRefusesWithoutLicenceAndWithoutSystemFiles()
@@ -22,6 +23,7 @@ Public Class SekisanTests
         Dim msg As String = Nothing
         Assert.False(ApplicationSub.Check_Protect(TryCast(props("protect"), SkProtection.SkProtection.SkProtection_GI), msg))
         Assert.Contains("プロテクタ", msg)
+        Assert.False(ApplicationSub.Check_Protect(Nothing, msg))
 
         Dim oldPath = H2Classes.Model.Global_Variable.System_Path
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "h2_sekisan_test_" & Guid.NewGuid.ToString("N"))

@@ -63,14 +63,23 @@ Namespace FarPoint.Win.Spread
             Return True
         End Function
 
-        ' Prints a sheet: to the PDF file its PrintInfo names when PrintToPdf is set (PDFsharp); no printer is driven here.
+        ' Prints a sheet (index -1: every sheet): to the PDF file its PrintInfo names when PrintToPdf is set (PDFsharp);
+        ' sheets naming the same file share one document. No printer is driven here.
         Public Sub PrintSheet(sheet As Integer)
-            PrintSheet(Sheets(sheet))
+            If sheet = -1 Then
+                For Each g In Enumerable.Range(0, Sheets.Count).Select(Function(i) Sheets(i)).
+                        Where(Function(s) s.PrintInfo IsNot Nothing AndAlso s.PrintInfo.PrintToPdf AndAlso Not String.IsNullOrEmpty(s.PrintInfo.PdfFileName)).
+                        GroupBy(Function(s) s.PrintInfo.PdfFileName)
+                    SpreadPdf.Save(g, g.Key)
+                Next
+            Else
+                PrintSheet(Sheets(sheet))
+            End If
         End Sub
 
         Public Sub PrintSheet(sheet As SheetView)
             If sheet.PrintInfo IsNot Nothing AndAlso sheet.PrintInfo.PrintToPdf AndAlso Not String.IsNullOrEmpty(sheet.PrintInfo.PdfFileName) Then
-                SpreadPdf.Save(sheet, sheet.PrintInfo.PdfFileName)
+                SpreadPdf.Save({sheet}, sheet.PrintInfo.PdfFileName)
             End If
         End Sub
 

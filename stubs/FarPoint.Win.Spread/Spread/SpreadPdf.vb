@@ -7,42 +7,47 @@ Namespace FarPoint.Win.Spread
 
     Friend Module SpreadPdf
 
-        Public Sub Save(sheet As SheetView, fileName As String)
-            Dim info = sheet.PrintInfo
+        ' The sheets go into one document, each from a new page; the first sheet's PrintInfo gives the security.
+        Public Sub Save(sheets As IEnumerable(Of SheetView), fileName As String)
             Dim doc As New PdfDocument()
             Dim font As New XFont("Arial", 8)
-            Dim page As PdfPage = Nothing
-            Dim gfx As XGraphics = Nothing
-            Dim y = 0.0
-            Dim r0 = 0, r1 = sheet.RowCount - 1, c0 = 0, c1 = sheet.ColumnCount - 1
-            If info.PrintType = PrintType.CellRange Then
-                r0 = info.RowStart : r1 = Math.Min(info.RowEnd, r1) : c0 = info.ColStart : c1 = Math.Min(info.ColEnd, c1)
-            End If
-            Dim zoom = If(info.ZoomFactor > 0, info.ZoomFactor, 1.0F)
-            Const margin = 36.0
-            For r = r0 To r1
-                If Not sheet.Rows(r).Visible Then Continue For
-                Dim h = sheet.Rows(r).Height * 72 / 96 * zoom
-                If page Is Nothing OrElse y + h > page.Height.Point - margin Then
-                    If gfx IsNot Nothing Then gfx.Dispose()
-                    page = doc.AddPage()
-                    If info.Orientation = PrintOrientation.Landscape Then page.Orientation = PdfSharp.PageOrientation.Landscape
-                    gfx = XGraphics.FromPdfPage(page)
-                    y = margin
+            Dim info As PrintInfo = Nothing
+            For Each sheet In sheets
+                Dim sheetInfo = sheet.PrintInfo
+                If info Is Nothing Then info = sheetInfo
+                Dim page As PdfPage = Nothing
+                Dim gfx As XGraphics = Nothing
+                Dim y = 0.0
+                Dim r0 = 0, r1 = sheet.RowCount - 1, c0 = 0, c1 = sheet.ColumnCount - 1
+                If sheetInfo.PrintType = PrintType.CellRange Then
+                    r0 = sheetInfo.RowStart : r1 = Math.Min(sheetInfo.RowEnd, r1) : c0 = sheetInfo.ColStart : c1 = Math.Min(sheetInfo.ColEnd, c1)
                 End If
-                Dim x = margin
-                For c = c0 To c1
-                    If Not sheet.Columns(c).Visible Then Continue For
-                    Dim w = sheet.Columns(c).Width * 72 / 96 * zoom
-                    If info.ShowGrid Then gfx.DrawRectangle(XPens.LightGray, x, y, w, h)
-                    gfx.DrawString(sheet.Cells(r, c).Text, font, XBrushes.Black, New XRect(x + 1, y, Math.Max(w - 2, 1), h), XStringFormats.CenterLeft)
-                    x += w
+                Dim zoom = If(sheetInfo.ZoomFactor > 0, sheetInfo.ZoomFactor, 1.0F)
+                Const margin = 36.0
+                For r = r0 To r1
+                    If Not sheet.Rows(r).Visible Then Continue For
+                    Dim h = sheet.Rows(r).Height * 72 / 96 * zoom
+                    If page Is Nothing OrElse y + h > page.Height.Point - margin Then
+                        If gfx IsNot Nothing Then gfx.Dispose()
+                        page = doc.AddPage()
+                        If sheetInfo.Orientation = PrintOrientation.Landscape Then page.Orientation = PdfSharp.PageOrientation.Landscape
+                        gfx = XGraphics.FromPdfPage(page)
+                        y = margin
+                    End If
+                    Dim x = margin
+                    For c = c0 To c1
+                        If Not sheet.Columns(c).Visible Then Continue For
+                        Dim w = sheet.Columns(c).Width * 72 / 96 * zoom
+                        If sheetInfo.ShowGrid Then gfx.DrawRectangle(XPens.LightGray, x, y, w, h)
+                        gfx.DrawString(sheet.Cells(r, c).Text, font, XBrushes.Black, New XRect(x + 1, y, Math.Max(w - 2, 1), h), XStringFormats.CenterLeft)
+                        x += w
+                    Next
+                    y += h
                 Next
-                y += h
+                If gfx IsNot Nothing Then gfx.Dispose()
             Next
-            If gfx IsNot Nothing Then gfx.Dispose()
             If doc.PageCount = 0 Then doc.AddPage()
-            If info.PdfSecurity IsNot Nothing Then
+            If info IsNot Nothing AndAlso info.PdfSecurity IsNot Nothing Then
                 Dim s = doc.SecuritySettings
                 s.OwnerPassword = info.PdfSecurity.OwnerPassword
                 s.UserPassword = info.PdfSecurity.UserPassword

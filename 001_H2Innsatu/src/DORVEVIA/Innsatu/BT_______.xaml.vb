@@ -72,10 +72,10 @@ Namespace Global.H2.Innsatu
                 ' The two calls differ only in HyoshiMode: preview for the output modes, view
                 ' otherwise.
                 view.Disp_Hyoshi(strNo, TabControl1, recTemplateProperty, _dic設定値, _dic帳票, _dic定数, _dic基本項目, _dic追加項目, _パターンID, _strTemplateID, gstrWorkExcelFileFullPath, _strTemplateExcelFileWorkPath,
-                                     strFilePathAll, _intTabItemF, GcSpreadGrid1_disp, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo, H2_Insatu_ViewModelHyoji.HyoshiMode.HyoshiModeInsatuPreview, _Grid_ColumnDefinition_TabControl0_Collespand, Grid_ColumnDefinition_TabContorl0.Width)
+                                     strFilePathAll, _intTabItemF, GcSpreadGrid1_disp, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo, H2_Insatu_ViewModelHyoji.HyoshiMode.Print, _Grid_ColumnDefinition_TabControl0_Collespand, Grid_ColumnDefinition_TabContorl0.Width)
             Else
                 view.Disp_Hyoshi(strNo, TabControl1, recTemplateProperty, _dic設定値, _dic帳票, _dic定数, _dic基本項目, _dic追加項目, _パターンID, _strTemplateID, gstrWorkExcelFileFullPath, _strTemplateExcelFileWorkPath,
-                                     strFilePathAll, _intTabItemF, GcSpreadGrid1_disp, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo, H2_Insatu_ViewModelHyoji.HyoshiMode.HyoshiModeView, _Grid_ColumnDefinition_TabControl0_Collespand, Grid_ColumnDefinition_TabContorl0.Width)
+                                     strFilePathAll, _intTabItemF, GcSpreadGrid1_disp, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo, H2_Insatu_ViewModelHyoji.HyoshiMode.Preview, _Grid_ColumnDefinition_TabControl0_Collespand, Grid_ColumnDefinition_TabContorl0.Width)
             End If
             ' Returns 2 without writing any file.
             If gintEsc = 2 Then

@@ -72,7 +72,7 @@ Imports SkClasses.Common.SkStringMath
                                     strTempKeyWordOfKeihiKubun = Select_Pre_Selected_計算設定.経費区分_絞込キーワード
                                 Else
                                     '計算設定入力制限で選択されている計算設定の条件を取得する
-                                    Dim select_ViewModel As Select_ViewModel_KeisanSettei = TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, Select_ViewModel_KeisanSettei)
+                                    Dim select_ViewModel As H2.Select.Select_ViewModel_KeisanSettei = TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, H2.Select.Select_ViewModel_KeisanSettei)
 
                                     If select_ViewModel IsNot Nothing Then
 
@@ -128,7 +128,7 @@ Imports SkClasses.Common.SkStringMath
                         Else
                             If String.IsNullOrWhiteSpace(_Kihon_ViewModel.Selected_計算設定.経費区分_絞込キーワード) Then
                                 If _Kihon_ViewModel.Selected_計算設定.Row_T031_設計書_積算 Is Nothing Then
-                                    TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, Select_ViewModel_KeisanSettei).getKeisanSetteiSyosai(_Kihon_ViewModel.Selected_計算設定)
+                                    TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, H2.Select.Select_ViewModel_KeisanSettei).getKeisanSetteiSyosai(_Kihon_ViewModel.Selected_計算設定)
                                     strKeihiKubun = _Kihon_ViewModel.Selected_計算設定.経費区分_絞込キーワード
                                 ElseIf String.IsNullOrWhiteSpace(_Kihon_ViewModel.Selected_計算設定.Row_T031_設計書_積算.T031_M900_施工パッケージ設定) = False Then
                                     Dim sk = New SkStringData
@@ -159,7 +159,7 @@ Imports SkClasses.Common.SkStringMath
                     changeCombo_広島佐賀(1, _Kihon_ViewModel.Selected_発注者マスター, Select_Pre_Selected_計算設定, int発注図書_単価適用日, Nothing, Date.MinValue, Nothing, _Kihon_ViewModel.Selected_発注者マスター.get経費区分(), _Kihon_ViewModel.Selected_発注者マスター.get帳票パターン, False)
 
 
-                    If _Kihon_ViewModel._lst単価適用日_ComboBox.Where(Function(x) x.単価適用日 = int発注図書_単価適用日).FirstOrDefault IsNot Nothing Then
+                    If _Kihon_ViewModel._lst単価適用日_ComboBox.Where(Function(x) x.int単価適用日 = int発注図書_単価適用日).FirstOrDefault IsNot Nothing Then
                         _Kihon_ViewModel.Selected_単価適用日 = int発注図書_単価適用日
                     End If
 
@@ -270,7 +270,7 @@ Imports SkClasses.Common.SkStringMath
                                     strTempKeyWordOfKeihiKubun = Select_Pre_Selected_計算設定.経費区分_絞込キーワード
                                 Else
                                     '計算設定入力制限で選択されている計算設定の条件を取得する
-                                    Dim select_ViewModel As Select_ViewModel_KeisanSettei = TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, Select_ViewModel_KeisanSettei)
+                                    Dim select_ViewModel As H2.Select.Select_ViewModel_KeisanSettei = TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, H2.Select.Select_ViewModel_KeisanSettei)
 
                                     If select_ViewModel IsNot Nothing Then
 
@@ -344,7 +344,7 @@ Imports SkClasses.Common.SkStringMath
                             If String.IsNullOrWhiteSpace(_Kihon_ViewModel.Selected_発注者マスター.KeihiKubunRule) Then
                                 If String.IsNullOrWhiteSpace(_Kihon_ViewModel.Selected_計算設定.経費区分_絞込キーワード) Then
                                     If _Kihon_ViewModel.Selected_計算設定.Row_T031_設計書_積算 Is Nothing Then
-                                        TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, Select_ViewModel_KeisanSettei).getKeisanSetteiSyosai(_Kihon_ViewModel.Selected_計算設定)
+                                        TryCast(Select_View_ComboBox_KeisanSettei.ViewModel, H2.Select.Select_ViewModel_KeisanSettei).getKeisanSetteiSyosai(_Kihon_ViewModel.Selected_計算設定)
                                         strKeihiKubun = _Kihon_ViewModel.Selected_計算設定.経費区分_絞込キーワード
                                     ElseIf String.IsNullOrWhiteSpace(_Kihon_ViewModel.Selected_計算設定.Row_T031_設計書_積算.T031_M900_施工パッケージ設定) = False Then
                                         Dim sk = New SkStringData
@@ -393,7 +393,7 @@ Imports SkClasses.Common.SkStringMath
 
                         ' The order's date is applied only when it exists in the date list;
                         ' otherwise the current date stays. It is assigned only when it differs.
-                        If _Kihon_ViewModel._lst単価適用日_ComboBox.Where(Function(x) x.単価適用日 = int発注図書_単価適用日).FirstOrDefault IsNot Nothing Then
+                        If _Kihon_ViewModel._lst単価適用日_ComboBox.Where(Function(x) x.int単価適用日 = int発注図書_単価適用日).FirstOrDefault IsNot Nothing Then
                             If _Kihon_ViewModel.Selected_単価適用日 <> int発注図書_単価適用日 Then
                                 _Kihon_ViewModel.Selected_単価適用日 = int発注図書_単価適用日
                             End If

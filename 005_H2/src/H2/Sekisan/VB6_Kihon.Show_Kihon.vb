@@ -8,10 +8,11 @@ Namespace H2.Sekisan
         ''' <summary>
         ''' The dispatcher behind Show_Kihon(Scripting.Dictionary), Show_Kihon_OrderedDictionary and
         ''' Getパラメータセンタ設定値優先. It reads "モード" and hands the call on:
-        ''' パラメータセンタ設定値優先取得 and Progress need no start-up; every other mode runs the COM start-up
-        ''' (ApplicationSub), points the connection at the host's data ("data", .tmp = design database), loads the
-        ''' design document ("sekkeisyono") when it changed, then: 新規 / 変更 / HK_Web起動 open 002's basic-settings
-        ''' window, 基本情報取得 and 単価取得_テーブル名指定 return text in the dictionary, and the search modes
+        ''' Progress needs no start-up; every other mode runs the COM start-up (ApplicationSub), points the
+        ''' connection at the host's data ("data", .tmp = design database), loads the design document
+        ''' ("sekkeisyono") when it changed, then: 新規 / 変更 / HK_Web起動 open 002's basic-settings window (centred
+        ''' on the host's window, 親Left/親Top/親Width/親Height), 基本情報取得, 単価取得_テーブル名指定 and
+        ''' パラメータセンタ設定値優先取得 return text in the dictionary, and the search modes
         ''' (Global_Const_マスター選択モード) go to 検索エンジン起動_初期化処理. Results and "errormessage" are
         ''' written into gdicPrm.
         ''' </summary>
@@ -20,8 +21,6 @@ Namespace H2.Sekisan
             Dim モード As String = CStr(dic.ValueGet(gdicPrm, "モード", ""))
             Try
                 Select Case モード
-                    Case "パラメータセンタ設定値優先取得"
-                        Return パラメータセンタ設定値優先取得(gdicPrm)
                     Case "Progress"
                         If CStr(dic.ValueGet(gdicPrm, "処理", "")) = "起動" Then
                             ProgressViewStart(gdicPrm)
@@ -47,7 +46,18 @@ Namespace H2.Sekisan
                 Select Case モード
                     Case "新規", "変更", "HK_Web起動"
                         Dim view As New H2.Kihon.d(_vm_T030_設計書, モード = "新規")
+                        Dim center As System.Windows.Point = GetCenterLocation(gdicPrm)
+                        If center.X <> 0 OrElse center.Y <> 0 Then
+                            view.WindowStartupLocation = System.Windows.WindowStartupLocation.Manual
+                            AddHandler view.Loaded, Sub()
+                                                        view.Left = center.X - view.ActualWidth / 2
+                                                        view.Top = center.Y - view.ActualHeight / 2
+                                                    End Sub
+                        End If
                         blnRet = (view.ShowDialog = True)
+
+                    Case "パラメータセンタ設定値優先取得"
+                        blnRet = パラメータセンタ設定値優先取得(gdicPrm)
 
                     Case "基本情報取得"
                         blnRet = H2_KihonView_Select_View_ComboBox_Haccyuusya_ViewModel AndAlso get基本情報(gdicPrm)
@@ -177,42 +187,17 @@ Namespace H2.Sekisan
         End Function
 
         ''' <summary>
-        ''' パラメータセンタ設定値優先取得: the value ("設定値") of the setting 設定項目名 of kind 種類, taken from the
-        ''' most specific layer that holds it: 設定_明細, then 設定_積算, 設定_発注者, 設定_システム. A layer is a
-        ''' parameter-center text ("|"-separated records, name followed by [属性]値 pairs); a record holds the
-        ''' setting when its name is 設定項目名, or its name is 種類 and its [名称_ID] is 設定項目名. The value is put
-        ''' into gdicPrm("設定値"); False when no layer holds it.
+        ''' パラメータセンタ設定値優先取得: the value ("設定値") of the item 設定項目名 of the settings group 種類, from the
+        ''' setting texts 設定_明細 / 設定_積算 / 設定_発注者 / 設定_システム in their priority order, else the item's
+        ''' initial value (H2Classes ViewModel_パラメータセンタ設定一覧, the rule the search uses too). False when
+        ''' the group has no such item.
         ''' </summary>
         Private Function パラメータセンタ設定値優先取得(ByRef gdicPrm As Dictionary(Of String, Object)) As Boolean
+            Dim 設定値 As String = New ViewModel_パラメータセンタ設定一覧().Getパラメータセンタ設定値優先ForParameterStringBuilder(gdicPrm)
+            If String.IsNullOrEmpty(設定値) Then Return False
             Dim dic As New SkClasses.Common.Dictionary
-            Dim 種類 As String = CStr(dic.ValueGet(gdicPrm, "種類", ""))
-            Dim 設定項目名 As String = CStr(dic.ValueGet(gdicPrm, "設定項目名", ""))
-            For Each layer In {"設定_明細", "設定_積算", "設定_発注者", "設定_システム"}
-                Dim value As String = Nothing
-                If パラメータセンタ設定値(CStr(dic.ValueGet(gdicPrm, layer, "")), 種類, 設定項目名, value) Then
-                    dic.ValueSet(gdicPrm, "設定値", value)
-                    Return True
-                End If
-            Next
-            Return False
-        End Function
-
-        ''' <summary>The [設定値] of the record of one layer that holds the setting (see パラメータセンタ設定値優先取得).</summary>
-        Private Shared Function パラメータセンタ設定値(ByVal strLayer As String, ByVal 種類 As String, ByVal 設定項目名 As String, ByRef value As String) As Boolean
-            If String.IsNullOrEmpty(strLayer) OrElse String.IsNullOrEmpty(設定項目名) Then Return False
-            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
-            For Each rec As String In strLayer.Split("|"c)
-                If rec = "" Then Continue For
-                Dim names() As String = sk.ParameterCenter属性名配列(rec)
-                Dim p As Integer = rec.IndexOf("["c)
-                Dim recName As String = If(p < 0, rec, rec.Substring(0, p))
-                If recName = 設定項目名 OrElse (recName = 種類 AndAlso sk.ParameterCenter値取出("", rec, names, "名称_ID") = 設定項目名) Then
-                    If Array.IndexOf(names, "設定値") < 0 Then Continue For
-                    value = sk.ParameterCenter値取出("", rec, names, "設定値")
-                    Return True
-                End If
-            Next
-            Return False
+            dic.ValueSet(gdicPrm, "設定値", 設定値)
+            Return True
         End Function
 
     End Class

@@ -1,0 +1,281 @@
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' The page build of the writer form, which Kaishi and 帳票の作成 call (dispPage_All), the sheet order of the
+''' output book (シートの並替) and the form's own printer output (Printer出力_GCss). The host (d, fast output) hands
+''' over the work books it wrote: one template book per report (_strFilePathAll_表紙以外, each named
+''' "パターンID_テンプレートID….xls" by TemplateRead_fromField_toFile) and the finished cover books
+''' (_strFilePathAll_表紙), both lists joined by "[,]", with the page items of every report in _dicPageKomokuAll.
+''' </summary>
+Partial Public Class h2_innsatu_ExecelOutPut
+
+    ''' <summary>Output sheet -> index of its report in _lstTemplateProperty, for シートの並替.</summary>
+    Private ReadOnly _dicSheetTemplateNo As New Dictionary(Of SheetView, Integer)
+
+    ''' <summary>
+    ''' Builds every sheet of the output book in FpSpread1: the cover books as they are, and for each report its
+    ''' template (FpSpread2) once per page, filled page by page by dispPage, with a page break after every page and
+    ''' the print range of the sheet. For the special form 発注者エクセルに上書き the client's workbook is asked for and
+    ''' written into instead of the template; a cancelled choice leaves gintEsc = 2, which ends Kaishi.
+    ''' </summary>
+    Private Sub dispPage_All()
+        Try
+            Dim clsCalc As New SkClasses.Common.SkStringMath.SkStringData
+            Dim clsDic As New SkClasses.Common.Dictionary
+
+            FpSpread1.Sheets.Clear()
+            _dicSheetTemplateNo.Clear()
+            _PageBreakCountDic.Clear()
+            _OverPageBreakPositionListDic.Clear()
+
+            Dim bln偶数ページ挿入_する_２頁ごとの改頁 As Boolean = (CStr(clsDic.ValueGet(_dic定数, "偶数ページ挿入", "")) = "する_２頁ごとの改頁")
+
+            '表紙（完成したブックのシートをそのまま取り込む）
+            For Each strFile As String In Split(If(_strFilePathAll_表紙, ""), "[,]")
+                If String.IsNullOrWhiteSpace(strFile) OrElse Not System.IO.File.Exists(strFile) Then Continue For
+                Dim spCover As New FpSpread
+                spCover.OpenExcel(strFile)
+                Dim intNo As Integer = TemplateNoOfFile(strFile)
+                For Each sv As SheetView In spCover.Sheets.Cast(Of SheetView).ToList
+                    spCover.Sheets.Remove(sv)
+                    AddOutputSheet(sv, If(intNo >= 0, _lstTemplateProperty(intNo).テンプレート名, sv.SheetName), intNo)
+                Next
+                spCover.Dispose()
+            Next
+
+            '帳票（テンプレートをページ数分展開して項目を書き込む）
+            For Each strFile As String In Split(If(_strFilePathAll_表紙以外, ""), "[,]")
+                If String.IsNullOrWhiteSpace(strFile) OrElse Not System.IO.File.Exists(strFile) Then Continue For
+                Dim intNo As Integer = TemplateNoOfFile(strFile)
+                If intNo < 0 Then Continue For
+                Dim recTemplateProperty As TemplateProperty = _lstTemplateProperty(intNo)
+
+                Dim dicPageKomoku As Dictionary(Of Integer, String) = _H2_Insatu_ViewModel1.dicPageKomokuAll_get(_dicPageKomokuAll, recTemplateProperty.テンプレートID, New Dictionary(Of Integer, String))
+                If dicPageKomoku.Count = 0 Then Continue For
+
+                FpSpread2.OpenExcel(strFile)
+                If FpSpread2.Sheets.Count = 0 Then Continue For
+
+                Dim str読込Path As String = ""
+                Dim mySheetView As SheetView
+                If clsCalc.PrmGet(recTemplateProperty.定義情報, "特殊な様式").Trim = "発注者エクセルに上書き" Then
+                    '発注者から与えられたエクセルに書き込む
+                    If Not File指定読込("発注者エクセルに上書き", _str発注者エクセルに上書きPath, str読込Path, "発注者の内訳書エクセルを指定してください") Then Exit Sub
+                    _str発注者エクセルに上書きPath = str読込Path
+                    _str特殊な様式 = "発注者エクセルに上書き"
+                    Dim spClient As New FpSpread
+                    spClient.OpenExcel(str読込Path)
+                    If spClient.Sheets.Count = 0 Then Continue For
+                    mySheetView = spClient.Sheets(0)
+                    spClient.Sheets.Remove(mySheetView)
+                    spClient.Dispose()
+                Else
+                    mySheetView = CopySheet(FpSpread2.Sheets(0))
+                End If
+                AddOutputSheet(mySheetView, recTemplateProperty.テンプレート名, intNo)
+                Dim intTabindex As Integer = FpSpread1.Sheets.IndexOf(mySheetView)
+
+                Dim intPage数 As Integer = dicPageKomoku.Count
+                Dim lstPageStart As New List(Of Integer)
+                Dim intLastRow As Integer = 0
+                For Each intPageNo As Integer In dicPageKomoku.Keys
+                    Dim intSrcStart As Integer
+                    Dim intSrcEnd As Integer
+                    Dim intDstStart As Integer
+                    If Not PageBlock(recTemplateProperty, intPageNo, intPage数, intSrcStart, intSrcEnd, intDstStart) Then Continue For
+                    If str読込Path = "" AndAlso intDstStart <> intSrcStart Then
+                        CopyRows(FpSpread2.Sheets(0), mySheetView, intSrcStart, intSrcEnd, intDstStart)
+                    End If
+                    lstPageStart.Add(intDstStart)
+                    intLastRow = Math.Max(intLastRow, intDstStart + intSrcEnd - intSrcStart)
+                Next
+
+                Dim dic合計対象セル As New Dictionary(Of String, String)
+                Dim Data(Math.Max(mySheetView.RowCount, intLastRow + 1), Math.Max(mySheetView.ColumnCount, 1)) As String
+                For Each intPageNo As Integer In dicPageKomoku.Keys
+                    If Not dispPage(intPageNo, intPage数, intTabindex, dicPageKomoku(intPageNo), recTemplateProperty, "", New Dictionary(Of Integer, Double), intPage数,
+                                    recTemplateProperty.テンプレート名, dicPageKomoku, dic合計対象セル, Data, bln偶数ページ挿入_する_２頁ごとの改頁, 0, str読込Path) Then
+                        If H2_Insatu.gintEsc = 2 Then Exit Sub
+                    End If
+                Next
+
+                '改ページ（各ページの先頭行）
+                lstPageStart.Sort()
+                For i As Integer = 1 To lstPageStart.Count - 1
+                    CheckAndSetRowPageBreak(mySheetView, lstPageStart(i))
+                Next
+
+                '印刷範囲
+                Dim intColEnd As Integer = mySheetView.ColumnCount
+                Dim strCol As String = ""
+                If Not String.IsNullOrWhiteSpace(recTemplateProperty.Excel出力列) AndAlso recTemplateProperty.Excel出力列.Contains(":") Then
+                    strCol = Split(recTemplateProperty.Excel出力列, ":")(1)
+                Else
+                    Dim strRow As String = ""
+                    _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲1 & ":", ":")(1), strCol, strRow)
+                End If
+                If ColumnNumber(strCol) > 0 Then intColEnd = ColumnNumber(strCol)
+                _Innsatu_ViewModel.Excel_Printer_余白_高速化(_dic定数, mySheetView, bln偶数ページ挿入_する_２頁ごとの改頁, 1, intColEnd, 1, Math.Max(intLastRow + 1, mySheetView.RowCount))
+            Next
+
+            SplitExcel改ページ制限超過Sheet()
+
+        Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Rows of one page: the template rows it is copied from (0-based, first and last) and the row it starts at in
+    ''' the output sheet, by the same offsets dispPage writes the items at (RowOffset計算): 出力範囲1 for every page, and
+    ''' 出力範囲2 for the pages after the first of a 工種別内訳 form (帳票種類 1).
+    ''' </summary>
+    Private Function PageBlock(recTemplateProperty As TemplateProperty, intPageNo As Integer, intPage数 As Integer,
+                               ByRef intSrcStart As Integer, ByRef intSrcEnd As Integer, ByRef intDstStart As Integer) As Boolean
+        Dim intRowOffset As Integer = 0
+        Dim intRowOffset1 As Integer = 0
+        Dim intRowMax As Integer = 0
+        If Not RowOffset計算(recTemplateProperty, intPageNo, intPage数, intRowOffset, intRowOffset1, intRowMax) Then Return False
+        Dim str範囲 As String = recTemplateProperty.出力範囲1
+        If recTemplateProperty.帳票種類 = 1 AndAlso intPageNo > 1 Then str範囲 = recTemplateProperty.出力範囲2
+        If String.IsNullOrWhiteSpace(str範囲) OrElse Not str範囲.Contains(":") Then Return False
+        Dim intRowS As Integer = 0
+        Dim intRowE As Integer = 0
+        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(0), "", intRowS)
+        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(1), "", intRowE)
+        ' For the 施工パッケージ condition a page runs to the end of 出力範囲2 (as RowOffset計算 counts it).
+        If recTemplateProperty.帳票種類 <> 1 AndAlso recTemplateProperty.出力範囲2 <> "" AndAlso recTemplateProperty.出力範囲2.Contains(":") AndAlso
+            New SkClasses.Common.SkStringMath.SkStringData().PrmGet(recTemplateProperty.定義情報, "出力範囲2の出力条件").Contains("施工パッケージ") Then
+            _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲2, ":")(1), "", intRowE)
+        End If
+        If intRowS < 1 OrElse intRowE < intRowS Then Return False
+        intSrcStart = intRowS - 1
+        intSrcEnd = intRowE - 1
+        If recTemplateProperty.帳票種類 = 1 AndAlso intPageNo > 1 Then
+            intDstStart = intRowOffset
+        Else
+            intDstStart = intRowOffset + intRowS - 1
+        End If
+        Return True
+    End Function
+
+    ''' <summary>Copies template rows intSrcStart..intSrcEnd (cells with their look, heights) to the sheet from row intDstStart.</summary>
+    Private Sub CopyRows(svFrom As SheetView, svTo As SheetView, intSrcStart As Integer, intSrcEnd As Integer, intDstStart As Integer)
+        For r As Integer = intSrcStart To intSrcEnd
+            Dim rTo As Integer = intDstStart + r - intSrcStart
+            svTo.Rows(rTo).Height = svFrom.Rows(r).Height
+            svTo.Rows(rTo).Visible = svFrom.Rows(r).Visible
+            For c As Integer = 0 To svFrom.ColumnCount - 1
+                Dim cFrom As Cell = svFrom.Cells(r, c)
+                Dim cTo As Cell = svTo.Cells(rTo, c)
+                cTo.CellType = cFrom.CellType
+                cTo.HorizontalAlignment = cFrom.HorizontalAlignment
+                cTo.VerticalAlignment = cFrom.VerticalAlignment
+                cTo.BackColor = cFrom.BackColor
+                cTo.ForeColor = cFrom.ForeColor
+                cTo.Font = cFrom.Font
+                cTo.Border = cFrom.Border
+                cTo.Locked = cFrom.Locked
+                cTo.RowSpan = cFrom.RowSpan
+                cTo.ColumnSpan = cFrom.ColumnSpan
+                If Not String.IsNullOrEmpty(cFrom.Formula) Then
+                    cTo.Formula = cFrom.Formula
+                Else
+                    cTo.Value = cFrom.Value
+                End If
+            Next
+        Next
+        If svTo.RowCount < intDstStart + intSrcEnd - intSrcStart + 1 Then svTo.RowCount = intDstStart + intSrcEnd - intSrcStart + 1
+    End Sub
+
+    ''' <summary>Adds a sheet to the output book under strName (made a valid, unused sheet name) for report intNo.</summary>
+    Private Sub AddOutputSheet(sv As SheetView, strName As String, intNo As Integer)
+        Dim strBase As String = ExceptInvalidExcelSheetStr(If(strName, "")).Trim
+        If strBase = "" Then strBase = "Sheet" & (FpSpread1.Sheets.Count + 1)
+        Dim strSheetName As String = strBase
+        Dim n As Integer = 1
+        While FpSpread1.Sheets.Cast(Of SheetView).Any(Function(s) String.Equals(s.SheetName, strSheetName, StringComparison.OrdinalIgnoreCase))
+            n += 1
+            Dim strSuffix As String = "(" & n & ")"
+            strSheetName = Strings.Left(strBase, MAX_EXCEL_SHEET_NAME_LENGTH - strSuffix.Length) & strSuffix
+        End While
+        sv.SheetName = strSheetName
+        FpSpread1.Sheets.Add(sv)
+        If intNo >= 0 Then _dicSheetTemplateNo(sv) = intNo
+    End Sub
+
+    ''' <summary>
+    ''' Index in _lstTemplateProperty of the report a work book belongs to: its file name starts with
+    ''' "パターンID_テンプレートID" (the longest such ID wins, so T1 does not take T10's book); -1 when none does.
+    ''' </summary>
+    Private Function TemplateNoOfFile(strFile As String) As Integer
+        Dim strName As String = System.IO.Path.GetFileNameWithoutExtension(strFile)
+        Dim intFound As Integer = -1
+        Dim intLen As Integer = -1
+        If _lstTemplateProperty Is Nothing Then Return -1
+        For i As Integer = 0 To _lstTemplateProperty.Count - 1
+            Dim strKey As String = _パターンID & "_" & _lstTemplateProperty(i).テンプレートID
+            If strName.StartsWith(strKey, StringComparison.Ordinal) AndAlso strKey.Length > intLen Then
+                intFound = i
+                intLen = strKey.Length
+            End If
+        Next
+        Return intFound
+    End Function
+
+    ''' <summary>Column number (A = 1) of Excel column letters; 0 when there are none.</summary>
+    Private Shared Function ColumnNumber(strCol As String) As Integer
+        Dim n As Integer = 0
+        For Each ch As Char In If(strCol, "").Replace("$", "").Trim.ToUpperInvariant
+            If ch < "A"c OrElse ch > "Z"c Then Return 0
+            n = n * 26 + (AscW(ch) - AscW("A"c) + 1)
+        Next
+        Return n
+    End Function
+
+    ''' <summary>
+    ''' Puts the sheets of the output book in the order of the reports in lstTemplateProperty (the order of the
+    ''' pattern); sheets split off or renamed after they were made keep their place behind the sheet they came from.
+    ''' </summary>
+    Private Sub シートの並替(lstTemplateProperty As List(Of TemplateProperty))
+        If lstTemplateProperty Is Nothing OrElse FpSpread1.Sheets.Count < 2 Then Exit Sub
+        Dim lstKey As New List(Of Integer)
+        Dim intKey As Integer = -1
+        For Each sv As SheetView In FpSpread1.Sheets
+            If _dicSheetTemplateNo.ContainsKey(sv) Then intKey = _dicSheetTemplateNo(sv)
+            lstKey.Add(intKey)
+        Next
+        Dim lstOrder As List(Of Integer) = Enumerable.Range(0, lstKey.Count).OrderBy(Function(i) lstKey(i)).ToList
+        Dim lstSheet As List(Of SheetView) = lstOrder.Select(Function(i) FpSpread1.Sheets(i)).ToList
+        FpSpread1.Sheets.Clear()
+        For Each sv As SheetView In lstSheet
+            FpSpread1.Sheets.Add(sv)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Printer output by the spread itself ("独自のPrinter出力機能"): every sheet of FpSpread1 goes to the printer with
+    ''' the print settings dispPage_All gave it, after the print dialog. strFilename names the job (the output file
+    ''' name of this run); strMode is the output mode Kaishi runs in.
+    ''' </summary>
+    Private Function Printer出力_GCss(ByVal strFilename As String, ByVal strMode As String) As Boolean
+        Try
+            For i As Integer = 0 To FpSpread1.Sheets.Count - 1
+                Dim printInfo As PrintInfo = FpSpread1.Sheets(i).PrintInfo
+                If printInfo Is Nothing Then printInfo = New PrintInfo
+                printInfo.PrintToPdf = False
+                printInfo.ShowPrintDialog = (i = 0)
+                printInfo.AbortMessage = System.IO.Path.GetFileNameWithoutExtension(strFilename) & " を印刷しています。キャンセルしますか?"
+                FpSpread1.Sheets(i).PrintInfo = printInfo
+            Next
+            FpSpread1.PrintSheet(-1)
+            Return True
+        Catch ex As Exception
+            myEventlog.WriteEntry(strMode & ":" & ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(strMode & ":" & ex.Message, EventLogEntryType.Warning, 1)
+            Return False
+        End Try
+    End Function
+
+End Class

@@ -1,0 +1,163 @@
+Imports H2Classes.Model
+Imports H2Classes.ViewModel
+Imports SkClasses.Common.SkStringMath
+Imports Xunit
+
+''' <summary>
+''' Output keys of the printing part (H2Classes.ViewModel.SeKeisyo) on an in-memory design document: the line
+''' list, the depth and root of a line, and the tables with the lines each holds that the unit-price table
+''' statements walk (明細レコード番号); and the print view model's table list (全表一覧) and the lines of the
+''' level-unit check. H2_Insatu_ViewModel's instance fields read Application.Current (WPF), so it is made without
+''' running its initialisers.
+''' </summary>
+Public Class InnsatuViewModelTests
+
+    Private Shared ReadOnly sd As New SkStringData
+
+    Private Shared Function Line(count As Integer, parent As Integer, kubun As String, name As String) As Row_U000_U040
+        Return New Row_U000_U040 With {.U000_L002_設計書階層カウントNo = count, .U000_L004_設計書階層親No = parent,
+                                       .U040_A006_区分 = kubun, .U040_A011_名称 = name, .U040_M900_M_予備2 = ""}
+    End Function
+
+    ''' <summary>
+    ''' 0 root 10 (直接工事費 of design 1), 1 work type under it, 2 table under that, 3 base price (D) in the table,
+    ''' 4 a line under the expense root 31 that no line holds.
+    ''' </summary>
+    Private Shared Function Document() As List(Of Row_U000_U040)
+        Return New List(Of Row_U000_U040) From {
+            Line(10, 0, "", "本工事費"),
+            Line(100, 10, "A", "土工"),
+            Line(101, 100, "B", "掘削"),
+            Line(102, 101, "D", "普通作業員"),
+            Line(200, 31, "A", "交通誘導")}
+    End Function
+
+    <Fact>
+    Public Sub MakeHyoList_GivesDepthRootKindAndParentOfEachLine()
+        Dim dic As New Dictionary(Of Decimal, String)
+        Assert.True(New SeKeisyo().MakeHyoList(True, dic, Document(), New Dictionary(Of String, Object)))
+
+        Assert.Equal(5, dic.Count)
+        Assert.Equal("0", sd.PrmGet(dic(0), "階層の深さ"))
+        Assert.Equal("1", sd.PrmGet(dic(0), "設計番号"))
+        Assert.Equal("2", sd.PrmGet(dic(2), "階層の深さ"))
+        Assert.Equal("1", sd.PrmGet(dic(2), "親レコードID"))          ' parent by its index in the list
+        Assert.Equal("直工積上", sd.PrmGet(dic(3), "明細種別"))
+        Assert.Equal("掘削", sd.PrmGet(dic(2), "レベル名称"))
+        ' A top line whose root no line holds points at the root number; root 3x is the 経費 side.
+        Assert.Equal("31", sd.PrmGet(dic(4), "親レコードID"))
+        Assert.Equal("経費積上", sd.PrmGet(dic(4), "明細種別"))
+        Assert.Equal("31", sd.PrmGet(dic(4), "設計番号"))
+    End Sub
+
+    <Fact>
+    Public Sub MakeHyoList_WithoutBasePrices_LeavesOutLinesOutsideABCI()
+        Dim dic As New Dictionary(Of Decimal, String)
+        Assert.True(New SeKeisyo().MakeHyoList(False, dic, Document(), Nothing))
+        Assert.False(dic.ContainsKey(3))   ' 区分 D
+        Assert.True(dic.ContainsKey(0))    ' empty 区分 counts as a table line
+        Assert.Equal(4, dic.Count)
+    End Sub
+
+    <Fact>
+    Public Sub LineDepth_FollowsParentsToTheRootNumber()
+        Dim lst = Document()
+        Dim dicIdx = SeKeisyo.IndexByCount(lst)
+        Dim root As Integer
+        Assert.Equal(3, SeKeisyo.LineDepth(lst, dicIdx, 3, root))
+        Assert.Equal(10, root)
+        Assert.Equal(1, SeKeisyo.LineDepth(lst, dicIdx, 4, root))
+        Assert.Equal(31, root)
+        Assert.Equal("経費明細", SeKeisyo.RootKind(21))
+        Assert.Equal(50, SeKeisyo.RootSekkeiNo(21))
+    End Sub
+
+    <Fact>
+    Public Sub MakeKaiso_ListsTheChosenLinesOfEachTableInOrder()
+        Dim lst = Document()
+        Dim dicItiran As New Dictionary(Of Decimal, String)
+        Call New SeKeisyo().MakeHyoList(True, dicItiran, lst, Nothing)
+        dicItiran.Remove(3)                  ' not chosen for output
+        lst.Add(Line(103, 101, "E", "バックホウ"))
+        dicItiran(5) = "階層の深さ=3;明細種別=直工積上;親レコードID=2"
+
+        Dim dicKaiso As New Dictionary(Of Decimal, String)
+        Dim dicHyo As New Dictionary(Of Decimal, String)
+        Assert.True(New SeKeisyo().MakeKaiso(False, dicKaiso, dicHyo, dicItiran, lst, 1, 2, Nothing))
+
+        Assert.False(dicKaiso.ContainsKey(0))                               ' above the start depth
+        Assert.Equal("5", sd.PrmGet(dicHyo(2), "明細レコード番号"))         ' only the chosen line of table 2
+        Assert.Equal("2", sd.PrmGet(dicHyo(1), "明細レコード番号"))
+        Assert.Equal("True", sd.PrmGet(dicKaiso(5), "最終階層"))
+        Assert.Equal("False", sd.PrmGet(dicKaiso(2), "最終階層"))
+        Assert.Equal("バックホウ", sd.PrmGet(dicKaiso(5), "レベル名称"))    ' name filled in from the line
+        Assert.False(dicHyo.ContainsKey(5))
+    End Sub
+
+    <Fact>
+    Public Sub MakeKaiso_KeyThatIsNoLineIndex_Fails()
+        Dim dicItiran As New Dictionary(Of Decimal, String) From {{9, "階層の深さ=1;親レコードID=10"}}
+        Assert.False(New SeKeisyo().MakeKaiso(False, New Dictionary(Of Decimal, String), New Dictionary(Of Decimal, String),
+                                              dicItiran, Document(), 0, 1, Nothing))
+    End Sub
+
+    Private Shared Function NewViewModel() As H2.Innsatu.H2_Insatu_ViewModel
+        Return DirectCast(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(H2.Innsatu.H2_Insatu_ViewModel)), H2.Innsatu.H2_Insatu_ViewModel)
+    End Function
+
+    <Fact>
+    Public Sub TableList_FollowsTheTreeAndAddsRootsNoLineHolds()
+        Dim lst As List(Of H2.Innsatu.ZenhyoList) = Nothing
+        Assert.True(NewViewModel().G2_SS_MakeHyoList(False, Nothing, lst, Document(), "コード:名称/規格", Nothing, Nothing))
+
+        Dim root = lst.Single(Function(z) z.明細種別 IsNot Nothing AndAlso z.明細種別.Contains("ルート"))
+        Assert.Equal(31, root.ID)                                   ' 10 is held by a line, 31 is not
+        Assert.Equal("経費ルートダミー", root.明細種別)
+        Assert.DoesNotContain(lst, Function(z) z.レコードID = "3")  ' base price left out without blnMode
+        Dim lines = lst.Where(Function(z) z.行番号 >= 0).ToList()
+        Assert.Equal(New Integer() {0, 1, 2, 4}, lines.Select(Function(z) z.行番号).ToArray())
+        Assert.Equal(2, lines(2).Level)
+        Assert.Equal("直工積上", lines(2).明細種別)
+        Assert.Equal(":掘削/", lines(2).Text)
+        Assert.Equal("経費積上", lines(3).明細種別)
+    End Sub
+
+    <Fact>
+    Public Sub StackedList_PutsRootsFirstThenTreeOrder()
+        Dim a As New H2.Innsatu.ZenhyoList With {.明細種別 = "直工積上", .階層順 = 1}
+        Dim b As New H2.Innsatu.ZenhyoList With {.明細種別 = "直工ルートダミー", .階層順 = 5}
+        Dim c As New H2.Innsatu.ZenhyoList With {.明細種別 = "経費積上", .階層順 = 0}
+        Dim result = NewViewModel().ZenhyoList_Tumiage_Select(New List(Of H2.Innsatu.ZenhyoList) From {a, b, c})
+        Assert.Equal(New H2.Innsatu.ZenhyoList() {b, c, a}, result.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub LevelCheckLines_ReadFromTheHandedOverParameters()
+        Dim str明細 As String = "U000_L002_設計書階層カウントNo=100;A011_名称=土工;C010_数量=2.5" & vbCrLf & vbCrLf & "A011_名称=掘削;C010_数量=x"
+        Dim lst = NewViewModel().階層単位チェックデータ準備_積算結果(str明細, Nothing)
+        Assert.Equal(2, lst.Count)
+        Assert.Equal(100, lst(0).U000_L002_設計書階層カウントNo)
+        Assert.Equal(2.5D, lst(0).U040_C010_数量)
+        Assert.Equal("掘削", lst(1).U040_A011_名称)
+        Assert.Null(lst(1).U040_C010_数量)                           ' a value that is no number stays empty
+
+        Dim dic As New Dictionary(Of String, Object) From {{"1", New Dictionary(Of String, Object) From {{"A011_名称", "土工"}}}}
+        Assert.Equal("土工", NewViewModel().階層単位チェックデータ準備_発注図書(dic, Nothing).Single().U040_A011_名称)
+    End Sub
+
+    <Fact>
+    Public Sub ComparisonCodeCheck_GroupsTheListedLinesByDetailID()
+        Dim lst = Document()
+        lst(1).U040_A001_明細ID = "A01"
+        lst(4).U040_A001_明細ID = "A01"
+        lst(2).U040_A004_ユーザーID = "U9"
+        Dim dicHyo As New Dictionary(Of Decimal, String)
+        Call New SeKeisyo().MakeHyoList(True, dicHyo, lst, Nothing)
+        Dim vm = DirectCast(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(H2.Innsatu.H2_Insatu_ViewModelCodeTukekae)), H2.Innsatu.H2_Insatu_ViewModelCodeTukekae)
+        Dim dicA004 As New Dictionary(Of String, String)
+        Assert.True(vm.CodeDouituCheck_Jyunbi(lst, dicHyo, dicA004))
+        Assert.Equal("1,4", dicA004("A01"))
+        Assert.Equal("2", dicA004("U9"))      ' no 明細ID: grouped by the user ID
+    End Sub
+
+End Class

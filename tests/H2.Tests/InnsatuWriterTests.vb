@@ -1,0 +1,50 @@
+Imports System.Runtime.Serialization
+Imports FarPoint.Win.Spread
+Imports H2.Innsatu
+Imports Xunit
+
+''' <summary>
+''' The Excel/PDF/printer writer of part 001 (h2_innsatu_ExecelOutPut): its page build (dispPage_All) gives every
+''' output sheet the print settings of the pattern through Innsatu_ViewModel.Excel_Printer_余白_高速化. The form
+''' itself cannot be loaded under Mono (its fields are WPF types), so the settings rule is run on a sheet directly.
+''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor.
+''' </summary>
+Public Class InnsatuWriterTests
+
+    Private Shared Function NewViewModel() As Innsatu_ViewModel
+        Return DirectCast(FormatterServices.GetUninitializedObject(GetType(Innsatu_ViewModel)), Innsatu_ViewModel)
+    End Function
+
+    <Fact>
+    Public Sub PrintSettings_PositiveMarginsZoomAndOneBasedRangeAreApplied()
+        Dim sheet As New SheetView("内訳書")
+        sheet.PrintInfo.Margin.Bottom = 5
+        sheet.PrintInfo.Margin.Left = 6
+        sheet.PrintInfo.Orientation = PrintOrientation.Landscape
+        Dim dic定数 As New Dictionary(Of String, Object) From {
+            {"プリンター_余白上", "12"}, {"プリンター_余白下", "0"}, {"プリンター_余白左", "abc"}, {"プリンター_余白右", "8"}, {"プリンター_縮小率", "90"}}
+
+        Assert.True(NewViewModel().Excel_Printer_余白_高速化(dic定数, sheet, False, 1, 12, 1, 40))
+
+        Dim p As PrintInfo = sheet.PrintInfo
+        Assert.Equal({12, 5, 6, 8}, {p.Margin.Top, p.Margin.Bottom, p.Margin.Left, p.Margin.Right})
+        Assert.Equal(0.9F, p.ZoomFactor, 3)
+        Assert.Equal(FarPoint.Win.Spread.PrintType.CellRange, p.PrintType)
+        Assert.Equal({0, 11, 0, 39}, {p.ColStart, p.ColEnd, p.RowStart, p.RowEnd})
+        Assert.Equal(PrintOrientation.Landscape, p.Orientation)
+    End Sub
+
+    <Fact>
+    Public Sub PrintSettings_TwoPagesPerSheet_PrintPortrait_AndAZoomOutOfRangeKeepsTheSheets()
+        Dim sheet As New SheetView("内訳書")
+        sheet.PrintInfo.ZoomFactor = 0.8F
+        sheet.PrintInfo.Orientation = PrintOrientation.Landscape
+        Dim dic定数 As New Dictionary(Of String, Object) From {{"プリンター_縮小率", "500"}}
+
+        Assert.True(NewViewModel().Excel_Printer_余白_高速化(dic定数, sheet, True, 1, 5, 1, 10))
+
+        Assert.Equal(0.8F, sheet.PrintInfo.ZoomFactor, 3)
+        Assert.Equal(PrintOrientation.Portrait, sheet.PrintInfo.Orientation)
+    End Sub
+
+End Class

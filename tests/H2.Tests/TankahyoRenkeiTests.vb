@@ -1,0 +1,136 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports H2.Tankahyo
+Imports Xunit
+
+''' <summary>
+''' Part 007 (H2.Tankahyo): the modes of H2_SP_Yobidashi.Renkei that open no window and the rules the modes rest on:
+''' condition matching (H2_SP_JyokenJIdo), fraction rules of the parameter center (H2_SP_Keisan) and the party-specific
+''' base prices (H2_SP_HacyusyabetuData). Renkei itself, and the constructors of these classes, first read
+''' Application.Current.Properties (WPF, absent under Mono): a mode is entered at the method Renkei's dispatch calls for
+''' it, and an instance is made without its constructor, holding the loggers Renkei puts into those properties.
+''' </summary>
+Public Class TankahyoRenkeiTests
+
+    Private Shared Function Make(Of T)() As T
+        Dim o As Object = FormatterServices.GetUninitializedObject(GetType(T))
+        For Each f In GetType(T).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+            If f.FieldType Is GetType(SkClasses.Common.SkStringMath.SkStringData) Then f.SetValue(o, New SkClasses.Common.SkStringMath.SkStringData)
+            If f.FieldType Is GetType(SkClasses.Common.SkLog.SKEventLog) Then f.SetValue(o, New SkClasses.Common.SkLog.SKEventLog)
+            If f.FieldType Is GetType(SkClasses.Common.SkLog.SKFileLog) Then f.SetValue(o, New SkClasses.Common.SkLog.SKFileLog With {.strLogFile = IO.Path.Combine(IO.Path.GetTempPath(), "h2tankahyo_test.log")})
+        Next
+        Return DirectCast(o, T)
+    End Function
+
+    ''' <summary>The method Renkei calls for a mode (H2_SP_Yobidashi.2.vb), with the caller's dictionary.</summary>
+    Private Shared Function Mode(ByVal method As String, ParamArray args() As Object) As Object
+        Dim m = GetType(H2_SP_Yobidashi).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic)
+        Return m.Invoke(Make(Of H2_SP_Yobidashi)(), args)
+    End Function
+
+    <Fact>
+    Public Sub Renkei_Tanka_GivesTheBaseUnitPriceCodesOfTheAppliedMaster()
+        Dim codes = Function(master As String) As String()
+                        Dim args() As Object = {New Dictionary(Of String, Object) From {{"適用基準単価", master}}, ""}
+                        Mode("基礎単価コード取得", args)
+                        Return Split(CStr(args(1)), vbCr)
+                    End Function
+        Assert.Equal({"D099000000141000000000", "D081013100000000000000"}, codes("岡山県"))
+        Assert.Equal(7, codes("佐賀県").Length)
+        Assert.Equal("D0999924K0163000000000", codes("川崎市").Last)
+        ' An EH master longer than "EH" gets the 公土研 codes; "EH" alone adds none.
+        Assert.Equal(codes("公土研_標準"), codes("EH東京都"))
+        Assert.Equal(4, codes("EH東京都").Length)
+        Assert.Equal(2, codes("EH").Length)
+    End Sub
+
+    <Fact>
+    Public Sub Renkei_PackageCsvModes_ConvertOnlyTheOtherForm_AndSelectionConditionAlwaysPasses()
+        Dim line As String = String.Join(vbTab, {"B3K00011-422510-00", "1", "歩車道境界ブロック", "", "", "", "", "ブロック種類", "A種"})
+        Dim dic As New Dictionary(Of String, Object) From {{"施工P_非正規化CSV", line}}
+        Assert.True(CBool(Mode("施工P_正規化CSV", dic)))
+        Dim strNormal As String = CStr(dic("施工P_正規化CSV"))
+        Assert.NotEqual("", New SkClasses.Common.SkStringMath.SkStringData().PrmGet(strNormal, "鏡"))
+        Dim j = New H2Classes.Model.H2_SP_Models().Get_SP_keisu(line)
+        Assert.Equal(j.C_code, New SkClasses.Common.SkStringMath.SkStringData().PrmGet(strNormal, "鏡").Split({"[タブ]"}, StringSplitOptions.None)(0))
+        ' Each mode hands the form it does not convert back as it came.
+        Dim same As New Dictionary(Of String, Object) From {{"施工P_非正規化CSV", strNormal}}
+        Mode("施工P_正規化CSV", same)
+        Assert.Equal(strNormal, same("施工P_正規化CSV"))
+        same = New Dictionary(Of String, Object) From {{"施工P_正規化CSV", line}}
+        Mode("施工P_非正規化CSV", same)
+        Assert.Equal(line, same("施工P_非正規化CSV"))
+
+        Dim sel As New Dictionary(Of String, Object)
+        Assert.True(CBool(Mode("選択条件", sel)))
+        Assert.Equal("True", sel("チェック結果"))
+    End Sub
+
+    ' ---- Condition matching: H2_SP_JyokenJIdo ----
+
+    Private Shared Function Hantei(ByVal orderer As String, ByVal title As String, ByVal strPdf As String, ByVal strM900 As String,
+                                   Optional ByVal dic設定 As Dictionary(Of String, Object) = Nothing) As String
+        Return Make(Of H2_SP_JyokenJIdo)().GetHacyuJyokenValue(orderer, "", strPdf, strM900, New List(Of ListClass), 0, 0, title,
+                                                               If(dic設定, New Dictionary(Of String, Object)), New List(Of Jyoken_Meisai))
+    End Function
+
+    <Fact>
+    Public Sub ConditionMatching_NightWorkOfHiroshima_FromTheOrderDocument()
+        ' Not named by the order document: no night work.
+        Assert.Equal("なし", Hantei("広島県", "夜間割増", "施工箇所 市道[改行]規格 A種", ""))
+        ' The document's remark decides before its condition lines.
+        Assert.Equal("あり", Hantei("広島県", "夜間割増", "夜間割増 なし", "PDF備考=夜間割増あり"))
+        ' No title, or an orderer without rules: nothing is matched.
+        Assert.Equal("", Hantei("広島県", "", "", ""))
+        Assert.Equal("", Hantei("大分県", "夜間割増", "", ""))
+    End Sub
+
+    <Fact>
+    Public Sub ConditionMatching_TokyoTakesTheInitialValueOfTheSettings()
+        Dim dic設定 As New Dictionary(Of String, Object) From {{"施工時間帯初期値", "昼間"}}
+        Assert.Equal("昼間", Hantei("東京都_その他", "施工時間帯", "", "", dic設定))
+        Assert.Equal("", Hantei("東京都_その他", "施工時間帯", "", ""))
+    End Sub
+
+    ' ---- Fractions of the parameter center: H2_SP_Keisan ----
+
+    <Fact>
+    Public Sub Fractions_TheRuleOfTheCodeAndCostingDate_RoundsTheValue()
+        Dim k = Make(Of H2_SP_Keisan)()
+        Dim rules As String = "端数処理[コード][開始年月日]2019/10/01[終了年月日][設定値]有効3桁四捨五入[備考]|" &
+                              "端数処理[コード]D0100[開始年月日][終了年月日][設定値]小数第3位切り捨て[備考]"
+        Dim at = Function(d As String) New Dictionary(Of String, Object) From {{"歩掛年月", d}, {"施工Ｐ_明細_単価_端数処理", rules}}
+        ' The code's own rule wins over the rule for every code.
+        Assert.Equal(1.23D, k.CalHasuSyoriFromParameterCenter(at("2020/05/01"), "施工Ｐ_明細_単価_端数処理", "D0100", 1.23456D))
+        Assert.Equal(123D, k.CalHasuSyoriFromParameterCenter(at("2020/05/01"), "施工Ｐ_明細_単価_端数処理", "D0200", 123.456D))
+        ' Outside the rule's period, before the rules apply at all (2018/10/01), or without rules: unchanged.
+        Assert.Equal(123.456D, k.CalHasuSyoriFromParameterCenter(at("2019/05/01"), "施工Ｐ_明細_単価_端数処理", "D0200", 123.456D))
+        Assert.Equal(1.23456D, k.CalHasuSyoriFromParameterCenter(at("2018/04/01"), "施工Ｐ_明細_単価_端数処理", "D0100", 1.23456D))
+        Assert.Equal(1.23456D, k.CalHasuSyoriFromParameterCenter(at("2020/05/01"), "施工Ｐ_賃料_明細_単価_端数処理", "D0100", 1.23456D))
+        ' Full-width digits name the same place; 処理しない keeps the value.
+        Dim one = New Dictionary(Of String, Object) From {{"歩掛年月", "2020/05/01"}, {"K", "端数処理[コード][開始年月日][終了年月日][設定値]小数第１位切り上げ[備考]"}}
+        Assert.Equal(13D, k.CalHasuSyoriFromParameterCenter(one, "K", "D0100", 12.01D))
+        one("K") = "端数処理[コード][開始年月日][終了年月日][設定値]処理しない[備考]"
+        Assert.Equal(12.01D, k.CalHasuSyoriFromParameterCenter(one, "K", "D0100", 12.01D))
+    End Sub
+
+    ' ---- Party-specific data: H2_SP_HacyusyabetuData ----
+
+    <Fact>
+    Public Sub PartyData_HierarchyName_AndTheStandardReplacementRow()
+        Dim h = Make(Of H2_SP_HacyusyabetuData)()
+        ' The first listed name found in the text wins.
+        Assert.Equal("神奈川県", h.get_階層発注者名("神奈川県 横浜市役所 道路局"))
+        Assert.Equal("横浜市役所", h.get_階層発注者名("横浜市役所"))
+        Assert.Equal("", h.get_階層発注者名("大分県"))
+        Assert.Equal("", h.get_階層発注者名(""))
+
+        Dim strData As String = "x"
+        Assert.True(h.追加データ置換_標準(strData, New Dictionary(Of String, Object) From {{"鉄筋工補正自動設定機能使用フラグ", "する"}}))
+        Assert.Equal(vbCrLf & "B0K00231-810010-00[,]t[,]D096050510000000000000[,]t[,]鉄筋工", strData)
+        Assert.True(h.追加データ置換_標準(strData, New Dictionary(Of String, Object) From {{"鉄筋工補正自動設定機能使用フラグ", "しない"}}))
+        Assert.Equal("", strData)
+        Assert.False(h.追加データ置換_標準(strData, New Dictionary(Of String, Object)))
+    End Sub
+
+End Class
