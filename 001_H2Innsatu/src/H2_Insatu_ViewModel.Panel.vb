@@ -132,8 +132,9 @@ Partial Public Class H2_Insatu_ViewModel
     End Function
 
     ''' <summary>
-    ''' Sets the ribbon for the output mode: one report button per template of the pattern (the others hidden) and the
-    ''' output buttons (preview, printer, Excel, PDF) enabled while the pattern has reports.
+    ''' Switches the output mode (RibbonButtonAll: 単独出力 ⇄ 一括出力; in 一括出力 its "_2.png" image, which the report
+    ''' buttons read to toggle their 出力 check) and sets the ribbon for it: one report button per template of the
+    ''' pattern (the others hidden) and the output buttons (preview, printer, Excel, PDF) enabled while it has reports.
     ''' </summary>
     Public Function RibbonButtonAll_Checked(ByVal RibbonGroup_StuturyokuSaki As RibbonGroup, ByVal RibbonButtonAll As RibbonButton,
                                             ByVal RibbonButton_Preview As RibbonButton, ByVal RibbonButton_Printer As RibbonButton,
@@ -141,6 +142,14 @@ Partial Public Class H2_Insatu_ViewModel
                                             ByVal lstTemplateProperty As List(Of TemplateProperty), ByVal Ribbon As Object,
                                             ByVal dicPageKomokuAll As Dictionary(Of String, Object), ByVal Group01_01 As RibbonGroup) As Boolean
         Try
+            Dim blnAll As Boolean = CStr(RibbonButtonAll.Label) <> "一括出力"
+            Dim strImage As String = If(blnAll, "Chohyo_32px_2", "Chohyo_32px_1")
+            Dim rc As New H2Classes.WPF.Design.ResourceManager
+            Dim sd As New SkStringData
+            RibbonButtonAll.Label = If(blnAll, "一括出力", "単独出力")
+            RibbonButtonAll.Tag = sd.PrmSet(sd.PrmSet(CStr(If(RibbonButtonAll.Tag, "")), "LargeImageSource=" & strImage & ".png"), "SmallImageSource=" & strImage & ".png")
+            RibbonButtonAll.LargeImageSource = rc.CreateBitmapSource(strImage)
+            RibbonButtonAll.SmallImageSource = rc.CreateBitmapSource(strImage)
             Dim intCount As Integer = If(lstTemplateProperty Is Nothing, 0, lstTemplateProperty.Count)
             For i As Integer = 0 To 9
                 Dim btn As RibbonButton = CyohyoButton(Ribbon, i)

@@ -1,7 +1,10 @@
-' Waits for 005's VB6_Kihon / VB6_Innsatu to be in the build (see README, "Left out of the build"); then rename to .vb.
 Imports Xunit
 Imports H2.Sekisan
 
+''' <summary>
+''' Part 005's COM entry class VB6_Kihon as its VB6 host calls it. VB6_Innsatu holds a window-typed field, so
+''' Mono (no WPF) cannot load it and its modes have no test here.
+''' </summary>
 Public Class SekisanComTests
 
     ''' <summary>

@@ -3,8 +3,8 @@ Imports Xunit
 Imports H2.Sekisan
 
 ''' <summary>
-''' Part 005 (H2.Sekisan): the start chain's stages that need no WPF type (ApplicationSub) and the dictionary
-''' hand-over the COM entry classes (VB6_Innsatu / VB6_Kihon) make with their VB6 host.
+''' Part 005 (H2.Sekisan): the start chain's stages that need no WPF type (ApplicationSub). The COM entry
+''' classes' tests are in SekisanComTests.
 ''' </summary>
 Public Class SekisanTests
 
@@ -53,62 +53,6 @@ Public Class SekisanTests
             If IO.File.Exists(file) Then IO.File.Delete(file)
         End Try
         Assert.Equal("ct.ini", IO.Path.GetFileName(ApplicationSub.IniFilePath))
-    End Sub
-
-    ''' <summary>
-    ''' The COM hand-over of Show_Innsatu(Scripting.Dictionary) / Show_Kihon(Scripting.Dictionary): the host's
-    ''' Scripting.Dictionary becomes a Dictionary(Of String, Object) (keys as text), the mode writes its results
-    ''' into it, and on the way back the caller's variable gets a new Scripting.Dictionary with every entry while
-    ''' the old one is emptied.
-    ''' </summary>
-    <Fact>
-    Public Sub ScriptingDictionaryRoundTripCarriesResultsBack()
-        Dim skDic As New SkClasses.Common.Dictionary
-        Dim sdicPrm As New Scripting.Dictionary
-        sdicPrm.Add("モード", "コードのソート")
-        sdicPrm.Add("ProKubu", 13)
-        sdicPrm.Add(5, "数値キー")
-        Dim hostRef = sdicPrm
-
-        Dim dicPrm As Dictionary(Of String, Object) = skDic.ConvertFromScriptingDictionary(sdicPrm)
-        Assert.Equal("コードのソート", skDic.ValueGet(dicPrm, "モード", ""))
-        Assert.Equal(13, dicPrm("ProKubu"))
-        Assert.Equal("数値キー", dicPrm("5"))
-
-        ' the mode's result goes into the dictionary
-        skDic.ValueSet(dicPrm, "innsaturesult", "OK")
-
-        ' Finally block of Show_Innsatu(Scripting.Dictionary)
-        With sdicPrm
-            sdicPrm = skDic.ConvertToScriptingDictionary(dicPrm)
-            .RemoveAll()
-        End With
-
-        Assert.Equal(0, hostRef.Count)
-        Assert.Equal(4, sdicPrm.Count)
-        Assert.Equal("OK", sdicPrm("innsaturesult"))
-        Assert.Equal("コードのソート", sdicPrm("モード"))
-    End Sub
-
-    ''' <summary>
-    ''' Show_Kihon mode IN_JidouPrmHosyu hands the design's parameter text ("引渡変数") to the automatic parameter
-    ''' maintenance and takes the text back: each key once with its first value, entries without a key dropped;
-    ''' a text without entries is refused and left as it was.
-    ''' </summary>
-    <Fact>
-    Public Sub JidouPrmHosyuRewritesTheParameterText()
-        Dim d As String = SkClasses.Common.SkStringMath.SkStringData.DefaultDelimita
-        Dim strText As String = "A=1" & d & "B=2" & d & "A=3" & d & "=x" & d & "ohne"
-        Assert.True(New IN_JidouPrmHosyu.H2_IN_ViewModel().kaishi(strText))
-        Dim entries = SkClasses.Common.SkStringMath.SkStringData.PrmToDictionary(strText)
-        Assert.Equal({"A", "B"}, entries.Keys.ToArray)
-        Assert.Equal("1", entries("A"))
-        Assert.Equal("2", entries("B"))
-
-        Dim empty As String = "ohne"
-        Assert.False(New IN_JidouPrmHosyu.H2_IN_ViewModel().kaishi(empty))
-        Assert.Equal("ohne", empty)
-        Assert.False(New IN_JidouPrmHosyu.H2_IN_ViewModel().kaishi(""))
     End Sub
 
 End Class

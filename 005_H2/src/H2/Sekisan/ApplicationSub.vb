@@ -153,19 +153,19 @@ Namespace H2.Sekisan
         ''' <summary>
         ''' COM side: the host's program kind (ProKubu) is taken over, as the callers also do after this call, and the
         ''' protection is run here, before the work (the callers' note: the protect class must be read first). The
-        ''' licence check's result is returned; the reason of a refusal is in StartupMessage.
+        ''' callers go on with the work after this call, so a refused licence check throws (its reason also in
+        ''' StartupMessage): the work of the call ends in its Catch.
         ''' </summary>
         Public Function VB6_Application_Startup_Protect(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
             Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
-            If protect Is Nothing Then Return False
             Dim kubu As Integer
-            If gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
+            If protect IsNot Nothing AndAlso gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
                 protect.ProKubu = kubu
             End If
             Dim msg As String = ""
             If Check_Protect(protect, msg) = False Then
                 StartupMessage = msg
-                Return False
+                Throw New ApplicationException(msg)
             End If
             Return True
         End Function

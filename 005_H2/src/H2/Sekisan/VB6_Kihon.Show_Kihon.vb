@@ -107,7 +107,12 @@ Namespace H2.Sekisan
             Global_Variable.Program_Kubu = CInt(dic.ValueGet(gdicPrm, "ProKubu", 0))
             Global_Variable.Program_Mode = CInt(dic.ValueGet(gdicPrm, "ProMode", 2))
             Gloval_Protect = TryCast(System.Windows.Application.Current.Properties("protect"), SkProtection.SkProtection.SkProtection_GI)
-            cApp.VB6_Application_Startup_Protect(gdicPrm)
+            Try
+                cApp.VB6_Application_Startup_Protect(gdicPrm)
+            Catch ex As ApplicationException
+                dic.ValueSet(gdicPrm, "errormessage", cApp.StartupMessage)
+                Return False
+            End Try
             cApp.Application_Startup_Variable()
             If cApp.VB6_Application_Startup_Data(gdicPrm) = False Then
                 dic.ValueSet(gdicPrm, "errormessage", cApp.StartupMessage)
