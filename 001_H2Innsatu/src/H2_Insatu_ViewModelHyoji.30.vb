@@ -79,28 +79,4 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         Return True
     End Function
 
-    ''' <summary>
-    ''' 広島版 様式１（表紙）プレビュー: shows the cover template (strNo, normally 1) in the settings control, as
-    ''' Disp_Sonota_Hiroshima does for the other Hiroshima sheets, and hands its grid back through gcss.
-    ''' </summary>
-    Public Function Disp_Hyoshi_Hiroshima(strNo As String, recTemplateProperty As TemplateProperty,
-                                          dic設定値 As Dictionary(Of String, Object),
-                                          dic帳票 As Dictionary(Of String, Object),
-                                          dic定数 As Dictionary(Of String, Object),
-                                          ByRef dic基本項目 As Dictionary(Of String, String),
-                                          ByRef dic追加項目 As Dictionary(Of String, String),
-                                          strパターンID As String,
-                                          strTemplateID() As String,
-                                          strWorkExcelFileFullPath As String,
-                                          strTemplateExcelFileWorkPath As String,
-                                          ByRef gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid,
-                                          lstU000_U040_Kijyun As List(Of Row_U000_U040),
-                                          lstU000_U040_Taisyo As List(Of Row_U000_U040),
-                                          HyoshiMode As HyoshiMode,
-                                          ByRef H2_InsatuSttei_UC1 As H2.Innsatu.g) As Boolean
-        Return Disp_Sonota_Hiroshima(strNo, recTemplateProperty, dic設定値, dic帳票, dic定数, dic基本項目, dic追加項目, strパターンID, strTemplateID,
-                                     strWorkExcelFileFullPath, strTemplateExcelFileWorkPath, gcss, lstU000_U040_Kijyun, lstU000_U040_Taisyo,
-                                     HyoshiMode, H2_InsatuSttei_UC1)
-    End Function
-
 End Class

@@ -288,7 +288,7 @@ Partial Public Class d
                     If GcSS_Hiroshima_Hyoshi.Visibility <> Windows.Visibility.Visible Then
                         GcSS_Hiroshima_Hyoshi.Visibility = Windows.Visibility.Visible
                     End If
-                    If linevm.Disp_Hyoshi_Hiroshima(1, c_hyoujo, _dic設定値, _dic帳票, _dic定数, _dic基本項目, _dic追加項目, _パターンID, _strTemplateID, gstrWorkExcelFileFullPath,
+                    If linevm.Disp_Sonota_Hiroshima(1, c_hyoujo, _dic設定値, _dic帳票, _dic定数, _dic基本項目, _dic追加項目, _パターンID, _strTemplateID, gstrWorkExcelFileFullPath,
                                                 _strTemplateExcelFileWorkPath, GcSS_Hiroshima_Hyoshi, _lstU000_U040_Kijyun, _lstU000_U040_Taisyo,
                                                 H2_Insatu_ViewModelHyoji.HyoshiMode.Preview, _H2_InsatuSttei_UC1_Hiroshima) Then
 

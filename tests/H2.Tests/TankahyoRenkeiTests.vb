@@ -53,6 +53,11 @@ Public Class TankahyoRenkeiTests
         Assert.NotEqual("", New SkClasses.Common.SkStringMath.SkStringData().PrmGet(strNormal, "鏡"))
         Dim j = New H2Classes.Model.H2_SP_Models().Get_SP_keisu(line)
         Assert.Equal(j.C_code, New SkClasses.Common.SkStringMath.SkStringData().PrmGet(strNormal, "鏡").Split({"[タブ]"}, StringSplitOptions.None)(0))
+        ' And back: the normalised form gives the 物調 line of the same condition.
+        Dim back As New Dictionary(Of String, Object) From {{"施工P_正規化CSV", strNormal}}
+        Assert.True(CBool(Mode("施工P_非正規化CSV", back)))
+        Dim j2 = New H2Classes.Model.H2_SP_Models().Get_SP_keisu(CStr(back("施工P_非正規化CSV")))
+        Assert.Equal({j.C_code, j.J1_name, j.J1_data}, {j2.C_code, j2.J1_name, j2.J1_data})
         ' Each mode hands the form it does not convert back as it came.
         Dim same As New Dictionary(Of String, Object) From {{"施工P_非正規化CSV", strNormal}}
         Mode("施工P_正規化CSV", same)
