@@ -1,7 +1,8 @@
 Namespace My
     ''' <summary>
-    ''' My.Computer for this part (MyType Custom makes none): the part calls
-    ''' My.Computer.FileSystem.CreateDirectory (work, preview and settings folders).
+    ''' My.Computer for an assembly built with MyType Custom, which makes none: 001 (work, preview and settings
+    ''' folders), 007 and SkClasses (003's SkXmlSerializer) call My.Computer.FileSystem.CreateDirectory; 007 and
+    ''' SkClasses link this file.
     ''' </summary>
     <Global.Microsoft.VisualBasic.HideModuleName()>
     Friend Module MyComputerExtension
