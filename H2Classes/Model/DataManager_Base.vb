@@ -276,6 +276,17 @@ Namespace H2Classes.Model
             Return SelectRows(Of TRow)(table, Function(r As TRow) m(r), WhereOf(table, codes), values)
         End Function
 
+        ''' <summary>The first row Lookup gives (row unchanged on an error); False when there is none.</summary>
+        Protected Function FirstRow(Of TRow As DataRow)(ByVal table As DataTable, ByRef row As TRow, ByVal codes As String(), ByVal ParamArray values As Object()) As Boolean
+            Dim lst As List(Of TRow) = Nothing
+            If Not Run(Function()
+                           lst = Lookup(Of TRow)(table, codes, values)
+                           Return True
+                       End Function) Then Return False
+            row = lst.FirstOrDefault()
+            Return row IsNot Nothing
+        End Function
+
         ''' <summary>FillTable with [col] = ? conditions for the codes.</summary>
         Protected Function FillBy(ByVal table As DataTable, ByVal codes As String(), ByVal blnClear As Boolean, ByVal ParamArray values As Object()) As Boolean
             Return FillTable(table, If(codes.Length = 0, Nothing, WhereOf(table, codes)), Nothing, blnClear, values)

@@ -34,13 +34,7 @@ Namespace H2Classes.Model
 
         ''' <summary>The T330 row of (領域区分 L000, Form A000, Index I000, KeyName A001); False when there is none.</summary>
         Public Function GetRow_T330_L000_A000_I000_A001(ByVal ds As DataSet_Gakusyu, ByRef row As DataSet_Gakusyu.T330Row, ByVal L000 As Integer, ByVal A000 As String, ByVal I000 As Short, ByVal A001 As String) As Boolean
-            Dim lst As List(Of DataSet_Gakusyu.T330Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Gakusyu.T330Row)(ds.T330, New String() {"L000", "A000", "I000", "A001"}, L000, A000, I000, A001)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T330, row, {"L000", "A000", "I000", "A001"}, L000, A000, I000, A001)
         End Function
 
         Public Function Add_T330(ByVal ds As DataSet_Gakusyu, ByVal row As DataSet_Gakusyu.T330Row) As Boolean

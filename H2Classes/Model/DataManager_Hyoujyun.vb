@@ -127,23 +127,11 @@ Namespace H2Classes.Model
 
 #Region "GetRow / GetList (rows of the DataSet; loaded when none is there yet)"
         Public Function GetRow_T131_L000_L001(ByVal ds As DataSet_Hyoujyun, ByRef row As DataSet_Hyoujyun.T131Row, ByVal L000 As Integer, ByVal L001 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Hyoujyun.T131Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Hyoujyun.T131Row)(ds.T131, New String() {"L000", "L001"}, L000, L001)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T131, row, {"L000", "L001"}, L000, L001)
         End Function
 
         Public Function Get_T182_L000_A000_I000_A001_L001(ByVal ds As DataSet_Hyoujyun, ByRef row As DataSet_Hyoujyun.T182Row, ByVal L000 As Integer, ByVal A000 As String, ByVal I000 As Short, ByVal A001 As String, ByVal L001 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Hyoujyun.T182Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Hyoujyun.T182Row)(ds.T182, New String() {"L000", "A000", "I000", "A001", "L001"}, L000, A000, I000, A001, L001)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T182, row, {"L000", "A000", "I000", "A001", "L001"}, L000, A000, I000, A001, L001)
         End Function
 
         ''' <summary>Rows whose L000 lies from intL000以上 to intL000以下.</summary>

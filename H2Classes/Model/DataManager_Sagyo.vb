@@ -48,33 +48,15 @@ Namespace H2Classes.Model
 
 #Region "GetRow / GetList (rows of the DataSet)"
         Public Function GetRow_U030_L000(ByVal ds As DataSet_Sagyo, ByRef row As DataSet_Sagyo.U030Row, ByVal L000 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sagyo.U030Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sagyo.U030Row)(ds.U030, {"L000"}, L000)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.U030, row, {"L000"}, L000)
         End Function
 
         Public Function GetRow_U031_L000_L001(ByVal ds As DataSet_Sagyo, ByRef row As DataSet_Sagyo.U031Row, ByVal L000 As Integer, ByVal L001 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sagyo.U031Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sagyo.U031Row)(ds.U031, {"L000", "L001"}, L000, L001)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.U031, row, {"L000", "L001"}, L000, L001)
         End Function
 
         Public Function GetRow_U040_L000_L001_L002(ByVal ds As DataSet_Sagyo, ByRef row As DataSet_Sagyo.U040Row, ByVal L000 As Integer, ByVal L001 As Integer, ByVal L002 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sagyo.U040Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sagyo.U040Row)(ds.U040, {"L000", "L001", "L002"}, L000, L001, L002)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.U040, row, {"L000", "L001", "L002"}, L000, L001, L002)
         End Function
 
         ''' <summary>The U042 row of one condition item (A001) of a detail; False when there is none.</summary>

@@ -62,33 +62,15 @@ Namespace H2Classes.Model
 
 #Region "GetRow / GetList (rows of the DataSet)"
         Public Function GetRow_T030_L000(ByVal ds As DataSet_Sekkeisyo, ByRef row As DataSet_Sekkeisyo.T030Row, ByVal L000 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sekkeisyo.T030Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sekkeisyo.T030Row)(ds.T030, {"L000"}, L000)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T030, row, {"L000"}, L000)
         End Function
 
         Public Function GetRow_T031_L000_L001(ByVal ds As DataSet_Sekkeisyo, ByRef row As DataSet_Sekkeisyo.T031Row, ByVal L000 As Integer, ByVal L001 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sekkeisyo.T031Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sekkeisyo.T031Row)(ds.T031, {"L000", "L001"}, L000, L001)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T031, row, {"L000", "L001"}, L000, L001)
         End Function
 
         Public Function GetRow_T040_L000_L001_L002(ByVal ds As DataSet_Sekkeisyo, ByRef row As DataSet_Sekkeisyo.T040Row, ByVal L000 As Integer, ByVal L001 As Integer, ByVal L002 As Integer) As Boolean
-            Dim lst As List(Of DataSet_Sekkeisyo.T040Row) = Nothing
-            If Not Run(Function()
-                           lst = Lookup(Of DataSet_Sekkeisyo.T040Row)(ds.T040, {"L000", "L001", "L002"}, L000, L001, L002)
-                           Return True
-                       End Function) Then Return False
-            row = lst.FirstOrDefault()
-            Return row IsNot Nothing
+            Return FirstRow(ds.T040, row, {"L000", "L001", "L002"}, L000, L001, L002)
         End Function
 
         ''' <summary>The T042 row of one condition item (A001) of a detail; False when there is none.</summary>
