@@ -307,8 +307,8 @@ Partial Public Class d
         End If
 
         ' While Group01_04 is visible, a close request only ends that view through Keihimeisai
-        ' with "終了". The close is cancelled, so the window stays open and the three exit
-        ' buttons are enabled again.
+        ' with "終了". The close is cancelled, so the window stays open and it and the three exit
+        ' buttons are enabled again. The group is shown only in that view (it starts collapsed).
         If Group01_04.Visibility = Visibility.Visible Then
             Dim intRow As Integer = GcSSTeigi.ActiveRowIndex
             Keihimeisai(intRow, "終了")
@@ -316,6 +316,7 @@ Partial Public Class d
             RibbonButton_Syuryo.IsEnabled = True
             RibbonButton_Syuryo_CodeTukekae.IsEnabled = True
             RibbonButton_Syuryo_CodeTikan.IsEnabled = True
+            Me.IsEnabled = True
             Exit Sub
         End If
 

@@ -24,12 +24,8 @@ Partial Public Class H2_Insatu_ViewModel
 
     ''' <summary>
     ''' Loads design document intSekeisyoNo (Read_Sekeisyo in print mode, from the design database or the work
-    ''' database by blnSekkeisyo_Data) and splits its lines by estimate: the base estimate (intSekisanNo(0), else the
-    ''' first estimate of the document) into lstU000_U040_Kijyun and the compared one (intSekisanNo(1)) into
-    ''' lstU000_U040_Taisyo; with 基準枠 2 the two swap. int積算検索実指示 gets the estimate numbers used. The offsets of
-    ''' the 高度化 estimates are applied (Load_Sekeisyo_Sub). dicL005 gets, for each 設計書階引用ID, the indexes of the
-    ''' base lines that share it ("i,j,..") and, under ID + 1000000, those of the compared lines. recU030_Kijyun gets the
-    ''' document's header row. The Hiroshima flag (its tab is open) loads the same lines.
+    ''' database by blnSekkeisyo_Data), takes its lines (recU030_Kijyun gets the document's header row) and splits them
+    ''' by estimate (Load_Sekeisyo_Kijyun_Taisyo). The Hiroshima flag (its tab is open) loads the same lines.
     ''' </summary>
     Public Function Load_Sekeisyo(ByVal intSekeisyoNo As Integer, ByVal int基準枠 As Integer, ByVal intSekisanNo() As Integer,
                                   ByRef int積算検索実指示() As Integer, ByRef recU030_Kijyun As Object,
@@ -61,38 +57,7 @@ Partial Public Class H2_Insatu_ViewModel
             End If
             RaiseEvent ProgressBaer_changed(60, "60%")
 
-            Dim lstSekisanNo As List(Of Integer) = lstAll.Where(Function(r) r.U040_L001_積算No.HasValue).Select(Function(r) r.U040_L001_積算No.Value).Distinct().OrderBy(Function(n) n).ToList()
-            If int積算検索実指示 Is Nothing OrElse int積算検索実指示.Length < 2 Then int積算検索実指示 = New Integer() {-1, -1}
-            Dim intNo0 As Integer = If(intSekisanNo IsNot Nothing AndAlso intSekisanNo.Length > 0 AndAlso intSekisanNo(0) > -1, intSekisanNo(0), If(lstSekisanNo.Count > 0, lstSekisanNo(0), -1))
-            Dim intNo1 As Integer = If(intSekisanNo IsNot Nothing AndAlso intSekisanNo.Length > 1, intSekisanNo(1), -1)
-            int積算検索実指示(0) = intNo0
-            int積算検索実指示(1) = intNo1
-
-            Dim lst0 As List(Of Row_U000_U040) = lstAll.Where(Function(r) r.U040_L001_積算No.GetValueOrDefault(-1) = intNo0).ToList()
-            Dim lst1 As List(Of Row_U000_U040) = If(intNo1 > -1, lstAll.Where(Function(r) r.U040_L001_積算No.GetValueOrDefault(-1) = intNo1).ToList(), New List(Of Row_U000_U040))
-            Load_Sekeisyo_Sub(lst0)
-            Load_Sekeisyo_Sub(lst1)
-            lstU000_U040_Kijyun.Clear()
-            lstU000_U040_Taisyo.Clear()
-            If int基準枠 = 2 AndAlso lst1.Count > 0 Then
-                lstU000_U040_Kijyun.AddRange(lst1)
-                lstU000_U040_Taisyo.AddRange(lst0)
-            Else
-                lstU000_U040_Kijyun.AddRange(lst0)
-                lstU000_U040_Taisyo.AddRange(lst1)
-            End If
-
-            dicL005.Clear()
-            For Each pair In {New With {.lst = lstU000_U040_Kijyun, .add = 0}, New With {.lst = lstU000_U040_Taisyo, .add = 1000000}}
-                For i As Integer = 0 To pair.lst.Count - 1
-                    If Not pair.lst(i).U000_L005_設計書階引用ID.HasValue Then Continue For
-                    Dim key As Integer = pair.lst(i).U000_L005_設計書階引用ID.Value + pair.add
-                    dicL005(key) = If(dicL005.ContainsKey(key), dicL005(key) & ",", "") & i.ToString
-                Next
-            Next
-            Dim dic As New SkClasses.Common.Dictionary
-            dic.ValueSet(dic定数, "設計書No", L000)
-            dic.ValueSet(dic定数, "積算No", intNo0)
+            Load_Sekeisyo_Kijyun_Taisyo(lstAll, L000, int基準枠, intSekisanNo, int積算検索実指示, lstU000_U040_Kijyun, lstU000_U040_Taisyo, dic定数, dicL005)
             RaiseEvent ProgressBaer_changed(100, "100%")
             Return True
         Catch ex As Exception
@@ -101,6 +66,57 @@ Partial Public Class H2_Insatu_ViewModel
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Splits the lines lstAll of design document L000 by estimate: the base estimate (intSekisanNo(0), else the first
+    ''' estimate of the document) into lstU000_U040_Kijyun and the compared one (intSekisanNo(1), none for -1) into
+    ''' lstU000_U040_Taisyo; with 基準枠 2 the two swap. int積算検索実指示 gets the estimate numbers used. The offsets of
+    ''' the 高度化 estimates are applied (Load_Sekeisyo_Sub). dicL005 gets, for each 設計書階引用ID, the indexes of the
+    ''' base lines that share it ("i,j,..") and, under ID + 1000000, those of the compared lines. dic定数 gets 設計書No,
+    ''' 積算No, 基準枠, 基準積算 (the estimate of the base lines) and 積算枠1/積算枠2 (the estimate numbers, "使用しない" for
+    ''' none), as GetSekisamMode writes them and the Option settings read them.
+    ''' </summary>
+    Public Sub Load_Sekeisyo_Kijyun_Taisyo(ByVal lstAll As List(Of Row_U000_U040), ByVal L000 As Integer, ByVal int基準枠 As Integer,
+                                          ByVal intSekisanNo() As Integer, ByRef int積算検索実指示() As Integer,
+                                          ByVal lstU000_U040_Kijyun As List(Of Row_U000_U040), ByVal lstU000_U040_Taisyo As List(Of Row_U000_U040),
+                                          ByVal dic定数 As Dictionary(Of String, Object), ByVal dicL005 As Dictionary(Of Integer, String))
+        Dim lstSekisanNo As List(Of Integer) = lstAll.Where(Function(r) r.U040_L001_積算No.HasValue).Select(Function(r) r.U040_L001_積算No.Value).Distinct().OrderBy(Function(n) n).ToList()
+        If int積算検索実指示 Is Nothing OrElse int積算検索実指示.Length < 2 Then int積算検索実指示 = New Integer() {-1, -1}
+        Dim intNo0 As Integer = If(intSekisanNo IsNot Nothing AndAlso intSekisanNo.Length > 0 AndAlso intSekisanNo(0) > -1, intSekisanNo(0), If(lstSekisanNo.Count > 0, lstSekisanNo(0), -1))
+        Dim intNo1 As Integer = If(intSekisanNo IsNot Nothing AndAlso intSekisanNo.Length > 1, intSekisanNo(1), -1)
+        int積算検索実指示(0) = intNo0
+        int積算検索実指示(1) = intNo1
+
+        Dim lst0 As List(Of Row_U000_U040) = lstAll.Where(Function(r) r.U040_L001_積算No.GetValueOrDefault(-1) = intNo0).ToList()
+        Dim lst1 As List(Of Row_U000_U040) = If(intNo1 > -1, lstAll.Where(Function(r) r.U040_L001_積算No.GetValueOrDefault(-1) = intNo1).ToList(), New List(Of Row_U000_U040))
+        Load_Sekeisyo_Sub(lst0)
+        Load_Sekeisyo_Sub(lst1)
+        lstU000_U040_Kijyun.Clear()
+        lstU000_U040_Taisyo.Clear()
+        If int基準枠 = 2 AndAlso lst1.Count > 0 Then
+            lstU000_U040_Kijyun.AddRange(lst1)
+            lstU000_U040_Taisyo.AddRange(lst0)
+        Else
+            lstU000_U040_Kijyun.AddRange(lst0)
+            lstU000_U040_Taisyo.AddRange(lst1)
+        End If
+
+        dicL005.Clear()
+        For Each pair In {New With {.lst = lstU000_U040_Kijyun, .add = 0}, New With {.lst = lstU000_U040_Taisyo, .add = 1000000}}
+            For i As Integer = 0 To pair.lst.Count - 1
+                If Not pair.lst(i).U000_L005_設計書階引用ID.HasValue Then Continue For
+                Dim key As Integer = pair.lst(i).U000_L005_設計書階引用ID.Value + pair.add
+                dicL005(key) = If(dicL005.ContainsKey(key), dicL005(key) & ",", "") & i.ToString
+            Next
+        Next
+        Dim dic As New SkClasses.Common.Dictionary
+        dic.ValueSet(dic定数, "設計書No", L000)
+        dic.ValueSet(dic定数, "積算No", intNo0)
+        dic.ValueSet(dic定数, "基準枠", int基準枠)
+        dic.ValueSet(dic定数, "基準積算", If(int基準枠 = 2 AndAlso lst1.Count > 0, intNo1, intNo0))
+        dic.ValueSet(dic定数, "積算枠1", If(intNo0 = -1, "使用しない", intNo0.ToString))
+        dic.ValueSet(dic定数, "積算枠2", If(intNo1 = -1, "使用しない", intNo1.ToString))
+    End Sub
 
     ''' <summary>The ribbon button of the report at intNo (RibbonButton01_&lt;intNo+5&gt;_04) in the 帳票 group.</summary>
     Private Function CyohyoButton(ByVal Ribbon As Object, ByVal intNo As Integer) As RibbonButton

@@ -54,8 +54,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' <summary>
     ''' Rebuilds the template list of a report pattern: one TemplateProperty per template entry (dictionary value) of
     ''' dic帳票パターン, in its order, filled by set帳票パターン同期, as H2_Insatu_ViewModelPatern does for its list; their
-    ''' IDs go to strTemplateID (in the same order, other slots emptied). Text entries (パターン名, 定義情報 ...) are not
-    ''' templates.
+    ''' IDs go to strTemplateID (strTemplateID_Set). Text entries (パターン名, 定義情報 ...) are not templates.
     ''' </summary>
     Public Sub lstTemplateproperty_Set(ByVal dic帳票パターン As Dictionary(Of String, Object), ByRef strTemplateID() As String,
                                        ByRef lstTemplateProperty As List(Of TemplateProperty), ByVal Ribbon As Object,
@@ -72,9 +71,17 @@ Partial Public Class H2_Insatu_ViewModel
             End If
             lstTemplateProperty.Add(recTemplateProperty)
         Next
+        strTemplateID_Set(strTemplateID, lstTemplateProperty)
+    End Sub
+
+    ''' <summary>
+    ''' The template IDs of lstTemplateProperty into strTemplateID, in the same order (at least 11 slots); the other
+    ''' slots hold "0", the empty-slot mark the output loop (d.4 Disp_Preview) skips.
+    ''' </summary>
+    Public Sub strTemplateID_Set(ByRef strTemplateID() As String, ByVal lstTemplateProperty As List(Of TemplateProperty))
         If strTemplateID Is Nothing OrElse strTemplateID.Length < lstTemplateProperty.Count Then ReDim Preserve strTemplateID(Math.Max(10, lstTemplateProperty.Count - 1))
         For i As Integer = 0 To strTemplateID.Length - 1
-            strTemplateID(i) = If(i < lstTemplateProperty.Count, lstTemplateProperty(i).テンプレートID, Nothing)
+            strTemplateID(i) = If(i < lstTemplateProperty.Count, lstTemplateProperty(i).テンプレートID, "0")
         Next
     End Sub
 

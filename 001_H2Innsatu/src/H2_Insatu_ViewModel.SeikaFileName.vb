@@ -11,7 +11,11 @@ Partial Public Class H2_Insatu_ViewModel
     ''' </summary>
     Public Function get_SeikaFileNameString(intNo As Integer, lstTemplateProperty As List(Of TemplateProperty), dic基本項目 As Dictionary(Of String, String), strパターンID As String) As String
         Dim str工事名 As String = ""
-        If dic基本項目 IsNot Nothing AndAlso dic基本項目.ContainsKey("工事名1") Then str工事名 = dic基本項目("工事名1")
+        If dic基本項目 IsNot Nothing AndAlso dic基本項目.ContainsKey("工事名1") Then
+            ' The item is stored as "項目値=…;属性=…;タイプ=…": its 項目値 is the name, as the window title takes it.
+            Dim sd As New SkClasses.Common.SkStringMath.SkStringData
+            str工事名 = Replace(sd.KeywordHenkanToKey(sd.PrmGet(dic基本項目("工事名1"), "項目値")), vbCrLf, " ")
+        End If
         Dim strName As String = If(String.IsNullOrWhiteSpace(str工事名), If(strパターンID, ""), str工事名.Trim)
         If intNo >= 0 AndAlso lstTemplateProperty IsNot Nothing AndAlso intNo < lstTemplateProperty.Count Then
             Dim strTemplate As String = lstTemplateProperty(intNo).テンプレート名

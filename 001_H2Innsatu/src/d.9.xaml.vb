@@ -294,7 +294,7 @@ Partial Public Class d
             dicFukaCode = New Dictionary(Of Decimal, String)
             Dim P0001 As New TemplateProperty
             '帳票データ作成 -------------------------------------------------------------------------
-            P0001.帳票種類 = H2Classes_Enum.PrintType.工種別内訳形式 ' 見積書 (the breakdown form, kind 1)
+            P0001.帳票種類 = PrintType.見積書
 
             Dim clsSeKeisyo As H2Classes.ViewModel.SeKeisyo = New H2Classes.ViewModel.SeKeisyo ''出力する経費を判断して、負荷コードを取得する処理を共通化したためインスタンスを作成
             clsSeKeisyo.MakeDicItiran(dicFukaCode, Me.GcSS_00, "経費明細金額0円行の出力=出力しない", _dicL002_L003, _lstU000_U040_Taisyo, _dic定数)

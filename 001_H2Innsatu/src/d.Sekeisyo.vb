@@ -7,8 +7,9 @@ Imports H2Classes.Model
 Partial Public Class d
 
     ''' <summary>
-    ''' Loads the estimate's lines into lstU000_U040_Kijyun (and the compared estimate's into lstU000_U040_Taisyo)
-    ''' through H2_Insatu_ViewModel.Load_Sekeisyo, unless a list already holds lines, then fills dicL002_L003:
+    ''' Loads the estimate's lines into lstU000_U040_Kijyun through H2_Insatu_ViewModel.Load_Sekeisyo, unless a list
+    ''' already holds lines: as the comparison window does, intSekisanNo(0) is the estimate dic定数 names (積算No),
+    ''' intSekisanNo(1) is -1 (none compared) and 基準枠 is 1 unless dic定数 names one. Then it fills dicL002_L003:
     ''' 設計書階層カウントNo of each base line -> index of the compared line with that number, -1 when it has none
     ''' (H2_Insatu_ViewModelHyoji reads the compared line by it). A failed load is reported and still returns True,
     ''' as in the comparison window.
@@ -22,8 +23,11 @@ Partial Public Class d
         Try
             If lstU000_U040_Kijyun.Count = 0 AndAlso lstU000_U040_Taisyo.Count = 0 Then
                 AddHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
+                Dim dic As New SkClasses.Common.Dictionary
+                intSekisanNo(0) = CInt(dic.ValueGet(dic定数, "積算No", 0))
+                intSekisanNo(1) = -1
                 Dim int積算検索実指示 As Integer() = New Integer() {-1, -1}
-                If _H2_Insatu_ViewModel1.Load_Sekeisyo(intSekeisyoNo, CInt(dic定数("基準枠")), intSekisanNo, int積算検索実指示,
+                If _H2_Insatu_ViewModel1.Load_Sekeisyo(intSekeisyoNo, CInt(dic.ValueGet(dic定数, "基準枠", 1)), intSekisanNo, int積算検索実指示,
                                                       recU030_Kijyun, lstU000_U040_Kijyun, lstU000_U040_Taisyo, dsSekkeisyo, dsSagyo,
                                                       dic定数, _dicL005, Global_Variable.CS_Sekkeisyo, Global_Variable.CS_Sagyo,
                                                       Global_Variable.Sekkeisyo_Data, RibbonTab_Hiroshima.IsSelected) = False Then

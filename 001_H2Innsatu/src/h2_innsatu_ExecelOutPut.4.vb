@@ -694,7 +694,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
         Pinfo.ColStart = 1
         Pinfo.RowStart = 1
         Pinfo.RowEnd = 20
-        Pinfo.PrintType = FarPoint.Win.Spread.PrintType.CellRange
+        Pinfo.PrintType = PrintType.CellRange
         Pinfo.Orientation = PrintOrientation.Landscape
         FpSpread1.Sheets(0).PrintInfo = Pinfo
         FpSpread1.SaveExcel("C:\Users\sampleuser\Documents\上水道管路整備測量設計業務(一次分)（Ｂブロック）_1.xlsx", FarPoint.Excel.ExcelSaveFlags.UseOOXMLFormat)

@@ -429,6 +429,8 @@ Public Class Kihon_View_KeisanSettei
                     e.Cancel = True
                     Exit Sub
                 End If
+                ' The caller (VB6_Kihon Show_MeisaiProperty) reads the line's settings string from Tag.
+                If TypeOf vmKeisanSettei Is Kihon_ViewModel_KeisanSettei_Meisai Then Me.Tag = DirectCast(vmKeisanSettei, Kihon_ViewModel_KeisanSettei_Meisai).明細計算設定
             ElseIf _Mode = "明細種類別端数処理" OrElse _Mode = "明細種類別端数処理編集" Then
                 Dim vmKeisanSettei = TryCast(Me.DataContext, Kihon_ViewModel_KeisanSettei)
                 If Not vmKeisanSettei.Save_KeisanSettei() Then

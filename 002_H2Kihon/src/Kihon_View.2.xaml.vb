@@ -316,8 +316,8 @@ Partial Public Class d
                 ' the entry of lst歩掛年月日全て dated date歩掛適用開始日. If no entry has that date, r歩掛年月日
                 ' stays a new blank row and the prefix check below is skipped.
                 If v単価詳細設定.単価パターンによる単価詳細設定の更新(lst単価適用月From_H2, lst単価適用月From小台帳, strKeyWord_発注者,
-                                                design_単価適用日, str単価区分ID, str適用開始年月, Nothing,
-                                                date歩掛適用開始日) Then
+                                                design_単価適用日, str単価区分ID, str適用開始年月, date歩掛適用開始日,
+                                                Me.ViewModel共通部品作成.dic_DocumentTypeID_to_H2年度版) Then
 
                     Dim _r単価のある日 = (From row In Me._Kihon_ViewModel_歩掛年月日.lst歩掛年月日全て
                                          Where row.歩掛年月日 = date歩掛適用開始日

@@ -22,6 +22,8 @@ Partial Public Class d
 
         _表示モード_新規or変更 = 表示モード_新規or変更
         _Kihon_ViewModel = New Kihon_ViewModel(設計書ViewModel)
+        _Kihon_ViewModel.get環境設定()
+        _Kihon_ViewModel.Read自動読込歩掛年度()
         _Kihon_ViewModel_歩掛年月日 = New ViewModel_歩掛年月日
 
         ' Started where no 発注者 is selected; its tick opens the 発注者 list once.
@@ -407,17 +409,78 @@ Partial Public Class d
     End Class
 #End Region
 
+#Region "共通部品"
+    ''' <summary>
+    ''' The window's common parts (共通部品) its rules hand on: dic_DocumentTypeID_to_H2年度版, the H2 year edition of
+    ''' each document type, given to the unit-price pattern rule (Kihon_View.2 Validation_Info_歩掛年月日). Nothing in
+    ''' this repository names an entry, so it stays empty.
+    ''' </summary>
+    Private ReadOnly ViewModel共通部品作成 As New 共通部品作成
+
+    Private Class 共通部品作成
+        Public ReadOnly dic_DocumentTypeID_to_H2年度版 As New Dictionary(Of String, String)
+    End Class
+#End Region
+
 #Region "自動読込"
     ''' <summary>
-    ''' 基本情報読込み: reads the basic information of the ordering documents chosen for automatic reading into
-    ''' the window. The reader of those documents (H2.PDFConv, the PDF conversion of the larger program; see
-    ''' KihonDataConverter.vb) is not in this repository, so no value is read: the document keeps the auto-read
-    ''' result it holds, the 設計書読込 tab and the result panel are set up (KihonJohoYomikomi環境構築), and the
-    ''' window, which the callers disable before the read, is enabled again. Every caller passes False for
-    ''' bln; the callers do not show its meaning.
+    ''' 基本情報読込み: reads the basic information of the document's ordering documents (T030_M900_自動読込ファイル_自動)
+    ''' through the ordering-document converter (H2.PDFConv.KihonDataConverter.ReadKihonData, with the orderer's read
+    ''' definition). What it reads becomes the document's auto-read result (T030_M900_自動読込定義ID_自動 /
+    ''' 自動読込基本情報 / 自動読込歩掛年月, the packed files) and the view model's 自動読込_* values; the read values fill
+    ''' the 工事情報 items of the same name, and the orderer, unit-price date and region are selected as the auto-read
+    ''' steps select them (changeCombo_自動読み込み); when they settle, the document is saved (KihonYomikomiCompleteCheck).
+    ''' When nothing is read the document keeps the result it holds. The 設計書読込 tab and the result panel are set up
+    ''' (KihonJohoYomikomi環境構築) and the window, which the callers disable before the read, is enabled again. Every
+    ''' caller passes False for bln; the callers do not show its meaning.
     ''' </summary>
     Private Sub KihonJohoYomikomi(ByVal bln As Boolean)
         Try
+            Dim t030 As H2Classes.Model.Row_T030_設計書 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書
+            If _pdfconvkihon Is Nothing Then _pdfconvkihon = New PDFConv.KihonDataConverter
+            If _bln進捗アニメ表示 Then KihonJohoYomikomiProgressShow("定義判別開始", "", "")
+
+            Dim str定義ID As String = "", str定義名 As String = "", str基本Files As String = "", str明細Files As String = ""
+            Dim dic As Dictionary(Of String, Object) = Nothing
+            If _pdfconvkihon.ReadKihonData(t030.T030_M900_自動読込ファイル_自動, t030.T030_M900_PDF読込定義ID,
+                                           str定義ID, str定義名, dic, str基本Files, str明細Files) AndAlso dic IsNot Nothing Then
+                _bln自動読込成功 = True
+                If _bln進捗アニメ表示 Then KihonJohoYomikomiProgressShow("基本読込開始", str定義名, str基本Files & "[,]" & str明細Files)
+
+                Dim sk As New SkClasses.Common.Dictionary
+                Dim str基本情報 As String = ""
+                sk.dicserialize(0, dic, str基本情報)
+                t030.T030_M900_自動読込定義ID_自動 = str定義ID
+                t030.T030_M900_自動読込基本情報 = New SkClasses.Common.SkStringMath.SkStringData().KeywordHenkanToKey(str基本情報)
+                t030.T030_M900_自動読込歩掛年月 = CStr(sk.ValueGet(dic, "歩掛年月", ""))
+                KihonJohoYomikomi_FileHozen(str基本Files, str明細Files)
+
+                With _Kihon_ViewModel
+                    .自動読込_発注者 = CStr(sk.ValueGet(dic, "発注者", ""))
+                    .自動読込_発注者名 = CStr(sk.ValueGet(dic, "発注者名", ""))
+                    .自動読込_単価適用日 = CInt(Val(sk.ValueGet(dic, "単価適用日", "0")))
+                    .自動読込_単価地区 = CStr(sk.ValueGet(dic, "単価地区", ""))
+                    .自動読込_経費区分 = CStr(sk.ValueGet(dic, "経費区分", ""))
+                    .自動読込_計算設定 = CStr(sk.ValueGet(dic, "計算設定", ""))
+                    .自動読込_週休2日補正 = CStr(sk.ValueGet(dic, "週休2日補正", ""))
+                    .自動読込_週休2日補正_確定済み = False
+                    .Read自動読込歩掛年度()
+                    If ._clt工事情報 IsNot Nothing Then
+                        For Each r As H2Classes.Model.Row_工事情報 In ._clt工事情報
+                            If r.工事情報_項目名 IsNot Nothing AndAlso dic.ContainsKey(r.工事情報_項目名) Then r.工事情報_項目値 = CStr(dic(r.工事情報_項目名))
+                        Next
+                    End If
+                End With
+                Update画面上の発注者名表示(False)
+                If _bln進捗アニメ表示 Then KihonJohoYomikomiProgressShow("結果", str基本情報, "")
+
+                ' A read that names no orderer keeps the one already chosen ("手動設定"); with none chosen it stays unresolved.
+                Dim str発注者 As String = _Kihon_ViewModel.自動読込_発注者
+                If String.IsNullOrEmpty(str発注者) AndAlso Select_View_ComboBox_Haccyuusya.SelectedItem IsNot Nothing Then str発注者 = "手動設定"
+                If changeCombo_自動読み込み(1, str発注者, _Kihon_ViewModel.自動読込_単価適用日, _Kihon_ViewModel.自動読込_単価地区) Then
+                    KihonYomikomiCompleteCheck()
+                End If
+            End If
             KihonJohoYomikomi環境構築()
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)

@@ -299,7 +299,7 @@ Partial Public Class Kihon_ViewModel
             For Each rowTanka As row_単価詳細設定 In cltKisoTankaSyousaiSettei
                 ' Only a type-17 row with a non-empty TankaName counts. A type-17 row without a
                 ' name still produces the message below.
-                If Val(rowTanka.TankaSyuruiNo) = 17 Then 'ユーザー基礎
+                If rowTanka.TankaSyuruiNo = 17 Then 'ユーザー基礎
                     If Not String.IsNullOrEmpty(rowTanka.TankaName) Then
                         blnData_Kiso = True
                     End If
@@ -310,7 +310,7 @@ Partial Public Class Kihon_ViewModel
             Dim blnData_Sonryou As Boolean = False
             For Each rowTanka As row_単価詳細設定 In cltSonryouTankaSyousaiSettei
                 ' Same rule for the rental list, using type 19.
-                If Val(rowTanka.TankaSyuruiNo) = 19 Then '機械損料
+                If rowTanka.TankaSyuruiNo = 19 Then '機械損料
                     If Not String.IsNullOrEmpty(rowTanka.TankaName) Then
                         blnData_Sonryou = True
                     End If
@@ -368,7 +368,7 @@ Partial Public Class Kihon_ViewModel
                         If cltTankaSyousaiSettei.Count >= intOrder Then
                             ' A negative TankaSyuruiNo means no unit-price type is set at this
                             ' priority.
-                            If Val(cltTankaSyousaiSettei.Item(intOrder - 1).TankaSyuruiNo) >= 0 Then '該当の優先順位に単価種類がある場合
+                            If cltTankaSyousaiSettei.Item(intOrder - 1).TankaSyuruiNo >= 0 Then '該当の優先順位に単価種類がある場合
                                 If Not String.IsNullOrEmpty(cltTankaSyousaiSettei.Item(intOrder - 1).TankaName) Then '該当優先順位に単価設定がある場合
                                     strMessage &= vbCrLf & strTanka & "単価優先順" & intOrder.ToString & "に設定があります。"
                                 End If
@@ -397,7 +397,7 @@ Partial Public Class Kihon_ViewModel
                                                                 strTanka_Saiyou, strTanka_TekiyouNengetu, strTanka_Chiku, strSettei) Then
                             ' When the type differs, names and comments are not compared; only the
                             ' type message is added.
-                            If Val(cltTankaSyousaiSettei.Item(intOrder - 1).TankaSyuruiNo) = intTanka Then
+                            If cltTankaSyousaiSettei.Item(intOrder - 1).TankaSyuruiNo = intTanka Then
                                 If Not String.IsNullOrEmpty(strTanka_Settei) Then
                                     If cltTankaSyousaiSettei.Item(intOrder - 1).TankaName <> strTanka_Settei Then
                                         strMessage &= vbCrLf & strTanka & "単価優先順" & intOrder.ToString & "の設定が違います。"

@@ -47,6 +47,18 @@ Public Class Kihon_ViewModel_KeisanSettei_Meisai
     End Sub
 
 
+    ''' <summary>The line's settings string after a save (the result Show_MeisaiProperty hands its caller).</summary>
+    Public Property 明細計算設定 As String
+
+    ''' <summary>
+    ''' Saves the line's settings: the edited rows go into the header read from its U040 row and the header is
+    ''' serialised into 明細計算設定 (Kihon_View_KeisanSettei hands it on as its Tag). False when it cannot be written.
+    ''' </summary>
+    Public Overrides Function Save_KeisanSettei_ViewModel設計書() As Boolean
+        _Row_KeisanSettei_Header.Row_KeisanSettei_Meisai1 = _KeisanSettei_MeisaiCollection.ToList
+        Return New KeisanSettei_LoadAndSave().Keisansetei_Hozon_Main(明細計算設定, _Row_KeisanSettei_Header)
+    End Function
+
     Protected Friend WithEvents _MeisaiProperty_Collection As ItemPropertyChangedObservableCollection(Of Row_KeisanSettei_Meisai)
     Public ReadOnly Property 明細プロパティCollection As ItemPropertyChangedObservableCollection(Of Row_KeisanSettei_Meisai)
         Get

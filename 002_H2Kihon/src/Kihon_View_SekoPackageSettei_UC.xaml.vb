@@ -72,10 +72,18 @@ Public Class Kihon_View_SekoPackageSettei_UC
     ''' </summary>
     Private _bln設定LoadComplete As Boolean
 
+    ''' <summary>
+    ''' The editor of a ParameterStringBuilder item: this control is the view model's ItemSettei_ViewModel (set in
+    ''' Loaded), and the "..." button of such an item hands the editor the row. It sits below the grid and shows once
+    ''' it has a row.
+    ''' </summary>
+    Public ReadOnly Property ParameterStringBuilderUC As New ParameterStringBuilderUC With {.Visibility = Visibility.Collapsed, .VerticalAlignment = VerticalAlignment.Bottom}
+
     Public Sub New()
         ' この呼び出しは、デザイナで必要です。
         Me.InitializeComponent()
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
+        DirectCast(Me.Content, Grid).Children.Add(ParameterStringBuilderUC)
 
     End Sub
 
@@ -143,6 +151,7 @@ Public Class Kihon_View_SekoPackageSettei_UC
             mvm24 = DirectCast(Me.DataContext, ViewModel_施工パッケージ設定)
             Me.Resources("vm施工P") = mvm24
         End If
+        mvm24.ItemSettei_ViewModel = Me
 
         '表示区分
         Dim mFilterDes As New SpreadFilterDescription

@@ -3,8 +3,8 @@ Imports System.Windows.Data
 
 ''' <summary>
 ''' The editor of a "ParameterStringBuilder" setting item (ViewModel_施工パッケージ設定.ItemSettei_ViewModel
-''' exposes it; Kihon_View_SekoPackageSettei_UC hands it the row through Set設定). Plainest working form:
-''' a text box bound to the row's 設定値.
+''' exposes it; Kihon_View_SekoPackageSettei_UC hosts it and hands it the row through Set設定). Plainest working
+''' form: a text box bound to the row's 設定値, shown once it has a row.
 ''' </summary>
 Public Class ParameterStringBuilderUC
     Inherits UserControl
@@ -22,6 +22,7 @@ Public Class ParameterStringBuilderUC
         Me.設定 = settei
         _TextBox.DataContext = settei
         _TextBox.SetBinding(TextBox.TextProperty, New Binding("設定値") With {.Mode = BindingMode.TwoWay, .UpdateSourceTrigger = UpdateSourceTrigger.PropertyChanged})
+        Me.Visibility = System.Windows.Visibility.Visible
     End Sub
 
 End Class

@@ -78,10 +78,10 @@ Public Class 端数処理ItemsWith有効桁
         Next
 
         Dim dic有効桁 = New Dictionary(Of String, Integer) From {
-            {"", 10004},
-            {"", 10003},
-            {"", 10002},
-            {"", 10001}
+            {"有効４桁", 10004},
+            {"有効３桁", 10003},
+            {"有効２桁", 10002},
+            {"有効１桁", 10001}
             }
 
         For Each item As KeyValuePair(Of String, Integer) In dic有効桁

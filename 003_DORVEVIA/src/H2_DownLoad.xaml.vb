@@ -106,7 +106,7 @@ Namespace H2.Maintenance
         ''' <summary>The server's file list for this protector as download entries.</summary>
         Private Function GetDownLoadList() As List(Of DownLoadData)
             Dim list As New List(Of DownLoadData)
-            Dim client As New DORVEVIA.Maintenance.H2Cloud_ServiceReference.Service1Client
+            Dim client As New DORVEVIA.Maintenance.H2Cloud_ServiceReference.Service1Client("BasicHttpBinding_IService1", My.Settings.H2Cloudサーバー)
             Try
                 Dim files = client.Get_DownLoadFileList_forClient(CInt(App_Properties.Protect.Protection_Code))
                 Dim ss As New SkClasses.Common.SkStringMath.SkStringData

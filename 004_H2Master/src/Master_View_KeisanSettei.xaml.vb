@@ -85,7 +85,7 @@ Partial Public Class Master_View_KeisanSettei
 
                 ' Saving happens only when every cell passes validation. Otherwise the close is
                 ' cancelled and the first failing cell is made active.
-                If (res Is Nothing) OrElse (res.Count() = 0) Then
+                If (res Is Nothing) OrElse (res.Length = 0) Then
                     If _vm計算設定.UpdateDatabase() = False Then
                         MessageBox.Show("データの保存中にエラーが発生しました。")
                         e.Cancel = True
@@ -216,11 +216,6 @@ Partial Public Class Master_View_KeisanSettei
             End If
 
             Dim syosaitemplate = Me.Resources("SyosaiButtonCellType")
-            ' The 詳細 button column (last, so the column indexes used below stay as they are).
-            If Not Me.GcSpreadGrid_KeisanSetteiMaster.Columns.Any(Function(c) c.Name = "詳細") Then
-                Me.GcSpreadGrid_KeisanSetteiMaster.Columns.Add(New Column With {.Name = "詳細", .Header = "詳細",
-                    .CellType = New DataTemplateCellType With {.DisplayElementTemplate = TryCast(syosaitemplate, DataTemplate)}})
-            End If
             ' Remove before add so the handler stays attached only once if Loaded runs again.
             RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
             AddHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
@@ -247,12 +242,12 @@ Partial Public Class Master_View_KeisanSettei
     Public Event SyosaiViewIDSelected As SyosaiViewIDSelectedEventHandler
 
     ''' <summary>
-    ''' The 詳細 button of a row (SyosaiButtonCellType): raises SyosaiViewIDSelected with that row,
-    ''' the view model and this window as owner; when the handler changed the setting, the grid
-    ''' shows the new values.
+    ''' A 詳細 button (SyosaiButtonCellType) in a row: raises SyosaiViewIDSelected with that row, the
+    ''' view model and this window as owner; when the handler changed the setting, the grid shows the
+    ''' new values. Other buttons of the grid (scroll bars, drop-downs) are not 詳細 buttons.
     ''' </summary>
     Private Sub GcSpreadGrid_KeisanSetteiMaster_ButtonBase_Click(sender As Object, e As RoutedEventArgs)
-        Dim btn = TryCast(e.OriginalSource, System.Windows.Controls.Primitives.ButtonBase)
+        Dim btn = TryCast(e.OriginalSource, Button)
         If btn Is Nothing Then Return
         Dim row = TryCast(btn.DataContext, Row_KeisanSetteiMaster)
         If row Is Nothing Then row = TryCast(Me.GcSpreadGrid_KeisanSetteiMaster.SelectedItem, Row_KeisanSetteiMaster)

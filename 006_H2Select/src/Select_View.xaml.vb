@@ -121,6 +121,10 @@ Partial Public Class Select_View
         ' Removing before adding keeps a single subscription even if Loaded fires more than once;
         ' RemoveHandler does nothing when no handler is attached.
         AddHandler _select_View_UserControl.画面閉じる, AddressOf Me.画面閉じる
+        RemoveHandler _select_View_UserControl.usercontrolから閉じる, AddressOf Me.usercontrolから閉じる
+        AddHandler _select_View_UserControl.usercontrolから閉じる, AddressOf Me.usercontrolから閉じる
+        ' The list is read once the window shows: the data view model the caller set lists its rows.
+        _select_View_UserControl.Select_View_Base1.getItemsSource()
     End Sub
     ''' <summary>
     ''' Runs when the hosted list raises its close event, and ends the dialog as confirmed.
@@ -132,6 +136,14 @@ Partial Public Class Select_View
         ' Setting DialogResult makes ShowDialog return True; it throws if the window was not
         ' opened with ShowDialog.
         Me.DialogResult = True
+        Me.Close()
+    End Sub
+    ''' <summary>
+    ''' Runs when the hosted list is closed without a choice (閉じる, OK without a row): ShowDialog returns False.
+    ''' </summary>
+    Private Sub usercontrolから閉じる()
+        RemoveHandler _select_View_UserControl.usercontrolから閉じる, AddressOf Me.usercontrolから閉じる
+        Me.DialogResult = False
         Me.Close()
     End Sub
     Private Sub Window_Closing(sender As Object, e As CancelEventArgs)

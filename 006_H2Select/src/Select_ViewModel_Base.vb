@@ -549,7 +549,7 @@ Public MustInherit Class Select_ViewModel_Base
                         sw.Close()
                     End Using
                     lst検索対象 = myViewModelKensaku.lstKensakuTaisyoMeisai_to_lst検索対象(lst検索対象明細Model)
-                    ' The entries are kept: the cache below holds them (its readers take List(Of KensakuTaisyoMeisai_Model)).
+                    lst検索対象明細Model.Clear()
 
                     ' When nothing was built, the data file stays but the _dic階層 file is not
                     ' written, so the next call finds the pair incomplete, deletes both and
@@ -557,9 +557,9 @@ Public MustInherit Class Select_ViewModel_Base
                     If lst検索対象.Count > 0 Then
                         'ステータスバーに表示　検索対象を記録　保存ファイルに書き込み
                         If System.Windows.Application.Current.Properties.Contains(_検索対象_明細_ModelName) Then
-                            System.Windows.Application.Current.Properties(_検索対象_明細_ModelName) = lst検索対象明細Model
+                            System.Windows.Application.Current.Properties(_検索対象_明細_ModelName) = lst検索対象
                         Else
-                            System.Windows.Application.Current.Properties.Add(_検索対象_明細_ModelName, lst検索対象明細Model)
+                            System.Windows.Application.Current.Properties.Add(_検索対象_明細_ModelName, lst検索対象)
                         End If
 
                         Dim dic階層Key値 As New Dictionary(Of Integer, String)

@@ -188,7 +188,7 @@ Public Class Select_ViewModel_Data_基礎単価
             Dim _dm_Hyoujyun As New DataManager_Hyoujyun(Global_Variable.CS_Hyoujyun)
             If (From a In lstMeisai
                 Where a.Kaisou_ParentID = parentID).Count < 1 Then     '明細Listに指定されたパラメータの親に属する明細が登録されていない場合
-                Dim mdlKensaku = From a In TryCast(Application.Current.Properties(_検索対象_明細_ModelName), List(Of KensakuTaisyoMeisai_Model))
+                Dim mdlKensaku = From a In TryCast(Application.Current.Properties(_検索対象_明細_ModelName), List(Of 検索対象))
                                  Where a.L002 = parentID And Not String.IsNullOrWhiteSpace(a.A010)
 
                 Dim vm_Kensaku As New ViewModel_マスター検索_基礎単価

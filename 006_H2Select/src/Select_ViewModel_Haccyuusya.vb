@@ -82,7 +82,7 @@ Public Class Select_ViewModel_Haccyuusya
                                     Dim prm As String = skData.PrmGet(nrow.M900_M_予備1, "階層表示する")
 
                                     If String.IsNullOrWhiteSpace(prm) Then
-                                        Select Case Global_Protect.ProKubu
+                                        Select Case ProKubu
                                             Case clsMain.emProduct.S, clsMain.emProduct.R, clsMain.emProduct.P, clsMain.emProduct.T
                                                 tvcol.Add(nrow)
                                         End Select
@@ -91,7 +91,7 @@ Public Class Select_ViewModel_Haccyuusya
                                     If prm.Contains(Program_OEM_Name) Or prm.Contains("全て") Then
                                         tvcol.Add(nrow)
                                     Else
-                                        Select Case Global_Protect.ProKubu
+                                        Select Case ProKubu
                                             Case clsMain.emProduct.S, clsMain.emProduct.R, clsMain.emProduct.P, clsMain.emProduct.T
                                                 If Not prm.Contains("建築マスター") Then
                                                     tvcol.Add(nrow)
@@ -100,7 +100,7 @@ Public Class Select_ViewModel_Haccyuusya
                                     End If
 
                                 Else
-                                    Select Case Global_Protect.ProKubu
+                                    Select Case ProKubu
                                         Case clsMain.emProduct.S, clsMain.emProduct.R, clsMain.emProduct.P, clsMain.emProduct.T
                                             tvcol.Add(nrow)
                                     End Select
@@ -126,7 +126,7 @@ Public Class Select_ViewModel_Haccyuusya
 
                         ' H and M2 skip the prefecture limit, so every agency that passed the
                         ' edition filter is kept.
-                        Select Case Global_Protect.ProKubu
+                        Select Case ProKubu
                             Case clsMain.emProduct.H, clsMain.emProduct.M2
                                 権限内の県あり = True
                             Case Else
@@ -389,7 +389,7 @@ Public Class Select_ViewModel_Haccyuusya
                             ElseIf rowMaster.明細表示する.Contains(Program_OEM_Name) Then
                                 lstMeisai.Add(rowMaster)
                             Else
-                                Select Case Global_Protect.ProKubu
+                                Select Case ProKubu
                                     Case clsMain.emProduct.S, clsMain.emProduct.R, clsMain.emProduct.P, clsMain.emProduct.T
                                         If Not rowMaster.明細表示する.Contains("建築マスター") Then
                                             lstMeisai.Add(rowMaster)

@@ -407,8 +407,7 @@ Start2:
                         For Each row In (From a In lst検索結果 Order By a.ポイント Descending)
                             Dim row_基礎 As H2Classes.Model.Row_Select_検索結果_基礎単価 = TryCast(row, H2Classes.Model.Row_Select_検索結果_基礎単価)
 
-                            ' Row_Select_検索キーワード.単価 is a Decimal: 0 means no price was given.
-                            If row_検索キーワード.単価 = 0 Then
+                            If row_検索キーワード.単価 Is Nothing Then
                                 '単価情報なし
                                 If ViewModel_Kensaku1.単位チェック(row_基礎.単位, row_検索キーワード.単位) Then
                                     If intポイント確定値 > 0 Then
@@ -717,6 +716,7 @@ Start2:
             dictionary.ValueSet(dicyuusen_All, "A011", row_検索キーワード.名称_規格)
             dictionary.ValueSet(dicyuusen_All, "A012", "")
             dictionary.ValueSet(dicyuusen_All, "M900", row_検索キーワード.M900)
+            dictionary.ValueSet(dicyuusen_All, "一覧定義名", If(row_検索キーワード.一覧定義名, ""))
 
             dictionary.ValueSet(dicyuusen_All, "検索方法", "キーワード分解")
 

@@ -154,7 +154,8 @@ Partial Public Class Select_View_UserControl
 #Region "列"
     ''' <summary>
     ''' Adds a result column bound to property strBinding of the rows, headed strHeader, width dblWidth (0 hides
-    ''' it) and, for a number format such as "#,###.###", shown in that format.
+    ''' it) and, for a number format such as "#,###.###", shown in that format. The user can filter the rows by
+    ''' it (the filter button of its header; フィルタ解除 clears the filters).
     ''' </summary>
     Public Sub AddColmn(ByVal strHeader As String, ByVal strBinding As String, ByVal dblWidth As Double, ByVal strFormat As String)
         Dim grid = Select_View_Base1.GcSpreadGrid_Meisai
@@ -163,6 +164,7 @@ Partial Public Class Select_View_UserControl
         col.Name = strHeader
         col.Header = strHeader
         col.DataField = New BindingDataField(New Data.Binding(strBinding) With {.Mode = Data.BindingMode.OneWay})
+        col.CanUserFilter = True
         If dblWidth <= 0 Then
             col.IsVisible = False
         Else
@@ -183,6 +185,7 @@ Partial Public Class Select_View_UserControl
         Try
             _画面起動回数 += 1
             ControlConfigLoad()
+            単価適用日_ComboBox読込()
             setLabel_検索優先階層()
             If Not String.IsNullOrWhiteSpace(TextBox_検索キーワード_名称規格_入力文字列.Text) OrElse
                Not String.IsNullOrWhiteSpace(TextBox_コード.Text) Then
@@ -192,6 +195,20 @@ Partial Public Class Select_View_UserControl
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The 単価適用日 choices of a 基礎単価 search: the unit-price months of its orderer
+    ''' (Kihon_ViewModel.GetList_単価適用日_ComboBox), with the date the search uses selected.
+    ''' </summary>
+    Private Sub 単価適用日_ComboBox読込()
+        Dim data基礎単価 = TryCast(ViewModel_Data, Select_ViewModel_Data_基礎単価)
+        If data基礎単価 Is Nothing Then Return
+        Dim lst As New List(Of H2Classes.Model.Kihon_Model.row_単価適用日_ComboBox)
+        Dim vm As New H2Classes.ViewModel.Kihon_ViewModel
+        vm.GetList_単価適用日_ComboBox(lst, "", data基礎単価.selected発注者マスター)
+        ComboBox_単価適用日.ItemsSource = lst
+        ComboBox_単価適用日.SelectedItem = lst.FirstOrDefault(Function(r) r.int単価適用日 = data基礎単価.selected単価適用日)
     End Sub
 
     ''' <summary>Row 1 grows and shrinks with the expander of added conditions.</summary>
@@ -297,13 +314,18 @@ Partial Public Class Select_View_UserControl
         If ComboBox_基本単価階層.IsKeyboardFocusWithin Then 画面上からの再検索()
     End Sub
 
-    ''' <summary>A filter button in the grid: the button that clears the filter is offered while one is set.</summary>
+    ''' <summary>
+    ''' A button in the grid (a column's filter button or its list): the button that clears the filters is offered
+    ''' while the grid filters its rows. Checked once the click is handled, since the grid sets the filter after it.
+    ''' </summary>
     Protected Sub CheckFilter(sender As Object, e As RoutedEventArgs)
-        Button_フィルタ解除.IsEnabled = Not String.IsNullOrEmpty(Select_View_Base1.filterRule_Now)
+        Dim grid = Select_View_Base1.GcSpreadGrid_Meisai
+        Dispatcher.BeginInvoke(Sub() Button_フィルタ解除.IsEnabled = grid.FilterDescriptions.Count > 0, System.Windows.Threading.DispatcherPriority.Background)
     End Sub
 
+    ''' <summary>Clears the filters the user set on the result columns: every result row is shown again.</summary>
     Private Sub Button_フィルタ解除_Click(sender As Object, e As RoutedEventArgs)
-        Select_View_Base1.filterRule_Now = ""
+        Select_View_Base1.GcSpreadGrid_Meisai.FilterDescriptions.Clear()
         Button_フィルタ解除.IsEnabled = False
     End Sub
 #End Region

@@ -5,7 +5,10 @@ Public Class Select_View_一覧定義Viewer
     Public _Select_ViewModel_Kensaku_Controller As Select_ViewModel_Kensaku_Controller
     Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs)
 
-        Dim M900_meisai As List(Of H2Classes.Model.KensakuTaisyoMeisai_Model) = TryCast(Windows.Application.Current.Properties("T116_基礎単価_明細"), List(Of H2Classes.Model.KensakuTaisyoMeisai_Model))
+        ' The 基礎単価 details are kept by a search (getItemsSource_Meisai_テキスト対応版); the viewer builds them as a search does.
+        Dim ViewModel_Data_基礎単価1 As New Select_ViewModel_Data_基礎単価
+        ViewModel_Data_基礎単価1.getItemsSource_Meisai_テキスト対応版()
+        Dim M900_meisai As List(Of H2Classes.Model.検索対象) = TryCast(Windows.Application.Current.Properties("T116_基礎単価_明細"), List(Of H2Classes.Model.検索対象))
 
         Dim 一覧定義名_list As New List(Of String)
         Dim sk1 As New SkClasses.Common.SkStringMath.SkStringData

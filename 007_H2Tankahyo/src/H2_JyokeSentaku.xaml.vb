@@ -26,18 +26,18 @@ Partial Public Class H2_JyokeSentaku
     Implements IDisposable
 
 #Region "変数"
-    Private myEventlog As SKEventLog
-    Private myFilelog As SKFileLog
-    Private Global_Protect As SkProtection_GI
-    Private Global_Variable As Global_Variable '共通変数
+    Private myEventlog As SKEventLog = TryCast(System.Windows.Application.Current.Properties("eventlog"), SKEventLog)
+    Private myFilelog As SKFileLog = TryCast(System.Windows.Application.Current.Properties("filelog"), SKFileLog)
+    Private Global_Protect As SkProtection_GI = TryCast(System.Windows.Application.Current.Properties("protect"), SkProtection_GI)
+    Private Global_Variable As Global_Variable = TryCast(System.Windows.Application.Current.Properties("variable"), Global_Variable) '共通変数
     ''' <summary>
     ''' Decimal parsing and formatting follow the culture given. For example, "1.5" does not read as
     ''' 1.5 under a culture that uses a comma as the decimal separator. Values written under one
     ''' culture should be read back under the same one.
     ''' </summary>
-    Private Global_CultureInfo As CultureInfo
+    Private Global_CultureInfo As CultureInfo = TryCast(System.Windows.Application.Current.Properties("ci"), CultureInfo)
 
-    Private skData As SkStringData
+    Private skData As New SkStringData
     Private _intJyokenNo_Open As Integer  '開いたタイミングの工種位置を保持しておくための変数　一覧で工種を押して開いた場合のみ_intGyo_Jyokenの値が変わるので、その前に値を保持しておく必要がある　条件選択の作成のためのみの変数
 
     Private _strJyoken As String() '現在の条件
@@ -197,7 +197,7 @@ Partial Public Class H2_JyokeSentaku
     Private _dicHikitugiJoken As Dictionary(Of String, String)
 #End Region
 
-    Private App_Properties As GI_App
+    Private App_Properties As New GI_App
 
     Private _GakusyuSaveDirectoryPath As String '学習の保存パス
     Private _defultConfigSource As skClasses.WPF.Gakusyu.ControlPropertyConfig()

@@ -332,17 +332,21 @@ Partial Public Class H2_SP_Yobidashi
 
             str一覧定義_全 = dic.ValueGet(dic設定, "一覧定義", "")
         End If
-        ' The string rebuilt from the 一覧定義_ entries of gdic設定 takes precedence. The stored 一覧定義
+        ' The string rebuilt from the caller's 一覧定義_ entries takes precedence. The stored 一覧定義
         ' string is used only when that result is blank.
-        str一覧定義_全 = 一覧定義結合(gdic設定)
+        str一覧定義_全 = 一覧定義結合(dic設定)
         If String.IsNullOrWhiteSpace(str一覧定義_全) Then
-            If gdic設定.ContainsKey("一覧定義") Then
-                str一覧定義_全 = gdic設定("一覧定義")
+            If dic設定.ContainsKey("一覧定義") Then
+                str一覧定義_全 = dic設定("一覧定義")
             End If
         End If
 
         'ProKubuの設定
-        Global_Protect.ProKubu = CInt(dic.ValueGet(gdic設定, "prokubu", 0))
+        If Global_Protect Is Nothing Then
+            System.Windows.Application.Current.Properties("protect") = SkProtection.SkProtection.SkProtection_GI.Instance
+            Global_Protect = CType(System.Windows.Application.Current.Properties("protect"), Global.SkProtection.SkProtection.SkProtection_GI)
+        End If
+        Global_Protect.ProKubu = CInt(dic.ValueGet(dic設定, "prokubu", 0))
 
         Dim wnd As New View_Hosyu_kisoItiran
         wnd.lstKensakuTaisyoMeisai = _lstKensakuTaisyoMeisai

@@ -39,6 +39,8 @@ Partial Public Class H2_SP_Yobidashi
     End Function
     Private Function 基礎単価改訂(ByRef dicNet As Generic.Dictionary(Of String, Object)) As Boolean
         Dim v As New H2Classes.View.View_単価資料変換
+        ' The window revises the caller's base prices (T010) in dicNet, which the run reads next.
+        v.dic設定 = dicNet
         Call v.ShowDialog()
         ' Always returns True, whatever the dialog outcome.
         Dim bln As Boolean = True

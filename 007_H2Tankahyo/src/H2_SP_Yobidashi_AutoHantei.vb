@@ -16,9 +16,10 @@ Partial Public Class H2_SP_Yobidashi
     ''' 一覧のリスト, 一覧の基準, 一覧の指定コード, 単価表コード, 単価表名, 夜間割増引継, PDF条件, 数値入力値, 発注者条件,
     ''' 条件番号, 週休補正区分 and the serialized パラメータセンタ設定_優先順; pdf明細一覧 and pdf条件 come from M900_表題).
     ''' The orderer's rule (自動積上_積上単価表_判定_広島, _東京都, _東京その他, _東京都水道, _大阪, _枚方市, _神奈川, _川崎市,
-    ''' _横浜市) decides first: "完了" means dicNet already holds "strJyokenti". On "継続" the remaining choices go
-    ''' through the general matcher H2_SP_JyokenJIdo.GetHacyuJyokenValue, and the result is stored as the 東京都 rule
-    ''' stores it: "strJyokenti", "PDF条件_work" and "条件番号". Returns False when a rule failed ("").
+    ''' _横浜市) decides first: "完了" means dicNet already holds "strJyokenti". On "継続" the value the rule found
+    ''' (strGakusyuvalue) stands, or else the remaining choices go through the general matcher
+    ''' H2_SP_JyokenJIdo.GetHacyuJyokenValue, and the result is stored as the 東京都 rule stores it: "strJyokenti",
+    ''' "PDF条件_work" and "条件番号". Returns False when a rule failed ("").
     ''' </summary>
     Private Function 自動積上_積上単価表_判定(ByRef dicNet As Dictionary(Of String, Object)) As Boolean
         Dim skdic As New SkClasses.Common.Dictionary
@@ -63,19 +64,10 @@ Partial Public Class H2_SP_Yobidashi
             gstr単価表名 = str単価表名
             gstrPDF条件_Work = strpdf条件
 
-            ' The choices of the condition, one a line, as the 東京都 rule builds them: Disp without the leading "*".
+            ' The choices of the condition, one for each line in its position, with the notes the rules read (リスト名オリジナル,
+            ' 明細数量による確定, 絞込文字, 単位).
             Dim lst As New List(Of ListClass)
-            Dim intID As Integer = 0
-            For Each str条件項目 In Split(str条件項目リスト, "[改行]")
-                Dim strName As String = skData.PrmGet(str条件項目, "リスト名", "[タブ]").Trim()
-                If String.IsNullOrWhiteSpace(strName) Then Continue For
-                Dim lc As New ListClass
-                lc.ID = intID
-                lc.Name = strName
-                lc.Disp = If(strName.Length > 1 AndAlso strName.StartsWith("*"), strName.Substring(1), strName)
-                lst.Add(lc)
-                intID += 1
-            Next
+            Call 自動積上_積上単価表判定_発注者リスト名(str条件項目リスト, str条件_発注者, str労務一括割増, lst)
             Dim intLstCnt As Integer = lst.Count
             Dim lstJyokenMeisai As New List(Of Jyoken_Meisai)
 
@@ -106,9 +98,12 @@ Partial Public Class H2_SP_Yobidashi
             If strRet = "完了" Then Return True
             If strRet = "" Then Return False
 
-            ' 継続: the remaining choices go through the general matcher.
-            Dim jsd As New H2_SP_JyokenJIdo
-            Dim j As String = jsd.GetHacyuJyokenValue(gstr条件_発注者, gstr単価表名, gstrPDF条件_Work, gstrM900_表題, lst, intGyo_Jyoken, intGyo_Jyoken, str条件タイトル, gdic設定, lstJyokenMeisai)
+            ' 継続: a value the rule found (strGakusyuvalue) stands; otherwise the remaining choices go through the general matcher.
+            Dim j As String = strGakusyuvalue
+            If String.IsNullOrWhiteSpace(j) Then
+                Dim jsd As New H2_SP_JyokenJIdo
+                j = jsd.GetHacyuJyokenValue(gstr条件_発注者, gstr単価表名, gstrPDF条件_Work, gstrM900_表題, lst, intGyo_Jyoken, intGyo_Jyoken, str条件タイトル, gdic設定, lstJyokenMeisai)
+            End If
             dicNet.Clear()
             dicNet.Add("strJyokenti", j)
             dicNet.Add("PDF条件_work", gstrPDF条件_Work)

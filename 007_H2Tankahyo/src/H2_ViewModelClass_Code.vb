@@ -16,14 +16,14 @@ Partial Public Class H2_ViewModelClass
     End Function
 
     ''' <summary>
-    ''' The code with a three-character prefix made of the given 区分/タイプ letter (ユーザー and タイプ blank, as
-    ''' MakeKisoCode writes an empty part). A code that already carries a prefix (third character a space, the test
-    ''' MakeKisoCode uses) is returned unchanged.
+    ''' The code with the three-character prefix the program builds for it: the given 区分/タイプ letter and "0 "
+    ''' (as H2_ViewModelClass_H2_SC___PDF and ViewModel_SP_KijunTanka do: "K5678" with "K" gives "K0 K5678"). A code
+    ''' that already carries a prefix (third character a space, the test MakeKisoCode uses) is returned unchanged.
     ''' </summary>
     Public Function コード_先頭3バイト付加(ByVal strタイプ区分 As String, ByVal strCode As String) As String
         If strCode Is Nothing Then strCode = ""
         If strCode.Length > 3 AndAlso strCode.Substring(2, 1) = " " Then Return strCode
-        Return Mid(strタイプ区分 & "   ", 1, 3) & strCode
+        Return Left(strタイプ区分, 1) & "0 " & strCode
     End Function
 
     ''' <summary>

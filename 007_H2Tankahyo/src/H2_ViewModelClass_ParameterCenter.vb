@@ -10,7 +10,7 @@ Imports System.IO
 
 ''' <summary>
 ''' H2_ViewModelClass.vb's parameter-center dialog, kept in its own piece: it opens 002's Kihon_View_SekoPackageSettei on
-''' H2Classes' ViewModel_パラメータセンタ設定一覧, and stays out of the build until those two build.
+''' H2Classes' ViewModel_パラメータセンタ設定一覧.
 ''' </summary>
 Partial Public Class H2_ViewModelClass
 

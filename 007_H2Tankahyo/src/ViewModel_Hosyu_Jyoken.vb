@@ -9,17 +9,21 @@ Imports SkClasses.Common.SkStringMath
 ''' additional-parameter export/import (View_SP_ParametaOut). No file held it; its members are written from their
 ''' callers (H2_SP_Yobidashi.4, H2_SP_JyokenJIdo.15, View_SP_ParametaOut, View_Hosyu_Jyoken).
 ''' The additional data ("csv+", handed by the outside program) is text: one row per line (CRLF), fields by tab.
-''' The first line is the header (its fifth field "1" = rows carry their display order). A data row is
-''' 0 テキスト(単価表コード), 1 No, 2 単価表名, 3 "タイトル" &amp; 条件番号, 4 表示項目名, 5 基準項目名, 6 判定式, 7 基準明細コード,
-''' and, only when any is set, 8 パラメータ, 9 置換明細コード, 10 一覧定義, 11 一覧定義_選択列, 12 表示順, 13 List順,
-''' 14 基準項目名パス. An eight-field row is what H2_SP_JyokenJIdo.15/.16 read (they put the group number in field 4).
+''' The first line is the header (its fifth field "1" = rows carry their display order). A data row has the columns
+''' in the order H2_SP_JyokenJIdo reads them (.15 dic追加コンボリスト_準備 and 新一覧定義の適用, .16 条件追加データ取込):
+''' 0 テキスト(単価表コード), 1 No, 2 単価表名, 3 "タイトル" &amp; 条件番号, 4 表示順, 5 基準項目名 &amp; "[_]" &amp; 表示項目名,
+''' 6 "基準" (a row naming its own base item; blank otherwise, the row then takes the base item of the row before),
+''' 7 計算式 (基準明細コード), 8 the code (置換明細コード), 9 and 10 the two flags (一覧定義, 一覧定義_選択列: the
+''' "kind=value,…" pairs 新一覧定義の適用 puts on the conditions), then 11 判定式, 12 パラメータ, 13 List順, 14 基準項目名パス,
+''' which only this view model reads. An eight-field row (no 表示順; the readers put the group number in field 4) has
+''' the name at 4, "基準" at 5, 計算式 at 6 and the code at 7.
 ''' </summary>
 Public Class ViewModel_Hosyu_Jyoken
 
     Private ReadOnly sd As New SkStringData
 
     ''' <summary>The header written before the rows (field 4 "1": rows carry their display order).</summary>
-    Public Const CsvPlusHeader As String = "テキスト" & vbTab & "No" & vbTab & "単価表名" & vbTab & "タイトル" & vbTab & "1" & vbTab & "基準項目名" & vbTab & "判定式" & vbTab & "基準明細コード"
+    Public Const CsvPlusHeader As String = "テキスト" & vbTab & "No" & vbTab & "単価表名" & vbTab & "タイトル" & vbTab & "1" & vbTab & "名称" & vbTab & "基準" & vbTab & "計算式"
 
     Private Shared Function Fld(ByVal s() As String, ByVal i As Integer) As String
         If s Is Nothing OrElse i >= s.Length Then Return ""
@@ -45,17 +49,23 @@ Public Class ViewModel_Hosyu_Jyoken
         r.No = Fld(s, 1)
         r.単価表名 = Fld(s, 2)
         r.条件番号 = CInt(str条件番号).ToString
-        r.表示項目名 = Fld(s, 4)
-        r.基準項目名 = Fld(s, 5)
-        r.判定式 = Fld(s, 6)
-        r.基準明細コード = Fld(s, 7)
-        r.パラメータ = Fld(s, 8)
-        r.置換明細コード = Fld(s, 9)
-        r.一覧定義 = Fld(s, 10)
-        r.一覧定義_選択列 = Fld(s, 11)
-        r.表示順 = Fld(s, 12)
-        r.List順 = Fld(s, 13)
-        r.基準項目名パス = Fld(s, 14)
+        ' The name stands at 4 in an eight-field row, at 5 after the display order in a longer one.
+        Dim k As Integer = If(s.Length = 8, 4, 5)
+        If k = 5 Then r.表示順 = Fld(s, 4)
+        ' As H2_SP_JyokenJIdo.16 takes the representative: the head of the name when the next field is "基準", else that field.
+        Dim str名称() As String = Split(Fld(s, k), "[_]")
+        r.表示項目名 = str名称(str名称.Length - 1).Trim
+        r.基準項目名 = If(Split(Fld(s, k + 1), "[_]")(0).Trim = "基準", str名称(0).Trim, Fld(s, k + 1))
+        r.基準明細コード = Fld(s, k + 2)
+        r.置換明細コード = Fld(s, k + 3)
+        If k = 5 Then
+            r.一覧定義 = Fld(s, 9)
+            r.一覧定義_選択列 = Fld(s, 10)
+            r.判定式 = Fld(s, 11)
+            r.パラメータ = Fld(s, 12)
+            r.List順 = Fld(s, 13)
+            r.基準項目名パス = Fld(s, 14)
+        End If
         If lstSP_CsvPlus Is Nothing Then lstSP_CsvPlus = New List(Of SP_CsvPlus)
         lstSP_CsvPlus.Add(r)
         intNo += 1
@@ -107,9 +117,9 @@ Public Class ViewModel_Hosyu_Jyoken
         sb.Append(CsvPlusHeader)
         If lstSP_CsvPlus IsNot Nothing Then
             For Each r In lstSP_CsvPlus
-                Dim f As New List(Of String) From {str単価表コード, r.No, str単価表名, "タイトル" & r.条件番号, r.表示項目名, r.基準項目名, r.判定式, r.基準明細コード}
-                Dim ext As New List(Of String) From {r.パラメータ, r.置換明細コード, r.一覧定義, r.一覧定義_選択列, r.表示順, If(r.List順 Is Nothing, "", r.List順.ToString), r.基準項目名パス}
-                If ext.Any(Function(x) Not String.IsNullOrEmpty(x)) Then f.AddRange(ext)
+                Dim f As New List(Of String) From {str単価表コード, r.No, str単価表名, "タイトル" & r.条件番号, r.表示順,
+                    r.基準項目名 & "[_]" & r.表示項目名, If(String.IsNullOrWhiteSpace(r.基準項目名), "", "基準"), r.基準明細コード, r.置換明細コード,
+                    r.一覧定義, r.一覧定義_選択列, r.判定式, r.パラメータ, If(r.List順 Is Nothing, "", r.List順.ToString), r.基準項目名パス}
                 sb.Append(vbCrLf).Append(String.Join(vbTab, f.Select(Function(x) If(x, ""))))
             Next
         End If

@@ -130,6 +130,17 @@ Namespace H2Classes.Model
             Return FirstRow(ds.T131, row, {"L000", "L001"}, L000, L001)
         End Function
 
+        ''' <summary>Every row (each 積算No) of the design number L000.</summary>
+        Public Function GetList_T131_L000(ByVal ds As DataSet_Hyoujyun, ByRef lst As List(Of DataSet_Hyoujyun.T131Row), ByVal L000 As Integer) As Boolean
+            Dim found As List(Of DataSet_Hyoujyun.T131Row) = Nothing
+            If Not Run(Function()
+                           found = Lookup(Of DataSet_Hyoujyun.T131Row)(ds.T131, {"L000"}, L000)
+                           Return True
+                       End Function) Then Return False
+            lst = found
+            Return lst.Count > 0
+        End Function
+
         Public Function Get_T182_L000_A000_I000_A001_L001(ByVal ds As DataSet_Hyoujyun, ByRef row As DataSet_Hyoujyun.T182Row, ByVal L000 As Integer, ByVal A000 As String, ByVal I000 As Short, ByVal A001 As String, ByVal L001 As Integer) As Boolean
             Return FirstRow(ds.T182, row, {"L000", "A000", "I000", "A001", "L001"}, L000, A000, I000, A001, L001)
         End Function

@@ -15,6 +15,11 @@ Namespace H2Classes.Model
             Return Run(Function() FillBy(ds.T400, New String() {}, True))
         End Function
 
+        ''' <summary>Every T430 row (the items of the calculation formulas).</summary>
+        Public Function T430_Fill(ByVal ds As DataSet_Sonota) As Boolean
+            Return Run(Function() FillBy(ds.T430, New String() {}, True))
+        End Function
+
         ''' <summary>T400 rows whose A000 (名称_区分) is LIKE the pattern (SQL LIKE: _ one character, % any).</summary>
         Public Function T400_FillBy_LIKE_A000(ByVal ds As DataSet_Sonota, ByVal strA000 As String) As Boolean
             Return Run(Function() FillTable(ds.T400, "[" & Col(ds.T400, "A000") & "] LIKE ?", Nothing, True, strA000))

@@ -129,6 +129,17 @@ Namespace H2Classes.Model
             Return FirstRow(ds.T231, row, {"L000", "L001"}, L000, L001)
         End Function
 
+        ''' <summary>Every row (each 積算No) of the design number L000.</summary>
+        Public Function GetList_T231_L000(ByVal ds As DataSet_User, ByRef lst As List(Of DataSet_User.T231Row), ByVal L000 As Integer) As Boolean
+            Dim found As List(Of DataSet_User.T231Row) = Nothing
+            If Not Run(Function()
+                           found = Lookup(Of DataSet_User.T231Row)(ds.T231, {"L000"}, L000)
+                           Return True
+                       End Function) Then Return False
+            lst = found
+            Return lst.Count > 0
+        End Function
+
         Public Function Get_T282_L000_A000_I000_A001_L001(ByVal ds As DataSet_User, ByRef row As DataSet_User.T282Row, ByVal L000 As Integer, ByVal A000 As String, ByVal I000 As Short, ByVal A001 As String, ByVal L001 As Integer) As Boolean
             Return FirstRow(ds.T282, row, {"L000", "A000", "I000", "A001", "L001"}, L000, A000, I000, A001, L001)
         End Function

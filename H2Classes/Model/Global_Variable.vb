@@ -27,16 +27,23 @@ Namespace H2Classes.Model
         ''' <summary>The program kind (製品区分, from the protection's ProKubu); resource names end in it, e.g. "Close_13".</summary>
         Public Shared Property Program_Kubu As Integer = 0
 
+        ''' <summary>The program kind as the protection check found it (protect.ProKubu); the selection lists read it by this name.</summary>
+        Public Shared ReadOnly Property ProKubu As Integer
+            Get
+                Return SkProtection.SkProtection.SkProtection_GI.Instance.ProKubu
+            End Get
+        End Property
+
         ''' <summary>1: in-house mode, 2: ordinary mode.</summary>
         Public Shared Property Program_Mode As Integer = Program_Mode_enum.Local
 
-        ''' <summary>The OEM name the program runs under ("" for the maker's own); part of its registry and folder names.</summary>
+        ''' <summary>The product name of the program kind (ViewModel_Path.getsystem_OEM_name, set at start-up); part of its folder names.</summary>
         Public Shared Property Program_OEM_Name As String = ""
 
         ''' <summary>The special settings read from the registry INI, a ";"-separated list (";IW;", "印刷先頭文字指定=...").</summary>
         Public Shared Property Registry_INI_特殊 As String = ""
 
-        ''' <summary>The Excel version set for output (12 = 2007); 0 when none is set.</summary>
+        ''' <summary>The version of the Excel installed (12 = 2007), set at start-up; 0 without Excel (outputs are refused).</summary>
         Public Shared Property Excel_Version As Integer = 0
 
         Public Shared Property IsGr As Boolean = False
@@ -73,7 +80,7 @@ Namespace H2Classes.Model
         ''' <summary>The design document's M015 text as held between reading and saving; Nothing until read.</summary>
         Public Shared Property _strM015 As String = Nothing
 
-        ''' <summary>The parameter-center settings in their priority order (section → settings).</summary>
+        ''' <summary>The parameter-center settings in their priority order (section → settings); the start-up fills the system level.</summary>
         Public Shared Property dicパラメータセンタ_優先順 As New Dictionary(Of String, Object)
 
         ''' <summary>The number of T116 rows of the basic unit prices, counted when the search text is made.</summary>

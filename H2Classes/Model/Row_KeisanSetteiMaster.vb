@@ -19,6 +19,8 @@ Namespace H2Classes.Model
         Public Property Can強制編集Mode As Boolean
         Public Property CanUserEditable As Boolean
         Public Property IsNewKeisanSetteiMaster As Boolean
+        Public Property 抽出タイトル As String
+        Public Property IsReferenced As Boolean
         Public Property Row_T030_設計書 As Row_T030_設計書
         Public Property Row_T031_設計書_積算 As Row_T031_設計書_積算
 

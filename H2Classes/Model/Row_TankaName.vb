@@ -5,7 +5,7 @@ Namespace H2Classes.Model
     Public Class Row_TankaName
 
         Public Property TankaName As String
-        Public Property TankaSyuruiNo As String
+        Public Property TankaSyuruiNo As Integer
         Public Property TankaKijyunTable As String
         Public Property ChikuName As String
         Public Property TableName As String

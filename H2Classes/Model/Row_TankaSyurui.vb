@@ -4,7 +4,7 @@ Namespace H2Classes.Model
     <Global.System.Serializable()>
     Public Class Row_TankaSyurui
 
-        Public Property TankaSyuruiNo As String
+        Public Property TankaSyuruiNo As Integer
         Public Property TankaSyuruiName As String
         Public Property TableSyurui As String
 

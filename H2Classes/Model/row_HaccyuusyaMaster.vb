@@ -10,6 +10,7 @@ Namespace H2Classes.Model
         Public Property KeihiKubunRule As String
         Public Property 帳票パターン_ルール As String
         Public Property 表示設定 As String
+        Public Property 施工パッケージ設定 As String
         Public Property KeisanSetteiHyoujyunUser As String
         Public Property Comments_KeisanSettei As String
         Public Property 表示設定_ルール As String

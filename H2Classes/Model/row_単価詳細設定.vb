@@ -5,7 +5,7 @@ Namespace H2Classes.Model
     Public Class row_単価詳細設定
 
         Public Property Order As Integer
-        Public Property TankaSyuruiNo As String
+        Public Property TankaSyuruiNo As Integer
         Public Property TankaName As String
         Public Property TankaKijyunTable As String
         Public Property Chiku As String

@@ -41,10 +41,10 @@ Namespace H2Classes.ViewModel
         ''' the unit-price month (yyyyMM) in the price region: both collections take the pattern's ranked tables;
         ''' str単価パターン名称 and dat歩掛年月日 get its name and labour-estimate date. False, collections untouched,
         ''' when no pattern fits. dat単価パターン更新日 is left as it is: the masters carry no update date.
-        ''' Written from its callers (002 d 単価詳細設定の更新, 歩掛年月日_Newボタンを出すか否か, Kihon_View.2).
+        ''' Written from its callers (002 d 単価詳細設定の更新, 歩掛年月日_Newボタンを出すか否か).
         ''' </summary>
-        Public Function 単価パターンによる単価詳細設定の更新(ByRef clt単価詳細設定_基礎 As ObservableCollection(Of row_単価詳細設定),
-                                                  ByRef clt単価詳細設定_損料 As ObservableCollection(Of row_単価詳細設定),
+        Public Function 単価パターンによる単価詳細設定の更新(ByVal clt単価詳細設定_基礎 As ObservableCollection(Of row_単価詳細設定),
+                                                  ByVal clt単価詳細設定_損料 As ObservableCollection(Of row_単価詳細設定),
                                                   ByVal strKeyWord_発注者 As String, ByVal int単価適用日 As Integer, ByVal str単価区分ID As String,
                                                   ByRef str単価パターン名称 As String, ByRef dat単価パターン更新日 As Date, ByRef dat歩掛年月日 As Date) As Boolean
             If String.IsNullOrEmpty(strKeyWord_発注者) OrElse int単価適用日 <= 0 Then Return False
@@ -61,6 +61,22 @@ Namespace H2Classes.ViewModel
                 End If
             Next
             Return False
+        End Function
+
+        ''' <summary>
+        ''' The same rule in the form the labour-estimate year rule calls it (002 Kihon_View.2 Validation_Info_歩掛年月日):
+        ''' dat歩掛適用開始日 gets the pattern's labour-estimate date. str適用開始年月 is left as it is and
+        ''' dic_DocumentTypeID_to_H2年度版 is not consulted: the pattern names its 歩掛年度 itself. (The map is taken as Object so
+        ''' that a call with Nothing in the last two places still finds the form above.)
+        ''' </summary>
+        Public Function 単価パターンによる単価詳細設定の更新(ByVal clt単価詳細設定_基礎 As ObservableCollection(Of row_単価詳細設定),
+                                                  ByVal clt単価詳細設定_損料 As ObservableCollection(Of row_単価詳細設定),
+                                                  ByVal strKeyWord_発注者 As String, ByVal int単価適用日 As Integer, ByVal str単価区分ID As String,
+                                                  ByRef str適用開始年月 As String, ByRef dat歩掛適用開始日 As Date,
+                                                  ByVal dic_DocumentTypeID_to_H2年度版 As Object) As Boolean
+            Dim str単価パターン名称 As String = ""
+            Return 単価パターンによる単価詳細設定の更新(clt単価詳細設定_基礎, clt単価詳細設定_損料, strKeyWord_発注者, int単価適用日, str単価区分ID,
+                                           str単価パターン名称, Nothing, dat歩掛適用開始日)
         End Function
 
         ''' <summary>

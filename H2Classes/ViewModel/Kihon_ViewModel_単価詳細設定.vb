@@ -70,7 +70,7 @@ Namespace H2Classes.ViewModel
                 r.TankaSyuruiNo = n.TankaSyuruiNo
             Else
                 Dim s As Row_TankaSyurui = Nothing
-                r.TankaSyuruiNo = If(vm.GetRow_TankaSyurui_From_TankaTable(s, vm._lstTankaSyurui, strTable), s.TankaSyuruiNo, "2")
+                r.TankaSyuruiNo = If(vm.GetRow_TankaSyurui_From_TankaTable(s, vm._lstTankaSyurui, strTable), s.TankaSyuruiNo, 2)
             End If
             Return r
         End Function

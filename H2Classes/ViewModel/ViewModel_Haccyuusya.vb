@@ -8,7 +8,9 @@ Namespace H2Classes.ViewModel
     ''' The orderer masters (発注者マスター). An orderer is a design-number record of the standard
     ''' (T130/T131, numbers from 10000000, HyoujyunUser "0") or user masters (T230/T231, numbers above
     ''' 20000000, "Z"): its name is A008_初期値名称, its unit-price tables by rank are the T131/T231
-    ''' M100-M119 / M150-M159 texts ("基準テーブル:単価名"), and it sits in the orderer hierarchy
+    ''' M100-M119 / M150-M159 texts ("基準テーブル:単価名") of its estimate row (積算No 0), its other
+    ''' settings (rules, display setting, parameter-center setting...) items of that row's
+    ''' M900_M_予備9 parameter text (設定項目), and it sits in the orderer hierarchy
     ''' (T146/T246 rows of design number 2: カウントNo, 親No, 行, A010 = the orderer's number).
     ''' The lists of correspondence tables and five-day-week corrections are T400 list data.
     ''' </summary>
@@ -76,7 +78,7 @@ Namespace H2Classes.ViewModel
                     Next
                 End If
                 Dim lstT230 As New List(Of DataSet_User.T230Row)
-                If _dmUser.GetList_T230_AND_OVER_L000_UNDER_L000(_dsUser, lstT230, 発注者_ユーザー開始No + 1, Integer.MaxValue) Then
+                If _dmUser.GetList_T230_AND_OVER_L000_UNDER_L000(_dsUser, lstT230, 発注者_ユーザー開始No, Integer.MaxValue) Then
                     For Each r In lstT230.OrderBy(Function(a) a.L000_設計書No)
                         Dim t231 As DataSet_User.T231Row = Nothing
                         _dmUser.GetRow_T231_L000_L001(_dsUser, t231, r.L000_設計書No, 0)
@@ -112,13 +114,32 @@ Namespace H2Classes.ViewModel
             End If
             If sekisan IsNot Nothing Then
                 For i As Integer = 1 To 20
-                    SetRank(m, "Kiso", i, Text(sekisan, sekisan.Table.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).FirstOrDefault(Function(c) c.StartsWith("M" & (99 + i).ToString("000") & "_"))))
+                    SetRank(m, "Kiso", i, Text(sekisan, RankColumn(sekisan.Table, 99 + i)))
                 Next
                 For i As Integer = 1 To 10
-                    SetRank(m, "Sonryou", i, Text(sekisan, sekisan.Table.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).FirstOrDefault(Function(c) c.StartsWith("M" & (149 + i).ToString("000") & "_"))))
+                    SetRank(m, "Sonryou", i, Text(sekisan, RankColumn(sekisan.Table, 149 + i)))
+                Next
+                Dim sk As New SkStringData
+                For Each kv In SkStringData.PrmToDictionary(Text(sekisan, "M900_M_予備9"))
+                    Dim p = 設定項目.FirstOrDefault(Function(x) x.Name = kv.Key)
+                    If p IsNot Nothing Then p.SetValue(m, sk.KeywordHenkanToWord(kv.Value), Nothing)
                 Next
             End If
             Return m
+        End Function
+
+        ''' <summary>
+        ''' The settings kept as items of the M900_M_予備9 text: every text property of the orderer but its
+        ''' ID, name and hierarchy place (T230/T246) and its ranked price tables (M100-M159).
+        ''' </summary>
+        Private Shared ReadOnly 設定項目 As List(Of System.Reflection.PropertyInfo) =
+            GetType(row_HaccyuusyaMaster).GetProperties().Where(Function(p) p.PropertyType Is GetType(String) AndAlso p.CanRead AndAlso p.CanWrite AndAlso
+                p.GetIndexParameters().Length = 0 AndAlso Not {"ID", "ID2", "Name", "HyoujyunUser", "Kaisou_ID", "Kaisou_ParentID", "Kaisou_HyoujyunUser"}.Contains(p.Name) AndAlso
+                Not System.Text.RegularExpressions.Regex.IsMatch(p.Name, "^(Kiso|Sonryou)\d\d")).ToList()
+
+        ''' <summary>The column of a rank (M100_基礎単価01位 ...) by its number.</summary>
+        Private Shared Function RankColumn(ByVal table As DataTable, ByVal no As Integer) As String
+            Return table.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).FirstOrDefault(Function(c) c.StartsWith("M" & no.ToString("000") & "_"))
         End Function
 
         Private Shared Function KaisouIdColumn(ByVal kaisou As DataTable) As String
@@ -134,38 +155,18 @@ Namespace H2Classes.ViewModel
             CallByName(m, kind & rank.ToString("00") & "TankaName", CallType.Set, If(p < 0, spec, spec.Substring(p + 1)))
         End Sub
 
-        ''' <summary>
-        ''' Writes the user orderers on screen back: a new one gets its T230 title and its T246
-        ''' hierarchy row, a known one its name and place; then the user tables are saved.
-        ''' </summary>
+        ''' <summary>"基準テーブル:単価名" of a rank, "" when neither is set.</summary>
+        Private Shared Function GetRank(ByVal m As row_HaccyuusyaMaster, ByVal kind As String, ByVal rank As Integer) As String
+            Dim t As String = CStr(CallByName(m, kind & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+            Dim n As String = CStr(CallByName(m, kind & rank.ToString("00") & "TankaName", CallType.Get))
+            Return If(String.IsNullOrEmpty(t) AndAlso String.IsNullOrEmpty(n), "", t & ":" & n)
+        End Function
+
+        ''' <summary>Saves the user orderers on screen (ApplyChanges) to the user database.</summary>
         Public Function UpdateDatabase() As Boolean
             Try
-                For Each m In _clt発注者マスター.Where(Function(x) x.HyoujyunUser = "Z")
-                    Dim no As Integer
-                    If Not Integer.TryParse(m.ID, no) Then Continue For
-                    Dim title = _dsUser.T230.FirstOrDefault(Function(r) r.RowState <> DataRowState.Deleted AndAlso r.L000_設計書No = no)
-                    If title Is Nothing Then
-                        title = _dsUser.T230.NewT230Row()
-                        title.L000_設計書No = no
-                        _dsUser.T230.AddT230Row(title)
-                    End If
-                    If title.IsA008_初期値名称Null OrElse title.A008_初期値名称 <> m.Name Then title.A008_初期値名称 = m.Name
-                    Dim idCol As String = KaisouIdColumn(_dsUser.T246)
-                    Dim k = _dsUser.T246.FirstOrDefault(Function(r) r.RowState <> DataRowState.Deleted AndAlso r.L000_設計書No = 階層_設計書No AndAlso Text(r, idCol) = m.ID)
-                    If k Is Nothing AndAlso Not String.IsNullOrEmpty(m.Kaisou_ID) Then
-                        k = _dsUser.T246.NewT246Row()
-                        k.L000_設計書No = 階層_設計書No
-                        k(idCol) = m.ID
-                        _dsUser.T246.AddT246Row(k)
-                    End If
-                    If k IsNot Nothing Then
-                        If Not String.IsNullOrEmpty(m.Kaisou_ID) Then k.L001_カウントNo = CInt(m.Kaisou_ID)
-                        If Not String.IsNullOrEmpty(m.Kaisou_ParentID) Then k.L002_親No = CInt(m.Kaisou_ParentID)
-                        k.L003_行 = m.Kaisou_Order
-                        k.L004_0階層1明細 = 1
-                    End If
-                Next
-                If Not (_dmUser.T230_Update(_dsUser) AndAlso _dmUser.T246_Update(_dsUser)) Then Return False
+                ApplyChanges()
+                If Not (_dmUser.T230_Update(_dsUser) AndAlso _dmUser.T231_Update(_dsUser) AndAlso _dmUser.T246_Update(_dsUser)) Then Return False
                 IsChanged = False
                 Return True
             Catch ex As Exception
@@ -173,6 +174,60 @@ Namespace H2Classes.ViewModel
                 Return False
             End Try
         End Function
+
+        ''' <summary>
+        ''' Writes the user orderers on screen into the user DataSet: the name into the T230 title, the
+        ''' place into the T246 hierarchy row, the ranked price tables and the settings (設定項目) into the
+        ''' estimate row (T231, 積算No 0); rows a new orderer lacks are added.
+        ''' </summary>
+        Public Sub ApplyChanges()
+            Dim sk As New SkStringData
+            For Each m In _clt発注者マスター.Where(Function(x) x.HyoujyunUser = "Z")
+                Dim no As Integer
+                If Not Integer.TryParse(m.ID, no) Then Continue For
+                Dim title = _dsUser.T230.FirstOrDefault(Function(r) r.RowState <> DataRowState.Deleted AndAlso r.L000_設計書No = no)
+                If title Is Nothing Then
+                    title = _dsUser.T230.NewT230Row()
+                    title.L000_設計書No = no
+                    _dsUser.T230.AddT230Row(title)
+                End If
+                If title.IsA008_初期値名称Null OrElse title.A008_初期値名称 <> m.Name Then title.A008_初期値名称 = m.Name
+                Dim idCol As String = KaisouIdColumn(_dsUser.T246)
+                Dim k = _dsUser.T246.FirstOrDefault(Function(r) r.RowState <> DataRowState.Deleted AndAlso r.L000_設計書No = 階層_設計書No AndAlso Text(r, idCol) = m.ID)
+                If k Is Nothing AndAlso Not String.IsNullOrEmpty(m.Kaisou_ID) Then
+                    k = _dsUser.T246.NewT246Row()
+                    k.L000_設計書No = 階層_設計書No
+                    k(idCol) = m.ID
+                    _dsUser.T246.AddT246Row(k)
+                End If
+                If k IsNot Nothing Then
+                    If Not String.IsNullOrEmpty(m.Kaisou_ID) Then k.L001_カウントNo = CInt(m.Kaisou_ID)
+                    If Not String.IsNullOrEmpty(m.Kaisou_ParentID) Then k.L002_親No = CInt(m.Kaisou_ParentID)
+                    k.L003_行 = m.Kaisou_Order
+                    k.L004_0階層1明細 = 1
+                End If
+                Dim s As DataSet_User.T231Row = Nothing
+                If Not _dmUser.GetRow_T231_L000_L001(_dsUser, s, no, 0) Then
+                    s = _dsUser.T231.NewT231Row()
+                    s.L000_設計書No = no
+                    s.L001_積算No = 0
+                    _dsUser.T231.AddT231Row(s)
+                End If
+                For i As Integer = 1 To 20
+                    s(RankColumn(s.Table, 99 + i)) = GetRank(m, "Kiso", i)
+                Next
+                For i As Integer = 1 To 10
+                    s(RankColumn(s.Table, 149 + i)) = GetRank(m, "Sonryou", i)
+                Next
+                Dim prm As String = Text(s, "M900_M_予備9")
+                Dim had = SkStringData.PrmToDictionary(prm)
+                For Each p In 設定項目
+                    Dim v As String = CStr(p.GetValue(m, Nothing))
+                    If v IsNot Nothing OrElse had.ContainsKey(p.Name) Then prm = sk.PrmSet(prm, p.Name & "=" & sk.KeywordHenkanToKey(v))
+                Next
+                s.M900_M_予備9 = prm
+            Next
+        End Sub
 #End Region
 
 #Region "Lists (T400)"

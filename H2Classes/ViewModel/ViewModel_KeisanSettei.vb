@@ -11,8 +11,10 @@ Namespace H2Classes.ViewModel
     ''' (T230/T231, "Z"). GetMaster reads them, SetCollection puts them on screen; new rows (copies of
     ''' a master, optionally linked to it), renames and removals are written to the DataSets by
     ''' ApplyChanges and to the databases by UpdateDatabase.
-    ''' A master's name is its T130/T230 A008_初期値名称; a display name and the link source
-    ''' (リンク元計算設定名) are parameters of its M900_M_予備2 text.
+    ''' A master's ID is its T130/T230 A008_初期値名称; it is shown (Name) under its display name when
+    ''' it has one. The display name and the link source (リンク元計算設定名) are parameters of its
+    ''' M900_M_予備2 text; its keyword is A043_A_予備10 of its estimate row (T131/T231, 積算No 0).
+    ''' User masters are the ones the user may edit (CanUserEditable).
     ''' </summary>
     Public Class ViewModel_KeisanSettei
 
@@ -44,7 +46,16 @@ Namespace H2Classes.ViewModel
             _dsUser = If(dsUser, New DataSet_User)
             _dmHyoujyun = dmHyoujyun
             _dmUser = dmUser
-            AddHandler _Collection計算設定マスタ.CollectionChanged, Sub(s, e) RaiseEvent Collection計算設定マスタChangedEnd(Me, e)
+            AddHandler _Collection計算設定マスタ.CollectionChanged, AddressOf Collection計算設定マスタ_CollectionChanged
+        End Sub
+
+        Private Sub Collection計算設定マスタ_CollectionChanged(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs)
+            If e.NewItems IsNot Nothing Then
+                For Each m In e.NewItems.OfType(Of Row_KeisanSetteiMaster)()
+                    m.CanUserEditable = (m.HyoujyunUser = HyoujyunUser_ユーザー)
+                Next
+            End If
+            RaiseEvent Collection計算設定マスタChangedEnd(Me, e)
         End Sub
 
         Private Shared Function AppProperty(ByVal key As String) As Object
@@ -59,25 +70,38 @@ Namespace H2Classes.ViewModel
         End Property
 
 #Region "Read"
-        ''' <summary>Every standard then every user master, each in design-number order.</summary>
+        ''' <summary>
+        ''' Every standard then every user master, each in design-number order. A master's estimate rows
+        ''' (T131/T231) are loaded with it, so that a copy or a removal takes them along.
+        ''' </summary>
         Public Function GetMaster() As List(Of Row_KeisanSetteiMaster)
             Dim lst As New List(Of Row_KeisanSetteiMaster)
             Dim lstT130 As New List(Of DataSet_Hyoujyun.T130Row)
             If _dmHyoujyun.GetList_T130_AND_OVER_L000_UNDER_L000(_dsHyoujyun, lstT130, 0, 99999) Then
                 For Each r In lstT130.OrderBy(Function(a) a.L000_設計書No)
-                    lst.Add(ToMaster(r, HyoujyunUser_標準, "標準 : "))
+                    Dim lstT131 As List(Of DataSet_Hyoujyun.T131Row) = Nothing
+                    _dmHyoujyun.GetList_T131_L000(_dsHyoujyun, lstT131, r.L000_設計書No)
+                    lst.Add(ToMaster(r, 積算No0(lstT131), HyoujyunUser_標準, "標準 : "))
                 Next
             End If
             Dim lstT230 As New List(Of DataSet_User.T230Row)
             If _dmUser.GetList_T230_AND_OVER_L000_UNDER_L000(_dsUser, lstT230, 0, 99999) Then
                 For Each r In lstT230.OrderBy(Function(a) a.L000_設計書No)
-                    lst.Add(ToMaster(r, HyoujyunUser_ユーザー, "ユーザー : "))
+                    Dim lstT231 As List(Of DataSet_User.T231Row) = Nothing
+                    _dmUser.GetList_T231_L000(_dsUser, lstT231, r.L000_設計書No)
+                    lst.Add(ToMaster(r, 積算No0(lstT231), HyoujyunUser_ユーザー, "ユーザー : "))
                 Next
             End If
             Return lst
         End Function
 
-        Private Function ToMaster(ByVal r As DataRow, ByVal hyoujyunUser As String, ByVal defaultNamePrefix As String) As Row_KeisanSetteiMaster
+        ''' <summary>The estimate row of 積算No 0 among a master's rows, or Nothing.</summary>
+        Private Shared Function 積算No0(ByVal rows As IEnumerable(Of DataRow)) As DataRow
+            If rows Is Nothing Then Return Nothing
+            Return rows.FirstOrDefault(Function(x) Not x.IsNull("L001_積算No") AndAlso CInt(x("L001_積算No")) = 0)
+        End Function
+
+        Private Function ToMaster(ByVal r As DataRow, ByVal sekisan As DataRow, ByVal hyoujyunUser As String, ByVal defaultNamePrefix As String) As Row_KeisanSetteiMaster
             Dim sk As New SkStringData
             Dim m As New Row_KeisanSetteiMaster
             m.Kubun = " "
@@ -86,17 +110,17 @@ Namespace H2Classes.ViewModel
             m.元HyoujyunUser = hyoujyunUser
             m.L000_設計書No = CInt(r("L000_設計書No"))
             m.元L000_設計書No = m.L000_設計書No
-            m.Name = If(r.IsNull("A008_初期値名称"), defaultNamePrefix & m.L000_設計書No.ToString(), CStr(r("A008_初期値名称")))
-            m.ID = m.Name
-            m.名称 = m.Name
+            m.ID = If(r.IsNull("A008_初期値名称"), defaultNamePrefix & m.L000_設計書No.ToString(), CStr(r("A008_初期値名称")))
+            m.名称 = m.ID
             Dim m900 As String = If(r.IsNull("M900_M_予備2"), "", CStr(r("M900_M_予備2")))
             m.表示名称 = If(m900.Contains(Key表示名称 & "="), sk.PrmGet(m900, Key表示名称), "")
+            m.Name = If(m.Has表示名称, m.表示名称, m.ID)
             m.リンク元計算設定名 = If(m900.Contains(Keyリンク元 & "="), sk.PrmGet(m900, Keyリンク元), "")
             If Not r.IsNull("D016_更新日") Then m.更新日 = CDate(r("D016_更新日"))
-            If Not r.IsNull("A020_事業名") Then m.KeyWord = CStr(r("A020_事業名"))
+            If sekisan IsNot Nothing AndAlso Not sekisan.IsNull("A043_A_予備10") Then m.KeyWord = CStr(sekisan("A043_A_予備10"))
             Dim t030 As New Row_T030_設計書
             t030.設計書No = m.L000_設計書No
-            t030.T030_A008_初期値名称 = m.Name
+            t030.T030_A008_初期値名称 = m.ID
             If Not r.IsNull("L001_初期値設定_元設計書No") Then t030.T030_L001_初期値設定_元設計書No = CInt(r("L001_初期値設定_元設計書No"))
             m.Row_T030_設計書 = t030
             Return m
@@ -207,7 +231,10 @@ Namespace H2Classes.ViewModel
                 Else
                     Dim title As DataRow = TitleRows(m.HyoujyunUser).FirstOrDefault(Function(x) CInt(x("L000_設計書No")) = m.L000_設計書No)
                     If title Is Nothing Then Return False
-                    If Not _original(m).SequenceEqual(Snapshot(m)) Then WriteTitle(title, m)
+                    If Not _original(m).SequenceEqual(Snapshot(m)) Then
+                        WriteTitle(title, m)
+                        WriteKeyWord(m)
+                    End If
                 End If
                 _original(m) = Snapshot(m)
             Next
@@ -270,7 +297,11 @@ Namespace H2Classes.ViewModel
             m.元L000_設計書No = newNo
             m.元HyoujyunUser = m.HyoujyunUser
             m.IsNewKeisanSetteiMaster = False
+            ' A copy keeps its source's keyword unless it was given one.
+            Dim copied As DataRow = KeyWordRow(m)
+            If m.KeyWord Is Nothing AndAlso copied IsNot Nothing AndAlso Not copied.IsNull("A043_A_予備10") Then m.KeyWord = CStr(copied("A043_A_予備10"))
             WriteTitle(title, m)
+            WriteKeyWord(m)
         End Sub
 
         Private Shared Sub CopyValues(ByVal src As DataRow, ByVal dst As DataRow)
@@ -279,7 +310,10 @@ Namespace H2Classes.ViewModel
             Next
         End Sub
 
-        ''' <summary>Name, display name, link and keyword of the master into its title row, with today's date.</summary>
+        ''' <summary>
+        ''' The name into the master's title row (as its display name when it has one, else as its stored
+        ''' name), the link, and today's date; ID stays the stored name.
+        ''' </summary>
         Private Shared Sub WriteTitle(ByVal title As DataRow, ByVal m As Row_KeisanSetteiMaster)
             Dim sk As New SkStringData
             Dim m900 As String = If(title.IsNull("M900_M_予備2"), "", CStr(title("M900_M_予備2")))
@@ -288,13 +322,26 @@ Namespace H2Classes.ViewModel
                 m.表示名称 = m.Name
             Else
                 title("A008_初期値名称") = m.Name
+                ' A copy's title row carries its source's display name, which would hide this name.
+                If m900.Contains(Key表示名称 & "=") Then m900 = sk.PrmSet(m900, Key表示名称 & "=")
             End If
             m900 = sk.PrmSet(m900, Keyリンク元 & "=" & If(m.リンク元計算設定名, ""))
             title("M900_M_予備2") = m900
-            title("A020_事業名") = If(m.KeyWord, "")
             title("D016_更新日") = Date.Today
             m.更新日 = Date.Today
-            m.ID = m.Name
+            If Not title.IsNull("A008_初期値名称") Then m.ID = CStr(title("A008_初期値名称"))
+            m.名称 = m.ID
+        End Sub
+
+        ''' <summary>The master's estimate row of 積算No 0 in the DataSets, or Nothing.</summary>
+        Private Function KeyWordRow(ByVal m As Row_KeisanSetteiMaster) As DataRow
+            Return 積算No0(SekisanRows(m.HyoujyunUser).Where(Function(x) CInt(x("L000_設計書No")) = m.L000_設計書No))
+        End Function
+
+        ''' <summary>The keyword into A043_A_予備10 of the master's estimate row, where the picker (006) and part 002 read it.</summary>
+        Private Sub WriteKeyWord(ByVal m As Row_KeisanSetteiMaster)
+            Dim r As DataRow = KeyWordRow(m)
+            If r IsNot Nothing Then r("A043_A_予備10") = If(m.KeyWord, "")
         End Sub
 #End Region
 

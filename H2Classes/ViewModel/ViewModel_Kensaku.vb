@@ -373,15 +373,24 @@ Namespace H2Classes.ViewModel
             Return ret
         End Function
 
-        ''' <summary>All lines whose A001 equals the code, found by a binary search over the lines ordered by A001.</summary>
+        ''' <summary>
+        ''' The code of a detail: A001, or, for the masters' details (whose tables have no A001), the code of its
+        ''' parameters that the lists keep in pdfコード (明細_Fillとテキスト保存 of H2.Select).
+        ''' </summary>
+        Private Shared Function 明細コード(ByVal m As KensakuTaisyoMeisai_Model) As String
+            If Not String.IsNullOrEmpty(m.A001) Then Return m.A001
+            Return If(m.pdfコード, "")
+        End Function
+
+        ''' <summary>All lines whose code (明細コード) equals the code, found by a binary search over the lines ordered by code.</summary>
         Public Function 二分探索による検索(ByVal strコード As String, ByVal lst検索対象 As List(Of 検索対象), ByVal dicyuusen As Dictionary(Of String, Object), ByVal dic階層All As Dictionary(Of Integer, String), ByVal keyword As Row_Select_検索キーワード) As List(Of 検索対象)
             Dim ret As New List(Of 検索対象)
             If lst検索対象 Is Nothing OrElse String.IsNullOrEmpty(strコード) Then Return ret
-            Dim sorted = lst検索対象.OrderBy(Function(x) If(x.A001, ""), StringComparer.Ordinal).ToList
+            Dim sorted = lst検索対象.OrderBy(Function(x) 明細コード(x), StringComparer.Ordinal).ToList
             Dim lo As Integer = 0, hi As Integer = sorted.Count - 1, found As Integer = -1
             While lo <= hi
                 Dim mid As Integer = (lo + hi) \ 2
-                Dim c As Integer = String.CompareOrdinal(If(sorted(mid).A001, ""), strコード)
+                Dim c As Integer = String.CompareOrdinal(明細コード(sorted(mid)), strコード)
                 If c = 0 Then
                     found = mid
                     hi = mid - 1
@@ -393,7 +402,7 @@ Namespace H2Classes.ViewModel
             End While
             If found < 0 Then Return ret
             For i = found To sorted.Count - 1
-                If sorted(i).A001 <> strコード Then Exit For
+                If 明細コード(sorted(i)) <> strコード Then Exit For
                 If dic階層All IsNot Nothing AndAlso String.IsNullOrEmpty(sorted(i).階層名) AndAlso dic階層All.ContainsKey(sorted(i).階層No) Then sorted(i).階層名 = dic階層All(sorted(i).階層No)
                 ret.Add(sorted(i))
             Next
@@ -575,7 +584,11 @@ Namespace H2Classes.ViewModel
             Return t
         End Function
 
-        ''' <summary>Reads the search text file into lst検索対象 (lines added to it); the hierarchy names come from the file "…_dic階層.txt" beside it ("番号 TAB 名称") when there is one.</summary>
+        ''' <summary>
+        ''' Reads the search text file into lst検索対象 (lines added to it); the hierarchy names come from the file
+        ''' "…_dic階層.txt" beside it ("番号 TAB 名称") when there is one. With a model name (strModelName) the list and
+        ''' its hierarchy names are kept under that name and name &amp; "_dic階層", where the searches read them.
+        ''' </summary>
         Public Sub テキストファイル_To_KensakuTaisyoMeisai_Model(ByVal str保存ファイル名 As String, ByRef lst検索対象 As List(Of 検索対象), ByVal strModelName As String)
             If lst検索対象 Is Nothing Then lst検索対象 = New List(Of 検索対象)
             If Not File.Exists(str保存ファイル名) Then Return
@@ -594,6 +607,11 @@ Namespace H2Classes.ViewModel
                 If dic.ContainsKey(t.階層No) Then t.階層名 = dic(t.階層No)
                 lst検索対象.Add(t)
             Next
+            If String.IsNullOrEmpty(strModelName) OrElse lst検索対象.Count = 0 Then Return
+            Dim props As IDictionary = 検索対象保存先
+            If props Is Nothing Then Return
+            props(strModelName) = lst検索対象
+            props(strModelName & "_dic階層") = dic
         End Sub
 
         ''' <summary>
@@ -608,7 +626,7 @@ Namespace H2Classes.ViewModel
                 Case "J" : name = "T154_単価表_機械運転_明細"
                 Case Else : name = "T116_基礎単価_明細"
             End Select
-            Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.Program_Kubu), "Ct標準")
+            Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.ProKubu), "Ct標準")
             Return Path.Combine(dir, name & ".txt")
         End Function
 
@@ -660,16 +678,58 @@ Namespace H2Classes.ViewModel
             Next
         End Sub
 
-        ''' <summary>The search details of a master: the list given when it holds lines, else the cached list of the application (key strTable, "T116_基礎単価_明細" when empty).</summary>
+        ''' <summary>
+        ''' Where the search details of the masters are kept between searches (model name → List(Of 検索対象), model
+        ''' name &amp; "_dic階層" → hierarchy names): the application's properties unless another store is set.
+        ''' </summary>
+        Public Shared Property 検索対象保存先 As IDictionary
+            Get
+                If s_検索対象保存先 IsNot Nothing Then Return s_検索対象保存先
+                Return アプリケーションProperties()
+            End Get
+            Set(value As IDictionary)
+                s_検索対象保存先 = value
+            End Set
+        End Property
+        Private Shared s_検索対象保存先 As IDictionary
+
+        ' Kept apart (not inlined) so that the WPF application is only touched when no other store was set.
+        <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+        Private Shared Function アプリケーションProperties() As IDictionary
+            Dim app = System.Windows.Application.Current
+            If app Is Nothing Then Return Nothing
+            Return app.Properties
+        End Function
+
+        ''' <summary>The model name the details of a master table are kept under (T116 → "T116_基礎単価_明細" …); a model name is kept.</summary>
+        Public Shared Function 検索対象ModelName(ByVal strTable As String) As String
+            Select Case strTable
+                Case "", "T116" : Return "T116_基礎単価_明細"
+                Case "T214" : Return "T214_基礎単価User_明細"
+                Case "T156" : Return "T156_単価表_明細"
+                Case "T154" : Return "T154_単価表_機械運転_明細"
+                Case "T124" : Return "T124_損料単価_明細"
+                Case Else : Return strTable
+            End Select
+        End Function
+
+        ''' <summary>
+        ''' The search details of a master table (strTable: T116, T214, T156, T154, T124, or the model name): the list
+        ''' given when it holds lines, else the details kept by the search lists (検索対象保存先), else those of the
+        ''' master's search text ("&lt;data folder&gt;\Ct標準\&lt;model name&gt;.txt"), which are then kept.
+        ''' </summary>
         Public Function マスターテキスト読込(ByVal strTable As String, ByVal lst検索対象 As List(Of 検索対象)) As List(Of 検索対象)
             If lst検索対象 IsNot Nothing AndAlso lst検索対象.Count > 0 Then Return lst検索対象
-            Dim key As String = If(String.IsNullOrEmpty(strTable), "T116_基礎単価_明細", strTable)
-            Dim app = System.Windows.Application.Current
-            If app Is Nothing OrElse Not app.Properties.Contains(key) Then Return If(lst検索対象, New List(Of 検索対象))
-            Dim o = app.Properties(key)
-            If TypeOf o Is List(Of 検索対象) Then Return DirectCast(o, List(Of 検索対象))
-            If TypeOf o Is List(Of KensakuTaisyoMeisai_Model) Then Return lstKensakuTaisyoMeisai_to_lst検索対象(DirectCast(o, List(Of KensakuTaisyoMeisai_Model)))
-            Return If(lst検索対象, New List(Of 検索対象))
+            Dim key As String = 検索対象ModelName(strTable)
+            Dim props As IDictionary = 検索対象保存先
+            If props IsNot Nothing Then
+                Dim o = props(key)
+                If TypeOf o Is List(Of 検索対象) AndAlso DirectCast(o, List(Of 検索対象)).Count > 0 Then Return DirectCast(o, List(Of 検索対象))
+            End If
+            Dim lst As New List(Of 検索対象)
+            Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.ProKubu), "Ct標準")
+            テキストファイル_To_KensakuTaisyoMeisai_Model(Path.Combine(dir, key & ".txt"), lst, key)
+            Return lst
         End Function
 
 #End Region

@@ -7,7 +7,8 @@ Namespace H2Classes.ViewModel
     ''' Copies between a DataSet row and a model whose properties are named &lt;table&gt;_&lt;column&gt;
     ''' (Row_T030_設計書, Row_T031_設計書_積算): a property T031_A042_xxx takes the row's column A042_xxx,
     ''' or else the first column of code A042. Properties &lt;table&gt;_M900_&lt;key&gt; / _M015_&lt;key&gt; are
-    ''' parameters (key=value;...) of the row's M900 / M015 column.
+    ''' parameters (key=value;...) of the row's M900 / M015 column. Dictionary properties (T030_M015_dic追加項目) hold
+    ''' no single column value and are left out.
     ''' </summary>
     Friend NotInheritable Class ViewModel_RowMapper
 
@@ -27,6 +28,7 @@ Namespace H2Classes.ViewModel
         Private Shared Function Props(ByVal model As Object, ByVal prefix As String) As IEnumerable(Of PropertyInfo)
             Return model.GetType().GetProperties(BindingFlags.Public Or BindingFlags.Instance).
                          Where(Function(p) p.Name.StartsWith(prefix) AndAlso p.CanWrite AndAlso p.GetIndexParameters().Length = 0 AndAlso
+                                           Not GetType(System.Collections.IDictionary).IsAssignableFrom(p.PropertyType) AndAlso
                                            System.Text.RegularExpressions.Regex.IsMatch(p.Name.Substring(prefix.Length), "^[A-Z]\d{3}_"))
         End Function
 

@@ -61,6 +61,7 @@ Namespace H2Classes.ViewModel
             Dim m015 As DataColumn = _titleRow.Table.Columns.Cast(Of DataColumn)().FirstOrDefault(Function(c) c.ColumnName.StartsWith("M015_"))
             If m015 IsNot Nothing AndAlso Not _titleRow.IsNull(m015) Then m.T030_M015 = CStr(_titleRow(m015))
             _T030_設計書 = m
+            childViewModel_T031_設計書_積算.設計書 = Me
             childViewModel_T031_設計書_積算.SetT031_設計書_積算From_DataTable(sekisan, 設計書No)
             ' The title of each estimate is its row's A011 (…事業名称タイトル) text.
             For Each t In childViewModel_T031_設計書_積算.lstT031_設計書_積算
@@ -82,7 +83,7 @@ Namespace H2Classes.ViewModel
             Try
                 If _titleRow Is Nothing OrElse _T030_設計書 Is Nothing Then Return False
                 ViewModel_RowMapper.ModelToRow(_T030_設計書, _titleRow, "T030_")
-                childViewModel_T031_設計書_積算.save_DataSet()
+                childViewModel_T031_設計書_積算.ModelsToRows()
                 If Global_Variable.Sekkeisyo_Data Then
                     Dim dm As New DataManager_Sekkeisyo(Global_Variable.CS_Sekkeisyo)
                     Return dm.T030_Update(_dsSekkeisyo) AndAlso dm.T031_Update(_dsSekkeisyo)

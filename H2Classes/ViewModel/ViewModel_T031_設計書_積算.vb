@@ -5,7 +5,7 @@ Namespace H2Classes.ViewModel
     ''' <summary>
     ''' The estimates (積算, T031/U031 rows) of a design document as Row_T031_設計書_積算 models, by
     ''' 積算No: lstT031_設計書_積算(積算No), the one being edited (activeT031_設計書_積算), and the way
-    ''' back into the DataSet rows (save_DataSet). The ranked unit-price tables are the row's
+    ''' back into the DataSet rows and the database (save_DataSet). The ranked unit-price tables are the row's
     ''' M100-M119 (基礎 1-20) and M150-M159 (損料 1-10) columns.
     ''' </summary>
     Public Class ViewModel_T031_設計書_積算
@@ -77,11 +77,24 @@ Namespace H2Classes.ViewModel
             Return True
         End Function
 
-        ''' <summary>Writes every model back into the DataSet row it came from (the caller saves the DataSet).</summary>
-        Public Function save_DataSet() As Boolean
+        ''' <summary>The design document the estimates belong to (set by ViewModel_T030_設計書.SetInstance).</summary>
+        Friend Property 設計書 As ViewModel_T030_設計書
+
+        ''' <summary>Writes every model back into the DataSet row it came from.</summary>
+        Friend Sub ModelsToRows()
             For Each m In lstT031_設計書_積算
                 If _rows.ContainsKey(m.T031_L001_積算ID) Then ToRow(m, _rows(m.T031_L001_積算ID))
             Next
+        End Sub
+
+        ''' <summary>
+        ''' Saves the estimates (002 Kihon_ViewModel save設計書 / 単価パターンによる単価詳細設定の更新と保存): the models go
+        ''' into their rows and the document's title and estimates are written to its database
+        ''' (ViewModel_T030_設計書.save_DataSet). Estimates read without a document only go into their rows.
+        ''' </summary>
+        Public Function save_DataSet() As Boolean
+            If 設計書 IsNot Nothing Then Return 設計書.save_DataSet()
+            ModelsToRows()
             Return True
         End Function
 

@@ -27,7 +27,7 @@ Namespace H2Classes.ViewModel
             If n Is Nothing Then
                 strComments = "_lstTankaNameに無い"
             Else
-                Integer.TryParse(n.TankaSyuruiNo, intTankaSyuruiNo)
+                intTankaSyuruiNo = n.TankaSyuruiNo
             End If
             Return True
         End Function

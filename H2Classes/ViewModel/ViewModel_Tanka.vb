@@ -34,8 +34,8 @@ Namespace H2Classes.ViewModel
         End Function
 
         ''' <summary>The unit-price kind of the number; False when the list has none.</summary>
-        Public Function GetRow_TankaSyurui_From_TankaSyuruiNo(ByRef row As Row_TankaSyurui, ByVal lstTankaSyurui As List(Of Row_TankaSyurui), ByVal strTankaSyuruiNo As String) As Boolean
-            row = If(lstTankaSyurui, _lstTankaSyurui).FirstOrDefault(Function(s) s.TankaSyuruiNo = strTankaSyuruiNo)
+        Public Function GetRow_TankaSyurui_From_TankaSyuruiNo(ByRef row As Row_TankaSyurui, ByVal lstTankaSyurui As List(Of Row_TankaSyurui), ByVal intTankaSyuruiNo As Integer) As Boolean
+            row = If(lstTankaSyurui, _lstTankaSyurui).FirstOrDefault(Function(s) s.TankaSyuruiNo = intTankaSyuruiNo)
             Return row IsNot Nothing
         End Function
 
@@ -143,7 +143,7 @@ Namespace H2Classes.ViewModel
         ''' </summary>
         Public Function get_TankaName_ComboList(ByVal intTankaSyurui As Integer, ByVal str単価地区 As String, ByVal str採用 As String,
                                                 ByVal int単価適用日 As Integer, ByVal row現在設定 As row_単価詳細設定) As List(Of Row_TankaName)
-            Dim lst = _lstTankaName.Where(Function(x) x.TankaSyuruiNo = CStr(intTankaSyurui))
+            Dim lst = _lstTankaName.Where(Function(x) x.TankaSyuruiNo = intTankaSyurui)
             Dim current As Row_TankaName = Nothing
             If row現在設定 IsNot Nothing AndAlso Not String.IsNullOrEmpty(row現在設定.TankaKijyunTable) Then
                 current = lst.FirstOrDefault(Function(x) x.TankaKijyunTable = row現在設定.TankaKijyunTable)

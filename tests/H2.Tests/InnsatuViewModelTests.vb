@@ -6,8 +6,9 @@ Imports Xunit
 ''' <summary>
 ''' Output keys of the printing part (H2Classes.ViewModel.SeKeisyo) on an in-memory design document: the line
 ''' list, the depth and root of a line, and the tables with the lines each holds that the unit-price table
-''' statements walk (明細レコード番号); and the print view model's table list (全表一覧) and the lines of the
-''' level-unit check. H2_Insatu_ViewModel's instance fields read Application.Current (WPF), so it is made without
+''' statements walk (明細レコード番号); and the print view model's table list (全表一覧), the lines of the
+''' level-unit check, the split of a document's lines by estimate with the frame keys of dic定数, and the template
+''' slots of a pattern. H2_Insatu_ViewModel's instance fields read Application.Current (WPF), so it is made without
 ''' running its initialisers.
 ''' </summary>
 Public Class InnsatuViewModelTests
@@ -143,6 +144,64 @@ Public Class InnsatuViewModelTests
 
         Dim dic As New Dictionary(Of String, Object) From {{"1", New Dictionary(Of String, Object) From {{"A011_名称", "土工"}}}}
         Assert.Equal("土工", NewViewModel().階層単位チェックデータ準備_発注図書(dic, Nothing).Single().U040_A011_名称)
+    End Sub
+
+    Private Shared Function EstimateLine(sekisan As Integer, count As Integer) As Row_U000_U040
+        Return New Row_U000_U040 With {.U040_L001_積算No = sekisan, .U000_L002_設計書階層カウントNo = count, .U000_L005_設計書階引用ID = count}
+    End Function
+
+    ''' <summary>Lines of a design document with two estimates: 0 (lines 10, 11) and 1 (lines 20, 21).</summary>
+    Private Shared Function TwoEstimates() As List(Of Row_U000_U040)
+        Return New List(Of Row_U000_U040) From {EstimateLine(0, 10), EstimateLine(0, 11), EstimateLine(1, 20), EstimateLine(1, 21)}
+    End Function
+
+    <Fact>
+    Public Sub LineLoad_TakesTheEstimateTheHostNames_AndStoresTheFrameKeys()
+        ' The print window loads with (0) = 積算No of dic定数, (1) = -1 and 基準枠 1, as the comparison window does.
+        Dim dic定数 As New Dictionary(Of String, Object) From {{"設計書No", 7}, {"積算No", 1}}
+        Dim kijyun As New List(Of Row_U000_U040), taisyo As New List(Of Row_U000_U040)
+        Dim dicL005 As New Dictionary(Of Integer, String)
+        Dim int積算検索実指示 As Integer() = {-1, -1}
+        NewViewModel().Load_Sekeisyo_Kijyun_Taisyo(TwoEstimates(), 7, 1, {1, -1}, int積算検索実指示, kijyun, taisyo, dic定数, dicL005)
+
+        Assert.Equal({20, 21}, kijyun.Select(Function(r) r.U000_L002_設計書階層カウントNo.Value).ToArray())
+        Assert.Empty(taisyo)
+        Assert.Equal({1, -1}, int積算検索実指示)
+        Assert.Equal("1", dicL005(21))
+        Assert.Equal(1, dic定数("積算No"))
+        ' The keys the Option settings (枠) and the expense lines read.
+        Assert.Equal(1, dic定数("基準枠"))
+        Assert.Equal(1, dic定数("基準積算"))
+        Assert.Equal("1", dic定数("積算枠1"))
+        Assert.Equal("使用しない", dic定数("積算枠2"))
+    End Sub
+
+    <Fact>
+    Public Sub LineLoad_Frame2_MakesTheComparedEstimateTheBase()
+        Dim dic定数 As New Dictionary(Of String, Object)
+        Dim kijyun As New List(Of Row_U000_U040), taisyo As New List(Of Row_U000_U040)
+        Dim dicL005 As New Dictionary(Of Integer, String)
+        NewViewModel().Load_Sekeisyo_Kijyun_Taisyo(TwoEstimates(), 7, 2, {1, 0}, Nothing, kijyun, taisyo, dic定数, dicL005)
+
+        Assert.Equal({10, 11}, kijyun.Select(Function(r) r.U000_L002_設計書階層カウントNo.Value).ToArray())
+        Assert.Equal({20, 21}, taisyo.Select(Function(r) r.U000_L002_設計書階層カウントNo.Value).ToArray())
+        Assert.Equal("1", dicL005(1000021))                        ' compared lines under ID + 1000000
+        Assert.Equal(0, dic定数("基準積算"))
+        Assert.Equal("1", dic定数("積算枠1"))
+        Assert.Equal("0", dic定数("積算枠2"))
+    End Sub
+
+    <Fact>
+    Public Sub TemplateSlots_UnusedSlotsHoldTheEmptyMark()
+        ' The output loop (d.4 Disp_Preview) skips slot "0" and reads the template of every other slot.
+        Dim lst As New List(Of H2.Innsatu.TemplateProperty) From {
+            New H2.Innsatu.TemplateProperty With {.テンプレートID = "T01"}, New H2.Innsatu.TemplateProperty With {.テンプレートID = "T02"}}
+        Dim strTemplateID(10) As String
+        NewViewModel().strTemplateID_Set(strTemplateID, lst)
+
+        Assert.Equal({"T01", "T02"}, strTemplateID.Take(2).ToArray())
+        Assert.All(strTemplateID.Skip(2), Sub(id) Assert.Equal("0", id))
+        Assert.Equal(11, strTemplateID.Length)
     End Sub
 
     <Fact>

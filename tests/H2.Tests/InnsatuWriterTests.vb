@@ -7,13 +7,32 @@ Imports Xunit
 ''' The Excel/PDF/printer writer of part 001 (h2_innsatu_ExecelOutPut): its page build (dispPage_All) gives every
 ''' output sheet the print settings of the pattern through Innsatu_ViewModel.Excel_Printer_余白_高速化. The form
 ''' itself cannot be loaded under Mono (its fields are WPF types), so the settings rule is run on a sheet directly.
-''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor.
+''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor. Also
+''' the form's resources (read by its designer code) and the name of the written file.
 ''' </summary>
 Public Class InnsatuWriterTests
 
     Private Shared Function NewViewModel() As Innsatu_ViewModel
         Return DirectCast(FormatterServices.GetUninitializedObject(GetType(Innsatu_ViewModel)), Innsatu_ViewModel)
     End Function
+
+    <Fact>
+    Public Sub FormResources_HoldTheNamesItsDesignerReads()
+        ' InitializeComponent reads them through ComponentResourceManager(GetType(h2_innsatu_ExecelOutPut)).
+        Dim rm As New System.Resources.ResourceManager("H2.Innsatu.h2_innsatu_ExecelOutPut", GetType(Innsatu_ViewModel).Assembly)
+        Assert.NotNull(rm.GetObject("SplitContainer2.Panel1.Controls"))
+        Assert.NotNull(rm.GetObject("SplitContainer2.Panel2.Controls"))
+    End Sub
+
+    <Fact>
+    Public Sub OutputFileName_IsTheItemValueOfTheConstructionName()
+        Dim vm = DirectCast(FormatterServices.GetUninitializedObject(GetType(H2_Insatu_ViewModel)), H2_Insatu_ViewModel)
+        Dim dic基本項目 As New Dictionary(Of String, String) From {{"工事名1", "項目値=県道改良工事;属性=文字;タイプ=テキスト"}}
+        Dim lst As New List(Of TemplateProperty) From {New TemplateProperty With {.テンプレート名 = "内訳書"}}
+        Assert.Equal("県道改良工事", vm.get_SeikaFileNameString(-1, lst, dic基本項目, "P01"))
+        Assert.Equal("県道改良工事_内訳書", vm.get_SeikaFileNameString(0, lst, dic基本項目, "P01"))
+        Assert.Equal("P01", vm.get_SeikaFileNameString(-1, lst, New Dictionary(Of String, String), "P01"))
+    End Sub
 
     <Fact>
     Public Sub PrintSettings_PositiveMarginsZoomAndOneBasedRangeAreApplied()

@@ -52,6 +52,43 @@ Public Class KeisanSetteiTests
         Assert.False(String.IsNullOrEmpty(message))
     End Sub
 
+    ' 有効桁 settings (端数処理ItemsWith有効桁And五捨五入, built on every HasuKeisan call of a setting name that is no
+    ' special rule): the list builds with 有効１桁 to 有効１０桁 and HasuKeisan rounds to N significant digits, in the
+    ' form 007 H2_SP_Keisan uses (マイナス数量端数処理 0, the VB6 form) and in the 計算設定 form (1).
+    <Fact>
+    Public Sub 有効桁_リストが作れ有効N桁の設定で丸める()
+        Dim items As New 端数処理ItemsWith有効桁And五捨五入
+        Assert.Equal(3, items("有効３桁切り捨て").端数処理有効桁)
+        Assert.Equal(10, items("有効１０桁四捨五入").端数処理有効桁)
+
+        Assert.Equal(123000D, Hasu(123456D, "有効３桁切り捨て"))
+        Assert.Equal(124000D, Hasu(123456D, "有効３桁切り上げ"))
+        Dim result As Decimal
+        Dim message As String = Nothing
+        Assert.True(New HasuKeisan().端数処理計算(123456D, "有効２桁四捨五入", 0, result, message), message)
+        Assert.Equal(120000D, result)
+    End Sub
+
+    ' 計算設定 quick pick (Kihon_ViewModel_KeisainSettei_SubWindow, Show_MeisaiPropertyPopUp): the line's two choices
+    ' are rows of their own, found by 名称_ID, so the second is added beside the first rather than found in it.
+    <Fact>
+    Public Sub クイック選択_労務費一括割増と明細ユーザー集計区分が別の行になる()
+        Dim ds As New DataSet_Sagyo
+        Dim u = ds.U040.NewU040Row()
+        u.L000_設計書No = 1
+        u.L001_積算No = 0
+        u.L002_階層ID = 3
+        u.M033_労務費一括割増 = "割増A"
+        u.A040_明細ユーザー集計区分 = "処分費"
+        ds.U040.AddU040Row(u)
+
+        Dim sut = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Kihon_ViewModel_KeisainSettei_SubWindow))
+        Dim header = DirectCast(GetType(Kihon_ViewModel_KeisainSettei_SubWindow).GetMethod("GetRow_KeisanSettei_Header_明細行",
+                                    Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sut, {u}), Row_KeisanSettei_Header)
+        Assert.Equal({"労務費一括割増", "明細ユーザー集計区分"}, header.Row_KeisanSettei_Meisai1.Select(Function(x) x.名称_ID).ToArray())
+        Assert.Equal({"割増A", "処分費"}, header.Row_KeisanSettei_Meisai1.Select(Function(x) x.設定値).ToArray())
+    End Sub
+
     ' ---- 条件付端数処理 (Kihon_ViewModel_明細種類別端数処理): the banded formula and its reading ----
 
     ''' <summary>The alias list depends on the host program's kind (Application.Current, WPF); these rules do not use it.</summary>

@@ -165,6 +165,41 @@ Public Class KihonTests
         Assert.False(vm.複数設計書チェック())
     End Sub
 
+    ' 基本設定の保存 (d 積算保存 → Kihon_ViewModel save設計書): 002 saves through the estimates' save_DataSet, which
+    ' writes the document's title and estimates into their DataSet rows and hands both tables to the design-document
+    ' DataManager's update. No Access database answers here, so the rows stay as the update got them: modified.
+    <Fact>
+    Public Sub 基本設定保存_積算のsave_DataSetが表題と積算の行を更新に渡す()
+        Dim ds As New DataSet_Sekkeisyo
+        Dim t = ds.T030.NewT030Row()
+        t.L000_設計書No = 7
+        t.A021_工事名1 = "旧工事名"
+        ds.T030.AddT030Row(t)
+        Dim r = ds.T031.NewT031Row()
+        r.L000_設計書No = 7
+        r.L001_積算No = 0
+        ds.T031.AddT031Row(r)
+        ds.AcceptChanges()
+
+        Dim keep As Boolean = Global_Variable.Sekkeisyo_Data
+        Try
+            Global_Variable.Sekkeisyo_Data = True
+            Dim vm As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
+            Assert.True(vm.SetInstance(ds.T030, ds.T031))
+            vm._T030_設計書.T030_A021_工事名1 = "新工事名"
+            vm.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_単価詳細設定_基礎01_20(1) = "T110_A:建設物価"
+
+            vm.childViewModel_T031_設計書_積算.save_DataSet()
+
+            Assert.Equal("新工事名", t.A021_工事名1)
+            Assert.Equal("T110_A:建設物価", r.M100_基礎単価01位)
+            Assert.Equal(DataRowState.Modified, t.RowState)
+            Assert.Equal(DataRowState.Modified, r.RowState)
+        Finally
+            Global_Variable.Sekkeisyo_Data = keep
+        End Try
+    End Sub
+
     ' 工事情報 of a report pattern (Kihon_ViewModel get_帳票項目): a free item's value comes from the document's
     ' 任意登録項目 text, split only where "[改行]" starts a new フィールド名, so a value may hold "[改行]".
     <Fact>

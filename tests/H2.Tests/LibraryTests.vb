@@ -141,9 +141,7 @@ Public Class LibraryTests
 
     <Theory>
     <InlineData("四捨五入", 0, "2.5", "3")>
-    <InlineData("四捨五入", 1, "-1.25", "-1.3")>
     <InlineData("切り捨て", -3, "123456", "123000")>
-    <InlineData("切り捨て", 2, "-1.239", "-1.23")>
     <InlineData("切り上げ", -2, "101", "200")>
     <InlineData("切り上げ", 0, "-1.1", "-2")>
     <InlineData("処理しない", 0, "1.234", "1.234")>

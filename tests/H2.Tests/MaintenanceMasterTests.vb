@@ -203,6 +203,36 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
         End Sub
 
         <Fact>
+        Public Sub DownLoad_FileThatCannotBeFetched_EndsAsError_AndTheDownloadFinishes()
+            SynchronizationContext.SetSynchronizationContext(Nothing)
+            Dim dir = Path.Combine(Path.GetTempPath(), "h34dl" & Guid.NewGuid.ToString("N"))
+            Dim product = "h34test" & Guid.NewGuid.ToString("N")
+            Using server As New LocalFileServer
+                server.Files("ok.bin") = New Byte(999) {}
+                ' gone.bin is not served (404); with one connection the next file waits on its end.
+                Dim list As New List(Of DownLoadData) From {
+                    New DownLoadData With {.uri = server.Prefix & "gone.bin", .destPath = Path.Combine(dir, "gone.bin"), .TotalBytesToReceive = 1000},
+                    New DownLoadData With {.uri = server.Prefix & "ok.bin", .destPath = Path.Combine(dir, "ok.bin"), .TotalBytesToReceive = 1000}}
+                Dim dl As New DownLoad(1)
+                Assert.Equal(2, dl.checkTotalBytesToReceive(list, product, ""))
+                ' As H2_DownLoad: each file's end is reported; no active file left means the download is finished.
+                Dim ended As New List(Of String)
+                Dim finished As New ManualResetEventSlim
+                AddHandler dl._OpenReadCompleted, Sub(s, param, flgError)
+                                                      ended.Add(Path.GetFileName(DirectCast(param, DownLoadData).destPath) & ":" & flgError)
+                                                      If Not dl.activeDownloadExist Then finished.Set()
+                                                  End Sub
+                dl.downloadParallelFile()
+
+                Assert.True(finished.Wait(30000))
+                Assert.Equal({"gone.bin:True", "ok.bin:False"}, ended.ToArray)
+                Assert.True(list(0).flgError)
+                Assert.Equal(1000, New FileInfo(list(1).destPath).Length)
+            End Using
+            Directory.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "CalvaNor", product), True)
+        End Sub
+
+        <Fact>
         Public Sub DownloadFile_Cancelled_ThenResumed_LandsWhole()
             SynchronizationContext.SetSynchronizationContext(Nothing)
             Dim dest = Path.Combine(Path.GetTempPath(), "h34dl" & Guid.NewGuid.ToString("N") & ".bin")

@@ -9,42 +9,85 @@ Imports H2.Sekisan
 Public Class SekisanSelectTests
 
     ''' <summary>
-    ''' The global stage stores loggers, variables and protection once; a second call (a COM host calling again)
-    ''' keeps the instances the windows already hold.
+    ''' The global stage stores what every window reads at construction: today's log file of the program, in a
+    ''' folder that exists, and the process's one protection (ViewModel_Path and the licence check read that one).
+    ''' A second call (a COM host calling again) keeps the instances the windows already hold.
     ''' </summary>
     <Fact>
     Public Sub GlobalStageKeepsSharedInstances()
         Dim props As New Hashtable
-        Dim app As New ApplicationSub
-        Assert.True(app.Application_Startup_Global(props))
-        Dim filelog = TryCast(props("filelog"), SkClasses.Common.SkLog.SKFileLog)
-        Assert.NotNull(filelog)
-        Assert.False(String.IsNullOrEmpty(filelog.strLogFile))
-        Assert.IsType(Of SkClasses.Common.SkLog.SKEventLog)(props("eventlog"))
-        Assert.IsType(Of SkClasses.Common.SkLog.SKMessageLog)(props("messagelog"))
-        Assert.IsType(Of H2Classes.Model.Global_Variable)(props("variable"))
+        Assert.True(New ApplicationSub().Application_Startup_Global(props))
+        Dim filelog = CType(props("filelog"), SkClasses.Common.SkLog.SKFileLog)
+        Assert.Equal(H2Classes.Model.Global_Variable.GetLogFilePath, filelog.strLogFile)
+        Assert.True(IO.Directory.Exists(IO.Path.GetDirectoryName(filelog.strLogFile)))
         Assert.Same(SkProtection.SkProtection.SkProtection_GI.Instance, props("protect"))
 
-        Dim variable = props("variable")
+        Dim keys = {"eventlog", "filelog", "messagelog", "variable", "protect"}
+        Dim held = keys.Select(Function(k) props(k)).ToArray
+        Assert.DoesNotContain(Nothing, held)
         Assert.True(New ApplicationSub().Application_Startup_Global(props))
-        Assert.Same(filelog, props("filelog"))
-        Assert.Same(variable, props("variable"))
+        Assert.Equal(held, keys.Select(Function(k) props(k)).ToArray)
     End Sub
 
-    ''' <summary>The data stage makes the shared data sets and dic_calc_data once and keeps them on later calls.</summary>
+    ''' <summary>
+    ''' The data stage fills the unit-price lists from the list data of the shared "dataset_sonota" (T400 単価種類 /
+    ''' 単価名), and Sekisan_Open's priority set-up (ViewModel_KisoTanka) finds the table an estimate ranks in the
+    ''' stored "lst_tankaname" and loads its price table; the licence's basic unit prices (KisoTan) tell which
+    ''' tables are licensed. A second call keeps what the windows hold.
+    ''' </summary>
     <Fact>
-    Public Sub DataStageKeepsSharedDataSets()
-        Dim props As New Hashtable
-        Dim app As New ApplicationSub
-        Assert.True(app.Application_Startup_Data(props))
-        Dim ds = props("dataset_sekkeisyo")
-        Assert.IsType(Of H2Classes.Model.DataSet_Sekkeisyo)(ds)
-        Assert.IsType(Of Dictionary(Of String, Integer))(props("dic_calc_data"))
-        Assert.IsType(Of List(Of H2Classes.Model.Row_TankaSyurui))(props("lst_tankasyurui"))
-        Assert.IsType(Of List(Of H2Classes.Model.Row_TankaName))(props("lst_tankaname"))
+    Public Sub DataStageListsTheTablesThePriorityTablesLoad()
+        Dim ds As New H2Classes.Model.DataSet_Sonota
+        Dim addRow = Sub(kubun As String, id As String, data As String, section As String, gyou As Integer, m900 As String)
+                         Dim r = ds.T400.NewT400Row
+                         r.A000_名称_区分 = kubun
+                         r.A010_リストID = id
+                         r.A010_リストデータ = data
+                         r.A001_セクション = section
+                         r.L003_行 = gyou
+                         r.M900_M_予備1 = m900
+                         ds.T400.AddT400Row(r)
+                     End Sub
+        addRow("単価種類", "", "基本単価", "", 2, "テーブル種類=T110")
+        addRow("単価名", "T110_A", "建設物価", "2", 1, "テーブル名=T110_A_201904;地区名=広島;地区コード=34001;単価区分=00;年月=201904")
+        addRow("単価名", "T110_B", "積算資料", "2", 2, "テーブル名=T110_B_201904;地区コード=13001;単価区分=00;年月=201904")
+        Dim props As New Hashtable From {{"dataset_sonota", ds}, {"protect", SkProtection.SkProtection.SkProtection_GI.Instance}}
+        Dim protect = SkProtection.SkProtection.SkProtection_GI.Instance
+        Dim oldKiso = protect.KisoTan
+        Try
+            protect.KisoTan = {"2019040034001"}
+            Assert.True(New ApplicationSub().Application_Startup_Data(props))
+        Finally
+            protect.KisoTan = oldKiso
+        End Try
+        Assert.Same(ds, props("dataset_sonota"))
+        Dim syurui = CType(props("lst_tankasyurui"), List(Of H2Classes.Model.Row_TankaSyurui))
+        Dim names = CType(props("lst_tankaname"), List(Of H2Classes.Model.Row_TankaName))
+        Assert.Equal({"2:基本単価:T110"}, syurui.Select(Function(k) k.TankaSyuruiNo & ":" & k.TankaSyuruiName & ":" & k.TableSyurui).ToArray)
+        Assert.Equal({True, False}, names.Select(Function(n) n.権限).ToArray)
+        Assert.Equal(201904, names(0).TableName_年月)
+
+        Dim loaded As New List(Of String)
+        Dim vm As New H2Classes.ViewModel.ViewModel_KisoTanka With {.lstTankaName = names}
+        vm.TableLoader = Function(n)
+                             loaded.Add(n.TableName)
+                             Return New H2Classes.Model.DataSet_Hyoujyun_KisoTanka
+                         End Function
+        vm.StoreDataSet = Sub(k, d)
+                          End Sub
+        Dim t031 = (New H2Classes.Model.DataSet_Sekkeisyo).T031.NewT031Row
+        t031.M100_基礎単価01位 = "T110_B:積算資料"
+        Dim dicDataSet As New Dictionary(Of String, Integer), dicName As New Dictionary(Of String, Integer), count As Integer
+        Assert.True(vm.Add_KisoTanka_DataSet_Yuusenjyun_Tanka(0, t031, dicDataSet, dicName, count))
+        Assert.Equal({"T110_B_201904"}, loaded.ToArray)
+        Assert.Equal(1, dicName(H2Classes.ViewModel.ViewModel_Yuusenjyun_Tanka.Key(0, 1)))
+
+        Dim sekkeisyo = props("dataset_sekkeisyo")
         CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No") = 3
-        Assert.True(app.Application_Startup_Data(props))
-        Assert.Same(ds, props("dataset_sekkeisyo"))
+        Assert.True(New ApplicationSub().Application_Startup_Data(props))
+        Assert.Same(sekkeisyo, props("dataset_sekkeisyo"))
+        Assert.Same(names, props("lst_tankaname"))
+        Assert.Equal(2, names.Count)
         Assert.Equal(3, CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No"))
     End Sub
 

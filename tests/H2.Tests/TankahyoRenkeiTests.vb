@@ -71,6 +71,30 @@ Public Class TankahyoRenkeiTests
         Assert.Equal("True", sel("チェック結果"))
     End Sub
 
+    <Fact>
+    Public Sub Renkei_AutoPostingJudgement_ReadsTheChoicesWithTheirNotesInTheirPlaces()
+        ' A 神奈川県 condition whose third line (after a blank one) is the initial value for the orderer: the rule takes
+        ' the choice at that line's place and answers with the choice's original list name, a note of the choice.
+        Dim dicNet As New Dictionary(Of String, Object) From {
+            {"条件_発注者", "神奈川県"}, {"条件タイトル", "施工区分"}, {"条件番号", "0"},
+            {"条件項目リスト", "リスト名=人力施工" & "[改行]" & "[改行]" & "リスト名=機械施工[タブ]M900=自動確定初期値=神奈川県"}}
+        Assert.True(CBool(Mode("自動積上_積上単価表_判定", dicNet)))
+        Assert.Equal("機械施工", dicNet("strJyokenti"))
+    End Sub
+
+    <Fact>
+    Public Sub Renkei_ListDefinitionMaintenance_JoinsTheCallersDefinitions()
+        ' 一覧定義保守 hands the window the caller's 一覧定義_<name> entries joined (keyword form, "[定義]" between them);
+        ' it reads them from the caller's settings, not from the shared ones Renkei has just cleared. (一覧定義保守 itself
+        ' opens the WPF window, which Mono cannot load.)
+        Dim sdata As New SkClasses.Common.SkStringMath.SkStringData
+        Dim defA As String = "一覧定義表題=一覧定義名=A;分類１=舗装" & vbTab & "一覧定義詳細=x"
+        Dim defB As String = "一覧定義表題=一覧定義名=B;分類１=土工"
+        Dim caller As New Dictionary(Of String, Object) From {{"prokubu", 13}, {"一覧定義_A", defA}, {"一覧定義_B", defB}}
+        Assert.Equal(sdata.KeywordHenkanToKey(defA) & "[定義]" & sdata.KeywordHenkanToKey(defB), Mode("一覧定義結合", caller))
+        Assert.Equal("", Mode("一覧定義結合", New Dictionary(Of String, Object) From {{"一覧定義", "x"}}))
+    End Sub
+
     ' ---- Condition matching: H2_SP_JyokenJIdo ----
 
     Private Shared Function Hantei(ByVal orderer As String, ByVal title As String, ByVal strPdf As String, ByVal strM900 As String,

@@ -82,6 +82,19 @@ Namespace My
             End Set
         End Property
         
+        ''' <summary>Address of the H2Cloud service (Service1Client, endpoint BasicHttpBinding_IService1 of App.config).</summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://h2cloud.example/Service1.svc")>  _
+        Public Property H2Cloudサーバー() As String
+            Get
+                Return CType(Me("H2Cloudサーバー"),String)
+            End Get
+            Set
+                Me("H2Cloudサーバー") = value
+            End Set
+        End Property
+        
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString),  _

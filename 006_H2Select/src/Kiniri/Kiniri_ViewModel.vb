@@ -5,8 +5,9 @@ Namespace Global.H2.Kiniri
     ''' The search engine over past (金入り) design documents of the larger H2 program, which no file of the first
     ''' commit holds: plainest working form with the members its callers use (006 Select_ViewModel_Kensaku, 005
     ''' VB6_Innsatu / VB6_Kihon). The caller hands in its settings (dic設定: A011 名称・規格, A014 単位, A004 コード)
-    ''' and the candidate lists it keeps between calls; the Yobidashi_* calls narrow those candidates to the
-    ''' matching rows (lstTankahyoItiran_Hyoji_All) and hand the state back. It lives here, in the search part,
+    ''' and the candidate lists it keeps between calls (the master's details are read in when it hands in none);
+    ''' the Yobidashi_* calls narrow those candidates to the matching rows (lstTankahyoItiran_Hyoji_All) and hand
+    ''' the state back. It lives here, in the search part,
     ''' because both 006 and 005 use it (005 references 006).
     ''' </summary>
     Public Class Kiniri_ViewModel
@@ -56,13 +57,52 @@ Namespace Global.H2.Kiniri
         End Function
 
         ''' <summary>
-        ''' The candidates (past documents first, then the master) whose 名称・規格 (A011) holds every word of the
-        ''' keyword (A011, split on blanks) and, when a unit (A014) is given, whose unit is that unit. Each row is
-        ''' kept once; the 単価表 index (dicTankahyoItiran_Taio) counts the rows found per 名称・規格.
+        ''' The candidates of the master, when the caller hands in none: the details of the master named by
+        ''' マスター区分 (D/E 基礎単価, B/C 単価表, J 機械運転, H/I 損料単価, DZ ユーザー基礎単価) that
+        ''' ViewModel_Kensaku.マスターテキスト読込 gives. Each becomes a candidate of its own (the details stay as
+        ''' they are) whose code (A001) is the detail's ID (A010), and whose 名称・規格 (A011) and unit (A014) are
+        ''' those of its parameters (M900: 名称_規格, "[:]" between name and spec, and 単位) when it carries none.
+        ''' </summary>
+        Private Sub 候補読込()
+            If lstTankahyoItiran_Master IsNot Nothing AndAlso lstTankahyoItiran_Master.Count > 0 Then Return
+            Dim table As String
+            Select Case 設定("マスター区分", "")
+                Case "B", "C" : table = "T156"
+                Case "J" : table = "T154"
+                Case "H", "I" : table = "T124"
+                Case "DZ" : table = "T214"
+                Case Else : table = "T116"
+            End Select
+            Dim vm As New H2Classes.ViewModel.ViewModel_Kensaku
+            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+            Dim lst = vm.lst検索対象_to_lstKensakuTaisyoMeisai(vm.マスターテキスト読込(table, Nothing))
+            For Each m In lst
+                If String.IsNullOrEmpty(m.A001) Then m.A001 = m.A010
+                If String.IsNullOrEmpty(m.A011) Then
+                    Dim str名称規格 As String = sk.PrmGet(m.M900, "名称_規格")
+                    m.A011 = If(str名称規格 <> "", sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf)), Trim(m.名称 & " " & m.規格))
+                End If
+                If String.IsNullOrEmpty(m.A014) Then
+                    Dim str単位 As String = sk.PrmGet(m.M900, "単位")
+                    m.A014 = If(str単位 <> "", str単位, m.単位)
+                End If
+            Next
+            lstTankahyoItiran_Master = lst
+        End Sub
+
+        ''' <summary>
+        ''' The candidates (past documents first, then the master's, read by 候補読込 when none were handed in) whose
+        ''' 名称・規格 (A011) holds every word of the keyword (A011, split on blanks), whose unit is the unit (A014) when
+        ''' one is given, and which belong to the list definition (一覧定義名, one of the comma-separated names of their
+        ''' parameter 一覧定義名) when one is given. Each row is kept once; the 単価表 index (dicTankahyoItiran_Taio)
+        ''' counts the rows found per 名称・規格.
         ''' </summary>
         Public Function Yobidashi_Shiborikomi() As Boolean
+            候補読込()
             Dim keyword As String = 設定("A011", A011)
             Dim unit As String = 設定("A014", A014)
+            Dim 一覧定義名 As String = 設定("一覧定義名", "")
+            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
             Dim words() As String = If(keyword, "").Split(New Char() {" "c, "　"c}, StringSplitOptions.RemoveEmptyEntries)
             Dim found As New List(Of KensakuTaisyoMeisai_Model)
             For Each lst In {lstTankahyoItiran_金入DB, lstTankahyoItiran_Master}
@@ -72,6 +112,7 @@ Namespace Global.H2.Kiniri
                     Dim text As String = If(row.A011, "")
                     If Not words.All(Function(w) text.IndexOf(w, StringComparison.OrdinalIgnoreCase) >= 0) Then Continue For
                     If Not String.IsNullOrEmpty(unit) AndAlso If(row.A014, "") <> unit Then Continue For
+                    If 一覧定義名 <> "" AndAlso Not sk.PrmGet(row.M900, "一覧定義名").Split(","c).Contains(一覧定義名) Then Continue For
                     found.Add(row)
                 Next
             Next
@@ -116,10 +157,8 @@ Namespace Global.H2.Kiniri
             Return Yobidashi_Kensaku()
         End Function
 
-        ''' <summary>一覧定義検索: the narrowing, with the list definition name (一覧定義名) as keyword when given.</summary>
+        ''' <summary>一覧定義検索: the narrowing, to the candidates of the list definition (一覧定義名) when one is given.</summary>
         Public Function Yobidashi_一覧定義検索実行() As Boolean
-            Dim name As String = 設定("一覧定義名", "")
-            If name <> "" Then dic設定("A011") = name
             Return Yobidashi_Kensaku()
         End Function
 
@@ -134,16 +173,14 @@ Namespace Global.H2.Kiniri
         End Function
 
         ''' <summary>
-        ''' The details of one code (A001) in a master's cached details ("T116_基礎単価_明細" …, kept by the search
-        ''' view models in the application properties), found by the binary search of ViewModel_Kensaku.
+        ''' The details of one code in a master's details ("T116_基礎単価_明細" …, as ViewModel_Kensaku.マスターテキスト読込
+        ''' gives them), found by the binary search of ViewModel_Kensaku.
         ''' </summary>
         Private Shared Function 二分探索(ByVal cacheName As String, ByVal strCode As String) As List(Of 検索対象)
-            Dim cached = TryCast(System.Windows.Application.Current.Properties(cacheName), IEnumerable(Of KensakuTaisyoMeisai_Model))
-            If cached Is Nothing Then Return New List(Of 検索対象)
             Dim vm As New H2Classes.ViewModel.ViewModel_Kensaku
-            Dim lst = TryCast(cached, List(Of 検索対象))
-            If lst Is Nothing Then lst = vm.lstKensakuTaisyoMeisai_to_lst検索対象(cached.ToList)
-            Dim dic階層 = TryCast(System.Windows.Application.Current.Properties(cacheName & "_dic階層"), Dictionary(Of Integer, String))
+            Dim lst = vm.マスターテキスト読込(cacheName, Nothing)
+            Dim props = H2Classes.ViewModel.ViewModel_Kensaku.検索対象保存先
+            Dim dic階層 = If(props Is Nothing, Nothing, TryCast(props(cacheName & "_dic階層"), Dictionary(Of Integer, String)))
             Return vm.二分探索による検索(strCode, lst, Nothing, dic階層, New Row_Select_検索キーワード With {.コード = strCode})
         End Function
 

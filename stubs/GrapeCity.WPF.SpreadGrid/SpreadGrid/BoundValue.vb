@@ -5,7 +5,9 @@ Namespace GrapeCity.Windows.SpreadGrid
 
     Friend Module BoundValue
 
+        ' The path "." is the item itself.
         Public Function Read(item As Object, path As String) As Object
+            If path = "." Then Return item
             Dim cur = item
             For Each part In path.Split("."c)
                 If cur Is Nothing Then Return Nothing
@@ -17,6 +19,7 @@ Namespace GrapeCity.Windows.SpreadGrid
         End Function
 
         Public Sub Write(item As Object, path As String, value As Object)
+            If path = "." Then Return
             Dim parts = path.Split("."c)
             Dim cur = item
             For i = 0 To parts.Length - 2

@@ -255,7 +255,7 @@ Public Class H2_ProtectFile
     ''' <returns></returns>
     Private Function Download(strProtectID As String, saveFileName As String) As Boolean
         Dim blnResult As Boolean = False
-        Dim client As New H2Cloud_ServiceReference.Service1Client
+        Dim client As New H2Cloud_ServiceReference.Service1Client("BasicHttpBinding_IService1", My.Settings.H2Cloudサーバー)
         ' Three-hour call timeout, because the single service call returns all three tables at
         ' once.
         client.InnerChannel.OperationTimeout = New TimeSpan(3, 0, 0)

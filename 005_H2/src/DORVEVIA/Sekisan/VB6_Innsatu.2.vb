@@ -115,6 +115,8 @@ Partial Public Class VB6_Innsatu
                     If cApp.Application_Startup_Variable() Then
 #Enable Warning BC42016 ' 暗黙的な型変換です。
                         cApp.VB6_Application_Startup_Data(gdicPrm)
+                        ' The data stage has built the priority-ordered settings: this search uses them.
+                        dicパラメータセンタ = Global_Variable.dicパラメータセンタ_優先順
                     End If
                 End If
             End If

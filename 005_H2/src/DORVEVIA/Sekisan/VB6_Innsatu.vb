@@ -59,22 +59,9 @@ Partial Public Class VB6_Innsatu
 
     Dim skDBAccess As New SkClasses.Common.Access
 
-    Private Property Global_Variable() As H2Classes.Model.Global_Variable
-        Get
-            Dim variable As H2Classes.Model.Global_Variable
-            ' When nothing is stored yet, a fresh instance is returned but not saved, so changes
-            ' to it are lost unless assigned through the setter.
-            If System.Windows.Application.Current.Properties("variable") Is Nothing Then
-                variable = New H2Classes.Model.Global_Variable
-            Else
-                variable = CType(System.Windows.Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
-            End If
-            Return variable
-        End Get
-        Set(ByVal value As H2Classes.Model.Global_Variable)
-            System.Windows.Application.Current.Properties("variable") = value
-        End Set
-    End Property
+    ' A plain property, as VB6_Innsatu.7.vb declared it: it reads nothing of the Application, so a host's first
+    ' call works before a WPF Application exists; the start-up stages assign it (Show_Innsatu Case Else).
+    Private Property Global_Variable As H2Classes.Model.Global_Variable
 
     Public Sub New()
         MyBase.New()

@@ -427,6 +427,7 @@ Partial Public Class VB6_Kihon
                 End If
                 strKensakuTaisyoMeisaiMojiretu &= model.A010
             Next
+            dic.ValueSet(gdicPrm, "return_value", strKensakuTaisyoMeisaiMojiretu)
             Return True
         Catch ex As Exception
             TryCast(System.Windows.Application.Current.Properties("eventlog"), SKEventLog).WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)

@@ -151,32 +151,38 @@ Namespace H2.Sekisan
         End Function
 
         ''' <summary>
-        ''' COM side: the host's program kind (ProKubu) is taken over, as the callers also do after this call, and the
-        ''' protection is run here, before the work (the callers' note: the protect class must be read first). The
-        ''' callers go on with the work after this call, so a refused licence check throws (its reason also in
-        ''' StartupMessage): the work of the call ends in its Catch.
+        ''' COM side: the protection is run here, before the work (the callers' note: the protect class must be read
+        ''' first), then the host's program kind (ProKubu) is taken over, as the callers also do, in place of the one
+        ''' the licence read gave. The callers go on with the work after this call, so a refused licence check throws
+        ''' (its reason also in StartupMessage): the work of the call ends in its Catch.
         ''' </summary>
         Public Function VB6_Application_Startup_Protect(ByVal gdicPrm As Dictionary(Of String, Object)) As Boolean
             Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
-            Dim kubu As Integer
-            If protect IsNot Nothing AndAlso gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
-                protect.ProKubu = kubu
-            End If
             Dim msg As String = ""
             If Check_Protect(protect, msg) = False Then
                 StartupMessage = msg
                 Throw New ApplicationException(msg)
             End If
+            Dim kubu As Integer
+            If gdicPrm IsNot Nothing AndAlso gdicPrm.ContainsKey("ProKubu") AndAlso Integer.TryParse(CStr(gdicPrm("ProKubu")), kubu) Then
+                protect.ProKubu = kubu
+            End If
             Return True
         End Function
 
         ''' <summary>
-        ''' Folders and connection strings: the system folder "sys" under the program folder holds the workgroup
-        ''' file ctsys.mdw and the system database ctsys.mdb, whose table S000 names the database file of each
-        ''' link table (Global_Const.CT_*_TBL.KIJUN_TABLE).
+        ''' Program variables, folders and connection strings. The product name of the program kind
+        ''' (Program_OEM_Name, as ViewModel_Path names it; the orderer master and the settings folders look for it)
+        ''' and the version of the Excel installed (Excel_Version, 0 without Excel: the print windows refuse their
+        ''' outputs then). The system folder "sys" under the program folder holds the workgroup file ctsys.mdw and
+        ''' the system database ctsys.mdb, whose table S000 names the database file of each link table
+        ''' (Global_Const.CT_*_TBL.KIJUN_TABLE); it is kept for "dataset_sys" (the data stage stores it).
         ''' </summary>
         Public Function Application_Startup_Variable() As Boolean
             Try
+                Global_Variable.Program_OEM_Name = New H2Classes.ViewModel.ViewModel_Path().getsystem_OEM_name(Global_Variable.Program_Kubu)
+                If Global_Variable.Excel_Version = 0 Then Global_Variable.Excel_Version = Excel_Version取得()
+
                 Dim sysFolder = IO.Path.Combine(Global_Variable.System_Path, "sys")
                 Dim mdw = IO.Path.Combine(sysFolder, "ctsys.mdw")
                 Dim sysMdb = IO.Path.Combine(sysFolder, "ctsys.mdb")
@@ -188,7 +194,12 @@ Namespace H2.Sekisan
 
                 Dim access As New SkClasses.Common.Access
                 Dim csSys As String = access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", sysMdb, mdw, Global_Const.CT_SYS_TBL.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
-                Dim files As Dictionary(Of String, String) = ReadLinkFiles(csSys)
+                _dsSys = ReadLinkFiles(csSys)
+                Dim files As New Dictionary(Of String, String)
+                For Each r As DataSet_Sys.S000Row In _dsSys.S000
+                    If r.IsA000_リンクテーブル名Null OrElse r.IsA011_ファイル_MDBNull Then Continue For
+                    files(r.A000_リンクテーブル名) = r.A011_ファイル_MDB
+                Next
 
                 Dim cs = Function(tbl As Global_Const_TableTaiouhyou) As String
                              Dim file As String = Nothing
@@ -212,25 +223,44 @@ Namespace H2.Sekisan
             End Try
         End Function
 
-        ''' <summary>S000: link table name (A000) to its database file (A011).</summary>
-        Private Shared Function ReadLinkFiles(ByVal csSys As String) As Dictionary(Of String, String)
-            Dim files As New Dictionary(Of String, String)
+        ''' <summary>The system data set read by the variable stage; Nothing until it ran.</summary>
+        Private _dsSys As DataSet_Sys
+
+        ''' <summary>S000 of the system database: link table name (A000) and its database file (A011).</summary>
+        Private Shared Function ReadLinkFiles(ByVal csSys As String) As DataSet_Sys
+            Dim ds As New DataSet_Sys
             Using cn As New OleDbConnection(csSys)
-                cn.Open()
-                Using cmd As New OleDbCommand("SELECT A000_リンクテーブル名, A011_ファイル_MDB FROM S000", cn)
-                    Using rd = cmd.ExecuteReader()
-                        While rd.Read()
-                            If rd.IsDBNull(0) OrElse rd.IsDBNull(1) Then Continue While
-                            files(CStr(rd.GetValue(0))) = CStr(rd.GetValue(1))
-                        End While
-                    End Using
+                Using da As New OleDbDataAdapter("SELECT A000_リンクテーブル名, A011_ファイル_MDB FROM S000", cn)
+                    da.Fill(ds.S000)
                 End Using
             End Using
-            Return files
+            Return ds
+        End Function
+
+        ''' <summary>The version of the Excel installed (its Application.Version "16.0" gives 16); 0 when none starts.</summary>
+        Public Shared Function Excel_Version取得() As Integer
+            Dim app As Microsoft.Office.Interop.Excel.Application = Nothing
+            Try
+                app = New Microsoft.Office.Interop.Excel.Application
+                Return CInt(Val(app.Version))
+            Catch ex As Exception
+                Return 0
+            Finally
+                If app IsNot Nothing Then
+                    Try
+                        app.Quit()
+                    Catch ex As Exception
+                    End Try
+                    Call New SkClasses.Common.Runtime.Mershal().ReleaseComObject(app)
+                End If
+            End Try
         End Function
 
         ''' <summary>
-        ''' Data sets and lists every window shares: stored once and kept on later (COM) calls.
+        ''' Data sets and lists every window shares: stored once and kept on later (COM) calls. "dataset_sys" is the
+        ''' system data set the variable stage read (S000); "dataset_sonota" holds the list data (T400) and the
+        ''' calculation items (T430) of the その他 database. The parameter-center settings of the system level
+        ''' (the environment settings' パラメータセンタ設定) go into Global_Variable.dicパラメータセンタ_優先順.
         ''' </summary>
         Public Function Application_Startup_Data(ByVal properties As IDictionary) As Boolean
             Try
@@ -239,7 +269,22 @@ Namespace H2.Sekisan
                 If properties("dataset_hyoujyun") Is Nothing Then properties("dataset_hyoujyun") = New DataSet_Hyoujyun
                 If properties("dataset_user") Is Nothing Then properties("dataset_user") = New DataSet_User
                 If properties("dataset_gakusyu") Is Nothing Then properties("dataset_gakusyu") = New DataSet_Gakusyu
+                If _dsSys IsNot Nothing Then
+                    properties("dataset_sys") = _dsSys
+                ElseIf properties("dataset_sys") Is Nothing Then
+                    properties("dataset_sys") = New DataSet_Sys
+                End If
+                If properties("dataset_sonota") Is Nothing Then
+                    Dim dsSonota As New DataSet_Sonota
+                    If Not String.IsNullOrEmpty(Global_Variable.CS_Sonota) Then
+                        Dim dm As New DataManager_Sonota(Global_Variable.CS_Sonota)
+                        dm.T400_Fill(dsSonota)
+                        dm.T430_Fill(dsSonota)
+                    End If
+                    properties("dataset_sonota") = dsSonota
+                End If
                 Application_Startup_Lists(properties)
+                Application_Startup_パラメータセンタ(properties)
                 If properties("dic_calc_data") Is Nothing Then properties("dic_calc_data") = New Dictionary(Of String, Integer)
                 Return True
             Catch ex As Exception
@@ -250,6 +295,32 @@ Namespace H2.Sekisan
 
         ''' <summary>The unit-price kind and name lists ("lst_tankasyurui", "lst_tankaname"): ApplicationSub.Lists.vb.</summary>
         Partial Private Sub Application_Startup_Lists(ByVal properties As IDictionary)
+        End Sub
+
+        ''' <summary>
+        ''' The parameter-center settings in their priority order, as VB6_Kihon builds them for its search: for every
+        ''' settings group its adopted values (ViewModel_パラメータセンタ設定一覧, from the system level: the environment
+        ''' settings' パラメータセンタ設定, else the templates' initial values). Made once; a failure leaves it empty.
+        ''' </summary>
+        Private Sub Application_Startup_パラメータセンタ(ByVal properties As IDictionary)
+            If Global_Variable.dicパラメータセンタ_優先順.Count > 0 OrElse String.IsNullOrEmpty(Global_Variable.CS_Sonota) Then Return
+            Try
+                Dim env As New H2Classes.ViewModel.ViewModel_環境設定
+                If Not String.IsNullOrEmpty(Global_Variable.CS_Gakusyu) Then env.Fill_And_SetInstance()
+                Dim dicPrm As New Dictionary(Of String, Object) From {{"設定_システム", If(env.パラメータセンタ設定, "")}}
+                Dim lst As New List(Of H2Classes_Classes.PropertyCenter)
+                Call New H2Classes.ViewModel.ViewModel_パラメータセンタ設定一覧().Getパラメータセンタ設定値優先_AllForParameterStringBuilder(dicPrm, lst)
+                Dim sk As New SkClasses.Common.Dictionary
+                For Each kvp In dicPrm
+                    If Not kvp.Key.StartsWith("Dic_") Then Continue For
+                    Dim dicTemp As New Dictionary(Of String, Object)
+                    sk.dicserializeReverce(0, dicTemp, kvp.Value)
+                    Global_Variable.dicパラメータセンタ_優先順(kvp.Key.Substring("Dic_".Length)) = dicTemp
+                Next
+            Catch ex As Exception
+                Dim filelog = TryCast(properties("filelog"), SKFileLog)
+                If filelog IsNot Nothing Then filelog.Append(ex.ToString, EventLogEntryType.Warning, Global_Const.CT_EVENTID)
+            End Try
         End Sub
 
         ''' <summary>COM side: the data stage; the caller's "data" path is set by the callers themselves.</summary>

@@ -135,6 +135,11 @@ Namespace H2.Sekisan
                 _設計書ID = CInt(dic.ValueGet(gdicPrm, "sekkeisyono", 0))
                 _前回DataPath = strData
                 _vm_T030_設計書 = New ViewModel_T030_設計書(_設計書ID)
+                If _vm_T030_設計書.Fill_And_SetInstance() = False Then
+                    _vm_T030_設計書 = Nothing
+                    dic.ValueSet(gdicPrm, "errormessage", "設計書(" & _設計書ID & ")を読み込めませんでした。")
+                    Return False
+                End If
             End If
             Return True
         End Function

@@ -5,8 +5,9 @@ Namespace SkClasses.WPF.Windows.SpreadGrid
 
     ''' <summary>
     ''' GcSpreadGrid with the maker's additions: a row menu (ContextMenu_RowsHeader_RightButtonDown with コピー /
-    ''' 切り取り / 貼り付け / 挿入 / 削除) whose 挿入 and 削除 insert or remove the row under the active cell and report
-    ''' it (insertedRowItem / deletedRowItem) when blnContextMenu_RowsHeader_RightButtonDown is set; cell tool tips
+    ''' 切り取り / 貼り付け / 挿入 / 削除), opened by a right click on the row header, whose 挿入 and 削除 insert or remove
+    ''' the row under the active cell and report it (insertedRowItem / deletedRowItem) while
+    ''' blnContextMenu_RowsHeader_RightButtonDown is set (the default); cell tool tips
     ''' kept per row and column (ToolTip_Update対応表); the count of rows left visible by a filter; and
     ''' ClipboardPasted after Ctrl+V. Callers may hang their own handlers on the menu items.
     ''' </summary>
@@ -20,8 +21,8 @@ Namespace SkClasses.WPF.Windows.SpreadGrid
         Public insertRowMenuItem As MenuItem
         Public removeRowMenuItem As MenuItem
 
-        ''' <summary>True: a right click opens the row menu, and its 挿入 / 削除 act on the rows.</summary>
-        Public Property blnContextMenu_RowsHeader_RightButtonDown As Boolean
+        ''' <summary>True (the default): a right click on the row header opens the row menu, and its 挿入 / 削除 act on the rows.</summary>
+        Public Property blnContextMenu_RowsHeader_RightButtonDown As Boolean = True
 
         Public Event insertedRowItem(ByVal insertRowIndex As Integer)
         Public Event deletedRowItem(ByVal deleteRowIndex As Integer)
@@ -53,7 +54,8 @@ Namespace SkClasses.WPF.Windows.SpreadGrid
 
         Protected Overrides Sub OnMouseRightButtonUp(ByVal e As MouseButtonEventArgs)
             MyBase.OnMouseRightButtonUp(e)
-            If blnContextMenu_RowsHeader_RightButtonDown AndAlso ContextMenu_RowsHeader_RightButtonDown IsNot Nothing Then
+            If blnContextMenu_RowsHeader_RightButtonDown AndAlso ContextMenu_RowsHeader_RightButtonDown IsNot Nothing AndAlso
+               HitTest(e.GetPosition(Me)).Area = SpreadArea.RowHeader Then
                 ContextMenu_RowsHeader_RightButtonDown.PlacementTarget = Me
                 ContextMenu_RowsHeader_RightButtonDown.IsOpen = True
                 e.Handled = True

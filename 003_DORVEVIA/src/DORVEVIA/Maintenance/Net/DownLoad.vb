@@ -54,8 +54,9 @@ Namespace DORVEVIA.Maintenance.Net
 
             Dim DownLoadInfo As DownLoadData = TryCast(e.userToken, DownLoadData)
 
-            ' An error whose message is empty or whitespace counts as success. On failure the
-            ' method returns before downloadNext, so this client is not handed another file.
+            ' An error whose message is empty or whitespace counts as success. A cancelled file
+            ' returns before downloadNext and stays pending for ResumeAsync; a failed one ends as
+            ' an error, so downloadNext reports it and hands this client the next file.
             If e.Cancelled Or (e.ErrorMessage IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(e.ErrorMessage.Message)) Then
 
                 DownLoadInfo.flgStart = False
@@ -64,7 +65,8 @@ Namespace DORVEVIA.Maintenance.Net
                 DownLoadInfo.BytesReceivedResumeOnly = DownLoadInfo.BytesReceived_ResumeInclude
                 DownLoadInfo.flgError = True
 
-                Return
+                If e.Cancelled Then Return
+                DownLoadInfo.flgComplate = True
             Else
                 DownLoadInfo.flgComplate = True
                 DownLoadInfo.flgError = False
