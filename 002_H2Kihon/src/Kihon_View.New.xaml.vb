@@ -182,13 +182,15 @@ Partial Public Class d
 #Region "変更・出来高設計"
     ''' <summary>
     ''' 積算の追加: the dialog picks the free 積算ID (1 to 3), its title and input mode; the new
-    ''' 積算 is then made active.
+    ''' 積算 (with the settings of the 元設計 when its content is copied) is then made active.
     ''' </summary>
     Private Sub RibbonButton_積算追加_Click(sender As Object, e As RoutedEventArgs)
         Try
             Dim wnd As New Kihon_View_積算_変更出来高設計書_編集(_Kihon_ViewModel.T030_設計書インスタンス)
             wnd.Owner = Me
             If wnd.ShowDialog() = True Then
+                Dim vm As ViewModel_T031_設計書_積算 = _Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算
+                vm.add積算(wnd._create積算ID, If(wnd.bln元設計の内容を複写する, vm.lstT031_設計書_積算.FirstOrDefault(Function(c) c.T031_L001_積算ID = wnd._source積算ID), Nothing))
                 change積算(wnd._create積算ID)
             End If
         Catch ex As Exception

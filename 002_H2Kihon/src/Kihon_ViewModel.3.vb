@@ -164,7 +164,7 @@ Partial Public Class Kihon_ViewModel : Implements IDisposable
             If row.T031_M900_週休補正区分 <> Me.Selected_週休補正区分 Then
                 r再計算対象 = True
             End If
-            If Not Common.Dictionary.DicCompareNoKeyIsSpace(Global_Const_発注者マスター.週休補正.Generate週休補正係数Dictionary(row.T031_M900_M_予備8), Me.Selected_週休補正係数Dictionary) Then
+            If Not Common.Dictionary.DicCompareNoKeyIsSpace(週休補正.Generate週休補正係数Dictionary(row.T031_M900_M_予備8), Me.Selected_週休補正係数Dictionary) Then
                 r再計算対象 = True
             End If
 

@@ -182,7 +182,7 @@ Partial Public Class Kihon_ViewModel
 
     Friend _lst単価適用日_ComboBox As New List(Of row_単価適用日_ComboBox)
     Friend _lst単価地区 As New List(Of Row_Select_Base)
-    Friend WithEvents _clt工事情報 As SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of Row_工事情報)
+    Friend WithEvents _clt工事情報 As New SkClasses.WPF.Collections.ItemPropertyChangedObservableCollection(Of Row_工事情報)
     Friend _clt設定内容 As New ObservableCollection(Of row_設定内容)
 
 #Region "自動読込に使用"
@@ -338,8 +338,6 @@ Partial Public Class Kihon_ViewModel
             End If
             Dim str工事名1 = ""
             ' The first item with this name wins. If there is no item, the cell stays blank.
-            ' _clt工事情報 must be set before this call, or the method logs the error and returns
-            ' False.
             Dim FItem As Row_工事情報 = _clt工事情報.Where(Function(c) c.工事情報_項目名 = "工事名1").FirstOrDefault
             If FItem IsNot Nothing Then
                 str工事名1 = FItem.工事情報_項目値

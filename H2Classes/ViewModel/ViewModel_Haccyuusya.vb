@@ -8,9 +8,11 @@ Namespace H2Classes.ViewModel
     ''' The orderer masters (発注者マスター). An orderer is a design-number record of the standard
     ''' (T130/T131, numbers from 10000000, HyoujyunUser "0") or user masters (T230/T231, numbers above
     ''' 20000000, "Z"): its name is A008_初期値名称, its unit-price tables by rank are the T131/T231
-    ''' M100-M119 / M150-M159 texts ("基準テーブル:単価名") of its estimate row (積算No 0), its other
-    ''' settings (rules, display setting, parameter-center setting...) items of that row's
-    ''' M900_M_予備9 parameter text (設定項目), and it sits in the orderer hierarchy
+    ''' M100-M119 / M150-M159 texts ("基準テーブル:単価名") of its estimate row (積算No 0), its
+    ''' calculation-setting rule that row's A029_A_予備1 (which 002's Set_HaccyuusyaMaster_To_KeisanSettei
+    ''' reads into the calculation setting's Rule), its other settings (rules, display setting,
+    ''' parameter-center setting...) items of that row's M900_M_予備9 parameter text (設定項目), and
+    ''' it sits in the orderer hierarchy
     ''' (T146/T246 rows of design number 2: カウントNo, 親No, 行, A010 = the orderer's number).
     ''' The lists of correspondence tables and five-day-week corrections are T400 list data.
     ''' </summary>
@@ -119,6 +121,7 @@ Namespace H2Classes.ViewModel
                 For i As Integer = 1 To 10
                     SetRank(m, "Sonryou", i, Text(sekisan, RankColumn(sekisan.Table, 149 + i)))
                 Next
+                If Not sekisan.IsNull("A029_A_予備1") Then m.KeisanSetteiRule = CStr(sekisan("A029_A_予備1"))
                 Dim sk As New SkStringData
                 For Each kv In SkStringData.PrmToDictionary(Text(sekisan, "M900_M_予備9"))
                     Dim p = 設定項目.FirstOrDefault(Function(x) x.Name = kv.Key)
@@ -130,11 +133,12 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' The settings kept as items of the M900_M_予備9 text: every text property of the orderer but its
-        ''' ID, name and hierarchy place (T230/T246) and its ranked price tables (M100-M159).
+        ''' ID, name and hierarchy place (T230/T246), its calculation-setting rule (A029_A_予備1) and its
+        ''' ranked price tables (M100-M159).
         ''' </summary>
         Private Shared ReadOnly 設定項目 As List(Of System.Reflection.PropertyInfo) =
             GetType(row_HaccyuusyaMaster).GetProperties().Where(Function(p) p.PropertyType Is GetType(String) AndAlso p.CanRead AndAlso p.CanWrite AndAlso
-                p.GetIndexParameters().Length = 0 AndAlso Not {"ID", "ID2", "Name", "HyoujyunUser", "Kaisou_ID", "Kaisou_ParentID", "Kaisou_HyoujyunUser"}.Contains(p.Name) AndAlso
+                p.GetIndexParameters().Length = 0 AndAlso Not {"ID", "ID2", "Name", "HyoujyunUser", "Kaisou_ID", "Kaisou_ParentID", "Kaisou_HyoujyunUser", "KeisanSetteiRule"}.Contains(p.Name) AndAlso
                 Not System.Text.RegularExpressions.Regex.IsMatch(p.Name, "^(Kiso|Sonryou)\d\d")).ToList()
 
         ''' <summary>The column of a rank (M100_基礎単価01位 ...) by its number.</summary>
@@ -177,8 +181,8 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' Writes the user orderers on screen into the user DataSet: the name into the T230 title, the
-        ''' place into the T246 hierarchy row, the ranked price tables and the settings (設定項目) into the
-        ''' estimate row (T231, 積算No 0); rows a new orderer lacks are added.
+        ''' place into the T246 hierarchy row, the ranked price tables, the calculation-setting rule (A029) and
+        ''' the settings (設定項目) into the estimate row (T231, 積算No 0); rows a new orderer lacks are added.
         ''' </summary>
         Public Sub ApplyChanges()
             Dim sk As New SkStringData
@@ -219,6 +223,7 @@ Namespace H2Classes.ViewModel
                 For i As Integer = 1 To 10
                     s(RankColumn(s.Table, 149 + i)) = GetRank(m, "Sonryou", i)
                 Next
+                s("A029_A_予備1") = If(CObj(m.KeisanSetteiRule), DBNull.Value)
                 Dim prm As String = Text(s, "M900_M_予備9")
                 Dim had = SkStringData.PrmToDictionary(prm)
                 For Each p In 設定項目

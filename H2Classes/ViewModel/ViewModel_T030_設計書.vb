@@ -58,8 +58,13 @@ Namespace H2Classes.ViewModel
             ViewModel_RowMapper.RowToModel(_titleRow, m, "T030_")
             m.設計書No = 設計書No
             m.ID = 設計書No.ToString()
-            Dim m015 As DataColumn = _titleRow.Table.Columns.Cast(Of DataColumn)().FirstOrDefault(Function(c) c.ColumnName.StartsWith("M015_"))
+            Dim m015 As DataColumn = M015Column()
             If m015 IsNot Nothing AndAlso Not _titleRow.IsNull(m015) Then m.T030_M015 = CStr(_titleRow(m015))
+            ' The M015 items that are no T030_M015_* property are the added 工事情報 items (Kihon_ViewModel Update_active_設計書_積算).
+            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+            For Each kv In SkClasses.Common.SkStringMath.SkStringData.PrmToDictionary(m.T030_M015)
+                If GetType(Row_T030_設計書).GetProperty("T030_M015_" & kv.Key) Is Nothing Then m.T030_M015_dic追加項目(kv.Key) = sk.KeywordHenkanToWord(kv.Value)
+            Next
             _T030_設計書 = m
             childViewModel_T031_設計書_積算.設計書 = Me
             childViewModel_T031_設計書_積算.SetT031_設計書_積算From_DataTable(sekisan, 設計書No)
@@ -68,6 +73,11 @@ Namespace H2Classes.ViewModel
                 m.積算タイトル(t.T031_L001_積算ID) = If(t.T031_A011_経費区分名称_子設計書基本情報_事業名称タイトル, "")
             Next
             Return True
+        End Function
+
+        ''' <summary>The title row's M015 parameter column (T030 M015_M_予備1), or Nothing.</summary>
+        Private Function M015Column() As DataColumn
+            Return _titleRow.Table.Columns.Cast(Of DataColumn)().FirstOrDefault(Function(c) c.ColumnName.StartsWith("M015_"))
         End Function
 
         ''' <summary>Sets the title of the estimate (index 0-3) in the title model and in the estimate.</summary>
@@ -83,6 +93,16 @@ Namespace H2Classes.ViewModel
             Try
                 If _titleRow Is Nothing OrElse _T030_設計書 Is Nothing Then Return False
                 ViewModel_RowMapper.ModelToRow(_T030_設計書, _titleRow, "T030_")
+                Dim m015 As DataColumn = M015Column()
+                If m015 IsNot Nothing Then
+                    Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+                    Dim text As String = If(_titleRow.IsNull(m015), "", CStr(_titleRow(m015)))
+                    For Each kv In _T030_設計書.T030_M015_dic追加項目
+                        text = sk.PrmSet(text, kv.Key & "=" & sk.KeywordHenkanToKey(kv.Value))
+                    Next
+                    If _titleRow.IsNull(m015) OrElse text <> CStr(_titleRow(m015)) Then _titleRow(m015) = text
+                    _T030_設計書.T030_M015 = text
+                End If
                 childViewModel_T031_設計書_積算.ModelsToRows()
                 If Global_Variable.Sekkeisyo_Data Then
                     Dim dm As New DataManager_Sekkeisyo(Global_Variable.CS_Sekkeisyo)

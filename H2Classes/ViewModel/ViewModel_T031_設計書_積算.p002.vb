@@ -30,13 +30,14 @@ Namespace H2Classes.ViewModel
         ''' Adds the multiple-document (複数設計書) records of construction-cost section int工事費番号 (0 on): its title
         ''' record (積算ID 130000 + 番号 × 10) and one detail record per estimate of the document (積算ID 130000 +
         ''' 番号 × 10 + the estimate's 積算ID), all with the section's values from the screen (002 Kihon_View_複数設計書).
+        ''' The detail of estimate 0 has the title's 積算ID, so it is the title record itself (one T031 row).
         ''' </summary>
         Public Function insert_複数設計書レコード(ByVal int工事費番号 As Integer, ByVal row As Row_複数設計書) As Boolean
             Dim title As New Row_T031_設計書_積算 With {.T031_L001_積算ID = 130000 + int工事費番号 * 10}
             Set複数設計書(title, row)
             lstT031_複数設計書_表題.Add(title)
             For Each t In lstT031_設計書_積算
-                Dim m As New Row_T031_設計書_積算 With {.T031_L001_積算ID = 130000 + int工事費番号 * 10 + t.T031_L001_積算ID}
+                Dim m As Row_T031_設計書_積算 = If(t.T031_L001_積算ID = 0, title, New Row_T031_設計書_積算 With {.T031_L001_積算ID = 130000 + int工事費番号 * 10 + t.T031_L001_積算ID})
                 Set複数設計書(m, row)
                 lstT031_複数設計書_明細.Add(m)
             Next

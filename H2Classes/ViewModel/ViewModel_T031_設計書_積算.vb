@@ -17,16 +17,31 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>The T031 (or U031) rows the models were read from, by 積算No.</summary>
         Private ReadOnly _rows As New Dictionary(Of Integer, DataRow)
+        Private _table As DataTable
+        Private _設計書No As Integer
 
-        ''' <summary>Reads the estimate rows (T031 or U031 table) of the design number (all when -1) into models, in 積算No order; the first becomes active.</summary>
+        ''' <summary>
+        ''' Reads the estimate rows (T031 or U031 table) of the design number (all when -1) into models, in 積算No order; the first becomes active.
+        ''' Rows from 積算No 130000 on are the 複数設計書 records (Kihon_View_複数設計書): each a detail, and the one at
+        ''' 130000 + 番号 × 10 (the detail of estimate 0) the section's title as well.
+        ''' </summary>
         Public Sub SetT031_設計書_積算From_DataTable(ByVal table As DataTable, Optional ByVal int設計書No As Integer = -1)
             lstT031_設計書_積算.Clear()
+            lstT031_複数設計書_表題.Clear()
+            lstT031_複数設計書_明細.Clear()
             _rows.Clear()
+            _table = table
+            _設計書No = int設計書No
             For Each r As DataRow In table.Rows.Cast(Of DataRow)().Where(Function(x) x.RowState <> DataRowState.Deleted AndAlso Not x.IsNull("L001_積算No") AndAlso
                                                                          (int設計書No < 0 OrElse (Not x.IsNull("L000_設計書No") AndAlso CInt(x("L000_設計書No")) = int設計書No))).
                                                                    OrderBy(Function(x) CInt(x("L001_積算No")))
                 Dim m As Row_T031_設計書_積算 = ToModel(r)
-                lstT031_設計書_積算.Add(m)
+                If m.T031_L001_積算ID < 130000 Then
+                    lstT031_設計書_積算.Add(m)
+                Else
+                    lstT031_複数設計書_明細.Add(m)
+                    If (m.T031_L001_積算ID - 130000) Mod 10 = 0 Then lstT031_複数設計書_表題.Add(m)
+                End If
                 _rows(m.T031_L001_積算ID) = r
             Next
             activeT031_設計書_積算 = lstT031_設計書_積算.FirstOrDefault()
@@ -80,12 +95,50 @@ Namespace H2Classes.ViewModel
         ''' <summary>The design document the estimates belong to (set by ViewModel_T030_設計書.SetInstance).</summary>
         Friend Property 設計書 As ViewModel_T030_設計書
 
-        ''' <summary>Writes every model back into the DataSet row it came from.</summary>
+        ''' <summary>
+        ''' Writes every model (estimates and 複数設計書 records) back into its DataSet row: a model without a row
+        ''' (積算追加, a new 複数設計書 section) gets a new one, and the row of a model no longer held (積算削除, a
+        ''' dropped section) is deleted.
+        ''' </summary>
         Friend Sub ModelsToRows()
-            For Each m In lstT031_設計書_積算
-                If _rows.ContainsKey(m.T031_L001_積算ID) Then ToRow(m, _rows(m.T031_L001_積算ID))
+            Dim models = lstT031_設計書_積算.Concat(lstT031_複数設計書_表題).Concat(lstT031_複数設計書_明細).Distinct().ToList()
+            For Each id In _rows.Keys.Where(Function(k) Not models.Any(Function(m) m.T031_L001_積算ID = k)).ToList()
+                _rows(id).Delete()
+                _rows.Remove(id)
+            Next
+            For Each m In models
+                If Not _rows.ContainsKey(m.T031_L001_積算ID) Then
+                    If _table Is Nothing Then Continue For
+                    Dim r As DataRow = _table.NewRow()
+                    r("L000_設計書No") = _設計書No
+                    r("L001_積算No") = m.T031_L001_積算ID
+                    _table.Rows.Add(r)
+                    _rows(m.T031_L001_積算ID) = r
+                End If
+                ToRow(m, _rows(m.T031_L001_積算ID))
             Next
         End Sub
+
+        ''' <summary>
+        ''' 積算の追加 (d RibbonButton_積算追加_Click after Kihon_View_積算_変更出来高設計書_編集): the estimate int積算ID
+        ''' under the document's title for it, with a copy of source's settings when one is given (元設計の内容を複写する),
+        ''' else blank. Its row is added at the next save_DataSet.
+        ''' </summary>
+        Public Function add積算(ByVal int積算ID As Integer, ByVal source As Row_T031_設計書_積算) As Row_T031_設計書_積算
+            Dim m As New Row_T031_設計書_積算
+            If source IsNot Nothing Then
+                For Each p In GetType(Row_T031_設計書_積算).GetProperties()
+                    If p.CanWrite AndAlso p.GetIndexParameters().Length = 0 Then p.SetValue(m, p.GetValue(source, Nothing), Nothing)
+                Next
+                m.T031_単価詳細設定_基礎01_20 = New Dictionary(Of Integer, String)(source.T031_単価詳細設定_基礎01_20)
+                m.T031_単価詳細設定_損料01_10 = New Dictionary(Of Integer, String)(source.T031_単価詳細設定_損料01_10)
+            End If
+            m.T031_L001_積算ID = int積算ID
+            If 設計書 IsNot Nothing AndAlso 設計書._T030_設計書 IsNot Nothing Then m.T031_A011_経費区分名称_子設計書基本情報_事業名称タイトル = 設計書._T030_設計書.get積算タイトル(int積算ID)
+            lstT031_設計書_積算.Add(m)
+            lstT031_設計書_積算.Sort(Function(a, b) a.T031_L001_積算ID.CompareTo(b.T031_L001_積算ID))
+            Return m
+        End Function
 
         ''' <summary>
         ''' Saves the estimates (002 Kihon_ViewModel save設計書 / 単価パターンによる単価詳細設定の更新と保存): the models go

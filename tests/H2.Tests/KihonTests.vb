@@ -200,20 +200,112 @@ Public Class KihonTests
         End Try
     End Sub
 
-    ' 工事情報 of a report pattern (Kihon_ViewModel get_帳票項目): a free item's value comes from the document's
-    ' 任意登録項目 text, split only where "[改行]" starts a new フィールド名, so a value may hold "[改行]".
+    ' A design document 7 in memory: its T030 row (M015 text given) and a T031 row per 積算No.
+    Private Shared Function 設計書DataSet(ByVal m015 As String, ParamArray 積算No As Integer()) As DataSet_Sekkeisyo
+        Dim ds As New DataSet_Sekkeisyo
+        Dim t = ds.T030.NewT030Row()
+        t.L000_設計書No = 7
+        t.M015_M_予備1 = m015
+        ds.T030.AddT030Row(t)
+        For Each no In 積算No
+            Dim r = ds.T031.NewT031Row()
+            r.L000_設計書No = 7
+            r.L001_積算No = no
+            ds.T031.AddT031Row(r)
+        Next
+        ds.AcceptChanges()
+        Return ds
+    End Function
+
+    ' The basic-settings save of the document (d 積算保存 → Kihon_ViewModel save設計書 → the estimates' save_DataSet); no
+    ' Access database answers here, so the rows stay in the DataSet as the update got them.
+    Private Shared Sub Save(ByVal vm As H2Classes.ViewModel.ViewModel_T030_設計書)
+        Dim keep As Boolean = Global_Variable.Sekkeisyo_Data
+        Try
+            Global_Variable.Sekkeisyo_Data = True
+            vm.childViewModel_T031_設計書_積算.save_DataSet()
+        Finally
+            Global_Variable.Sekkeisyo_Data = keep
+        End Try
+    End Sub
+
+    ' 工事情報 added items (Kihon_ViewModel Update_active_設計書_積算 fills T030_M015_dic追加項目; get_帳票項目 reads them back
+    ' with getDic任意登録項目): the save writes them as items of the T030 row's M015 text beside the T030_M015_* items, values
+    ' in keyword form, and the next load gives them back.
     <Fact>
-    Public Sub 任意登録項目_ValueByItemName()
-        Dim m015 As String = "フィールド名=F1;項目名=監督員;項目値=山田[改行]田中[改行]フィールド名=F2;項目値=x"
-        Dim v As String = "none"
-        Dim vm As New H2Classes.ViewModel.ViewModel_Innsatu
-        Assert.True(vm.getDic任意登録項目(m015, "監督員", v))
-        Assert.Equal("山田[改行]田中", v)
-        Assert.True(vm.getDic任意登録項目(m015, "F2", v))
-        Assert.Equal("x", v)
-        v = "none"
-        Assert.False(vm.getDic任意登録項目(m015, "工期", v))
-        Assert.Equal("none", v)
+    Public Sub 基本設定保存_工事情報の追加項目がM015に残る()
+        Dim ds = 設計書DataSet("帳票パターン_ID=P1;監督員=山田", 0)
+        Dim vm As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
+        Assert.True(vm.SetInstance(ds.T030, ds.T031))
+        Assert.Equal({"監督員"}, vm._T030_設計書.T030_M015_dic追加項目.Keys.ToArray())
+        vm._T030_設計書.T030_M015_dic追加項目("監督員") = "田中"
+        vm._T030_設計書.T030_M015_dic追加項目("工期備考") = "雨天=順延;" & vbCrLf & "2期"
+        Save(vm)
+
+        Dim v As String = ""
+        Assert.True(New H2Classes.ViewModel.ViewModel_Innsatu().getDic任意登録項目(ds.T030(0).M015_M_予備1, "工期備考", v))
+        Assert.Equal("雨天=順延;" & vbCrLf & "2期", v)
+        Dim again As New H2Classes.ViewModel.ViewModel_T030_設計書(7)
+        Assert.True(again.SetInstance(ds.T030, ds.T031))
+        Assert.Equal("田中", again._T030_設計書.T030_M015_dic追加項目("監督員"))
+        Assert.Equal("P1", again._T030_設計書.T030_M015_帳票パターン_ID)
+        Assert.False(again._T030_設計書.T030_M015_dic追加項目.ContainsKey("帳票パターン_ID"))
+    End Sub
+
+    ' 積算の追加と削除 (d RibbonButton_積算追加_Click / RibbonButton_積算削除_Click, then the save): the save adds the T031 row
+    ' of an added estimate, with its title and the settings of the 元設計 it copies, and deletes the row of a removed one.
+    <Fact>
+    Public Sub 基本設定保存_積算の追加と削除がT031の行になる()
+        Dim ds = 設計書DataSet("", 0, 1)
+        ds.T031(0).M033_労務費一括割増 = "割増A"
+        ds.T031(0).M100_基礎単価01位 = "T110_A:建設物価"
+        ds.AcceptChanges()
+        Dim vm As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
+        Assert.True(vm.SetInstance(ds.T030, ds.T031))
+        Dim c = vm.childViewModel_T031_設計書_積算
+        vm.set積算タイトル(2, "第1回変更")
+        c.add積算(2, c.lstT031_設計書_積算(0))
+        c.lstT031_設計書_積算.RemoveAll(Function(x) x.T031_L001_積算ID = 1)
+        Dim row1 = ds.T031(1)
+        Save(vm)
+
+        Dim added = ds.T031.Single(Function(r) r.RowState = DataRowState.Added)
+        Assert.Equal(7, added.L000_設計書No)
+        Assert.Equal(2, added.L001_積算No)
+        Assert.Equal("割増A", added.M033_労務費一括割増)
+        Assert.Equal("T110_A:建設物価", added.M100_基礎単価01位)
+        Assert.Equal("第1回変更", added.A011_経費区分名称_子設計書基本情報_事業名称タイトル)
+        Assert.Equal(DataRowState.Deleted, row1.RowState)
+    End Sub
+
+    ' 複数設計書 (Kihon_View_複数設計書 Update_複数設計書 in 積算保存, then the save): the sections' title and detail records become
+    ' T031 rows of their own 積算ID (the detail of estimate 0 is the title's row), come back into the 表題/明細 lists and not
+    ' among the estimates at the next load, and a dropped section's rows are deleted.
+    <Fact>
+    Public Sub 基本設定保存_複数設計書レコードがT031の行になり読み戻される()
+        Dim ds = 設計書DataSet("", 0, 1)
+        ds.T031.Columns.Add("A017_工事費名", GetType(String))
+        Dim vm As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
+        Assert.True(vm.SetInstance(ds.T030, ds.T031))
+        vm.childViewModel_T031_設計書_積算.insert_複数設計書レコード(0, New Row_複数設計書 With {.工事費名 = "本工事"})
+        vm.childViewModel_T031_設計書_積算.insert_複数設計書レコード(1, New Row_複数設計書 With {.工事費名 = "附帯工事"})
+        vm.childViewModel_T031_設計書_積算.lstT031_複数設計書_表題(0).T031_M900_M_予備8 = "最終子設計書ﾌﾗｸﾞ=1;"
+        Save(vm)
+        Dim ids = Function() ds.T031.Where(Function(r) r.RowState <> DataRowState.Deleted).Select(Function(r) r.L001_積算No).OrderBy(Function(x) x).ToArray()
+        Assert.Equal({0, 1, 130000, 130001, 130010, 130011}, ids())
+
+        Dim again As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
+        Assert.True(again.SetInstance(ds.T030, ds.T031))
+        Dim c = again.childViewModel_T031_設計書_積算
+        Assert.Equal({0, 1}, c.lstT031_設計書_積算.Select(Function(x) x.T031_L001_積算ID).ToArray())
+        Assert.Equal({130000, 130010}, c.lstT031_複数設計書_表題.Select(Function(x) x.T031_L001_積算ID).ToArray())
+        Assert.Equal("附帯工事", c.lstT031_複数設計書_表題(1).T031_A017_工事費名)
+        Assert.Equal("最終子設計書ﾌﾗｸﾞ=1;", c.lstT031_複数設計書_表題(0).T031_M900_M_予備8)
+        Assert.Equal({130000, 130001, 130010, 130011}, c.lstT031_複数設計書_明細.Select(Function(x) x.T031_L001_積算ID).ToArray())
+
+        c.delete_複数設計書レコード(1)
+        Save(again)
+        Assert.Equal({0, 1, 130000, 130001}, ids())
     End Sub
 
 End Class

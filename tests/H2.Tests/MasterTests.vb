@@ -79,7 +79,9 @@ Public Class MasterTests
     ''' 002's ユーザー設定として保存: a new user orderer with the window's ranks, 歩掛年度, display setting
     ''' and rules (as Kihon_View.New's UpdateNew発注者 sets them) and the settings 004's window edits,
     ''' saved and read again, comes back with all of them; so does an orderer under the first user
-    ''' number (20000000, which 002's import of old unit-price patterns gives).
+    ''' number (20000000, which 002's import of old unit-price patterns gives). The calculation-setting
+    ''' rule is where 002's Set_HaccyuusyaMaster_To_KeisanSettei reads it: the orderer's T231 row
+    ''' (積算No 0), A029_A_予備1.
     ''' </summary>
     <Fact>
     Public Sub HaccyuusyaMaster_UserSettingSave_ReadsBackRulesAndSettings()
@@ -111,6 +113,7 @@ Public Class MasterTests
         vm._clt発注者マスター.Add(New row_HaccyuusyaMaster With {.HyoujyunUser = "Z", .ID = "20000000", .Name = "旧単価パターン"})
         vm.変更機能(True)
         vm.ApplyChanges()
+        Assert.Equal("U1", dsU.T231.Single(Function(r) r.L000_設計書No = 20000001 AndAlso r.L001_積算No = 0).A029_A_予備1)
 
         Dim back = HaccyuusyaViewModel(dsH, dsU)
         Assert.True(back.Get_clt発注者マスター())
