@@ -276,13 +276,20 @@ Namespace H2Classes.Model
             Return SelectRows(Of TRow)(table, Function(r As TRow) m(r), WhereOf(table, codes), values)
         End Function
 
-        ''' <summary>The first row Lookup gives (row unchanged on an error); False when there is none.</summary>
-        Protected Function FirstRow(Of TRow As DataRow)(ByVal table As DataTable, ByRef row As TRow, ByVal codes As String(), ByVal ParamArray values As Object()) As Boolean
+        ''' <summary>The rows Lookup gives; Nothing on an error (Run logs it).</summary>
+        Protected Function FoundRows(Of TRow As DataRow)(ByVal table As DataTable, ByVal codes As String(), ByVal ParamArray values As Object()) As List(Of TRow)
             Dim lst As List(Of TRow) = Nothing
             If Not Run(Function()
                            lst = Lookup(Of TRow)(table, codes, values)
                            Return True
-                       End Function) Then Return False
+                       End Function) Then Return Nothing
+            Return lst
+        End Function
+
+        ''' <summary>The first row Lookup gives (row unchanged on an error); False when there is none.</summary>
+        Protected Function FirstRow(Of TRow As DataRow)(ByVal table As DataTable, ByRef row As TRow, ByVal codes As String(), ByVal ParamArray values As Object()) As Boolean
+            Dim lst As List(Of TRow) = FoundRows(Of TRow)(table, codes, values)
+            If lst Is Nothing Then Return False
             row = lst.FirstOrDefault()
             Return row IsNot Nothing
         End Function

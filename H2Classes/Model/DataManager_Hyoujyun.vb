@@ -132,11 +132,8 @@ Namespace H2Classes.Model
 
         ''' <summary>Every row (each 積算No) of the design number L000.</summary>
         Public Function GetList_T131_L000(ByVal ds As DataSet_Hyoujyun, ByRef lst As List(Of DataSet_Hyoujyun.T131Row), ByVal L000 As Integer) As Boolean
-            Dim found As List(Of DataSet_Hyoujyun.T131Row) = Nothing
-            If Not Run(Function()
-                           found = Lookup(Of DataSet_Hyoujyun.T131Row)(ds.T131, {"L000"}, L000)
-                           Return True
-                       End Function) Then Return False
+            Dim found As List(Of DataSet_Hyoujyun.T131Row) = FoundRows(Of DataSet_Hyoujyun.T131Row)(ds.T131, {"L000"}, L000)
+            If found Is Nothing Then Return False
             lst = found
             Return lst.Count > 0
         End Function

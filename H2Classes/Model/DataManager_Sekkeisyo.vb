@@ -80,11 +80,8 @@ Namespace H2Classes.Model
         End Function
 
         Public Function GetList_T031_L000_L001(ByVal ds As DataSet_Sekkeisyo, ByRef lst As List(Of DataSet_Sekkeisyo.T031Row), ByVal L000 As Integer, ByVal L001 As Integer) As Boolean
-            Dim found As List(Of DataSet_Sekkeisyo.T031Row) = Nothing
-            If Not Run(Function()
-                           found = Lookup(Of DataSet_Sekkeisyo.T031Row)(ds.T031, {"L000", "L001"}, L000, L001)
-                           Return True
-                       End Function) Then Return False
+            Dim found As List(Of DataSet_Sekkeisyo.T031Row) = FoundRows(Of DataSet_Sekkeisyo.T031Row)(ds.T031, {"L000", "L001"}, L000, L001)
+            If found Is Nothing Then Return False
             If lst Is Nothing Then lst = New List(Of DataSet_Sekkeisyo.T031Row)
             lst.Clear()
             lst.AddRange(found)

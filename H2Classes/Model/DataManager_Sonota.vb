@@ -27,11 +27,8 @@ Namespace H2Classes.Model
 
         ''' <summary>The T400 rows of the DataSet whose A000 (名称_区分) is the text.</summary>
         Public Function GetList_T400_A000(ByVal ds As DataSet_Sonota, ByRef lst As List(Of DataSet_Sonota.T400Row), ByVal strA000 As String) As Boolean
-            Dim found As List(Of DataSet_Sonota.T400Row) = Nothing
-            If Not Run(Function()
-                           found = Lookup(Of DataSet_Sonota.T400Row)(ds.T400, New String() {"A000"}, strA000)
-                           Return True
-                       End Function) Then Return False
+            Dim found As List(Of DataSet_Sonota.T400Row) = FoundRows(Of DataSet_Sonota.T400Row)(ds.T400, New String() {"A000"}, strA000)
+            If found Is Nothing Then Return False
             If lst Is Nothing Then lst = New List(Of DataSet_Sonota.T400Row)
             lst.Clear()
             lst.AddRange(found)
@@ -66,11 +63,8 @@ Namespace H2Classes.Model
 
         ''' <summary>The T436 rows of the ID (L000), as Row_T436 models.</summary>
         Public Function Get_T436_L000(ByVal ds As DataSet_Sonota, ByRef lst As List(Of Row_T436), ByVal L000 As Integer) As Boolean
-            Dim found As List(Of DataSet_Sonota.T436Row) = Nothing
-            If Not Run(Function()
-                           found = Lookup(Of DataSet_Sonota.T436Row)(ds.T436, New String() {"L000"}, L000)
-                           Return True
-                       End Function) Then Return False
+            Dim found As List(Of DataSet_Sonota.T436Row) = FoundRows(Of DataSet_Sonota.T436Row)(ds.T436, New String() {"L000"}, L000)
+            If found Is Nothing Then Return False
             If lst Is Nothing Then lst = New List(Of Row_T436)
             lst.Clear()
             For Each r As DataSet_Sonota.T436Row In found

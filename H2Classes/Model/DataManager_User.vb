@@ -131,11 +131,8 @@ Namespace H2Classes.Model
 
         ''' <summary>Every row (each 積算No) of the design number L000.</summary>
         Public Function GetList_T231_L000(ByVal ds As DataSet_User, ByRef lst As List(Of DataSet_User.T231Row), ByVal L000 As Integer) As Boolean
-            Dim found As List(Of DataSet_User.T231Row) = Nothing
-            If Not Run(Function()
-                           found = Lookup(Of DataSet_User.T231Row)(ds.T231, {"L000"}, L000)
-                           Return True
-                       End Function) Then Return False
+            Dim found As List(Of DataSet_User.T231Row) = FoundRows(Of DataSet_User.T231Row)(ds.T231, {"L000"}, L000)
+            If found Is Nothing Then Return False
             lst = found
             Return lst.Count > 0
         End Function

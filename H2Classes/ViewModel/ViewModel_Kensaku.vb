@@ -626,8 +626,13 @@ Namespace H2Classes.ViewModel
                 Case "J" : name = "T154_単価表_機械運転_明細"
                 Case Else : name = "T116_基礎単価_明細"
             End Select
+            Return Ct標準テキストファイル(name)
+        End Function
+
+        ''' <summary>The search text file of a model name: "&lt;data folder of the program&gt;\Ct標準\&lt;model name&gt;.txt".</summary>
+        Private Function Ct標準テキストファイル(ByVal strModelName As String) As String
             Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.ProKubu), "Ct標準")
-            Return Path.Combine(dir, name & ".txt")
+            Return Path.Combine(dir, strModelName & ".txt")
         End Function
 
         ''' <summary>Adds to lst検索対象 the lines of the master's search text that come after the first int件数 lines (the lines added after the T116 rows).</summary>
@@ -727,8 +732,7 @@ Namespace H2Classes.ViewModel
                 If TypeOf o Is List(Of 検索対象) AndAlso DirectCast(o, List(Of 検索対象)).Count > 0 Then Return DirectCast(o, List(Of 検索対象))
             End If
             Dim lst As New List(Of 検索対象)
-            Dim dir As String = Path.Combine(New ViewModel_Path().getOEM_Registry_Name_Folder(Global_Variable.ProKubu), "Ct標準")
-            テキストファイル_To_KensakuTaisyoMeisai_Model(Path.Combine(dir, key & ".txt"), lst, key)
+            テキストファイル_To_KensakuTaisyoMeisai_Model(Ct標準テキストファイル(key), lst, key)
             Return lst
         End Function
 
