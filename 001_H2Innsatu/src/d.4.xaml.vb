@@ -407,6 +407,7 @@ Partial Public Class d
                 If String.IsNullOrWhiteSpace(strIf) = False Then
 
                     '------------------------------------------------------------------
+                    SeikaFileNameString = get_SeikaFileNameString(-1)
                     Call 最終エクセル出力(strSyuturyokuMode, strIf, dtimeTime, excelApp, _Process, _Mershal, "", _lstTemplateProperty)
                     '------------------------------------------------------------------
                 Else

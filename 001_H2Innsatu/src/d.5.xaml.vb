@@ -39,7 +39,7 @@ Partial Public Class d
             End If
 
 
-            Dim strFileName As String = Me.get_SeikaFileNameString(-1) '-- 2024.09.20
+            Dim strFileName As String = Me.SeikaFileNameString '-- 2024.09.20
 
             If Not String.IsNullOrWhiteSpace(strFileSubName) Then
                 strFileName &= "_" & strFileSubName '-- 2024.06.21

@@ -355,6 +355,13 @@ PDF実行:
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' The output name of the whole pattern, which 最終エクセル出力 reads: get_SeikaFileNameString(-1), taken by
+    ''' Disp_Preview before it calls 最終エクセル出力. A field, since a property of this name would declare a
+    ''' get_SeikaFileNameString of its own beside the function above (BC31061).
+    ''' </summary>
+    Public SeikaFileNameString As String = ""
 #End Region
 
 End Class

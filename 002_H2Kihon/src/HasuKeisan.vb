@@ -18,12 +18,12 @@ Public Class HasuKeisan
             If gdicPrm.ContainsKey("数値") = False Then gdicPrm.Add("数値", 0.0)
             If gdicPrm.ContainsKey("マイナス数量端数処理") = False Then gdicPrm.Add("マイナス数量端数処理", False)
             If gdicPrm.ContainsKey("Data") = False Then gdicPrm.Add("Data", "")
-            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0)
+            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0D)
             If gdicPrm.ContainsKey("ErrorMessage") = False Then gdicPrm.Add("ErrorMessage", "")
             Return Me.端数処理計算(gdicPrm("設定項目ID"),
                            gdicPrm("数値"),
-                           gdicPrm("マイナス数量端数処理"),
                            gdicPrm("Data"),
+                           gdicPrm("マイナス数量端数処理"),
                            gdicPrm("結果"),
                            gdicPrm("ErrorMessage"))
         Catch ex As Exception
@@ -90,7 +90,7 @@ Public Class HasuKeisan
                 End Select
             End If
             If gdicPrm.ContainsKey("Data") = False Then gdicPrm.Add("Data", "")
-            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0.0)
+            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0D)
             If gdicPrm.ContainsKey("ErrorMessage") = False Then gdicPrm.Add("ErrorMessage", "")
             If gdicPrm.ContainsKey("設定値") = False Then gdicPrm.Add("設定値", "")
 

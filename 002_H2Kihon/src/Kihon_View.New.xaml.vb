@@ -497,8 +497,9 @@ Partial Public Class d
     ''' <summary>
     ''' The orderer profile being saved (a new user profile, or the selected one when it is overwritten) takes
     ''' the settings shown in the window: a new profile first copies the selected orderer's settings; then the
-    ''' ranked unit-price tables of 単価詳細設定, the labour-rate year, the display setting, the calculation
-    ''' setting and the overhead class. The master list is marked changed; the caller saves it.
+    ''' ranked unit-price tables of 単価詳細設定, the labour-rate year, the display setting, the chosen calculation
+    ''' setting and overhead class (not their rules, the keywords that narrow the pickers). The master list is
+    ''' marked changed; the caller saves it.
     ''' </summary>
     Private Sub UpdateNew発注者(ByVal row As row_HaccyuusyaMaster, ByVal vm_haccyuusya As H2.Master.Master_View_Haccyuusya)
         If row Is Nothing Then Exit Sub
@@ -523,11 +524,18 @@ Partial Public Class d
         Next
         If _Kihon_ViewModel.Selected_歩掛年月日 IsNot Nothing Then row.歩掛年度 = _Kihon_ViewModel.Selected_歩掛年月日.歩掛年度
         row.表示設定 = _Kihon_ViewModel.T030_設計書インスタンス._T030_設計書.T030_M900_表示設定
+        ' The chosen masters go where 004's window keeps them (Master_View_Haccyuusya_Sub); the rules stay keywords.
         If _Kihon_ViewModel.Selected_計算設定 IsNot Nothing Then
-            row.KeisanSetteiRule = _Kihon_ViewModel.Selected_計算設定.ID
             row.KeisanSetteiHyoujyunUser = _Kihon_ViewModel.Selected_計算設定.HyoujyunUser
+            row.KeisanSetteiID = _Kihon_ViewModel.Selected_計算設定.ID
+            row.KeisanSetteiName = _Kihon_ViewModel.Selected_計算設定.Name
         End If
-        If _Kihon_ViewModel.Selected_経費区分 IsNot Nothing Then row.KeihiKubunRule = _Kihon_ViewModel.Selected_経費区分.ID
+        Dim k As Row_KeihikubunMaster = _Kihon_ViewModel.Selected_経費区分
+        If k IsNot Nothing Then
+            row.KeihiKubunKaisouHyoujyunUser = k.Kaisou_HyoujyunUser : row.KeihiKubunKaisouID = k.Kaisou_ID
+            row.KeihiKubunKubun = k.Kubun : row.KeihiKubunHyoujyunUser = k.HyoujyunUser : row.KeihiKubunType = k.Type
+            row.KeihiKubunName = k.Name : row.KeihiKubunID = k.ID
+        End If
         vm_haccyuusya._ViewModel_Haccyuusya.変更機能(True)
     End Sub
 #End Region

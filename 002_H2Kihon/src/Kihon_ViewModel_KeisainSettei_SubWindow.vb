@@ -142,7 +142,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
                 Dim Row_Meisai As Row_KeisanSettei_Meisai = Nothing
                 Select Case i
                     Case 0
-                        Row_Meisai = Me.Get計算設定明細(Row_Header.Row_KeisanSettei_Meisai1, "", "労務費一括割増")
+                        Row_Meisai = Me.Get計算設定明細("労務費一括割増", Row_Header.Row_KeisanSettei_Meisai1)
                         If Row_Meisai Is Nothing Then
                             Row_Meisai = New Row_KeisanSettei_Meisai()
                             With Row_Meisai
@@ -159,7 +159,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
                             Row_Header.Row_KeisanSettei_Meisai1.Add(Row_Meisai)
                         End If
                     Case 1
-                        Row_Meisai = Me.Get計算設定明細(Row_Header.Row_KeisanSettei_Meisai1, "", "明細ユーザー集計区分")
+                        Row_Meisai = Me.Get計算設定明細("明細ユーザー集計区分", Row_Header.Row_KeisanSettei_Meisai1)
                         If Row_Meisai Is Nothing Then
                             Row_Meisai = New Row_KeisanSettei_Meisai()
                             With Row_Meisai
@@ -204,7 +204,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
         Set(ByVal value As String)
             ' Setting this before a successful load throws, because the header is dereferenced
             ' directly. Unknown rows are ignored silently, with no change notification.
-            Dim Row_L_Meisai As Row_KeisanSettei_Meisai = Me.Get計算設定明細(_Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1, "", "労務費一括割増")
+            Dim Row_L_Meisai As Row_KeisanSettei_Meisai = Me.Get計算設定明細("労務費一括割増", _Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1)
             If Row_L_Meisai Is Nothing = False Then
                 Row_L_Meisai.設定値 = value
                 OnPropertyChanged("Selected労務一括補正")
@@ -213,7 +213,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
         Get
             ' Returns Nothing until a load has succeeded.
             If _Collection_Row_KeisanSettei_Meisai_明細行 Is Nothing Then Return Nothing
-            Dim Row_JYOBUN As Row_KeisanSettei_Meisai = Me.Get計算設定明細(_Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1, "", "労務費一括割増")
+            Dim Row_JYOBUN As Row_KeisanSettei_Meisai = Me.Get計算設定明細("労務費一括割増", _Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1)
             If Row_JYOBUN Is Nothing Then
                 Return Nothing
             End If
@@ -222,7 +222,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
     End Property
     Public Property Selected明細ユーザー集計区分 As String
         Set(ByVal value As String)
-            Dim Row_L_Meisai As Row_KeisanSettei_Meisai = Me.Get計算設定明細(_Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1, "", "明細ユーザー集計区分")
+            Dim Row_L_Meisai As Row_KeisanSettei_Meisai = Me.Get計算設定明細("明細ユーザー集計区分", _Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1)
             If Row_L_Meisai Is Nothing = False Then
                 Row_L_Meisai.設定値 = value
                 OnPropertyChanged("Selected明細ユーザー集計区分")
@@ -230,7 +230,7 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
         End Set
         Get
             If _Collection_Row_KeisanSettei_Meisai_明細行 Is Nothing Then Return Nothing
-            Dim Row_JYOBUN As Row_KeisanSettei_Meisai = Me.Get計算設定明細(_Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1, "", "明細ユーザー集計区分")
+            Dim Row_JYOBUN As Row_KeisanSettei_Meisai = Me.Get計算設定明細("明細ユーザー集計区分", _Row_KeisanSettei_Header_明細行.Row_KeisanSettei_Meisai1)
             If Row_JYOBUN Is Nothing Then
                 Return Nothing
             End If

@@ -230,8 +230,8 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
     ''' <summary>
     ''' Returns the first setting whose item ID, the part before "@", matches. For example "12@x"
-    ''' matches "12". A row with no item counts as a match, so it is returned if it comes before the
-    ''' real one. Returns Nothing for a Nothing or empty list.
+    ''' matches "12". A row's item is its 名称_ID where nothing else names it; only a row with neither
+    ''' counts as a match for any ID. Returns Nothing for a Nothing or empty list.
     ''' </summary>
     Protected Function Get計算設定明細(ByVal str端数処理設定項目ID As String, ByVal lst計算設定明細 As List(Of Row_KeisanSettei_Meisai)) As Row_KeisanSettei_Meisai
         If lst計算設定明細 Is Nothing OrElse lst計算設定明細.Count = 0 Then

@@ -61,7 +61,8 @@ Namespace H2.Maintenance
         End Sub
 
         Private Sub timer_Tick(sender As Object, e As EventArgs) Handles timer.Tick
-            If dl IsNot Nothing AndAlso dl.activeDownloadExist Then Return
+            ' Only a running download skips the check; files left after 中断 stay pending (activeDownloadExist) but run no more.
+            If dl IsNot Nothing AndAlso dl.IsBusy Then Return
             CheckUpdate()
         End Sub
 

@@ -219,6 +219,8 @@ Partial Public Class Master_View_KeisanSettei
             ' Remove before add so the handler stays attached only once if Loaded runs again.
             RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
             AddHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
+            RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.cutRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_cutRowMenuItem_Click
+            AddHandler Me.GcSpreadGrid_KeisanSetteiMaster.cutRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_cutRowMenuItem_Click
 
             RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.pasteRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_pasteRowMenuItem_Click
             AddHandler Me.GcSpreadGrid_KeisanSetteiMaster.pasteRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_pasteRowMenuItem_Click
@@ -285,6 +287,13 @@ Partial Public Class Master_View_KeisanSettei
 
     End Sub
 
+    ''' <summary>切り取り: the selected rows are copied as コピー does, then those the user may remove (as 削除) leave the list.</summary>
+    Private Sub GcSpreadGrid_KeisanSetteiMaster_cutRowMenuItem_Click(sender As Object, e As RoutedEventArgs)
+        Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click(sender, e)
+        For Each item In Me._copyItem.Where(Function(m) m.CanUserEditable).ToList()
+            Me._vm計算設定.Collection計算設定マスタ.Remove(item)
+        Next
+    End Sub
 
     Public Sub GcSpreadGrid_KeisanSetteiMaster_pasteRowMenuItem_Click(sender As Object, e As RoutedEventArgs)
         Try
@@ -568,6 +577,7 @@ Partial Public Class Master_View_KeisanSettei
                 ' Detach the handlers attached in Loaded so the grid and the view model no longer
                 ' reference this window.
                 RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.copyRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_copyRowMenuItem_Click
+                RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.cutRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_cutRowMenuItem_Click
                 RemoveHandler Me.GcSpreadGrid_KeisanSetteiMaster.pasteRowMenuItem.Click, AddressOf Me.GcSpreadGrid_KeisanSetteiMaster_pasteRowMenuItem_Click
                 If Not (Me._vm計算設定 Is Nothing) Then
                     RemoveHandler Me._vm計算設定.Collection計算設定マスタChangedEnd, AddressOf Me.Collection計算設定マスタChangedEnd

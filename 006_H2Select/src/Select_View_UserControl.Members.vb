@@ -148,6 +148,7 @@ Partial Public Class Select_View_UserControl
         ' Confirming a row (double-click, Enter) and the grid's filter buttons reach the panel; the 設計書
         ' variant attaches ConfirmValue once more itself, which only confirms the same row again.
         AddHandler Select_View_Base1.ConfirmValue, AddressOf ConfirmValue
+        AddHandler Select_View_Base1.GcSpreadGrid_Meisai.MouseDoubleClick, AddressOf Select_View_Base1.ExGcSpreadGrid1_MouseDoubleClick
         Select_View_Base1.GcSpreadGrid_Meisai.AddHandler(ButtonBase.ClickEvent, New RoutedEventHandler(AddressOf CheckFilter))
     End Sub
 
@@ -236,11 +237,18 @@ Partial Public Class Select_View_UserControl
             If Select_ViewModel_Kensaku_Controller1 Is Nothing Then Return
             Dim keyword As New Row_Select_検索キーワード
             keyword.マスター区分 = _マスター区分
+            ' The 置換候補 panel is fixed to "D", but a host with 明細区分 H, I or J fills only the 損料 / 機械運転 model.
+            If _dicPrm IsNot Nothing Then
+                Select Case New SkClasses.Common.Dictionary().ValueGet(_dicPrm, "明細区分", "")
+                    Case "H", "I" : keyword.マスター区分 = "H"
+                    Case "J" : keyword.マスター区分 = "J"
+                End Select
+            End If
             keyword.名称_規格 = TextBox_検索キーワード_名称規格_入力文字列.Text
             keyword.単位 = ComboBox_単位.Text
             keyword.コード = TextBox_コード.Text
             If ViewModel_Data IsNot Nothing Then keyword.歩掛年月日 = ViewModel_Data.歩掛年月日
-            Dim vm = Select_ViewModel_Kensaku_Controller1.ViewModel_マスター区分(_マスター区分)
+            Dim vm = Select_ViewModel_Kensaku_Controller1.ViewModel_マスター区分(keyword.マスター区分)
             If vm Is Nothing Then Return
             Dim lst = vm.検索開始(keyword)
             If lst Is Nothing Then lst = New List(Of Row_Select_検索結果)

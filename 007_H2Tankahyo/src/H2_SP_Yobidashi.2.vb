@@ -466,6 +466,11 @@ Partial Public Class H2_SP_Yobidashi
                     Application.Current.Properties("protect") = SkProtection.SkProtection.SkProtection_GI.Instance
                     Global_Protect = CType(Application.Current.Properties("protect"), Global.SkProtection.SkProtection.SkProtection_GI)
                 End If
+                ' The program variables likewise (the condition window reads their Program_Kubu, set below).
+                If Global_Variable Is Nothing Then
+                    Application.Current.Properties("variable") = New H2Classes.Model.Global_Variable
+                    Global_Variable = CType(Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)
+                End If
                 If Not IsNothing(Global_Protect) Then
                     ' This overwrites the ProKubu set earlier from dicNet, now with an integer
                     ' default of 0.

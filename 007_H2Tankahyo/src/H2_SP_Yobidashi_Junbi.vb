@@ -12,7 +12,8 @@ Partial Public Class H2_SP_Yobidashi
     ''' - dic発注者別_基準単価_施工_残置 gets the ordering party's base prices (gdic発注者別_基準単価) that a detail row of this
     '''   table uses (its A001 or SPKijyun_Code, with or without the 3-byte prefix), under "発注者別_基準単価_" &amp; code; Renkei
     '''   hands them back to the outside program with the table.
-    ''' - dic歩掛 is handed back as the caller filled it: the table's own rows go back through gdicT040/T041/T420.
+    ''' - dic歩掛 is left as it is: Renkei hands in a new, empty dictionary, so its rows add nothing to the answer (dicKomoku);
+    '''   the table's own rows go back through gdicT040/T041/T420.
     ''' strMasterDB_Name (the applied base-price master) is stored in the settings as 適用基準単価 when they hold none.
     ''' </summary>
     Private Sub Renkei_単価表編集準備(ByRef dic歩掛 As Dictionary(Of String, String),

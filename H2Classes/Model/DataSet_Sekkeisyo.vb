@@ -2126,6 +2126,30 @@ Namespace H2Classes.Model
             Private columnA016_県別仕様区分_子設計書基本情報_事業名称 As Global.System.Data.DataColumn
             Private columnI016_明細_直工_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
             Private columnI061_表題_直工_内訳表_含右大_N階層_端数処理 As Global.System.Data.DataColumn
+            Private columnA001_経費区分マスター_ID As Global.System.Data.DataColumn
+            Private columnA006_経費区分マスター_区分 As Global.System.Data.DataColumn
+            Private columnA007_経費区分マスター_標準ユーザー As Global.System.Data.DataColumn
+            Private columnA008_経費区分マスター_タイプ As Global.System.Data.DataColumn
+            Private columnA010_工事費番号 As Global.System.Data.DataColumn
+            Private columnA017_工事費名 As Global.System.Data.DataColumn
+            Private columnA035_発注者マスター_階層ID As Global.System.Data.DataColumn
+            Private columnA035_発注者マスター_階層標準ユーザー As Global.System.Data.DataColumn
+            Private columnA036_発注者マスター_ID As Global.System.Data.DataColumn
+            Private columnA036_発注者マスター_標準ユーザー As Global.System.Data.DataColumn
+            Private columnA037_単価適用日 As Global.System.Data.DataColumn
+            Private columnA039_単価地区 As Global.System.Data.DataColumn
+            Private columnA042_計算設定マスター_ID As Global.System.Data.DataColumn
+            Private columnA042_計算設定マスター_ID_元 As Global.System.Data.DataColumn
+            Private columnA042_計算設定マスター_標準ユーザー As Global.System.Data.DataColumn
+            Private columnA044_経費区分マスター_階層ID As Global.System.Data.DataColumn
+            Private columnA044_経費区分マスター_階層標準ユーザー As Global.System.Data.DataColumn
+            Private columnD001_経費区分マスター_対象年月日 As Global.System.Data.DataColumn
+            Private columnD010_経費区分マスター_更新日 As Global.System.Data.DataColumn
+            Private columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
+            Private columnI050_経費区分マスター_更新番号 As Global.System.Data.DataColumn
+            Private columnI062_表題_直工_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
+            Private columnM022_損料単価_被災地補正 As Global.System.Data.DataColumn
+            Private columnM025_歩掛年月日_履歴 As Global.System.Data.DataColumn
 
             Public Sub New()
                 MyBase.New()
@@ -2884,6 +2908,150 @@ Namespace H2Classes.Model
                 End Get
             End Property
 
+            Public ReadOnly Property A001_経費区分マスター_IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA001_経費区分マスター_ID
+                End Get
+            End Property
+
+            Public ReadOnly Property A006_経費区分マスター_区分Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA006_経費区分マスター_区分
+                End Get
+            End Property
+
+            Public ReadOnly Property A007_経費区分マスター_標準ユーザーColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA007_経費区分マスター_標準ユーザー
+                End Get
+            End Property
+
+            Public ReadOnly Property A008_経費区分マスター_タイプColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA008_経費区分マスター_タイプ
+                End Get
+            End Property
+
+            Public ReadOnly Property A010_工事費番号Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA010_工事費番号
+                End Get
+            End Property
+
+            Public ReadOnly Property A017_工事費名Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA017_工事費名
+                End Get
+            End Property
+
+            Public ReadOnly Property A035_発注者マスター_階層IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA035_発注者マスター_階層ID
+                End Get
+            End Property
+
+            Public ReadOnly Property A035_発注者マスター_階層標準ユーザーColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA035_発注者マスター_階層標準ユーザー
+                End Get
+            End Property
+
+            Public ReadOnly Property A036_発注者マスター_IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA036_発注者マスター_ID
+                End Get
+            End Property
+
+            Public ReadOnly Property A036_発注者マスター_標準ユーザーColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA036_発注者マスター_標準ユーザー
+                End Get
+            End Property
+
+            Public ReadOnly Property A037_単価適用日Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA037_単価適用日
+                End Get
+            End Property
+
+            Public ReadOnly Property A039_単価地区Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA039_単価地区
+                End Get
+            End Property
+
+            Public ReadOnly Property A042_計算設定マスター_IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA042_計算設定マスター_ID
+                End Get
+            End Property
+
+            Public ReadOnly Property A042_計算設定マスター_ID_元Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA042_計算設定マスター_ID_元
+                End Get
+            End Property
+
+            Public ReadOnly Property A042_計算設定マスター_標準ユーザーColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA042_計算設定マスター_標準ユーザー
+                End Get
+            End Property
+
+            Public ReadOnly Property A044_経費区分マスター_階層IDColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA044_経費区分マスター_階層ID
+                End Get
+            End Property
+
+            Public ReadOnly Property A044_経費区分マスター_階層標準ユーザーColumn() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnA044_経費区分マスター_階層標準ユーザー
+                End Get
+            End Property
+
+            Public ReadOnly Property D001_経費区分マスター_対象年月日Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnD001_経費区分マスター_対象年月日
+                End Get
+            End Property
+
+            Public ReadOnly Property D010_経費区分マスター_更新日Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnD010_経費区分マスター_更新日
+                End Get
+            End Property
+
+            Public ReadOnly Property I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理
+                End Get
+            End Property
+
+            Public ReadOnly Property I050_経費区分マスター_更新番号Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnI050_経費区分マスター_更新番号
+                End Get
+            End Property
+
+            Public ReadOnly Property I062_表題_直工_内訳表_左大_N階層_端数処理Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理
+                End Get
+            End Property
+
+            Public ReadOnly Property M022_損料単価_被災地補正Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnM022_損料単価_被災地補正
+                End Get
+            End Property
+
+            Public ReadOnly Property M025_歩掛年月日_履歴Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnM025_歩掛年月日_履歴
+                End Get
+            End Property
+
             Public ReadOnly Property Count() As Integer
                 Get
                     Return Me.Rows.Count
@@ -3056,6 +3224,30 @@ Namespace H2Classes.Model
                 Me.columnA016_県別仕様区分_子設計書基本情報_事業名称 = MyBase.Columns("A016_県別仕様区分_子設計書基本情報_事業名称")
                 Me.columnI016_明細_直工_内訳表_左大_N階層_端数処理 = MyBase.Columns("I016_明細_直工_内訳表_左大_N階層_端数処理")
                 Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理 = MyBase.Columns("I061_表題_直工_内訳表_含右大_N階層_端数処理")
+                Me.columnA001_経費区分マスター_ID = MyBase.Columns("A001_経費区分マスター_ID")
+                Me.columnA006_経費区分マスター_区分 = MyBase.Columns("A006_経費区分マスター_区分")
+                Me.columnA007_経費区分マスター_標準ユーザー = MyBase.Columns("A007_経費区分マスター_標準ユーザー")
+                Me.columnA008_経費区分マスター_タイプ = MyBase.Columns("A008_経費区分マスター_タイプ")
+                Me.columnA010_工事費番号 = MyBase.Columns("A010_工事費番号")
+                Me.columnA017_工事費名 = MyBase.Columns("A017_工事費名")
+                Me.columnA035_発注者マスター_階層ID = MyBase.Columns("A035_発注者マスター_階層ID")
+                Me.columnA035_発注者マスター_階層標準ユーザー = MyBase.Columns("A035_発注者マスター_階層標準ユーザー")
+                Me.columnA036_発注者マスター_ID = MyBase.Columns("A036_発注者マスター_ID")
+                Me.columnA036_発注者マスター_標準ユーザー = MyBase.Columns("A036_発注者マスター_標準ユーザー")
+                Me.columnA037_単価適用日 = MyBase.Columns("A037_単価適用日")
+                Me.columnA039_単価地区 = MyBase.Columns("A039_単価地区")
+                Me.columnA042_計算設定マスター_ID = MyBase.Columns("A042_計算設定マスター_ID")
+                Me.columnA042_計算設定マスター_ID_元 = MyBase.Columns("A042_計算設定マスター_ID_元")
+                Me.columnA042_計算設定マスター_標準ユーザー = MyBase.Columns("A042_計算設定マスター_標準ユーザー")
+                Me.columnA044_経費区分マスター_階層ID = MyBase.Columns("A044_経費区分マスター_階層ID")
+                Me.columnA044_経費区分マスター_階層標準ユーザー = MyBase.Columns("A044_経費区分マスター_階層標準ユーザー")
+                Me.columnD001_経費区分マスター_対象年月日 = MyBase.Columns("D001_経費区分マスター_対象年月日")
+                Me.columnD010_経費区分マスター_更新日 = MyBase.Columns("D010_経費区分マスター_更新日")
+                Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 = MyBase.Columns("I018_明細_共通仮設費_内訳表_左大_N階層_端数処理")
+                Me.columnI050_経費区分マスター_更新番号 = MyBase.Columns("I050_経費区分マスター_更新番号")
+                Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理 = MyBase.Columns("I062_表題_直工_内訳表_左大_N階層_端数処理")
+                Me.columnM022_損料単価_被災地補正 = MyBase.Columns("M022_損料単価_被災地補正")
+                Me.columnM025_歩掛年月日_履歴 = MyBase.Columns("M025_歩掛年月日_履歴")
             End Sub
 
             Private Sub InitClass()
@@ -3307,6 +3499,54 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnI016_明細_直工_内訳表_左大_N階層_端数処理)
                 Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理 = New Global.System.Data.DataColumn("I061_表題_直工_内訳表_含右大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理)
+                Me.columnA001_経費区分マスター_ID = New Global.System.Data.DataColumn("A001_経費区分マスター_ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA001_経費区分マスター_ID)
+                Me.columnA006_経費区分マスター_区分 = New Global.System.Data.DataColumn("A006_経費区分マスター_区分", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA006_経費区分マスター_区分)
+                Me.columnA007_経費区分マスター_標準ユーザー = New Global.System.Data.DataColumn("A007_経費区分マスター_標準ユーザー", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA007_経費区分マスター_標準ユーザー)
+                Me.columnA008_経費区分マスター_タイプ = New Global.System.Data.DataColumn("A008_経費区分マスター_タイプ", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA008_経費区分マスター_タイプ)
+                Me.columnA010_工事費番号 = New Global.System.Data.DataColumn("A010_工事費番号", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA010_工事費番号)
+                Me.columnA017_工事費名 = New Global.System.Data.DataColumn("A017_工事費名", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA017_工事費名)
+                Me.columnA035_発注者マスター_階層ID = New Global.System.Data.DataColumn("A035_発注者マスター_階層ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA035_発注者マスター_階層ID)
+                Me.columnA035_発注者マスター_階層標準ユーザー = New Global.System.Data.DataColumn("A035_発注者マスター_階層標準ユーザー", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA035_発注者マスター_階層標準ユーザー)
+                Me.columnA036_発注者マスター_ID = New Global.System.Data.DataColumn("A036_発注者マスター_ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA036_発注者マスター_ID)
+                Me.columnA036_発注者マスター_標準ユーザー = New Global.System.Data.DataColumn("A036_発注者マスター_標準ユーザー", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA036_発注者マスター_標準ユーザー)
+                Me.columnA037_単価適用日 = New Global.System.Data.DataColumn("A037_単価適用日", GetType(Global.System.Int32), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA037_単価適用日)
+                Me.columnA039_単価地区 = New Global.System.Data.DataColumn("A039_単価地区", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA039_単価地区)
+                Me.columnA042_計算設定マスター_ID = New Global.System.Data.DataColumn("A042_計算設定マスター_ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA042_計算設定マスター_ID)
+                Me.columnA042_計算設定マスター_ID_元 = New Global.System.Data.DataColumn("A042_計算設定マスター_ID_元", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA042_計算設定マスター_ID_元)
+                Me.columnA042_計算設定マスター_標準ユーザー = New Global.System.Data.DataColumn("A042_計算設定マスター_標準ユーザー", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA042_計算設定マスター_標準ユーザー)
+                Me.columnA044_経費区分マスター_階層ID = New Global.System.Data.DataColumn("A044_経費区分マスター_階層ID", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA044_経費区分マスター_階層ID)
+                Me.columnA044_経費区分マスター_階層標準ユーザー = New Global.System.Data.DataColumn("A044_経費区分マスター_階層標準ユーザー", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnA044_経費区分マスター_階層標準ユーザー)
+                Me.columnD001_経費区分マスター_対象年月日 = New Global.System.Data.DataColumn("D001_経費区分マスター_対象年月日", GetType(Global.System.DateTime), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnD001_経費区分マスター_対象年月日)
+                Me.columnD010_経費区分マスター_更新日 = New Global.System.Data.DataColumn("D010_経費区分マスター_更新日", GetType(Global.System.DateTime), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnD010_経費区分マスター_更新日)
+                Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 = New Global.System.Data.DataColumn("I018_明細_共通仮設費_内訳表_左大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理)
+                Me.columnI050_経費区分マスター_更新番号 = New Global.System.Data.DataColumn("I050_経費区分マスター_更新番号", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnI050_経費区分マスター_更新番号)
+                Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理 = New Global.System.Data.DataColumn("I062_表題_直工_内訳表_左大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理)
+                Me.columnM022_損料単価_被災地補正 = New Global.System.Data.DataColumn("M022_損料単価_被災地補正", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnM022_損料単価_被災地補正)
+                Me.columnM025_歩掛年月日_履歴 = New Global.System.Data.DataColumn("M025_歩掛年月日_履歴", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnM025_歩掛年月日_履歴)
             End Sub
 
             Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
@@ -4961,6 +5201,318 @@ Namespace H2Classes.Model
                 End Set
             End Property
 
+            Public Property A001_経費区分マスター_ID() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A001_経費区分マスター_IDColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A001_経費区分マスター_ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A001_経費区分マスター_IDColumn) = value
+                End Set
+            End Property
+
+            Public Property A006_経費区分マスター_区分() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A006_経費区分マスター_区分Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A006_経費区分マスター_区分' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A006_経費区分マスター_区分Column) = value
+                End Set
+            End Property
+
+            Public Property A007_経費区分マスター_標準ユーザー() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A007_経費区分マスター_標準ユーザーColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A007_経費区分マスター_標準ユーザー' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A007_経費区分マスター_標準ユーザーColumn) = value
+                End Set
+            End Property
+
+            Public Property A008_経費区分マスター_タイプ() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A008_経費区分マスター_タイプColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A008_経費区分マスター_タイプ' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A008_経費区分マスター_タイプColumn) = value
+                End Set
+            End Property
+
+            Public Property A010_工事費番号() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A010_工事費番号Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A010_工事費番号' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A010_工事費番号Column) = value
+                End Set
+            End Property
+
+            Public Property A017_工事費名() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A017_工事費名Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A017_工事費名' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A017_工事費名Column) = value
+                End Set
+            End Property
+
+            Public Property A035_発注者マスター_階層ID() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A035_発注者マスター_階層IDColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A035_発注者マスター_階層ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A035_発注者マスター_階層IDColumn) = value
+                End Set
+            End Property
+
+            Public Property A035_発注者マスター_階層標準ユーザー() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A035_発注者マスター_階層標準ユーザーColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A035_発注者マスター_階層標準ユーザー' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A035_発注者マスター_階層標準ユーザーColumn) = value
+                End Set
+            End Property
+
+            Public Property A036_発注者マスター_ID() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A036_発注者マスター_IDColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A036_発注者マスター_ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A036_発注者マスター_IDColumn) = value
+                End Set
+            End Property
+
+            Public Property A036_発注者マスター_標準ユーザー() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A036_発注者マスター_標準ユーザーColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A036_発注者マスター_標準ユーザー' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A036_発注者マスター_標準ユーザーColumn) = value
+                End Set
+            End Property
+
+            Public Property A037_単価適用日() As Integer
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A037_単価適用日Column), Integer)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A037_単価適用日' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Integer)
+                    Me(Me.tableT031.A037_単価適用日Column) = value
+                End Set
+            End Property
+
+            Public Property A039_単価地区() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A039_単価地区Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A039_単価地区' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A039_単価地区Column) = value
+                End Set
+            End Property
+
+            Public Property A042_計算設定マスター_ID() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A042_計算設定マスター_IDColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A042_計算設定マスター_ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A042_計算設定マスター_IDColumn) = value
+                End Set
+            End Property
+
+            Public Property A042_計算設定マスター_ID_元() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A042_計算設定マスター_ID_元Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A042_計算設定マスター_ID_元' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A042_計算設定マスター_ID_元Column) = value
+                End Set
+            End Property
+
+            Public Property A042_計算設定マスター_標準ユーザー() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A042_計算設定マスター_標準ユーザーColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A042_計算設定マスター_標準ユーザー' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A042_計算設定マスター_標準ユーザーColumn) = value
+                End Set
+            End Property
+
+            Public Property A044_経費区分マスター_階層ID() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A044_経費区分マスター_階層IDColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A044_経費区分マスター_階層ID' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A044_経費区分マスター_階層IDColumn) = value
+                End Set
+            End Property
+
+            Public Property A044_経費区分マスター_階層標準ユーザー() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.A044_経費区分マスター_階層標準ユーザーColumn), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'A044_経費区分マスター_階層標準ユーザー' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.A044_経費区分マスター_階層標準ユーザーColumn) = value
+                End Set
+            End Property
+
+            Public Property D001_経費区分マスター_対象年月日() As Date
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.D001_経費区分マスター_対象年月日Column), Date)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'D001_経費区分マスター_対象年月日' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Date)
+                    Me(Me.tableT031.D001_経費区分マスター_対象年月日Column) = value
+                End Set
+            End Property
+
+            Public Property D010_経費区分マスター_更新日() As Date
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.D010_経費区分マスター_更新日Column), Date)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'D010_経費区分マスター_更新日' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Date)
+                    Me(Me.tableT031.D010_経費区分マスター_更新日Column) = value
+                End Set
+            End Property
+
+            Public Property I018_明細_共通仮設費_内訳表_左大_N階層_端数処理() As Short
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column), Short)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'I018_明細_共通仮設費_内訳表_左大_N階層_端数処理' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Short)
+                    Me(Me.tableT031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column) = value
+                End Set
+            End Property
+
+            Public Property I050_経費区分マスター_更新番号() As Short
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.I050_経費区分マスター_更新番号Column), Short)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'I050_経費区分マスター_更新番号' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Short)
+                    Me(Me.tableT031.I050_経費区分マスター_更新番号Column) = value
+                End Set
+            End Property
+
+            Public Property I062_表題_直工_内訳表_左大_N階層_端数処理() As Short
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.I062_表題_直工_内訳表_左大_N階層_端数処理Column), Short)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'I062_表題_直工_内訳表_左大_N階層_端数処理' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Short)
+                    Me(Me.tableT031.I062_表題_直工_内訳表_左大_N階層_端数処理Column) = value
+                End Set
+            End Property
+
+            Public Property M022_損料単価_被災地補正() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.M022_損料単価_被災地補正Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'M022_損料単価_被災地補正' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.M022_損料単価_被災地補正Column) = value
+                End Set
+            End Property
+
+            Public Property M025_歩掛年月日_履歴() As String
+                Get
+                    Try
+                        Return CType(Me(Me.tableT031.M025_歩掛年月日_履歴Column), String)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'T031' にある列 'M025_歩掛年月日_履歴' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As String)
+                    Me(Me.tableT031.M025_歩掛年月日_履歴Column) = value
+                End Set
+            End Property
+
             Public Function IsL000_設計書NoNull() As Boolean
                 Return Me.IsNull(Me.tableT031.L000_設計書NoColumn)
             End Function
@@ -5951,6 +6503,198 @@ Namespace H2Classes.Model
 
             Public Sub SetI061_表題_直工_内訳表_含右大_N階層_端数処理Null()
                 Me(Me.tableT031.I061_表題_直工_内訳表_含右大_N階層_端数処理Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA001_経費区分マスター_IDNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A001_経費区分マスター_IDColumn)
+            End Function
+
+            Public Sub SetA001_経費区分マスター_IDNull()
+                Me(Me.tableT031.A001_経費区分マスター_IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA006_経費区分マスター_区分Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A006_経費区分マスター_区分Column)
+            End Function
+
+            Public Sub SetA006_経費区分マスター_区分Null()
+                Me(Me.tableT031.A006_経費区分マスター_区分Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA007_経費区分マスター_標準ユーザーNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A007_経費区分マスター_標準ユーザーColumn)
+            End Function
+
+            Public Sub SetA007_経費区分マスター_標準ユーザーNull()
+                Me(Me.tableT031.A007_経費区分マスター_標準ユーザーColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA008_経費区分マスター_タイプNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A008_経費区分マスター_タイプColumn)
+            End Function
+
+            Public Sub SetA008_経費区分マスター_タイプNull()
+                Me(Me.tableT031.A008_経費区分マスター_タイプColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA010_工事費番号Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A010_工事費番号Column)
+            End Function
+
+            Public Sub SetA010_工事費番号Null()
+                Me(Me.tableT031.A010_工事費番号Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA017_工事費名Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A017_工事費名Column)
+            End Function
+
+            Public Sub SetA017_工事費名Null()
+                Me(Me.tableT031.A017_工事費名Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA035_発注者マスター_階層IDNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A035_発注者マスター_階層IDColumn)
+            End Function
+
+            Public Sub SetA035_発注者マスター_階層IDNull()
+                Me(Me.tableT031.A035_発注者マスター_階層IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA035_発注者マスター_階層標準ユーザーNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A035_発注者マスター_階層標準ユーザーColumn)
+            End Function
+
+            Public Sub SetA035_発注者マスター_階層標準ユーザーNull()
+                Me(Me.tableT031.A035_発注者マスター_階層標準ユーザーColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA036_発注者マスター_IDNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A036_発注者マスター_IDColumn)
+            End Function
+
+            Public Sub SetA036_発注者マスター_IDNull()
+                Me(Me.tableT031.A036_発注者マスター_IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA036_発注者マスター_標準ユーザーNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A036_発注者マスター_標準ユーザーColumn)
+            End Function
+
+            Public Sub SetA036_発注者マスター_標準ユーザーNull()
+                Me(Me.tableT031.A036_発注者マスター_標準ユーザーColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA037_単価適用日Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A037_単価適用日Column)
+            End Function
+
+            Public Sub SetA037_単価適用日Null()
+                Me(Me.tableT031.A037_単価適用日Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA039_単価地区Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A039_単価地区Column)
+            End Function
+
+            Public Sub SetA039_単価地区Null()
+                Me(Me.tableT031.A039_単価地区Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA042_計算設定マスター_IDNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A042_計算設定マスター_IDColumn)
+            End Function
+
+            Public Sub SetA042_計算設定マスター_IDNull()
+                Me(Me.tableT031.A042_計算設定マスター_IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA042_計算設定マスター_ID_元Null() As Boolean
+                Return Me.IsNull(Me.tableT031.A042_計算設定マスター_ID_元Column)
+            End Function
+
+            Public Sub SetA042_計算設定マスター_ID_元Null()
+                Me(Me.tableT031.A042_計算設定マスター_ID_元Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA042_計算設定マスター_標準ユーザーNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A042_計算設定マスター_標準ユーザーColumn)
+            End Function
+
+            Public Sub SetA042_計算設定マスター_標準ユーザーNull()
+                Me(Me.tableT031.A042_計算設定マスター_標準ユーザーColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA044_経費区分マスター_階層IDNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A044_経費区分マスター_階層IDColumn)
+            End Function
+
+            Public Sub SetA044_経費区分マスター_階層IDNull()
+                Me(Me.tableT031.A044_経費区分マスター_階層IDColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsA044_経費区分マスター_階層標準ユーザーNull() As Boolean
+                Return Me.IsNull(Me.tableT031.A044_経費区分マスター_階層標準ユーザーColumn)
+            End Function
+
+            Public Sub SetA044_経費区分マスター_階層標準ユーザーNull()
+                Me(Me.tableT031.A044_経費区分マスター_階層標準ユーザーColumn) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsD001_経費区分マスター_対象年月日Null() As Boolean
+                Return Me.IsNull(Me.tableT031.D001_経費区分マスター_対象年月日Column)
+            End Function
+
+            Public Sub SetD001_経費区分マスター_対象年月日Null()
+                Me(Me.tableT031.D001_経費区分マスター_対象年月日Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsD010_経費区分マスター_更新日Null() As Boolean
+                Return Me.IsNull(Me.tableT031.D010_経費区分マスター_更新日Column)
+            End Function
+
+            Public Sub SetD010_経費区分マスター_更新日Null()
+                Me(Me.tableT031.D010_経費区分マスター_更新日Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsI018_明細_共通仮設費_内訳表_左大_N階層_端数処理Null() As Boolean
+                Return Me.IsNull(Me.tableT031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column)
+            End Function
+
+            Public Sub SetI018_明細_共通仮設費_内訳表_左大_N階層_端数処理Null()
+                Me(Me.tableT031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsI050_経費区分マスター_更新番号Null() As Boolean
+                Return Me.IsNull(Me.tableT031.I050_経費区分マスター_更新番号Column)
+            End Function
+
+            Public Sub SetI050_経費区分マスター_更新番号Null()
+                Me(Me.tableT031.I050_経費区分マスター_更新番号Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsI062_表題_直工_内訳表_左大_N階層_端数処理Null() As Boolean
+                Return Me.IsNull(Me.tableT031.I062_表題_直工_内訳表_左大_N階層_端数処理Column)
+            End Function
+
+            Public Sub SetI062_表題_直工_内訳表_左大_N階層_端数処理Null()
+                Me(Me.tableT031.I062_表題_直工_内訳表_左大_N階層_端数処理Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsM022_損料単価_被災地補正Null() As Boolean
+                Return Me.IsNull(Me.tableT031.M022_損料単価_被災地補正Column)
+            End Function
+
+            Public Sub SetM022_損料単価_被災地補正Null()
+                Me(Me.tableT031.M022_損料単価_被災地補正Column) = Global.System.Convert.DBNull
+            End Sub
+
+            Public Function IsM025_歩掛年月日_履歴Null() As Boolean
+                Return Me.IsNull(Me.tableT031.M025_歩掛年月日_履歴Column)
+            End Function
+
+            Public Sub SetM025_歩掛年月日_履歴Null()
+                Me(Me.tableT031.M025_歩掛年月日_履歴Column) = Global.System.Convert.DBNull
             End Sub
 
         End Class

@@ -60,39 +60,22 @@ End Class
 Partial Public Class Global_Const_発注者マスター
 
     ''' <summary>
-    ''' One 週休補正 entry. Its settings are a parameter string (M900) such as
-    ''' "週休補正区分=...;階層=...;週休補正係数_1=..."; the key names are the constants below.
+    ''' One 週休補正 entry, listed for the orderer: part 003's DORVEVIA.Maintenance.週休補正 (its key names and
+    ''' Generate週休補正係数Dictionary) with the values of the entry.
     ''' </summary>
     Partial Public Class 週休補正
-        Public Const Key週休補正区分 As String = "週休補正区分"
-        Public Const Key階層 As String = "階層"
-        Public Const 週休補正係数Keyword As String = "週休補正係数_"
+        Inherits Global.DORVEVIA.Maintenance.週休補正
 
         Public Property ID As Object
         Public Property Name As String = ""
-        Public Property 週休補正区分 As String = ""
-        Public Property 階層 As String = ""
+        Public Shadows Property 週休補正区分 As String = ""
+        Public Shadows Property 階層 As String = ""
         Public Property 週休補正係数Dictionary As New Dictionary(Of String, String)
         ''' <summary>The text the entry is listed under.</summary>
         Public Property DisplayLabel As String = ""
         ''' <summary>The group the entry is listed in (its 階層 group); below 0 for none.</summary>
         Public Property 階層GroupNo As Integer = -1
         Public Property 階層GroupName As String = ""
-
-        ''' <summary>
-        ''' The 週休補正係数_* items of the parameter string, keys kept with their prefix; empty when there are none.
-        ''' </summary>
-        Public Shared Function Generate週休補正係数Dictionary(ByVal strM900 As String) As Dictionary(Of String, String)
-            Dim 週休補正係数変数辞書 As New Dictionary(Of String, String)
-            Dim open計算式 As Dictionary(Of String, String) = SkClasses.Common.SkStringMath.SkStringData.PrmToDictionary(strM900)
-
-            For Each key As String In open計算式.Keys
-                If key.StartsWith(週休補正係数Keyword) Then
-                    週休補正係数変数辞書.Add(key, open計算式.Item(key))
-                End If
-            Next
-            Return 週休補正係数変数辞書
-        End Function
 
         Public Overrides Function ToString() As String
             Return If(String.IsNullOrEmpty(DisplayLabel), If(String.IsNullOrEmpty(Name), 週休補正区分, Name), DisplayLabel)

@@ -32,6 +32,7 @@ Namespace H2Classes.Model
         Private _端数処理項目名 As String
         Private _明細区分 As String
         Private _備考 As String
+        Private _端数処理設定項目 As String
 
         Public Property 設計書No As Integer
         Public Property 積算No As Integer
@@ -40,7 +41,21 @@ Namespace H2Classes.Model
         Public Property 分類 As String
         Public Property 親区分 As String
         Public Property データ型 As String
+
+        ''' <summary>
+        ''' The item the row stands for, which 002's Get計算設定明細 looks rows up by (the part before "@"):
+        ''' its 名称_ID where nothing else names it, so a row made or read without one is still found as
+        ''' itself, and the value is written with the row.
+        ''' </summary>
         Public Property 端数処理設定項目 As String
+            Get
+                Return If(_端数処理設定項目, _名称_ID)
+            End Get
+            Set(value As String)
+                _端数処理設定項目 = value
+            End Set
+        End Property
+
         Public Property 計算設定ID As String
 
         Public Property 設定値 As String

@@ -103,20 +103,35 @@ Namespace H2Classes.Model
         Public Property TankaChikuName1 As String
         Public Property TankaChikuName2 As String
         Public Property 明細表示する As String
+        Public Property KeisanSetteiID As String
+        Public Property KeisanSetteiName As String
+        Public Property KeihiKubunKaisouHyoujyunUser As String
+        Public Property KeihiKubunKaisouID As String
+        Public Property KeihiKubunKubun As String
+        Public Property KeihiKubunHyoujyunUser As String
+        Public Property KeihiKubunType As String
+        Public Property KeihiKubunName As String
+        Public Property KeihiKubunID As String
+        Public Property 帳票パターン_標準ユーザー As String
+        Public Property 帳票パターン_ID As String
+        Public Property 帳票パターン_名称 As String
+        Public Property 地区_マスター表示用文字 As String
 
-        ''' <summary>The calculation-settings master the orderer's rule names.</summary>
+        ''' <summary>The calculation-settings master chosen for the orderer (KeisanSetteiID ...), with its rule (keywords that narrow the picker).</summary>
         Public Function get計算設定() As Row_KeisanSetteiMaster
-            Return New Row_KeisanSetteiMaster With {.ID = KeisanSetteiRule, .Name = KeisanSetteiRule, .HyoujyunUser = KeisanSetteiHyoujyunUser, .Comments = Comments_KeisanSettei}
+            Return New Row_KeisanSetteiMaster With {.ID = KeisanSetteiID, .Name = KeisanSetteiName, .HyoujyunUser = KeisanSetteiHyoujyunUser, .Rule = KeisanSetteiRule, .Comments = Comments_KeisanSettei}
         End Function
 
-        ''' <summary>The overhead-classification master the orderer's rule names.</summary>
+        ''' <summary>The overhead-classification master chosen for the orderer (KeihiKubunID ...), with its rule (keywords that narrow the picker).</summary>
         Public Function get経費区分() As Row_KeihikubunMaster
-            Return New Row_KeihikubunMaster With {.ID = KeihiKubunRule, .Rule = KeihiKubunRule, .KeyWord = 経費区分_絞込キーワード_ルール, .Comments = Comments_KeihiKubun}
+            Return New Row_KeihikubunMaster With {.Kaisou_HyoujyunUser = KeihiKubunKaisouHyoujyunUser, .Kaisou_ID = KeihiKubunKaisouID, .Kubun = KeihiKubunKubun,
+                                                  .HyoujyunUser = KeihiKubunHyoujyunUser, .Type = KeihiKubunType, .Name = KeihiKubunName, .ID = KeihiKubunID,
+                                                  .Rule = KeihiKubunRule, .KeyWord = 経費区分_絞込キーワード_ルール, .Comments = Comments_KeihiKubun}
         End Function
 
-        ''' <summary>The report pattern the orderer's rule names.</summary>
+        ''' <summary>The report pattern chosen for the orderer (帳票パターン_ID ...), with its rule.</summary>
         Public Function get帳票パターン() As Row_CyouhyouPatternMaster
-            Return New Row_CyouhyouPatternMaster With {.ID = 帳票パターン_ルール, .Rule = 帳票パターン_ルール, .Comments = Comments_CyouhyouPattern}
+            Return New Row_CyouhyouPatternMaster With {.ID = 帳票パターン_ID, .Name = 帳票パターン_名称, .HyoujyunUser = 帳票パターン_標準ユーザー, .Rule = 帳票パターン_ルール, .Comments = Comments_CyouhyouPattern}
         End Function
 
         ''' <summary>The unit-price name of the reference rank (基準優先順, 1-20), or 基準_単価名 when no rank is set.</summary>

@@ -10,7 +10,7 @@ Namespace H2Classes.ViewModel
     ''' 20000000, "Z"): its name is A008_初期値名称, its unit-price tables by rank are the T131/T231
     ''' M100-M119 / M150-M159 texts ("基準テーブル:単価名") of its estimate row (積算No 0), its
     ''' calculation-setting rule that row's A029_A_予備1 (which 002's Set_HaccyuusyaMaster_To_KeisanSettei
-    ''' reads into the calculation setting's Rule), its other settings (rules, display setting,
+    ''' reads into the calculation setting's Rule), its other settings (rules, chosen masters, display setting,
     ''' parameter-center setting...) items of that row's M900_M_予備9 parameter text (設定項目), and
     ''' it sits in the orderer hierarchy
     ''' (T146/T246 rows of design number 2: カウントNo, 親No, 行, A010 = the orderer's number).
@@ -281,9 +281,9 @@ Namespace H2Classes.ViewModel
                 If Not String.IsNullOrEmpty(ken) AndAlso Not String.IsNullOrEmpty(str県コード) AndAlso Not ken.Split(","c).Contains(str県コード) Then Continue For
                 lst.Add(New Global_Const_発注者マスター.週休補正 With {
                         .ID = If(r.IsL003_行Null, 0, r.L003_行), .Name = r.A010_リストデータ, .DisplayLabel = r.A010_リストデータ,
-                        .週休補正区分 = sk.PrmGet(prm, Global_Const_発注者マスター.週休補正.Key週休補正区分),
-                        .階層 = sk.PrmGet(prm, Global_Const_発注者マスター.週休補正.Key階層),
-                        .週休補正係数Dictionary = Global_Const_発注者マスター.週休補正.Generate週休補正係数Dictionary(prm)})
+                        .週休補正区分 = sk.PrmGet(prm, Global.DORVEVIA.Maintenance.週休補正.週休補正区分),
+                        .階層 = sk.PrmGet(prm, Global.DORVEVIA.Maintenance.週休補正.階層),
+                        .週休補正係数Dictionary = Global.DORVEVIA.Maintenance.週休補正.Generate週休補正係数Dictionary(prm)})
             Next
             Return lst
         End Function

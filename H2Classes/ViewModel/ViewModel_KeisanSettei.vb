@@ -49,9 +49,17 @@ Namespace H2Classes.ViewModel
             AddHandler _Collection計算設定マスタ.CollectionChanged, AddressOf Collection計算設定マスタ_CollectionChanged
         End Sub
 
+        ''' <summary>
+        ''' A row not read from the databases (pasted, or inserted by the row menu) is a new master: in mode 1 it stays a
+        ''' user master only when it is one already, else it is a standard one; in every other mode it is a user master.
+        ''' </summary>
         Private Sub Collection計算設定マスタ_CollectionChanged(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs)
             If e.NewItems IsNot Nothing Then
                 For Each m In e.NewItems.OfType(Of Row_KeisanSetteiMaster)()
+                    If Not _original.ContainsKey(m) Then
+                        m.IsNewKeisanSetteiMaster = True
+                        If m.HyoujyunUser <> HyoujyunUser_ユーザー Then m.HyoujyunUser = If(Global_Variable.Program_Mode = 1, HyoujyunUser_標準, HyoujyunUser_ユーザー)
+                    End If
                     m.CanUserEditable = (m.HyoujyunUser = HyoujyunUser_ユーザー)
                 Next
             End If
@@ -131,8 +139,8 @@ Namespace H2Classes.ViewModel
             _Collection計算設定マスタ.Clear()
             _original.Clear()
             For Each m In lst
-                _Collection計算設定マスタ.Add(m)
                 _original(m) = Snapshot(m)
+                _Collection計算設定マスタ.Add(m)
             Next
         End Sub
 
@@ -216,6 +224,20 @@ Namespace H2Classes.ViewModel
         ''' </summary>
         Public Function ApplyChanges() As Boolean
             If Check計算設定マスタ() <> "" Then Return False
+            For Each m In _Collection計算設定マスタ
+                If m.IsNewKeisanSetteiMaster OrElse Not _original.ContainsKey(m) Then
+                    AddMaster(m)
+                Else
+                    Dim title As DataRow = TitleRows(m.HyoujyunUser).FirstOrDefault(Function(x) CInt(x("L000_設計書No")) = m.L000_設計書No)
+                    If title Is Nothing Then Return False
+                    If Not _original(m).SequenceEqual(Snapshot(m)) Then
+                        WriteTitle(title, m, False)
+                        WriteKeyWord(m)
+                    End If
+                End If
+                _original(m) = Snapshot(m)
+            Next
+            ' Removed masters go after the new ones are made, so a row cut and pasted again is copied from them.
             For Each m In _original.Keys.Where(Function(k) Not _Collection計算設定マスタ.Contains(k)).ToList()
                 For Each r In TitleRows(m.HyoujyunUser).Where(Function(x) CInt(x("L000_設計書No")) = m.L000_設計書No).ToList()
                     r.Delete()
@@ -224,19 +246,6 @@ Namespace H2Classes.ViewModel
                     r.Delete()
                 Next
                 _original.Remove(m)
-            Next
-            For Each m In _Collection計算設定マスタ
-                If m.IsNewKeisanSetteiMaster OrElse Not _original.ContainsKey(m) Then
-                    AddMaster(m)
-                Else
-                    Dim title As DataRow = TitleRows(m.HyoujyunUser).FirstOrDefault(Function(x) CInt(x("L000_設計書No")) = m.L000_設計書No)
-                    If title Is Nothing Then Return False
-                    If Not _original(m).SequenceEqual(Snapshot(m)) Then
-                        WriteTitle(title, m)
-                        WriteKeyWord(m)
-                    End If
-                End If
-                _original(m) = Snapshot(m)
             Next
             Return True
         End Function
@@ -294,13 +303,20 @@ Namespace H2Classes.ViewModel
                 st.Rows.Add(r)
             Next
             m.L000_設計書No = newNo
+            ' A master made from nothing (the row menu's 挿入) gets its estimate row of 積算No 0.
+            If KeyWordRow(m) Is Nothing Then
+                Dim r0 As DataRow = SekisanTable(m.HyoujyunUser).NewRow()
+                r0("L000_設計書No") = newNo
+                r0("L001_積算No") = 0
+                SekisanTable(m.HyoujyunUser).Rows.Add(r0)
+            End If
             m.元L000_設計書No = newNo
             m.元HyoujyunUser = m.HyoujyunUser
             m.IsNewKeisanSetteiMaster = False
             ' A copy keeps its source's keyword unless it was given one.
             Dim copied As DataRow = KeyWordRow(m)
             If m.KeyWord Is Nothing AndAlso copied IsNot Nothing AndAlso Not copied.IsNull("A043_A_予備10") Then m.KeyWord = CStr(copied("A043_A_予備10"))
-            WriteTitle(title, m)
+            WriteTitle(title, m, True)
             WriteKeyWord(m)
         End Sub
 
@@ -311,13 +327,14 @@ Namespace H2Classes.ViewModel
         End Sub
 
         ''' <summary>
-        ''' The name into the master's title row (as its display name when it has one, else as its stored
-        ''' name), the link, and today's date; ID stays the stored name.
+        ''' The name into the master's title row (as its display name when it has one or, for a master already
+        ''' stored, when it differs from its ID; else, for a new master, as its stored name), the link, and today's
+        ''' date; the ID (A008) of a stored master stays, since documents name their master by it (T031 A042).
         ''' </summary>
-        Private Shared Sub WriteTitle(ByVal title As DataRow, ByVal m As Row_KeisanSetteiMaster)
+        Private Shared Sub WriteTitle(ByVal title As DataRow, ByVal m As Row_KeisanSetteiMaster, ByVal isNew As Boolean)
             Dim sk As New SkStringData
             Dim m900 As String = If(title.IsNull("M900_M_予備2"), "", CStr(title("M900_M_予備2")))
-            If m.Has表示名称 Then
+            If m.Has表示名称 OrElse (Not isNew AndAlso m.Name <> m.ID) Then
                 m900 = sk.PrmSet(m900, Key表示名称 & "=" & m.Name)
                 m.表示名称 = m.Name
             Else

@@ -557,30 +557,37 @@ Namespace H2Classes.ViewModel
         End Function
 
         ''' <summary>
-        ''' Writes one line of the search text: 区分, L000-L003, A001, A006-A008, A010, A011, A014, hierarchy number, 名称, 規格, 単位, 単価, M900, 発注者コード, システムコード, pdfコード, split by tabs.
+        ''' Writes one line of the search text, the 11 fields the lists check before they read a kept text again
+        ''' (H2.Select Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版): 区分, L000-L003, A006-A008, A010, hierarchy
+        ''' number, M900, split by tabs. Name and spec, unit and code stand in M900; テキスト行_To_検索対象 takes them from there.
         ''' The hierarchy name (key "K_" &amp; name) gets the next number in dic階層All when it has none; intLine counts the lines written.
         ''' </summary>
         Public Sub テキストファイル_行書出し(ByVal sw As StreamWriter, ByVal m As KensakuTaisyoMeisai_Model, ByVal str区分 As String, ByVal dic階層All As Dictionary(Of String, Integer), ByRef intLine As Integer)
             ' Keys are "K_" & name: the writer of the "_dic階層.txt" file (Select_ViewModel_Base) cuts each key after its first "_".
             Dim 階層名 As String = "K_" & If(m.階層名, "")
             If Not dic階層All.ContainsKey(階層名) Then dic階層All.Add(階層名, dic階層All.Count)
-            Dim f As String() = {str区分, CStr(m.L000), CStr(m.L001), CStr(m.L002), CStr(m.L003), m.A001, m.A006, m.A007, m.A008, m.A010, m.A011, m.A014,
-                                 CStr(dic階層All(階層名)), m.名称, m.規格, m.単位, CStr(m.単価), m.M900, m.発注者コード, m.システムコード, m.pdfコード}
+            Dim f As String() = {str区分, CStr(m.L000), CStr(m.L001), CStr(m.L002), CStr(m.L003), m.A006, m.A007, m.A008, m.A010,
+                                 CStr(dic階層All(階層名)), m.M900}
             sw.WriteLine(String.Join(vbTab, f.Select(Function(x) If(x, "").Replace(vbTab, " ").Replace(vbCr, "").Replace(vbLf, ""))))
             intLine += 1
         End Sub
 
-        ''' <summary>One line written by テキストファイル_行書出し as a 検索対象; Nothing for a line of another form.</summary>
+        ''' <summary>
+        ''' One line written by テキストファイル_行書出し as a 検索対象; Nothing for a line of another form. 名称・規格 (A011) and
+        ''' unit (A014) come from its parameters (M900: 名称_規格, "[:]" between name and spec, and 単位) as Kiniri's 候補読込
+        ''' takes them, 名称 and 単位 follow them, and the code (pdfコード) is M900's コード, as the lists set it when they write.
+        ''' </summary>
         Public Function テキスト行_To_検索対象(ByVal line As String) As 検索対象
             Dim f = line.Split(CChar(vbTab))
-            If f.Length < 21 Then Return Nothing
+            If f.Length < 11 Then Return Nothing
             Dim t As New 検索対象
             t.L000 = CInt(Val(f(1))) : t.L001 = CInt(Val(f(2))) : t.L002 = CInt(Val(f(3))) : t.L003 = CInt(Val(f(4)))
-            t.A001 = f(5) : t.A006 = f(6) : t.A007 = f(7) : t.A008 = f(8) : t.A010 = f(9) : t.A011 = f(10) : t.A014 = f(11)
-            t.階層No = CInt(Val(f(12))) : t.名称 = f(13) : t.規格 = f(14) : t.単位 = f(15)
-            Dim d As Decimal
-            If Decimal.TryParse(f(16), d) Then t.単価 = d
-            t.M900 = f(17) : t.発注者コード = f(18) : t.システムコード = f(19) : t.pdfコード = f(20)
+            t.A006 = f(5) : t.A007 = f(6) : t.A008 = f(7) : t.A010 = f(8) : t.階層No = CInt(Val(f(9))) : t.M900 = f(10)
+            Dim str名称規格 As String = sk.PrmGet(t.M900, "名称_規格")
+            t.A011 = If(str名称規格 <> "", sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf)), "")
+            t.A014 = sk.PrmGet(t.M900, "単位")
+            t.名称 = t.A011 : t.単位 = t.A014
+            t.pdfコード = sk.PrmGet(t.M900, "コード")
             Return t
         End Function
 

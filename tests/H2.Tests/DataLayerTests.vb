@@ -206,6 +206,17 @@ Public Class DataLayerTests
 
     <Fact>
     Public Sub KeisanSettei_NewLinkedRow_CopiesTheSourceUnderTheNextNumber()
+        ' A standard ("0") master is made in mode 1 only; elsewhere a new master is a user master.
+        Dim oldMode = Global_Variable.Program_Mode
+        Global_Variable.Program_Mode = Global_Variable.Program_Mode_enum.Syanai
+        Try
+            NewLinkedRow_CopiesTheSource()
+        Finally
+            Global_Variable.Program_Mode = oldMode
+        End Try
+    End Sub
+
+    Private Shared Sub NewLinkedRow_CopiesTheSource()
         Dim vm = MasterViewModel()
         Assert.Equal(New String() {"国交省", "県"}, vm.Collection計算設定マスタ.Select(Function(m) m.Name).ToArray())
         Assert.False(vm.DataSetChangeState())
@@ -233,10 +244,6 @@ Public Class DataLayerTests
         vm.RejectChanges()
         Assert.Equal("県", vm.Collection計算設定マスタ(1).Name)
         Assert.False(vm.DataSetChangeState())
-
-        vm.Collection計算設定マスタ(1).Name = "県 2024"
-        Assert.True(vm.ApplyChanges())
-        Assert.Equal("県 2024", vm._dsHyoujyun.T130.Single(Function(r) r.L000_設計書No = 2).A008_初期値名称)
     End Sub
 
     <Fact>

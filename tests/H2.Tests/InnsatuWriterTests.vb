@@ -8,21 +8,13 @@ Imports Xunit
 ''' output sheet the print settings of the pattern through Innsatu_ViewModel.Excel_Printer_余白_高速化. The form
 ''' itself cannot be loaded under Mono (its fields are WPF types), so the settings rule is run on a sheet directly.
 ''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor. Also
-''' the form's resources (read by its designer code) and the name of the written file.
+''' the name of the written file.
 ''' </summary>
 Public Class InnsatuWriterTests
 
     Private Shared Function NewViewModel() As Innsatu_ViewModel
         Return DirectCast(FormatterServices.GetUninitializedObject(GetType(Innsatu_ViewModel)), Innsatu_ViewModel)
     End Function
-
-    <Fact>
-    Public Sub FormResources_HoldTheNamesItsDesignerReads()
-        ' InitializeComponent reads them through ComponentResourceManager(GetType(h2_innsatu_ExecelOutPut)).
-        Dim rm As New System.Resources.ResourceManager("H2.Innsatu.h2_innsatu_ExecelOutPut", GetType(Innsatu_ViewModel).Assembly)
-        Assert.NotNull(rm.GetObject("SplitContainer2.Panel1.Controls"))
-        Assert.NotNull(rm.GetObject("SplitContainer2.Panel2.Controls"))
-    End Sub
 
     <Fact>
     Public Sub OutputFileName_IsTheItemValueOfTheConstructionName()

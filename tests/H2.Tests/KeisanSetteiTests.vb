@@ -89,6 +89,41 @@ Public Class KeisanSetteiTests
         Assert.Equal({"割増A", "処分費"}, header.Row_KeisanSettei_Meisai1.Select(Function(x) x.設定値).ToArray())
     End Sub
 
+    ' 計算設定 read back (Show_MeisaiProperty, the 計算設定 window, the quick pick): rows made as the windows make them are
+    ' saved to the settings text and read back (KeisanSettei_LoadAndSave), then each item is looked up with the view
+    ' model's Get計算設定明細(ID, rows): each finds its own row, an item the text does not hold finds none.
+    <Fact>
+    Public Sub 計算設定_保存した設定を読み戻すと項目ごとに自分の値になる()
+        Dim header As New Row_KeisanSettei_Header
+        header.Row_KeisanSettei_Meisai1.Add(New Row_KeisanSettei_Meisai With {.名称_ID = "労務費一括割増", .設定値 = "割増A"})
+        header.Row_KeisanSettei_Meisai1.Add(New Row_KeisanSettei_Meisai With {.名称_ID = "明細ユーザー集計区分", .設定値 = "処分費"})
+        header.Row_KeisanSettei_Meisai1.Add(New Row_KeisanSettei_Meisai With {.名称_ID = "基礎単価_稼動状態補正", .設定値 = "1.2"})
+        Dim io = CType(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(KeisanSettei_LoadAndSave)), KeisanSettei_LoadAndSave)
+        Dim text As String = Nothing
+        Assert.True(io.Keisansetei_Hozon_Main(text, header))
+        Dim back As Row_KeisanSettei_Header = Nothing
+        Assert.True(io.Keisansetei_Read_Main(text, back))
+
+        Dim lookup = GetType(Kihon_ViewModel_KeisanSettei).GetMethod("Get計算設定明細", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance,
+                                                                     Nothing, {GetType(String), GetType(List(Of Row_KeisanSettei_Meisai))}, Nothing)
+        Dim sut = NewKeisanSetteiWithoutHost()
+        Dim find = Function(id As String) DirectCast(lookup.Invoke(sut, {id, back.Row_KeisanSettei_Meisai1}), Row_KeisanSettei_Meisai)
+        Assert.Equal("割増A", find("労務費一括割増").設定値)
+        Assert.Equal("処分費", find("明細ユーザー集計区分").設定値)
+        Assert.Equal("1.2", find("基礎単価_稼動状態補正").設定値)
+        Assert.Null(find("施工Ｐ_賃料"))
+    End Sub
+
+    ' HasuKeisan's Dictionary form hands its items to the six-argument form in that form's order (ID, 数値, Data,
+    ' マイナス数量端数処理, 結果, ErrorMessage): with no settings data the value comes back as it was, with no error.
+    <Fact>
+    Public Sub HasuKeisan_DictionaryForm_HandsItsItemsInOrder()
+        Dim prm As New Dictionary(Of String, Object) From {{"設定項目ID", "内訳_明細_単価_端数処理"}, {"数値", 12.345D}, {"マイナス数量端数処理", 1}}
+        Assert.False(New HasuKeisan().端数処理計算(prm))
+        Assert.Equal(12.345D, prm("結果"))
+        Assert.Equal("", prm("ErrorMessage"))
+    End Sub
+
     ' ---- 条件付端数処理 (Kihon_ViewModel_明細種類別端数処理): the banded formula and its reading ----
 
     ''' <summary>The alias list depends on the host program's kind (Application.Current, WPF); these rules do not use it.</summary>

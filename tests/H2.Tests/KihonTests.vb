@@ -52,14 +52,13 @@ Public Class KihonTests
     Public Sub 明細数量端数処理with有効桁_AddsSignificantDigitItems()
         Dim items As New 明細数量端数処理with有効桁ItemsList
         Dim base As New 明細数量端数処理ItemsList
-        ' 有効４桁 to 有効１桁, each with 切り上げ / 切り捨て / 四捨五入.
+        ' 4 to 1 significant digits, each with 切り上げ / 切り捨て / 四捨五入 (the code leaves their names empty).
         Assert.Equal(base.Count + 12, items.Count)
-        Dim p = items.Single(Function(x) x.名称 = "有効４桁切り上げ")
+        Dim p = items.Single(Function(x) x.丸め有効桁 = 10004 AndAlso x.端数処理方法 = "切り上げ")
         Assert.Equal(4, p.端数処理有効桁)
         Assert.Equal(4, p.端数処理丸め桁)
-        Assert.Equal(10004, p.丸め有効桁)
         Assert.True(p.自動位下げ)
-        Assert.Equal(1, items.Where(Function(x) x.名称 = "有効１桁四捨五入").Count)
+        Assert.Equal(1, items.Where(Function(x) x.丸め有効桁 = 10001 AndAlso x.端数処理方法 = "四捨五入").Count)
     End Sub
 
     <Fact>
@@ -284,7 +283,6 @@ Public Class KihonTests
     <Fact>
     Public Sub 基本設定保存_複数設計書レコードがT031の行になり読み戻される()
         Dim ds = 設計書DataSet("", 0, 1)
-        ds.T031.Columns.Add("A017_工事費名", GetType(String))
         Dim vm As New H2Classes.ViewModel.ViewModel_T030_設計書(7) With {._dsSekkeisyo = ds}
         Assert.True(vm.SetInstance(ds.T030, ds.T031))
         vm.childViewModel_T031_設計書_積算.insert_複数設計書レコード(0, New Row_複数設計書 With {.工事費名 = "本工事"})

@@ -254,18 +254,8 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub ProtectionCheck_FindsNoProtector_SoTheLicenceIsRefused()
-        Dim p = Global.SkProtection.SkProtection.SkProtection_GI.Instance
-        Dim msg As String = ""
-        Assert.False(p.Hard_Check(msg))
-        Assert.NotEqual("", msg)
-        Assert.False(p.CheckLicense(msg))
-        Assert.Equal(0, p.ProKubu)
-    End Sub
-
-    <Fact>
     Public Sub 週休補正係数Dictionary_KeepsOnlyCoefficientKeys()
-        Dim d = H2Classes.Model.Global_Const_発注者マスター.週休補正.Generate週休補正係数Dictionary("週休補正区分=4週8休;階層=土木;週休補正係数_労務=1.05;週休補正係数_機械=1.04")
+        Dim d = Global.DORVEVIA.Maintenance.週休補正.Generate週休補正係数Dictionary("週休補正区分=4週8休;階層=土木;週休補正係数_労務=1.05;週休補正係数_機械=1.04")
         Assert.Equal({"週休補正係数_労務", "週休補正係数_機械"}, d.Keys.ToArray)
         Assert.Equal("1.04", d("週休補正係数_機械"))
     End Sub

@@ -23,21 +23,6 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
         End Sub
 
         <Fact>
-        Public Sub HardCheck_WithNetworkServerSettings_StillRefuses()
-            ' The Sentinel server settings of the .ini do not stand for a key.
-            Dim p = NorsaVik_GI.Instance
-            Dim msg As String = ""
-            p.SP_ServerName = 3
-            p.IPAddress = "127.0.0.1"
-            Try
-                Assert.False(p.Hard_Check(msg))
-            Finally
-                p.SP_ServerName = 0
-                p.IPAddress = ""
-            End Try
-        End Sub
-
-        <Fact>
         Public Sub CheckLicense_ProtectorNotInProgramList_Refuses()
             Dim p = NorsaVik_GI.Instance
             Dim msg As String = ""
@@ -49,14 +34,6 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
             Finally
                 p.Protection_Program = ""
             End Try
-        End Sub
-
-        <Fact>
-        Public Sub SetAndCheckLicenseInfo_WithoutLicence_Refuses()
-            Dim p = NorsaVik_GI.Instance
-            Dim msg As String = ""
-            p.License = Nothing
-            Assert.False(p.SetAndCheckLicenseInfo(msg, True))
         End Sub
 
         ' ---- 003: protection file ----

@@ -11,10 +11,11 @@ Imports Xunit
 Public Class MasterTests
 
     ''' <summary>
-    ''' 004's window on the user masters (as 002's 計算設定マスター button opens it): a user master with a
-    ''' display name is renamed and given another keyword, and a copy of it is pasted (as 004's paste
+    ''' 004's window on the user masters (as 002's 計算設定マスター button opens it): a user master is
+    ''' renamed and given another keyword, and a copy of it is pasted (as 004's paste
     ''' menu builds it), renamed and tagged; read again, the masters come back as saved, under their
-    ''' names, with their keywords where the picker (006) reads them and editable by the user.
+    ''' names, with their keywords where the picker (006) reads them and editable by the user; the renamed
+    ''' master keeps its ID (A008), by which documents name their master (T031 A042).
     ''' </summary>
     <Fact>
     Public Sub KeisanSetteiMaster_RenamedTaggedPastedUserMaster_ReadsBackAsSaved()
@@ -23,7 +24,6 @@ Public Class MasterTests
         Dim t = dsU.T230.NewT230Row()
         t.L000_設計書No = 1
         t.A008_初期値名称 = "U1"
-        t.M900_M_予備2 = "計算設定表示名称=ユーザー表示"
         dsU.T230.AddT230Row(t)
         Dim s = dsU.T231.NewT231Row()
         s.L000_設計書No = 1
@@ -36,11 +36,11 @@ Public Class MasterTests
         Dim vm As New ViewModel_KeisanSettei(dsH, dsU, New DataManager_Hyoujyun(""), New DataManager_User(""))
         vm.SetCollection(vm.GetMaster())
         Dim src = vm.Collection計算設定マスタ.Single()
-        Assert.Equal("ユーザー表示", src.Name)
+        Assert.Equal("U1", src.Name)
         Assert.Equal("KW", src.KeyWord)
         Assert.True(src.CanUserEditable)
 
-        src.Name = "ユーザー表示2"
+        src.Name = "U1改"
         src.KeyWord = "道路"
         Dim pasted As New Row_KeisanSetteiMaster With {.Name = src.Name, .HyoujyunUser = src.HyoujyunUser, .元HyoujyunUser = src.HyoujyunUser,
                                                         .IsNewKeisanSetteiMaster = True, .L000_設計書No = src.L000_設計書No, .元L000_設計書No = src.L000_設計書No,
@@ -53,7 +53,7 @@ Public Class MasterTests
 
         Dim back As New ViewModel_KeisanSettei(dsH, dsU, New DataManager_Hyoujyun(""), New DataManager_User(""))
         back.SetCollection(back.GetMaster())
-        Assert.Equal(New String() {"ユーザー表示2", "複写"}, back.Collection計算設定マスタ.Select(Function(m) m.Name).ToArray())
+        Assert.Equal(New String() {"U1改", "複写"}, back.Collection計算設定マスタ.Select(Function(m) m.Name).ToArray())
         Assert.Equal(New String() {"道路", "橋梁"}, back.Collection計算設定マスタ.Select(Function(m) m.KeyWord).ToArray())
         Assert.All(back.Collection計算設定マスタ, Sub(m) Assert.True(m.CanUserEditable))
         Assert.Equal("U1", back.Collection計算設定マスタ(0).ID)
@@ -61,6 +61,45 @@ Public Class MasterTests
         Dim copy = dsU.T231.Single(Function(r) r.L000_設計書No = back.Collection計算設定マスタ(1).L000_設計書No)
         Assert.Equal("T110_A:建設物価", copy.M100_基礎単価01位)
         Assert.Equal("橋梁", copy.A043_A_予備10)
+    End Sub
+
+    ''' <summary>
+    ''' Outside mode 1, a master pasted from a standard one (as 004's paste menu builds it, with its source's "0")
+    ''' and one inserted by the row menu (an empty row, then named) are saved as user masters, each with its
+    ''' estimate row of 積算No 0 (the copy with its source's settings), so 詳細一覧 reads every master.
+    ''' </summary>
+    <Fact>
+    Public Sub KeisanSetteiMaster_PastedAndInsertedMasters_AreUserMastersWithDetails()
+        Global_Variable.Program_Mode = Global_Variable.Program_Mode_enum.Local
+        Dim dsH As New DataSet_Hyoujyun
+        Dim dsU As New DataSet_User
+        Dim t = dsH.T130.NewT130Row()
+        t.L000_設計書No = 1
+        t.A008_初期値名称 = "S1"
+        dsH.T130.AddT130Row(t)
+        Dim s = dsH.T131.NewT131Row()
+        s.L000_設計書No = 1
+        s.L001_積算No = 0
+        s.M100_基礎単価01位 = "T110_A:建設物価"
+        dsH.T131.AddT131Row(s)
+        dsH.AcceptChanges()
+
+        Dim vm As New ViewModel_KeisanSettei(dsH, dsU, New DataManager_Hyoujyun(""), New DataManager_User(""))
+        vm.SetCollection(vm.GetMaster())
+        Dim src = vm.Collection計算設定マスタ.Single()
+        Dim pasted As New Row_KeisanSetteiMaster With {.Name = "複写", .HyoujyunUser = src.HyoujyunUser, .元HyoujyunUser = src.HyoujyunUser,
+                                                        .IsNewKeisanSetteiMaster = True, .L000_設計書No = src.L000_設計書No, .元L000_設計書No = src.L000_設計書No}
+        vm.Collection計算設定マスタ.Add(pasted)
+        Dim inserted As New Row_KeisanSetteiMaster
+        vm.Collection計算設定マスタ.Add(inserted)
+        inserted.Name = "新規"
+        Assert.True(vm.ApplyChanges())
+
+        Assert.Equal(New String() {"複写", "新規"}, dsU.T230.Select(Function(r) r.A008_初期値名称).ToArray())
+        Assert.Equal("T110_A:建設物価", dsU.T231.Single(Function(r) r.L000_設計書No = pasted.L000_設計書No AndAlso r.L001_積算No = 0).M100_基礎単価01位)
+        Assert.Single(dsU.T231.Where(Function(r) r.L000_設計書No = inserted.L000_設計書No AndAlso r.L001_積算No = 0))
+        Assert.Equal(1, dsH.T130.Count)
+        Assert.True(vm.Get全計算設定マスタ一覧データ(New Dictionary(Of String, Object), New Dictionary(Of String, ViewModel_T031_設計書_積算_Master_標準)))
     End Sub
 
     ''' <summary>A ViewModel_Haccyuusya on the given DataSets (its constructor reads the WPF application's).</summary>
@@ -77,11 +116,12 @@ Public Class MasterTests
 
     ''' <summary>
     ''' 002's ユーザー設定として保存: a new user orderer with the window's ranks, 歩掛年度, display setting
-    ''' and rules (as Kihon_View.New's UpdateNew発注者 sets them) and the settings 004's window edits,
-    ''' saved and read again, comes back with all of them; so does an orderer under the first user
-    ''' number (20000000, which 002's import of old unit-price patterns gives). The calculation-setting
-    ''' rule is where 002's Set_HaccyuusyaMaster_To_KeisanSettei reads it: the orderer's T231 row
-    ''' (積算No 0), A029_A_予備1.
+    ''' and chosen calculation setting and overhead class (as Kihon_View.New's UpdateNew発注者 sets them), its
+    ''' rules (keywords, as 004's pickers join them) and the settings 004's window edits, saved and read
+    ''' again, comes back with all of them, its chosen masters where 002 reads them (get計算設定 /
+    ''' get経費区分); so does an orderer under the first user number (20000000, which 002's import of old
+    ''' unit-price patterns gives). The calculation-setting rule is where 002's
+    ''' Set_HaccyuusyaMaster_To_KeisanSettei reads it: the orderer's T231 row (積算No 0), A029_A_予備1.
     ''' </summary>
     <Fact>
     Public Sub HaccyuusyaMaster_UserSettingSave_ReadsBackRulesAndSettings()
@@ -104,16 +144,17 @@ Public Class MasterTests
         row.Sonryou01TankaKijyunTable = "T120_S" : row.Sonryou01TankaName = "損料標準"
         row.歩掛年度 = "令和06年度"
         row.表示設定 = "207P版"
-        row.KeisanSetteiRule = "U1"
-        row.KeisanSetteiHyoujyunUser = "Z"
-        row.KeihiKubunRule = "KH1"
+        row.KeisanSetteiRule = "道路 橋梁 "
+        row.KeisanSetteiHyoujyunUser = "Z" : row.KeisanSetteiID = "U1" : row.KeisanSetteiName = "ユーザー計算"
+        row.KeihiKubunRule = "上水 "
+        row.KeihiKubunHyoujyunUser = "0" : row.KeihiKubunID = "KH1"
         row.帳票パターン_ルール = "P1"
         row.施工パッケージ設定 = "施工P設定=A;B"
         row.パラメータセンタ設定 = "[区分1]基本入力設定[,1][Dic]"
         vm._clt発注者マスター.Add(New row_HaccyuusyaMaster With {.HyoujyunUser = "Z", .ID = "20000000", .Name = "旧単価パターン"})
         vm.変更機能(True)
         vm.ApplyChanges()
-        Assert.Equal("U1", dsU.T231.Single(Function(r) r.L000_設計書No = 20000001 AndAlso r.L001_積算No = 0).A029_A_予備1)
+        Assert.Equal("道路 橋梁 ", dsU.T231.Single(Function(r) r.L000_設計書No = 20000001 AndAlso r.L001_積算No = 0).A029_A_予備1)
 
         Dim back = HaccyuusyaViewModel(dsH, dsU)
         Assert.True(back.Get_clt発注者マスター())
@@ -125,9 +166,11 @@ Public Class MasterTests
         Assert.Equal("損料標準", m.Sonryou01TankaName)
         Assert.Equal("令和06年度", m.歩掛年度)
         Assert.Equal("207P版", m.表示設定)
-        Assert.Equal("U1", m.KeisanSetteiRule)
-        Assert.Equal("Z", m.KeisanSetteiHyoujyunUser)
-        Assert.Equal("KH1", m.KeihiKubunRule)
+        Assert.Equal("道路 橋梁 ", m.KeisanSetteiRule)
+        Assert.Equal("上水 ", m.KeihiKubunRule)
+        Dim keisan = m.get計算設定()
+        Assert.Equal({"U1", "Z", "ユーザー計算"}, {keisan.ID, keisan.HyoujyunUser, keisan.Name})
+        Assert.Equal({"KH1", "0"}, {m.get経費区分().ID, m.get経費区分().HyoujyunUser})
         Assert.Equal("P1", m.帳票パターン_ルール)
         Assert.Equal("施工P設定=A;B", m.施工パッケージ設定)
         Assert.Equal("[区分1]基本入力設定[,1][Dic]", m.パラメータセンタ設定)

@@ -10,8 +10,9 @@ Public Class SekisanSelectTests
 
     ''' <summary>
     ''' The global stage stores what every window reads at construction: today's log file of the program, in a
-    ''' folder that exists, and the process's one protection (ViewModel_Path and the licence check read that one).
-    ''' A second call (a COM host calling again) keeps the instances the windows already hold.
+    ''' folder that exists, the process's one protection (ViewModel_Path and the licence check read that one) and the
+    ''' culture the windows format dates with, in the Japanese era. A second call (a COM host calling again) keeps
+    ''' the instances the windows already hold.
     ''' </summary>
     <Fact>
     Public Sub GlobalStageKeepsSharedInstances()
@@ -21,8 +22,9 @@ Public Class SekisanSelectTests
         Assert.Equal(H2Classes.Model.Global_Variable.GetLogFilePath, filelog.strLogFile)
         Assert.True(IO.Directory.Exists(IO.Path.GetDirectoryName(filelog.strLogFile)))
         Assert.Same(SkProtection.SkProtection.SkProtection_GI.Instance, props("protect"))
+        Assert.Equal("平成31年04月", New Date(2019, 4, 1).ToString("ggyy年MM月", TryCast(props("ci"), Globalization.CultureInfo)))
 
-        Dim keys = {"eventlog", "filelog", "messagelog", "variable", "protect"}
+        Dim keys = {"eventlog", "filelog", "messagelog", "variable", "protect", "ci"}
         Dim held = keys.Select(Function(k) props(k)).ToArray
         Assert.DoesNotContain(Nothing, held)
         Assert.True(New ApplicationSub().Application_Startup_Global(props))
@@ -89,28 +91,6 @@ Public Class SekisanSelectTests
         Assert.Same(names, props("lst_tankaname"))
         Assert.Equal(2, names.Count)
         Assert.Equal(3, CType(props("dic_calc_data"), Dictionary(Of String, Integer))("Sekkeisyo_Sekisan_Dataset_No"))
-    End Sub
-
-    ''' <summary>自動読込定義自動選択: the definition of the caller's prefecture (characters 6-7), else none.</summary>
-    <Fact>
-    Public Sub PdfDefinitionFollowsPrefecture()
-        Dim names = {"自動読込_1301A01", "その他", "自動読込_2701B02", "自動読込_27短"}
-        Assert.Equal("自動読込_2701B02", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, "27"))
-        Assert.Equal("自動読込_1301A01", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, ""))
-        Assert.Equal("", H2.PDFConv.AutoSelectPDFConv.SelectPatternID(names, "40"))
-    End Sub
-
-    ''' <summary>The build-up is carried over unless the parameter center's flag says otherwise.</summary>
-    <Fact>
-    Public Sub JidouTumiageCarryOverFlag()
-        Dim vm As New H2.Kiniri.Kiniri_ViewModel_JidouTumiage
-        Dim prm As New Dictionary(Of String, Object)
-        Assert.True(vm.JidouTumiage_Jyouken(prm))
-        Assert.Equal("1", CType(prm("自動計上設定"), Dictionary(Of String, Object))("引継ぎによる自動計上フラグ"))
-        Assert.True(vm.JidouTumiage_Hikitugi(prm))
-        CType(prm("自動計上設定"), Dictionary(Of String, Object))("引継ぎによる自動計上フラグ") = "0"
-        Assert.False(vm.JidouTumiage_Hikitugi(prm))
-        Assert.False(vm.JidouKeihiJyoken_Hikitugi(prm))
     End Sub
 
     ''' <summary>

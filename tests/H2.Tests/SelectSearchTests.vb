@@ -87,7 +87,7 @@ Public Class SelectSearchTests
 
             ' The master's candidates stay with the caller for its next search; the kept details are not changed.
             Assert.Equal(3, kiniri.lstTankahyoItiran_Master.Count)
-            Assert.Equal("", DirectCast(store("T116_基礎単価_明細"), List(Of 検索対象))(0).A001)
+            Assert.True(String.IsNullOrEmpty(DirectCast(store("T116_基礎単価_明細"), List(Of 検索対象))(0).A001))
 
             ' The 一覧定義 viewer's search: no keyword, the rows of one list definition (一覧定義名 of their parameters).
             kiniri.dic設定("A011") = ""
@@ -97,6 +97,31 @@ Public Class SelectSearchTests
             Assert.Equal({"D0100010", "D0100030"}, kiniri.lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A001).ToArray)
         Finally
             ViewModel_Kensaku.検索対象保存先 = Nothing
+            File.Delete(txt)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The master text is kept for the next run: the list keeps the file only when its first line splits into 11 tab
+    ''' fields (Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版; else it deletes and rebuilds it) and then reads it
+    ''' back, each detail with its ID, hierarchy and parameters, and the name and spec, unit and code they hold.
+    ''' </summary>
+    <Fact>
+    Public Sub KeptMasterTextIsReadBack()
+        Dim txt = Path.Combine(Path.GetTempPath(), "i29_" & Guid.NewGuid.ToString("N") & "_T116_基礎単価_明細.txt")
+        Try
+            マスターテキスト作成(txt)
+            Dim firstLine = File.ReadLines(txt, System.Text.Encoding.GetEncoding("shift_jis")).First
+            Assert.Equal(11, Split(firstLine, vbTab).Length)
+            Dim lst検索対象 As New List(Of 検索対象)
+            Call New ViewModel_Kensaku().テキストファイル_To_KensakuTaisyoMeisai_Model(txt, lst検索対象, "")
+            Assert.Equal({"D0100010", "D0100020", "D0100030"}, lst検索対象.Select(Function(t) t.A010).ToArray)
+            Dim t2 = lst検索対象(1)
+            Assert.Equal({102, 10, 2}, {t2.L001, t2.L002, t2.L003})
+            Assert.Equal("生コンクリート" & vbCrLf & "21-8-40 高炉", t2.A011)
+            Assert.Equal("m3", t2.A014)
+            Assert.Equal("B3K00008", t2.pdfコード)
+        Finally
             File.Delete(txt)
         End Try
     End Sub

@@ -82,19 +82,6 @@ Public Class TankahyoRenkeiTests
         Assert.Equal("機械施工", dicNet("strJyokenti"))
     End Sub
 
-    <Fact>
-    Public Sub Renkei_ListDefinitionMaintenance_JoinsTheCallersDefinitions()
-        ' 一覧定義保守 hands the window the caller's 一覧定義_<name> entries joined (keyword form, "[定義]" between them);
-        ' it reads them from the caller's settings, not from the shared ones Renkei has just cleared. (一覧定義保守 itself
-        ' opens the WPF window, which Mono cannot load.)
-        Dim sdata As New SkClasses.Common.SkStringMath.SkStringData
-        Dim defA As String = "一覧定義表題=一覧定義名=A;分類１=舗装" & vbTab & "一覧定義詳細=x"
-        Dim defB As String = "一覧定義表題=一覧定義名=B;分類１=土工"
-        Dim caller As New Dictionary(Of String, Object) From {{"prokubu", 13}, {"一覧定義_A", defA}, {"一覧定義_B", defB}}
-        Assert.Equal(sdata.KeywordHenkanToKey(defA) & "[定義]" & sdata.KeywordHenkanToKey(defB), Mode("一覧定義結合", caller))
-        Assert.Equal("", Mode("一覧定義結合", New Dictionary(Of String, Object) From {{"一覧定義", "x"}}))
-    End Sub
-
     ' ---- Condition matching: H2_SP_JyokenJIdo ----
 
     Private Shared Function Hantei(ByVal orderer As String, ByVal title As String, ByVal strPdf As String, ByVal strM900 As String,

@@ -7,7 +7,8 @@ Namespace FarPoint.Win.Spread
 
         Public Sub Open(spread As FpSpread, fileName As String)
             spread.Sheets.Clear()
-            Using wb As New XLWorkbook(fileName)
+            ' Through a stream, since ClosedXML refuses a file name with another extension than its own (the program's .xls).
+            Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite), wb As New XLWorkbook(fs)
                 For Each ws In wb.Worksheets
                     Dim sv As New SheetView(ws.Name)
                     Dim used = ws.RangeUsed()
@@ -65,7 +66,9 @@ Namespace FarPoint.Win.Spread
                     Next
                 Next
                 If n = 0 Then wb.Worksheets.Add("Sheet1")
-                wb.SaveAs(fileName)
+                Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Create)
+                    wb.SaveAs(fs)
+                End Using
             End Using
         End Sub
 

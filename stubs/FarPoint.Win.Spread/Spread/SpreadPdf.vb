@@ -1,6 +1,7 @@
-' Part of the FarPoint Spread stand-in: prints a sheet to a PDF file as a plain table of its texts with PDFsharp,
-' with the PdfSecurity passwords and permissions of its PrintInfo.
+' Part of the FarPoint Spread stand-in: prints a sheet to a PDF file as a plain table of its texts with PDFsharp, in the
+' Japanese gothic of SpreadPdfFont, with the PdfSecurity passwords and permissions of its PrintInfo.
 Imports PdfSharp.Drawing
+Imports PdfSharp.Fonts
 Imports PdfSharp.Pdf
 
 Namespace FarPoint.Win.Spread
@@ -10,7 +11,8 @@ Namespace FarPoint.Win.Spread
         ' The sheets go into one document, each from a new page; the first sheet's PrintInfo gives the security.
         Public Sub Save(sheets As IEnumerable(Of SheetView), fileName As String)
             Dim doc As New PdfDocument()
-            Dim font As New XFont("Arial", 8)
+            If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New SpreadPdfFont()
+            Dim font As New XFont(SpreadPdfFont.FaceName, 8)
             Dim info As PrintInfo = Nothing
             For Each sheet In sheets
                 Dim sheetInfo = sheet.PrintInfo

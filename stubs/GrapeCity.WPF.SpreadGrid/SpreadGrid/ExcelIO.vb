@@ -63,7 +63,10 @@ Namespace GrapeCity.Windows.SpreadGrid
                 For c = 0 To grid.ColumnCount - 1
                     If grid.Columns(c).Width > 0 Then ws.Column(c + 1).Width = grid.Columns(c).Width / 7
                 Next
-                wb.SaveAs(fileName)
+                ' Through a stream, since ClosedXML refuses a file name with another extension than its own (the program's .xls).
+                Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Create)
+                    wb.SaveAs(fs)
+                End Using
             End Using
         End Sub
 

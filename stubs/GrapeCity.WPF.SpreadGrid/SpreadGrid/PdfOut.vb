@@ -1,5 +1,7 @@
-' Part of the GrapeCity SpreadGrid stand-in: GcSpreadGrid.SavePdf draws the cells' texts as a plain table with PDFsharp.
+' Part of the GrapeCity SpreadGrid stand-in: GcSpreadGrid.SavePdf draws the cells' texts as a plain table with PDFsharp,
+' in the Japanese gothic of the FarPoint stand-in's SpreadPdfFont (linked into this project).
 Imports PdfSharp.Drawing
+Imports PdfSharp.Fonts
 Imports PdfSharp.Pdf
 
 Namespace GrapeCity.Windows.SpreadGrid
@@ -8,7 +10,8 @@ Namespace GrapeCity.Windows.SpreadGrid
 
         Public Sub Save(grid As GcSpreadGrid, stream As System.IO.Stream, settings As PrintSettings)
             Dim doc As New PdfDocument()
-            Dim font As New XFont("Arial", 8)
+            If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New Global.FarPoint.Win.Spread.SpreadPdfFont()
+            Dim font As New XFont(Global.FarPoint.Win.Spread.SpreadPdfFont.FaceName, 8)
             Dim page As PdfPage = Nothing
             Dim gfx As XGraphics = Nothing
             Dim y = 0.0

@@ -21,7 +21,7 @@ Namespace H2.Sekisan
         ''' <summary>
         ''' The unit-price kinds and the unit-price tables, from the list data T400 of the その他 database:
         ''' - 名称_区分 "単価種類", in 行 order: 行 = 単価種類No, リストデータ = 単価種類名, M900 "テーブル種類" = the kind's
-        '''   table kinds ("," or ";" between them);
+        '''   table kinds, "," between them (";" ends the M900 item, so a kind after one is not read);
         ''' - 名称_区分 "単価名": リストID = 基準テーブル, リストデータ = 単価名, セクション = 単価種類No, M900 "テーブル名" (the
         '''   price table of the standard database), "ファイル", "地区名", "地区コード" (県 2 and 地区 3 digits),
         '''   "単価区分" and "年月" (yyyyMM). A table is licensed (権限) when the protection's basic unit prices

@@ -9,8 +9,8 @@ Namespace H2.Sekisan
     ''' Start-up of the estimating program (Application_Startup) and of the COM entry classes (the staged
     ''' VB6_* members). Everything the windows read at construction is put into Application.Current.Properties:
     ''' the loggers ("eventlog", "filelog", "messagelog"), the protection ("protect"), the program variables
-    ''' ("variable"), the data sets, the unit-price lists ("lst_tankasyurui", "lst_tankaname"), "dic_calc_data"
-    ''' and, for the program, the shown splash window ("SplashScreen"). A failed start-up check returns False;
+    ''' ("variable"), the date culture ("ci"), the data sets, the unit-price lists ("lst_tankasyurui",
+    ''' "lst_tankaname"), "dic_calc_data" and, for the program, the shown splash window ("SplashScreen"). A failed start-up check returns False;
     ''' its reason is in StartupMessage.
     ''' Written from its callers: Application.xaml.vb, VB6_Innsatu (Show_Innsatu, Show_KiniriView, Getパラメータ…)
     ''' and VB6_Kihon (Show_MeisaiProperty*).
@@ -65,8 +65,8 @@ Namespace H2.Sekisan
 
 #Region "段階"
         ''' <summary>
-        ''' Loggers, program variables and protection into the given properties. Entries already there (a COM
-        ''' host calling again) are kept, so every window of the process shares one instance of each.
+        ''' Loggers, program variables, the date culture and protection into the given properties. Entries already
+        ''' there (a COM host calling again) are kept, so every window of the process shares one instance of each.
         ''' </summary>
         Public Function Application_Startup_Global(ByVal properties As IDictionary) As Boolean
             Try
@@ -80,6 +80,12 @@ Namespace H2.Sekisan
                 End If
                 If TypeOf properties("messagelog") IsNot SKMessageLog Then properties("messagelog") = New SKMessageLog
                 If TypeOf properties("variable") IsNot Global_Variable Then properties("variable") = New Global_Variable
+                ' The culture the windows format dates with ("ggyy年MM月" gives 平成31年04月): Japanese with its era calendar.
+                If TypeOf properties("ci") IsNot Globalization.CultureInfo Then
+                    Dim ci As New Globalization.CultureInfo("ja-JP", False)
+                    ci.DateTimeFormat.Calendar = New Globalization.JapaneseCalendar
+                    properties("ci") = ci
+                End If
                 If TypeOf properties("protect") IsNot SkProtection.SkProtection.SkProtection_GI Then
                     properties("protect") = SkProtection.SkProtection.SkProtection_GI.Instance
                 End If
@@ -90,21 +96,51 @@ Namespace H2.Sekisan
             End Try
         End Function
 
-        ''' <summary>COM side: a WPF Application is made when the host has none (as Show_SekoPackageSettei does).</summary>
+        ''' <summary>COM side: the global stage, in the WPF Application made when the host has none (VB6_Application_Create).</summary>
         Public Function VB6_Application_Startup_Global() As Boolean
+            VB6_Application_Create()
+            Return Application_Startup_Global(Props)
+        End Function
+
+        ''' <summary>
+        ''' COM side: a WPF Application is made when the host has none (as Show_SekoPackageSettei does), since the
+        ''' entries keep their shared values in Application.Current.Properties.
+        ''' </summary>
+        Public Shared Sub VB6_Application_Create()
             If System.Windows.Application.Current Is Nothing Then
                 Dim app As New System.Windows.Application()
                 app.ShutdownMode = System.Windows.ShutdownMode.OnExplicitShutdown
             End If
-            Return Application_Startup_Global(Props)
-        End Function
+        End Sub
 
-        ''' <summary>The program folder's ct.ini: [設定] レジストリ names the registry key of this installation.</summary>
+        ''' <summary>
+        ''' The program folder's ct.ini: [設定] レジストリ names the registry key of this installation. The protector
+        ''' settings go to the protection the licence check runs (003's NorsaVik_GI), read as the maintenance program
+        ''' reads them: [プロテクト] プログラム (the protector IDs accepted), [設定] プロテクト２, [Sentinel]
+        ''' センチネルプロトコル / センチネルアクセスモード / センチネルＩＰアドレス, and WithOut of the registry key
+        ''' CT&lt;レジストリ&gt;\Protect.
+        ''' </summary>
         Public Sub Application_Startup_IniFile()
             Try
                 Dim protect = TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI)
                 If protect Is Nothing Then Return
-                protect.Registry_Name = ReadRegistryName(IniFilePath())
+                Dim iniFile As String = IniFilePath()
+                protect.Registry_Name = ReadRegistryName(iniFile)
+                Dim nv = DORVEVIA.Maintenance.NorsaVik.NorsaVik_GI.Instance
+                If IO.File.Exists(iniFile) Then
+                    Dim skFile As New SkClasses.Common.SkFile.SkFile
+                    ' An entry missing or blank keeps the setting, as 003 does.
+                    Dim value = Function(section As String, key As String, current As String) As String
+                                    Dim v As String = skFile.IniFile_Get(section, key, "", iniFile)
+                                    Return If(String.IsNullOrEmpty(v), current, v)
+                                End Function
+                    nv.Protection_Program = value("プロテクト", "プログラム", nv.Protection_Program)
+                    nv.Protection_2Code = value("設定", "プロテクト２", nv.Protection_2Code)
+                    nv.Protocol = CShort(value("Sentinel", "センチネルプロトコル", CStr(nv.Protocol)))
+                    nv.SP_ServerName = CShort(value("Sentinel", "センチネルアクセスモード", CStr(nv.SP_ServerName)))
+                    nv.IPAddress = value("Sentinel", "センチネルＩＰアドレス", nv.IPAddress)
+                End If
+                nv.Protection_WithOut = GetSetting("CT" & protect.Registry_Name, "Protect", "WithOut", String.Empty)
             Catch ex As Exception
                 StartupMessage = ex.Message
             End Try
@@ -210,6 +246,7 @@ Namespace H2.Sekisan
                 Global_Variable.CS_Sagyo = cs(Global_Const.CT_SAGYO_TBL)
                 Global_Variable.CS_Hyoujyun = cs(Global_Const.CT_HYOUJYUN_TBL)
                 Global_Variable.CS_User = cs(Global_Const.CT_USER_TBL)
+                Global_Variable.CS_User_KisoTanka = cs(Global_Const.CT_USER_KISOTANKA_TBL)
                 Global_Variable.CS_Gakusyu = cs(Global_Const.CT_GAKUSYU_TBL)
                 Global_Variable.CS_Sonota = cs(Global_Const.CT_SONOTA_TBL)
                 Dim sekkeisyoFile As String = Nothing
@@ -328,10 +365,18 @@ Namespace H2.Sekisan
             Return Application_Startup_Data(Props)
         End Function
 
-        ''' <summary>COM side, all stages at once (VB6_Kihon.Show_MeisaiProperty*): the host's licence stands.</summary>
+        ''' <summary>
+        ''' COM side, all stages at once (VB6_Kihon.Show_MeisaiProperty*), the licence stage as the other entries run it:
+        ''' refused, False with the reason in StartupMessage.
+        ''' </summary>
         Public Function VB6_Application_Startup() As Boolean
             If VB6_Application_Startup_Global() = False Then Return False
             Application_Startup_IniFile()
+            Dim msg As String = ""
+            If Check_Protect(TryCast(Props("protect"), SkProtection.SkProtection.SkProtection_GI), msg) = False Then
+                StartupMessage = msg
+                Return False
+            End If
             If Application_Startup_Variable() = False Then
                 ' The host passes its database paths itself ("data"); the system folder may lie elsewhere.
                 StartupMessage = ""

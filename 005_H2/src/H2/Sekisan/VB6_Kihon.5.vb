@@ -293,6 +293,8 @@ Partial Public Class VB6_Kihon
     ''' saved settings into the dictionary.
     ''' </summary>
     Public Function GetKeisanSetteiValue(ByRef sdicPrm As Scripting.Dictionary) As Boolean
+        ' A host's first call finds no Application to keep the properties in: one is made, as the other entries do.
+        ApplicationSub.VB6_Application_Create()
         Dim evtLog As SKEventLog = New SKEventLog()
         ' These Application properties are replaced on every call. select_View_戻り casts "eventlog"
         ' with DirectCast, so that handler needs it set by this point.
@@ -314,6 +316,8 @@ Partial Public Class VB6_Kihon
     'Add 2024/03 プロ区分により変更
     Public Function Show_PDFFilePaths(ByRef sdicPrm As Dictionary(Of String, Object)) As Boolean
         Dim pdfPatternAutoSet_ViewModel As AutoSelectPDFConv
+        ' The file dialog reads the Application's properties: one is made on a host's first call, as the other entries do.
+        ApplicationSub.VB6_Application_Create()
         Try
             If sdicPrm.ContainsKey("mode") Then
                 Dim strMode As String = sdicPrm("mode")
@@ -451,6 +455,8 @@ Partial Public Class VB6_Kihon
     ''' </summary>
     Public Function Show_PDFFilePaths(ByRef sdicPrm As Scripting.Dictionary) As Boolean
         Dim pdfPatternAutoSet_ViewModel As AutoSelectPDFConv
+        ' The file dialog reads the Application's properties: one is made on a host's first call, as the other entries do.
+        ApplicationSub.VB6_Application_Create()
         Try
             If sdicPrm.Exists("mode") Then
                 Dim strMode As String = sdicPrm("mode")
