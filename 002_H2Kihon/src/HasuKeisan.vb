@@ -90,7 +90,7 @@ Public Class HasuKeisan
                 End Select
             End If
             If gdicPrm.ContainsKey("Data") = False Then gdicPrm.Add("Data", "")
-            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0D)
+            If gdicPrm.ContainsKey("結果") = False Then gdicPrm.Add("結果", 0.0)
             If gdicPrm.ContainsKey("ErrorMessage") = False Then gdicPrm.Add("ErrorMessage", "")
             If gdicPrm.ContainsKey("設定値") = False Then gdicPrm.Add("設定値", "")
 
