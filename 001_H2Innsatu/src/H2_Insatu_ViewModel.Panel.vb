@@ -149,8 +149,9 @@ Partial Public Class H2_Insatu_ViewModel
 
     ''' <summary>
     ''' Switches the output mode (RibbonButtonAll: 単独出力 ⇄ 一括出力; in 一括出力 its "_2.png" image, which the report
-    ''' buttons read to toggle their 出力 check) and sets the ribbon for it: one report button per template of the
-    ''' pattern (the others hidden) and the output buttons (preview, printer, Excel, PDF) enabled while it has reports.
+    ''' buttons read to toggle their 出力 check; in 単独出力 its "_3.png" image, for which they start Excel) and sets the
+    ''' ribbon for it: one report button per template of the pattern (the others hidden) and the output buttons (preview,
+    ''' printer, Excel, PDF) enabled while it has reports.
     ''' </summary>
     Public Function RibbonButtonAll_Checked(ByVal RibbonGroup_StuturyokuSaki As RibbonGroup, ByVal RibbonButtonAll As RibbonButton,
                                             ByVal RibbonButton_Preview As RibbonButton, ByVal RibbonButton_Printer As RibbonButton,
@@ -159,7 +160,7 @@ Partial Public Class H2_Insatu_ViewModel
                                             ByVal dicPageKomokuAll As Dictionary(Of String, Object), ByVal Group01_01 As RibbonGroup) As Boolean
         Try
             Dim blnAll As Boolean = CStr(RibbonButtonAll.Label) <> "一括出力"
-            Dim strImage As String = If(blnAll, "Chohyo_32px_2", "Chohyo_32px_1")
+            Dim strImage As String = If(blnAll, "Chohyo_32px_2", "Chohyo_32px_3")
             Dim rc As New H2Classes.WPF.Design.ResourceManager
             Dim sd As New SkStringData
             RibbonButtonAll.Label = If(blnAll, "一括出力", "単独出力")

@@ -326,6 +326,7 @@ PDF実行:
                  TabControl0, TabControl1, _dicPageKomokuAll, StackPanel_ChyohyoPatern, CheckBox_Kosyubetu, ToggleButton_Hyojikirikae, GcSS_00, StackPanel_Statusbar, _dicItiranPageNo)
             If "Printer　Excel　PDF".Contains(strsyuturyokuMode) <> 0 AndAlso
               strLargeimageSource.Contains("_2.png") = False Then
+                SeikaFileNameString = get_SeikaFileNameString(-1)
                 最終エクセル出力(strsyuturyokuMode, strSyuturyokupuriter, dtmKaisisikan,
                         objApp1, clsExcel, clasMersol, _lstTemplateProperty(intパターンNo).テンプレート名, _lstTemplateProperty)
             End If
@@ -358,8 +359,9 @@ PDF実行:
 
     ''' <summary>
     ''' The output name of the whole pattern, which 最終エクセル出力 reads: get_SeikaFileNameString(-1), taken by
-    ''' Disp_Preview before it calls 最終エクセル出力. A field, since a property of this name would declare a
-    ''' get_SeikaFileNameString of its own beside the function above (BC31061).
+    ''' Disp_Preview and RibbonButton_Cyohyo_Click before they call 最終エクセル出力.
+    ''' A field, since a property of this name would declare a get_SeikaFileNameString of its own beside the function
+    ''' above (BC31061).
     ''' </summary>
     Public SeikaFileNameString As String = ""
 #End Region

@@ -5,7 +5,8 @@ Imports FarPoint.Win.Spread
 ''' output book (シートの並替) and the form's own printer output (Printer出力_GCss). The host (d, fast output) hands
 ''' over the work books it wrote: one template book per report (_strFilePathAll_表紙以外, each named
 ''' "パターンID_テンプレートID….xls" by TemplateRead_fromField_toFile) and the finished cover books
-''' (_strFilePathAll_表紙), both lists joined by "[,]", with the page items of every report in _dicPageKomokuAll.
+''' (_strFilePathAll_表紙, each named "パターン名_テンプレートID成果….xls" by Disp_Preview_Hyoshi), both lists joined by
+''' "[,]", with the page items of every report in _dicPageKomokuAll.
 ''' </summary>
 Partial Public Class h2_innsatu_ExecelOutPut
 
@@ -35,7 +36,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
                 If String.IsNullOrWhiteSpace(strFile) OrElse Not System.IO.File.Exists(strFile) Then Continue For
                 Dim spCover As New FpSpread
                 spCover.OpenExcel(strFile)
-                Dim intNo As Integer = TemplateNoOfFile(strFile)
+                Dim intNo As Integer = _H2_Insatu_ViewModel1.TemplateNoOfFile(strFile, True, _パターンID, _dic帳票, _lstTemplateProperty)
                 For Each sv As SheetView In spCover.Sheets.Cast(Of SheetView).ToList
                     spCover.Sheets.Remove(sv)
                     AddOutputSheet(sv, If(intNo >= 0, _lstTemplateProperty(intNo).テンプレート名, sv.SheetName), intNo)
@@ -46,7 +47,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
             '帳票（テンプレートをページ数分展開して項目を書き込む）
             For Each strFile As String In Split(If(_strFilePathAll_表紙以外, ""), "[,]")
                 If String.IsNullOrWhiteSpace(strFile) OrElse Not System.IO.File.Exists(strFile) Then Continue For
-                Dim intNo As Integer = TemplateNoOfFile(strFile)
+                Dim intNo As Integer = _H2_Insatu_ViewModel1.TemplateNoOfFile(strFile, False, _パターンID, _dic帳票, _lstTemplateProperty)
                 If intNo < 0 Then Continue For
                 Dim recTemplateProperty As TemplateProperty = _lstTemplateProperty(intNo)
 
@@ -204,25 +205,6 @@ Partial Public Class h2_innsatu_ExecelOutPut
         FpSpread1.Sheets.Add(sv)
         If intNo >= 0 Then _dicSheetTemplateNo(sv) = intNo
     End Sub
-
-    ''' <summary>
-    ''' Index in _lstTemplateProperty of the report a work book belongs to: its file name starts with
-    ''' "パターンID_テンプレートID" (the longest such ID wins, so T1 does not take T10's book); -1 when none does.
-    ''' </summary>
-    Private Function TemplateNoOfFile(strFile As String) As Integer
-        Dim strName As String = System.IO.Path.GetFileNameWithoutExtension(strFile)
-        Dim intFound As Integer = -1
-        Dim intLen As Integer = -1
-        If _lstTemplateProperty Is Nothing Then Return -1
-        For i As Integer = 0 To _lstTemplateProperty.Count - 1
-            Dim strKey As String = _パターンID & "_" & _lstTemplateProperty(i).テンプレートID
-            If strName.StartsWith(strKey, StringComparison.Ordinal) AndAlso strKey.Length > intLen Then
-                intFound = i
-                intLen = strKey.Length
-            End If
-        Next
-        Return intFound
-    End Function
 
     ''' <summary>Column number (A = 1) of Excel column letters; 0 when there are none.</summary>
     Private Shared Function ColumnNumber(strCol As String) As Integer

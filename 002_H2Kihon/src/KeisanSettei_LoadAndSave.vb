@@ -10,8 +10,8 @@ Public Class 明細数量端数処理with有効桁ItemsList
 
 	Public Sub New()
 		Dim str端数処理方法() As String = New String() {"切り上げ", "切り捨て", "四捨五入"}
-		Dim dic端数処理内容 As New List(Of KeyValuePair(Of String, Integer)) From _
-			{{"", 10004}, {"", 10003}, {"", 10002}, {"", 10001}}
+		Dim dic端数処理内容 As New Dictionary(Of String, Integer) From _
+			{{"有効４桁", 10004}, {"有効３桁", 10003}, {"有効２桁", 10002}, {"有効１桁", 10001}}
 
 		For Each kv As KeyValuePair(Of String, Integer) In dic端数処理内容
 			For i As Integer = 0 To 2

@@ -3,11 +3,11 @@ Imports GrapeCity.Windows.SpreadGrid
 ''' <summary>
 ''' 発注者マスター (client master): the rows of _ViewModel_Haccyuusya._clt発注者マスター in a grid
 ''' with the validators of 発注者名, 標準ユーザー and 発注者マスターID; the rule columns choose from the
-''' lists of _Master_ViewModel_Haccyuusya, and the buttons 計算設定 ... PDF読込定義 open 006's pickers, whose
+''' lists of _Master_ViewModel_Haccyuusya, and the buttons 計算設定 ... 地区設定 open 006's pickers, whose
 ''' choice fills the row's cells (Master_View_Haccyuusya_Sub). 施工P設定 and
 ''' パラメータセンタ設定 are edited by the caller (002) through the events ShowSekoPackageSettei and
 ''' ShowParameterCenterSettei; 保存して閉じる writes the master (UpdateDatabase), which keeps the user
-''' orderers: standard ("0") rows are read-only outside mode 1.
+''' orderers: standard ("0") rows are read-only.
 ''' </summary>
 Partial Public Class Master_View_Haccyuusya
     Inherits Window
@@ -41,27 +41,21 @@ Partial Public Class Master_View_Haccyuusya
     End Sub
 
     Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
-        Try
-            With _Master_ViewModel_Haccyuusya
-                ComboColumn("表示設定_ルール", .表示設定_ルール_ComboList, False)
-                ComboColumn("歩掛年度ルール", .BugakariNengetuRule_ComboList, False)
-                ComboColumn("KeisanSetteiRule", .KeisanSetteiRule_ComboList, True)
-                ComboColumn("経費区分_絞込キーワード_ルール", .経費区分_絞込キーワード_ルール_ComboList, False)
-                ComboColumn("歩掛年月ルール", .歩掛年月ルール_ComboList, False)
-            End With
-        Catch ex As Exception
-            Trace.WriteLine(ex.ToString())
-        End Try
-        ' As in Master_View_KeisanSettei, standard rows are locked and greyed; here outside mode 1 only.
-        If H2Classes.Model.Global_Variable.Program_Mode <> 1 Then
-            Dim readonlyback = TryCast(Me.TryFindResource("ReadOnlyCellBackGroudColor"), System.Windows.Media.Brush)
-            For i As Integer = 0 To _ViewModel_Haccyuusya._clt発注者マスター.Count - 1
-                If _ViewModel_Haccyuusya._clt発注者マスター(i).HyoujyunUser = "0" Then
-                    GcSpreadGrid_Haccyuusya.Rows(i).Locked = True
-                    GcSpreadGrid_Haccyuusya.Rows(i).Background = readonlyback
-                End If
-            Next
-        End If
+        With _Master_ViewModel_Haccyuusya
+            ComboColumn("表示設定_ルール", .表示設定_ルール_ComboList, False)
+            ComboColumn("歩掛年度ルール", .BugakariNengetuRule_ComboList, False)
+            ComboColumn("KeisanSetteiRule", .KeisanSetteiRule_ComboList, True)
+            ComboColumn("経費区分_絞込キーワード_ルール", .経費区分_絞込キーワード_ルール_ComboList, False)
+            ComboColumn("歩掛年月ルール", .歩掛年月ルール_ComboList, False)
+        End With
+        ' As in Master_View_KeisanSettei, standard rows are locked and greyed: only user rows are saved (UpdateDatabase).
+        Dim readonlyback = TryCast(Me.TryFindResource("ReadOnlyCellBackGroudColor"), System.Windows.Media.Brush)
+        For i As Integer = 0 To _ViewModel_Haccyuusya._clt発注者マスター.Count - 1
+            If _ViewModel_Haccyuusya._clt発注者マスター(i).HyoujyunUser = "0" Then
+                GcSpreadGrid_Haccyuusya.Rows(i).Locked = True
+                GcSpreadGrid_Haccyuusya.Rows(i).Background = readonlyback
+            End If
+        Next
     End Sub
 
     ''' <summary>The column's cells choose from the list (editable: a text of its own may be typed).</summary>
@@ -78,8 +72,8 @@ Partial Public Class Master_View_Haccyuusya
 
     ''' <summary>
     ''' A picker of 006 for the active row: the button's Tag names the part of the row; the picker starts from
-    ''' the row's choice, and what is chosen fills the row's cells (a master's keys and name, or the joined
-    ''' keywords of a rule).
+    ''' the row's choice, and what is chosen fills the row's cells (a master's keys and name, the joined
+    ''' keywords of a rule, or the codes and names of the regions of the row's unit-price kind).
     ''' </summary>
     Private Sub Button_Picker_Click(sender As Object, e As RoutedEventArgs)
         If EditableRowIndex() < 0 Then Return
@@ -101,6 +95,8 @@ Partial Public Class Master_View_Haccyuusya
                 subView = New Master_View_Haccyuusya_帳票パターン : vm = New H2.Select.Select_ViewModel_CyouhyouPattern(dic帳票) : active = New H2Classes.Model.Row_CyouhyouPatternMaster
             Case "PDF読込定義"
                 subView = New Master_View_Haccyuusya_PDF読込定義 : vm = New H2.Select.Select_ViewModel_PDF読込定義 : active = New H2Classes.Model.Row_Select_Base
+            Case "地区設定"
+                subView = New Master_View_Haccyuusya_地区設定 : vm = New H2.Select.Select_ViewModel_単価地区 With {.単価種類No = _ViewModel_Haccyuusya._clt発注者マスター(EditableRowIndex()).get基準_単価種類No}
             Case Else
                 Return
         End Select

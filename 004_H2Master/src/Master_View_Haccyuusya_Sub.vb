@@ -71,10 +71,10 @@ Friend MustInherit Class Master_View_Haccyuusya_Sub
 	Protected Function ルール文字の連結(SelectedItems As IEnumerable(Of Model.Row_Select_Base)) As String
 		Dim strAns As String = ""
 		For Each row As Model.Row_Select_Base In SelectedItems
-			' Only non-empty keywords are kept, and each one gets a trailing space, so the last
-			' space stays. For example, "A", "" and "B" give "A B ". No items give "".
+			' Only non-empty keywords are kept, and each one gets a trailing ";" (the picker of 006
+			' splits the rule on ";"). For example, "A", "" and "B" give "A;B;". No items give "".
 			If IsNothing(row.KeyWord) = False AndAlso row.KeyWord = "" = False Then
-				strAns += row.KeyWord + " "
+				strAns += row.KeyWord + ";"
 			End If
 		Next
 		Return strAns

@@ -14,7 +14,7 @@ Namespace H2Classes.Model
         Public Property TableName_単価区分_文字 As String
         Public Property TableName_年月 As Integer
         Public Property 権限 As Boolean
-        ''' <summary>The table's 単価区分, 県 and 地区 code as one key (part 004: the 地区 chosen for a client are matched against it).</summary>
+        ''' <summary>The table's region code (県 and 地区, as TableName_地区コード): part 004 matches the regions chosen for a client against it (006's region picker gives these codes as IDs).</summary>
         Public Property TableName_単価区分_県_地区コード As String
 
     End Class

@@ -35,7 +35,6 @@ Namespace H2Classes.Model
         Public Property 事業区分_L024 As String
         Public Property 地区コード As String
         Public Property 基準優先順 As String
-        Public Property get基準_単価種類No As String
         Public Property 表示するフラグ As String
         Public Property 経費区分_絞込キーワード_ルール As String
         Public Property 基準_単価名 As String
@@ -152,6 +151,18 @@ Namespace H2Classes.Model
                 dic(i) = If(String.IsNullOrEmpty(t) AndAlso String.IsNullOrEmpty(n), "", t & ":" & n)
             Next
             Return dic
+        End Function
+
+        ''' <summary>
+        ''' The unit-price kind (単価種類No) of the unit-price table of the reference rank (基準優先順, else rank 1) in the list of
+        ''' unit-price names; 0 when the rank names no table in the list. 002's and 004's region pickers list that kind's regions.
+        ''' </summary>
+        Public Function get基準_単価種類No() As Integer
+            Dim rank As Integer
+            If Not Integer.TryParse(基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
+            Dim table As String = CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+            Dim hit As Row_TankaName = New H2Classes.ViewModel.ViewModel_Tanka()._lstTankaName.FirstOrDefault(Function(n) Not String.IsNullOrEmpty(table) AndAlso n.TankaKijyunTable = table)
+            Return If(hit Is Nothing, 0, hit.TankaSyuruiNo)
         End Function
 
         ''' <summary>

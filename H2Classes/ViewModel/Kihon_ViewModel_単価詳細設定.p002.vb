@@ -54,7 +54,7 @@ Namespace H2Classes.ViewModel
                 If Not Integer.TryParse(p.基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
                 Dim table As String = CStr(CallByName(p, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
                 If names.Any(Function(n) n.TankaKijyunTable = table AndAlso n.TableName_年月 = int単価適用日 AndAlso
-                                             (String.IsNullOrEmpty(str単価区分ID) OrElse n.TableName_地区コード = str単価区分ID OrElse n.TableName_単価区分_県_地区コード = str単価区分ID)) Then
+                                             (String.IsNullOrEmpty(str単価区分ID) OrElse n.TableName_地区コード = str単価区分ID)) Then
                     単価パターン適用(p, clt単価詳細設定_基礎, clt単価詳細設定_損料, dat歩掛年月日)
                     str単価パターン名称 = p.Name
                     Return True

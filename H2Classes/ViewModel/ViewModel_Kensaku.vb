@@ -573,9 +573,9 @@ Namespace H2Classes.ViewModel
         End Sub
 
         ''' <summary>
-        ''' One line written by テキストファイル_行書出し as a 検索対象; Nothing for a line of another form. 名称・規格 (A011) and
-        ''' unit (A014) come from its parameters (M900: 名称_規格, "[:]" between name and spec, and 単位) as Kiniri's 候補読込
-        ''' takes them, 名称 and 単位 follow them, and the code (pdfコード) is M900's コード, as the lists set it when they write.
+        ''' One line written by テキストファイル_行書出し as a 検索対象; Nothing for a line of another form. Name and spec (A011),
+        ''' unit (A014), 名称 and 単位 come from its parameters (M900名称単位), and the code (pdfコード) is M900's コード, as the
+        ''' lists set it when they write.
         ''' </summary>
         Public Function テキスト行_To_検索対象(ByVal line As String) As 検索対象
             Dim f = line.Split(CChar(vbTab))
@@ -583,13 +583,24 @@ Namespace H2Classes.ViewModel
             Dim t As New 検索対象
             t.L000 = CInt(Val(f(1))) : t.L001 = CInt(Val(f(2))) : t.L002 = CInt(Val(f(3))) : t.L003 = CInt(Val(f(4)))
             t.A006 = f(5) : t.A007 = f(6) : t.A008 = f(7) : t.A010 = f(8) : t.階層No = CInt(Val(f(9))) : t.M900 = f(10)
-            Dim str名称規格 As String = sk.PrmGet(t.M900, "名称_規格")
-            t.A011 = If(str名称規格 <> "", sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf)), "")
-            t.A014 = sk.PrmGet(t.M900, "単位")
-            t.名称 = t.A011 : t.単位 = t.A014
+            M900名称単位(t)
             t.pdfコード = sk.PrmGet(t.M900, "コード")
             Return t
         End Function
+
+        ''' <summary>
+        ''' 名称・規格 (A011) and unit (A014) of a detail from its parameters (M900: 名称_規格, "[:]" between name and spec, and
+        ''' 単位) as Kiniri's 候補読込 takes them, where M900 holds them; 名称 and 単位 follow them. A freshly built list
+        ''' (ViewModel_マスター検索.DataSetRow_To_KensakuTaisyoMeisai_Model) and its read-back both take them here.
+        ''' </summary>
+        Public Shared Sub M900名称単位(ByVal m As KensakuTaisyoMeisai_Model)
+            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
+            Dim str名称規格 As String = sk.PrmGet(m.M900, "名称_規格")
+            If str名称規格 <> "" Then m.A011 = sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf))
+            Dim str単位 As String = sk.PrmGet(m.M900, "単位")
+            If str単位 <> "" Then m.A014 = str単位
+            m.名称 = m.A011 : m.単位 = m.A014
+        End Sub
 
         ''' <summary>
         ''' Reads the search text file into lst検索対象 (lines added to it); the hierarchy names come from the file

@@ -17,7 +17,8 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' A master row as a search entry: every column whose name starts with an entry field name (A001_…, L002_…,
-        ''' M900_…) fills that field; 名称 / 規格 / 単位 follow A011 and A014 when the row has no such columns.
+        ''' M900_…) fills that field; name and spec (A011), unit (A014), 名称 and 単位 are taken from M900 where it holds
+        ''' them, as the read-back of the kept text takes them (ViewModel_Kensaku.M900名称単位).
         ''' </summary>
         Public Overridable Function DataSetRow_To_KensakuTaisyoMeisai_Model(ByVal row As DataRow) As KensakuTaisyoMeisai_Model
             Dim model As New KensakuTaisyoMeisai_Model
@@ -35,8 +36,7 @@ Namespace H2Classes.ViewModel
                 End Try
             Next
             If String.IsNullOrEmpty(model.A010) Then model.A010 = model.A011
-            If String.IsNullOrEmpty(model.名称) Then model.名称 = model.A011
-            If String.IsNullOrEmpty(model.単位) Then model.単位 = model.A014
+            ViewModel_Kensaku.M900名称単位(model)
             Return model
         End Function
 
@@ -47,10 +47,14 @@ Namespace H2Classes.ViewModel
             Return row
         End Function
 
-        ''' <summary>The fields every result row takes from its entry; the row is its own obj (the lists hand it back).</summary>
+        ''' <summary>
+        ''' The fields every result row takes from its entry; the row is its own obj (the lists hand it back). A master
+        ''' detail, which has no A001, is named by its ID (A010); its hierarchy is its own count (L001) under its parent
+        ''' (L002), by which the lists' hierarchy view shows it (H2.Select Select_View_Base.ExColumnView_Kaisou_ConfirmValue).
+        ''' </summary>
         Protected Sub FillRow(ByVal row As Row_Select_検索結果, ByVal model As KensakuTaisyoMeisai_Model)
             Dim sk As New SkClasses.Common.SkStringMath.SkStringData
-            row.ID = model.A001
+            row.ID = If(String.IsNullOrEmpty(model.A001), model.A010, model.A001)
             row.Kubun = model.A006
             row.HyoujyunUser = model.A007
             row.Type = model.A008
@@ -58,7 +62,9 @@ Namespace H2Classes.ViewModel
             row.Kikaku = sk.PrmGet(model.DicItiran, "規格")
             row.単位 = model.A014
             row.KeyWord = model.A010
-            row.Kaisou_ID = model.L002.ToString
+            row.Kaisou_ID = model.L001.ToString
+            row.Kaisou_ParentID = model.L002.ToString
+            row.Kaisou_HyoujyunUser = model.A007
             row.階層名 = model.階層名
             Dim point As Integer
             If Integer.TryParse(model.ポイント, point) Then row.ポイント = point

@@ -8,7 +8,7 @@ Imports Xunit
 ''' output sheet the print settings of the pattern through Innsatu_ViewModel.Excel_Printer_余白_高速化. The form
 ''' itself cannot be loaded under Mono (its fields are WPF types), so the settings rule is run on a sheet directly.
 ''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor. Also
-''' the name of the written file.
+''' the name of the written file, and which report each work book handed to the page build belongs to.
 ''' </summary>
 Public Class InnsatuWriterTests
 
@@ -56,6 +56,18 @@ Public Class InnsatuWriterTests
 
         Assert.Equal(0.8F, sheet.PrintInfo.ZoomFactor, 3)
         Assert.Equal(PrintOrientation.Portrait, sheet.PrintInfo.Orientation)
+    End Sub
+
+    <Fact>
+    Public Sub WorkBooks_CoverBookByPatternName_TemplateBookByPatternIDAndSizeDigit()
+        Dim vm = DirectCast(FormatterServices.GetUninitializedObject(GetType(H2_Insatu_ViewModel)), H2_Insatu_ViewModel)
+        Dim lst As New List(Of TemplateProperty) From {New TemplateProperty With {.テンプレートID = "T1"}, New TemplateProperty With {.テンプレートID = "T10"}}
+        Dim dic帳票 As New Dictionary(Of String, Object) From {{"P01", New Dictionary(Of String, Object) From {{"パターン名", "県道改良"}}}}
+        Assert.Equal(1, vm.TemplateNoOfFile("/w/県道改良_T10成果.xls", True, "P01", dic帳票, lst))
+        Assert.Equal(0, vm.TemplateNoOfFile("/w/県道改良_T1成果_3.xls", True, "P01", dic帳票, lst))
+        Assert.Equal(-1, vm.TemplateNoOfFile("/w/P01_T1成果.xls", True, "P01", dic帳票, lst))
+        Assert.Equal(0, vm.TemplateNoOfFile("/w/P01_T10.xls", False, "P01", dic帳票, lst))
+        Assert.Equal(1, vm.TemplateNoOfFile("/w/P01_T100.xls", False, "P01", dic帳票, lst))
     End Sub
 
 End Class

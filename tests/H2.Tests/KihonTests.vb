@@ -52,13 +52,14 @@ Public Class KihonTests
     Public Sub 明細数量端数処理with有効桁_AddsSignificantDigitItems()
         Dim items As New 明細数量端数処理with有効桁ItemsList
         Dim base As New 明細数量端数処理ItemsList
-        ' 4 to 1 significant digits, each with 切り上げ / 切り捨て / 四捨五入 (the code leaves their names empty).
+        ' 有効４桁 to 有効１桁, each with 切り上げ / 切り捨て / 四捨五入; the 機械運転 combo stores the item's 名称.
         Assert.Equal(base.Count + 12, items.Count)
-        Dim p = items.Single(Function(x) x.丸め有効桁 = 10004 AndAlso x.端数処理方法 = "切り上げ")
+        Dim p = items.Single(Function(x) x.名称 = "有効４桁切り上げ")
         Assert.Equal(4, p.端数処理有効桁)
         Assert.Equal(4, p.端数処理丸め桁)
         Assert.True(p.自動位下げ)
-        Assert.Equal(1, items.Where(Function(x) x.丸め有効桁 = 10001 AndAlso x.端数処理方法 = "四捨五入").Count)
+        ' HasuKeisan rounds a chosen item by its digits.
+        Assert.Equal(12.3D, Hasu(12.3456D, items.Single(Function(x) x.名称 = "有効３桁切り捨て").名称, 0))
     End Sub
 
     <Fact>

@@ -21,17 +21,7 @@ Public Class MasterTests
     Public Sub KeisanSetteiMaster_RenamedTaggedPastedUserMaster_ReadsBackAsSaved()
         Dim dsH As New DataSet_Hyoujyun
         Dim dsU As New DataSet_User
-        Dim t = dsU.T230.NewT230Row()
-        t.L000_設計書No = 1
-        t.A008_初期値名称 = "U1"
-        dsU.T230.AddT230Row(t)
-        Dim s = dsU.T231.NewT231Row()
-        s.L000_設計書No = 1
-        s.L001_積算No = 0
-        s.A043_A_予備10 = "KW"
-        s.M100_基礎単価01位 = "T110_A:建設物価"
-        dsU.T231.AddT231Row(s)
-        dsU.AcceptChanges()
+        OneMaster(dsU.T230, dsU.T231, "U1", "KW")
 
         Dim vm As New ViewModel_KeisanSettei(dsH, dsU, New DataManager_Hyoujyun(""), New DataManager_User(""))
         vm.SetCollection(vm.GetMaster())
@@ -70,28 +60,24 @@ Public Class MasterTests
     ''' </summary>
     <Fact>
     Public Sub KeisanSetteiMaster_PastedAndInsertedMasters_AreUserMastersWithDetails()
-        Global_Variable.Program_Mode = Global_Variable.Program_Mode_enum.Local
         Dim dsH As New DataSet_Hyoujyun
         Dim dsU As New DataSet_User
-        Dim t = dsH.T130.NewT130Row()
-        t.L000_設計書No = 1
-        t.A008_初期値名称 = "S1"
-        dsH.T130.AddT130Row(t)
-        Dim s = dsH.T131.NewT131Row()
-        s.L000_設計書No = 1
-        s.L001_積算No = 0
-        s.M100_基礎単価01位 = "T110_A:建設物価"
-        dsH.T131.AddT131Row(s)
-        dsH.AcceptChanges()
+        OneMaster(dsH.T130, dsH.T131, "S1", Nothing)
 
         Dim vm As New ViewModel_KeisanSettei(dsH, dsU, New DataManager_Hyoujyun(""), New DataManager_User(""))
         vm.SetCollection(vm.GetMaster())
         Dim src = vm.Collection計算設定マスタ.Single()
         Dim pasted As New Row_KeisanSetteiMaster With {.Name = "複写", .HyoujyunUser = src.HyoujyunUser, .元HyoujyunUser = src.HyoujyunUser,
                                                         .IsNewKeisanSetteiMaster = True, .L000_設計書No = src.L000_設計書No, .元L000_設計書No = src.L000_設計書No}
-        vm.Collection計算設定マスタ.Add(pasted)
         Dim inserted As New Row_KeisanSetteiMaster
-        vm.Collection計算設定マスタ.Add(inserted)
+        Dim oldMode = Global_Variable.Program_Mode
+        Global_Variable.Program_Mode = Global_Variable.Program_Mode_enum.Local
+        Try
+            vm.Collection計算設定マスタ.Add(pasted)
+            vm.Collection計算設定マスタ.Add(inserted)
+        Finally
+            Global_Variable.Program_Mode = oldMode
+        End Try
         inserted.Name = "新規"
         Assert.True(vm.ApplyChanges())
 
@@ -100,6 +86,24 @@ Public Class MasterTests
         Assert.Single(dsU.T231.Where(Function(r) r.L000_設計書No = inserted.L000_設計書No AndAlso r.L001_積算No = 0))
         Assert.Equal(1, dsH.T130.Count)
         Assert.True(vm.Get全計算設定マスタ一覧データ(New Dictionary(Of String, Object), New Dictionary(Of String, ViewModel_T031_設計書_積算_Master_標準)))
+    End Sub
+
+    ''' <summary>
+    ''' One master in the title table (T130/T230) under design number 1, with its estimate row (積算No 0, T131/T231) ranking
+    ''' 建設物価 first and holding the keyword when one is given; the DataSet is then as read.
+    ''' </summary>
+    Private Shared Sub OneMaster(ByVal title As DataTable, ByVal sekisan As DataTable, ByVal name As String, ByVal keyWord As String)
+        Dim t = title.NewRow()
+        t("L000_設計書No") = 1
+        t("A008_初期値名称") = name
+        title.Rows.Add(t)
+        Dim s = sekisan.NewRow()
+        s("L000_設計書No") = 1
+        s("L001_積算No") = 0
+        If keyWord IsNot Nothing Then s("A043_A_予備10") = keyWord
+        s("M100_基礎単価01位") = "T110_A:建設物価"
+        sekisan.Rows.Add(s)
+        title.DataSet.AcceptChanges()
     End Sub
 
     ''' <summary>A ViewModel_Haccyuusya on the given DataSets (its constructor reads the WPF application's).</summary>
@@ -144,9 +148,9 @@ Public Class MasterTests
         row.Sonryou01TankaKijyunTable = "T120_S" : row.Sonryou01TankaName = "損料標準"
         row.歩掛年度 = "令和06年度"
         row.表示設定 = "207P版"
-        row.KeisanSetteiRule = "道路 橋梁 "
+        row.KeisanSetteiRule = "道路;橋梁;"
         row.KeisanSetteiHyoujyunUser = "Z" : row.KeisanSetteiID = "U1" : row.KeisanSetteiName = "ユーザー計算"
-        row.KeihiKubunRule = "上水 "
+        row.KeihiKubunRule = "上水;"
         row.KeihiKubunHyoujyunUser = "0" : row.KeihiKubunID = "KH1"
         row.帳票パターン_ルール = "P1"
         row.施工パッケージ設定 = "施工P設定=A;B"
@@ -154,7 +158,7 @@ Public Class MasterTests
         vm._clt発注者マスター.Add(New row_HaccyuusyaMaster With {.HyoujyunUser = "Z", .ID = "20000000", .Name = "旧単価パターン"})
         vm.変更機能(True)
         vm.ApplyChanges()
-        Assert.Equal("道路 橋梁 ", dsU.T231.Single(Function(r) r.L000_設計書No = 20000001 AndAlso r.L001_積算No = 0).A029_A_予備1)
+        Assert.Equal("道路;橋梁;", dsU.T231.Single(Function(r) r.L000_設計書No = 20000001 AndAlso r.L001_積算No = 0).A029_A_予備1)
 
         Dim back = HaccyuusyaViewModel(dsH, dsU)
         Assert.True(back.Get_clt発注者マスター())
@@ -166,8 +170,8 @@ Public Class MasterTests
         Assert.Equal("損料標準", m.Sonryou01TankaName)
         Assert.Equal("令和06年度", m.歩掛年度)
         Assert.Equal("207P版", m.表示設定)
-        Assert.Equal("道路 橋梁 ", m.KeisanSetteiRule)
-        Assert.Equal("上水 ", m.KeihiKubunRule)
+        Assert.Equal("道路;橋梁;", m.KeisanSetteiRule)
+        Assert.Equal("上水;", m.KeihiKubunRule)
         Dim keisan = m.get計算設定()
         Assert.Equal({"U1", "Z", "ユーザー計算"}, {keisan.ID, keisan.HyoujyunUser, keisan.Name})
         Assert.Equal({"KH1", "0"}, {m.get経費区分().ID, m.get経費区分().HyoujyunUser})

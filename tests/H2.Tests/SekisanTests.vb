@@ -47,6 +47,37 @@ Public Class SekisanTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The variable stage's connection strings from a made-up S000 (the system database's link tables): each
+    ''' CS_* gets the database file S000 names for its table, and the design database's folder is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub VariableStageSetsEveryConnectionFromS000()
+        Dim gv = GetType(H2Classes.Model.Global_Variable)
+        Dim names = {"CS_Sekkeisyo", "CS_Sagyo", "CS_Hyoujyun", "CS_User", "CS_User_KisoTanka", "CS_Gakusyu", "CS_Sonota", "Sekkeisyo_FilesPath"}
+        Dim tables = {"T030", "\LINK", "T154", "T254", "T210", "T330", "T400"}
+        Dim old = names.Select(Function(n) gv.GetProperty(n).GetValue(Nothing)).ToArray
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "ct_data")
+        Try
+            Dim ds As New H2Classes.Model.DataSet_Sys
+            For Each t In tables
+                Dim r = ds.S000.NewS000Row
+                r.A000_リンクテーブル名 = t
+                r.A011_ファイル_MDB = IO.Path.Combine(dir, t.Trim("\"c) & ".mdb")
+                ds.S000.AddS000Row(r)
+            Next
+            ApplicationSub.Set_ConnectionStrings(ds, "ctsys.mdw")
+            For i = 0 To tables.Length - 1
+                Assert.Contains(IO.Path.Combine(dir, tables(i).Trim("\"c) & ".mdb"), CStr(gv.GetProperty(names(i)).GetValue(Nothing)))
+            Next
+            Assert.Equal(dir, H2Classes.Model.Global_Variable.Sekkeisyo_FilesPath)
+        Finally
+            For i = 0 To names.Length - 1
+                gv.GetProperty(names(i)).SetValue(Nothing, old(i))
+            Next
+        End Try
+    End Sub
+
     ''' <summary>ct.ini beside the program names the registry key: [設定] レジストリ, "" when missing or blank.</summary>
     <Fact>
     Public Sub IniFileNamesTheRegistryKey()

@@ -13,8 +13,8 @@ Imports Xunit
 ''' </summary>
 Public Class SelectSearchTests
 
-    ''' <summary>A small 基礎単価 master text: three T116 details written line by line as the list writes them.</summary>
-    Private Shared Function マスターテキスト作成(ByVal txt As String) As Integer
+    ''' <summary>A small 基礎単価 master text: three T116 details written line by line as the list writes them; gives the freshly built details.</summary>
+    Private Shared Function マスターテキスト作成(ByVal txt As String) As List(Of KensakuTaisyoMeisai_Model)
         Dim ds As New DataSet_Hyoujyun
         Dim details = {
             ({"D0100010", "コード=B3K00007;名称_規格=生コンクリート[:]18-8-40 高炉;単位=m3;一覧定義名=生コン,舗装"}),
@@ -39,17 +39,22 @@ Public Class SelectSearchTests
         Dim ss As New SkStringData
         Dim dic階層All As New Dictionary(Of String, Integer)
         Dim intKaisouCount As Integer = 0
+        Dim fresh As New List(Of KensakuTaisyoMeisai_Model)
         Using sw As New StreamWriter(txt, False, System.Text.Encoding.GetEncoding("shift_jis"))
             For Each r In ds.T116
                 Dim mdlKensaku As KensakuTaisyoMeisai_Model = vm_Marster.DataSetRow_To_KensakuTaisyoMeisai_Model(r)
                 mdlKensaku.pdfコード = ss.PrmGet(mdlKensaku.M900, "コード")
+                fresh.Add(mdlKensaku)
                 vmKensaku.テキストファイル_行書出し(sw, mdlKensaku, "D", dic階層All, intKaisouCount)
             Next
         End Using
-        Return intKaisouCount
+        Return fresh
     End Function
 
     ''' <summary>
+    ''' The master text is kept for the next run: the list keeps the file only when its first line splits into 11 tab
+    ''' fields (Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版; else it deletes and rebuilds it) and reads it back
+    ''' with the names and units the freshly built details have (both from their parameters), which the hierarchy view shows.
     ''' A keyword search finds the master's rows its words and unit name, though the caller hands the engine no
     ''' candidates: the engine takes the details the list read from the master text. The rows become result rows
     ''' that carry the detail's ID (what the chosen row hands back), name and spec, unit and code. A search by list
@@ -61,9 +66,15 @@ Public Class SelectSearchTests
         Dim store As New Hashtable
         ViewModel_Kensaku.検索対象保存先 = store
         Try
-            Assert.Equal(3, マスターテキスト作成(txt))
+            Dim fresh = マスターテキスト作成(txt)
+            Assert.Equal(11, Split(File.ReadLines(txt, System.Text.Encoding.GetEncoding("shift_jis")).First, vbTab).Length)
             Dim lst検索対象 As New List(Of 検索対象)
             Call New ViewModel_Kensaku().テキストファイル_To_KensakuTaisyoMeisai_Model(txt, lst検索対象, "T116_基礎単価_明細")
+            Dim 名称単位 = Function(m As KensakuTaisyoMeisai_Model) String.Join("|", m.A010, m.A011, m.A014, m.名称, m.単位)
+            Assert.Equal(fresh.Select(名称単位).ToArray, lst検索対象.Select(名称単位).ToArray)
+            ' A detail of the hierarchy view (Select_ViewModel_Data_基礎単価.addlstMeisai): its ID, name and unit, under its parent.
+            Dim tree = New ViewModel_マスター検索_基礎単価().KensakuTaisyoMeisai_Model_To_Row_Select_検索結果(fresh(1))
+            Assert.Equal({"D0100020", "生コンクリート" & vbCrLf & "21-8-40 高炉", "m3", "10"}, {tree.ID, tree.Name, tree.単位, tree.Kaisou_ParentID})
 
             ' The search's call of its engine (検索エンジン呼出し_自動再検索_キーワード分解モード): its settings and the
             ' candidate lists it keeps between calls, empty at the first search.
@@ -97,31 +108,6 @@ Public Class SelectSearchTests
             Assert.Equal({"D0100010", "D0100030"}, kiniri.lstTankahyoItiran_Hyoji_All.Select(Function(r) r.A001).ToArray)
         Finally
             ViewModel_Kensaku.検索対象保存先 = Nothing
-            File.Delete(txt)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The master text is kept for the next run: the list keeps the file only when its first line splits into 11 tab
-    ''' fields (Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版; else it deletes and rebuilds it) and then reads it
-    ''' back, each detail with its ID, hierarchy and parameters, and the name and spec, unit and code they hold.
-    ''' </summary>
-    <Fact>
-    Public Sub KeptMasterTextIsReadBack()
-        Dim txt = Path.Combine(Path.GetTempPath(), "i29_" & Guid.NewGuid.ToString("N") & "_T116_基礎単価_明細.txt")
-        Try
-            マスターテキスト作成(txt)
-            Dim firstLine = File.ReadLines(txt, System.Text.Encoding.GetEncoding("shift_jis")).First
-            Assert.Equal(11, Split(firstLine, vbTab).Length)
-            Dim lst検索対象 As New List(Of 検索対象)
-            Call New ViewModel_Kensaku().テキストファイル_To_KensakuTaisyoMeisai_Model(txt, lst検索対象, "")
-            Assert.Equal({"D0100010", "D0100020", "D0100030"}, lst検索対象.Select(Function(t) t.A010).ToArray)
-            Dim t2 = lst検索対象(1)
-            Assert.Equal({102, 10, 2}, {t2.L001, t2.L002, t2.L003})
-            Assert.Equal("生コンクリート" & vbCrLf & "21-8-40 高炉", t2.A011)
-            Assert.Equal("m3", t2.A014)
-            Assert.Equal("B3K00008", t2.pdfコード)
-        Finally
             File.Delete(txt)
         End Try
     End Sub

@@ -1,8 +1,8 @@
 Namespace My.Resources
     ''' <summary>
     ''' The program's bitmaps (My.Resources.Close_13 …) used by H2.Sekisan.ResourceManager for the splash and
-    ''' start-up menu of program kind 13, and those of kinds 17 and 19 (Bitmap). They ship as embedded PNG files in
-    ''' My/Resources; the art of the first commit is missing, so these are blank placeholders of the windows' sizes.
+    ''' start-up menu of program kind 13. They ship as embedded PNG files in My/Resources; the art of the
+    ''' first commit is missing, so these are blank placeholders of the windows' sizes.
     ''' </summary>
     <Global.Microsoft.VisualBasic.HideModuleName()>
     Friend Module Resources
@@ -46,14 +46,5 @@ Namespace My.Resources
                 Return Load("StartUp_Menu_13")
             End Get
         End Property
-
-        ''' <summary>A bitmap by its file name in any case ("SplashScreen_17", "close_19" …); Nothing when none is embedded.</summary>
-        Friend Function Bitmap(ByVal name As String) As Global.System.Drawing.Bitmap
-            Const prefix As String = "H2.Sekisan.Resources."
-            Dim found = GetType(Resources).Assembly.GetManifestResourceNames().FirstOrDefault(
-                Function(n) String.Equals(n, prefix & name & ".png", StringComparison.OrdinalIgnoreCase))
-            If found Is Nothing Then Return Nothing
-            Return Load(found.Substring(prefix.Length, found.Length - prefix.Length - ".png".Length))
-        End Function
     End Module
 End Namespace

@@ -60,8 +60,8 @@ Namespace Global.H2.Kiniri
         ''' The candidates of the master, when the caller hands in none: the details of the master named by
         ''' マスター区分 (D/E 基礎単価, B/C 単価表, J 機械運転, H/I 損料単価, DZ ユーザー基礎単価) that
         ''' ViewModel_Kensaku.マスターテキスト読込 gives. Each becomes a candidate of its own (the details stay as
-        ''' they are) whose code (A001) is the detail's ID (A010), and whose 名称・規格 (A011) and unit (A014) are
-        ''' those of its parameters (M900: 名称_規格, "[:]" between name and spec, and 単位) when it carries none.
+        ''' they are) whose code (A001) is the detail's ID (A010); its 名称・規格 (A011) and unit (A014) are those the
+        ''' details took from their parameters (ViewModel_Kensaku.M900名称単位), else its 名称 and 規格 and its 単位.
         ''' </summary>
         Private Sub 候補読込()
             If lstTankahyoItiran_Master IsNot Nothing AndAlso lstTankahyoItiran_Master.Count > 0 Then Return
@@ -74,18 +74,11 @@ Namespace Global.H2.Kiniri
                 Case Else : table = "T116"
             End Select
             Dim vm As New H2Classes.ViewModel.ViewModel_Kensaku
-            Dim sk As New SkClasses.Common.SkStringMath.SkStringData
             Dim lst = vm.lst検索対象_to_lstKensakuTaisyoMeisai(vm.マスターテキスト読込(table, Nothing))
             For Each m In lst
                 If String.IsNullOrEmpty(m.A001) Then m.A001 = m.A010
-                If String.IsNullOrEmpty(m.A011) Then
-                    Dim str名称規格 As String = sk.PrmGet(m.M900, "名称_規格")
-                    m.A011 = If(str名称規格 <> "", sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf)), Trim(m.名称 & " " & m.規格))
-                End If
-                If String.IsNullOrEmpty(m.A014) Then
-                    Dim str単位 As String = sk.PrmGet(m.M900, "単位")
-                    m.A014 = If(str単位 <> "", str単位, m.単位)
-                End If
+                If String.IsNullOrEmpty(m.A011) Then m.A011 = Trim(m.名称 & " " & m.規格)
+                If String.IsNullOrEmpty(m.A014) Then m.A014 = m.単位
             Next
             lstTankahyoItiran_Master = lst
         End Sub

@@ -62,11 +62,14 @@ Namespace FarPoint.Win.Spread
 
         Private _formula As String
 
+        ' In R1C1 form ("RC[-2]*RC[-1]", with or without "="), as the program's writer gives it; a formula that does not
+        ' parse is refused here, as the control refuses it.
         Public Property Formula As String
             Get
                 Return _formula
             End Get
             Set(v As String)
+                If Block Is Nothing AndAlso Not String.IsNullOrEmpty(v) Then ClosedXML.Parser.FormulaConverter.ToA1(v.TrimStart("="c), Row.Index + 1, Column.Index + 1)
                 If Block IsNot Nothing Then ForEachCell(Sub(c) c.Formula = v) Else _formula = v
             End Set
         End Property

@@ -1,5 +1,5 @@
-' Part of the FarPoint Spread stand-in: writes and reads a SheetView's values, spans, row heights and column widths
-' as XML (used by Serializer to copy sheets).
+' Part of the FarPoint Spread stand-in: writes and reads a SheetView's values, formulas, spans, row heights and column
+' widths as XML (used by Serializer to copy sheets).
 Imports System.Xml.Linq
 
 Namespace FarPoint.Win.Spread
@@ -12,7 +12,7 @@ Namespace FarPoint.Win.Spread
             For Each kv In sv.CellMap
                 Dim c = kv.Value
                 root.Add(New XElement("Cell", New XAttribute("R", c.Row.Index), New XAttribute("C", c.Column.Index),
-                                      New XAttribute("RS", c.RowSpan), New XAttribute("CS", c.ColumnSpan),
+                                      New XAttribute("RS", c.RowSpan), New XAttribute("CS", c.ColumnSpan), New XAttribute("F", If(c.Formula, "")),
                                       New XAttribute("T", If(c.Value Is Nothing, "", c.Value.GetType().FullName)),
                                       If(c.Value Is Nothing, "", Convert.ToString(c.Value, Globalization.CultureInfo.InvariantCulture))))
             Next
@@ -33,6 +33,7 @@ Namespace FarPoint.Win.Spread
                 Dim c = sv.Cells(CInt(e.Attribute("R")), CInt(e.Attribute("C")))
                 c.RowSpan = CInt(e.Attribute("RS"))
                 c.ColumnSpan = CInt(e.Attribute("CS"))
+                If CStr(e.Attribute("F")) <> "" Then c.Formula = CStr(e.Attribute("F"))
                 Dim t = CStr(e.Attribute("T"))
                 If t <> "" Then
                     Dim tp = Type.GetType(t)

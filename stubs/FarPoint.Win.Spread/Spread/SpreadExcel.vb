@@ -1,4 +1,5 @@
 ' Part of the FarPoint Spread stand-in: FpSpread.OpenExcel / SaveExcel hand the sheets' values on to ClosedXML.
+' A cell's Formula is kept in R1C1 form ("RC[-2]*RC[-1]"), the form the program's writer gives it.
 Imports ClosedXML.Excel
 
 Namespace FarPoint.Win.Spread
@@ -17,7 +18,7 @@ Namespace FarPoint.Win.Spread
                         sv.ColumnCount = used.LastColumn().ColumnNumber()
                         For Each xc In used.CellsUsed()
                             Dim c = sv.Cells(xc.Address.RowNumber - 1, xc.Address.ColumnNumber - 1)
-                            If xc.HasFormula Then c.Formula = xc.FormulaA1
+                            If xc.HasFormula Then c.Formula = xc.FormulaR1C1
                             Dim v = xc.Value
                             If v.IsBoolean Then
                                 c.Value = v.GetBoolean()
@@ -42,35 +43,42 @@ Namespace FarPoint.Win.Spread
         End Sub
 
         Public Sub Save(spread As FpSpread, fileName As String)
-            Using wb As New XLWorkbook()
-                Dim n = 0
-                For Each sv In spread.Sheets
-                    n += 1
-                    Dim ws = wb.Worksheets.Add(If(String.IsNullOrEmpty(sv.SheetName), "Sheet" & n, sv.SheetName))
-                    For Each c In sv.CellMap.Values
-                        Dim xc = ws.Cell(c.Row.Index + 1, c.Column.Index + 1)
-                        If Not String.IsNullOrEmpty(c.Formula) Then
-                            xc.FormulaA1 = c.Formula
-                        ElseIf c.Value IsNot Nothing Then
-                            xc.Value = XLCellValue.FromObject(c.Value)
-                        End If
-                        If c.RowSpan > 1 OrElse c.ColumnSpan > 1 Then ws.Range(c.Row.Index + 1, c.Column.Index + 1, c.Row.Index + c.RowSpan, c.Column.Index + c.ColumnSpan).Merge()
-                    Next
-                    For r = 0 To sv.RowCount - 1
-                        ws.Row(r + 1).Height = sv.Rows(r).Height * 72 / 96
-                        If Not sv.Rows(r).Visible Then ws.Row(r + 1).Hide()
-                    Next
-                    For c = 0 To sv.ColumnCount - 1
-                        ws.Column(c + 1).Width = sv.Columns(c).Width / 7
-                        If Not sv.Columns(c).Visible Then ws.Column(c + 1).Hide()
-                    Next
-                Next
-                If n = 0 Then wb.Worksheets.Add("Sheet1")
+            Using wb = ToWorkbook(spread.Sheets)
                 Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Create)
                     wb.SaveAs(fs)
                 End Using
             End Using
         End Sub
+
+        ' The sheets as a ClosedXML workbook, one worksheet each in their order (also read by SpreadPdf for the
+        ' values of formula cells).
+        Public Function ToWorkbook(sheets As IEnumerable(Of SheetView)) As XLWorkbook
+            Dim wb As New XLWorkbook()
+            Dim n = 0
+            For Each sv In sheets
+                n += 1
+                Dim ws = wb.Worksheets.Add(If(String.IsNullOrEmpty(sv.SheetName), "Sheet" & n, sv.SheetName))
+                For Each c In sv.CellMap.Values
+                    Dim xc = ws.Cell(c.Row.Index + 1, c.Column.Index + 1)
+                    If Not String.IsNullOrEmpty(c.Formula) Then
+                        xc.FormulaR1C1 = c.Formula
+                    ElseIf c.Value IsNot Nothing Then
+                        xc.Value = XLCellValue.FromObject(c.Value)
+                    End If
+                    If c.RowSpan > 1 OrElse c.ColumnSpan > 1 Then ws.Range(c.Row.Index + 1, c.Column.Index + 1, c.Row.Index + c.RowSpan, c.Column.Index + c.ColumnSpan).Merge()
+                Next
+                For r = 0 To sv.RowCount - 1
+                    ws.Row(r + 1).Height = sv.Rows(r).Height * 72 / 96
+                    If Not sv.Rows(r).Visible Then ws.Row(r + 1).Hide()
+                Next
+                For c = 0 To sv.ColumnCount - 1
+                    ws.Column(c + 1).Width = sv.Columns(c).Width / 7
+                    If Not sv.Columns(c).Visible Then ws.Column(c + 1).Hide()
+                Next
+            Next
+            If n = 0 Then wb.Worksheets.Add("Sheet1")
+            Return wb
+        End Function
 
     End Module
 

@@ -1,5 +1,6 @@
 ' Part of the FarPoint Spread stand-in: prints a sheet to a PDF file as a plain table of its texts with PDFsharp, in the
-' Japanese gothic of SpreadPdfFont, with the PdfSecurity passwords and permissions of its PrintInfo.
+' Japanese gothic of SpreadPdfFont, with the PdfSecurity passwords and permissions of its PrintInfo. A formula cell
+' prints its value, as ClosedXML computes it in the book of the sheet's spread.
 Imports PdfSharp.Drawing
 Imports PdfSharp.Fonts
 Imports PdfSharp.Pdf
@@ -14,8 +15,15 @@ Namespace FarPoint.Win.Spread
             If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New SpreadPdfFont()
             Dim font As New XFont(SpreadPdfFont.FaceName, 8)
             Dim info As PrintInfo = Nothing
+            Dim books As New Dictionary(Of IList(Of SheetView), ClosedXML.Excel.XLWorkbook)
             For Each sheet In sheets
                 Dim sheetInfo = sheet.PrintInfo
+                Dim ws As ClosedXML.Excel.IXLWorksheet = Nothing
+                If sheet.CellMap.Values.Any(Function(x) Not String.IsNullOrEmpty(x.Formula)) Then
+                    Dim book As IList(Of SheetView) = If(sheet.Owner IsNot Nothing AndAlso sheet.Owner.Contains(sheet), sheet.Owner, {sheet})
+                    If Not books.ContainsKey(book) Then books(book) = SpreadExcel.ToWorkbook(book)
+                    ws = books(book).Worksheet(book.IndexOf(sheet) + 1)
+                End If
                 If info Is Nothing Then info = sheetInfo
                 Dim page As PdfPage = Nothing
                 Dim gfx As XGraphics = Nothing
@@ -41,12 +49,17 @@ Namespace FarPoint.Win.Spread
                         If Not sheet.Columns(c).Visible Then Continue For
                         Dim w = sheet.Columns(c).Width * 72 / 96 * zoom
                         If sheetInfo.ShowGrid Then gfx.DrawRectangle(XPens.LightGray, x, y, w, h)
-                        gfx.DrawString(sheet.Cells(r, c).Text, font, XBrushes.Black, New XRect(x + 1, y, Math.Max(w - 2, 1), h), XStringFormats.CenterLeft)
+                        Dim cell = sheet.Cells(r, c)
+                        Dim text = If(ws IsNot Nothing AndAlso Not String.IsNullOrEmpty(cell.Formula), ws.Cell(r + 1, c + 1).Value.ToString(), cell.Text)
+                        gfx.DrawString(text, font, XBrushes.Black, New XRect(x + 1, y, Math.Max(w - 2, 1), h), XStringFormats.CenterLeft)
                         x += w
                     Next
                     y += h
                 Next
                 If gfx IsNot Nothing Then gfx.Dispose()
+            Next
+            For Each wb In books.Values
+                wb.Dispose()
             Next
             If doc.PageCount = 0 Then doc.AddPage()
             If info IsNot Nothing AndAlso info.PdfSecurity IsNot Nothing Then

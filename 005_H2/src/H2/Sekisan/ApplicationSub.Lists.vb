@@ -55,9 +55,10 @@ Namespace H2.Sekisan
                                                      .TableName_地区コード = sd.PrmGet(prm, "地区コード"),
                                                      .TableName_単価区分_文字 = sd.PrmGet(prm, "単価区分")}
                     Integer.TryParse(sd.PrmGet(prm, "年月"), n.TableName_年月)
-                    n.TableName_単価区分_県_地区コード = n.TableName_単価区分_文字 & n.TableName_地区コード
+                    ' The region code as 006's region picker gives it (its IDs), by which 004 names an orderer's regions.
+                    n.TableName_単価区分_県_地区コード = n.TableName_地区コード
                     n.権限 = kisoTan.Any(Function(code) code IsNot Nothing AndAlso code.Length = 13 AndAlso
-                                           (code = "9999999999999" OrElse code.Substring(6) = n.TableName_単価区分_県_地区コード))
+                                           (code = "9999999999999" OrElse code.Substring(6) = n.TableName_単価区分_文字 & n.TableName_地区コード))
                     lstTankaName.Add(n)
                 Next
             End If

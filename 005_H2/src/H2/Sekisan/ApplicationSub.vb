@@ -231,34 +231,44 @@ Namespace H2.Sekisan
                 Dim access As New SkClasses.Common.Access
                 Dim csSys As String = access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", sysMdb, mdw, Global_Const.CT_SYS_TBL.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
                 _dsSys = ReadLinkFiles(csSys)
-                Dim files As New Dictionary(Of String, String)
-                For Each r As DataSet_Sys.S000Row In _dsSys.S000
-                    If r.IsA000_リンクテーブル名Null OrElse r.IsA011_ファイル_MDBNull Then Continue For
-                    files(r.A000_リンクテーブル名) = r.A011_ファイル_MDB
-                Next
-
-                Dim cs = Function(tbl As Global_Const_TableTaiouhyou) As String
-                             Dim file As String = Nothing
-                             If Not files.TryGetValue(tbl.KIJUN_TABLE, file) Then Return ""
-                             Return access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", file, mdw, tbl.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
-                         End Function
-                Global_Variable.CS_Sekkeisyo = cs(Global_Const.CT_SEKKEISYO_TBL)
-                Global_Variable.CS_Sagyo = cs(Global_Const.CT_SAGYO_TBL)
-                Global_Variable.CS_Hyoujyun = cs(Global_Const.CT_HYOUJYUN_TBL)
-                Global_Variable.CS_User = cs(Global_Const.CT_USER_TBL)
-                Global_Variable.CS_User_KisoTanka = cs(Global_Const.CT_USER_KISOTANKA_TBL)
-                Global_Variable.CS_Gakusyu = cs(Global_Const.CT_GAKUSYU_TBL)
-                Global_Variable.CS_Sonota = cs(Global_Const.CT_SONOTA_TBL)
-                Dim sekkeisyoFile As String = Nothing
-                If files.TryGetValue(Global_Const.CT_SEKKEISYO_TBL.KIJUN_TABLE, sekkeisyoFile) Then
-                    Global_Variable.Sekkeisyo_FilesPath = IO.Path.GetDirectoryName(sekkeisyoFile)
-                End If
+                Set_ConnectionStrings(_dsSys, mdw)
                 Return True
             Catch ex As Exception
                 StartupMessage = ex.Message
                 Return False
             End Try
         End Function
+
+        ''' <summary>
+        ''' The variable stage's connection strings (CS_*) from S000: each Global_Const.CT_*_TBL names its link table
+        ''' (KIJUN_TABLE), whose database file S000 gives, opened with the table's password; "" when S000 names none.
+        ''' </summary>
+        Public Shared Sub Set_ConnectionStrings(ByVal dsSys As DataSet_Sys, ByVal mdw As String)
+            Dim access As New SkClasses.Common.Access
+            Dim files As New Dictionary(Of String, String)
+            For Each r As DataSet_Sys.S000Row In dsSys.S000
+                If r.IsA000_リンクテーブル名Null OrElse r.IsA011_ファイル_MDBNull Then Continue For
+                files(r.A000_リンクテーブル名) = r.A011_ファイル_MDB
+            Next
+
+            ' The CT_*_TBL constants return part 003's holder type (H2Classes.Model's class only derives from it).
+            Dim cs = Function(tbl As Global.DORVEVIA.Maintenance.Global_Const_TableTaiouhyou) As String
+                         Dim file As String = Nothing
+                         If Not files.TryGetValue(tbl.KIJUN_TABLE, file) Then Return ""
+                         Return access.Get_ConnectionString("Microsoft.ACE.OLEDB.12.0", file, mdw, tbl.PASSWORD, "CTﾕｰｻﾞｰ", "<WORKGROUP_PASSWORD>")
+                     End Function
+            Global_Variable.CS_Sekkeisyo = cs(Global_Const.CT_SEKKEISYO_TBL)
+            Global_Variable.CS_Sagyo = cs(Global_Const.CT_SAGYO_TBL)
+            Global_Variable.CS_Hyoujyun = cs(Global_Const.CT_HYOUJYUN_TBL)
+            Global_Variable.CS_User = cs(Global_Const.CT_USER_TBL)
+            Global_Variable.CS_User_KisoTanka = cs(Global_Const.CT_USER_KISOTANKA_TBL)
+            Global_Variable.CS_Gakusyu = cs(Global_Const.CT_GAKUSYU_TBL)
+            Global_Variable.CS_Sonota = cs(Global_Const.CT_SONOTA_TBL)
+            Dim sekkeisyoFile As String = Nothing
+            If files.TryGetValue(Global_Const.CT_SEKKEISYO_TBL.KIJUN_TABLE, sekkeisyoFile) Then
+                Global_Variable.Sekkeisyo_FilesPath = IO.Path.GetDirectoryName(sekkeisyoFile)
+            End If
+        End Sub
 
         ''' <summary>The system data set read by the variable stage; Nothing until it ran.</summary>
         Private _dsSys As DataSet_Sys

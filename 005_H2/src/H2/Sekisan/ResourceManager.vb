@@ -42,10 +42,6 @@ Namespace H2.Sekisan
                         Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.SplashScreen_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
                     Case "startup_menu_13"
                         Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.StartUp_Menu_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
-                    Case "close_17", "mainte_17", "mypage_17", "sekisan_17", "splashscreen_17", "startup_menu_17",
-                         "close_19", "mainte_19", "mypage_19", "sekisan_19", "splashscreen_19", "startup_menu_19"
-                        ' Program kinds 17 and 19 have their placeholders beside those of 13.
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Bitmap(strResourceName).GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
 
                     Case Else
                         ' The name is passed on with its original casing.

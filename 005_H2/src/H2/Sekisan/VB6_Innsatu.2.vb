@@ -211,6 +211,8 @@ Partial Public Class VB6_Innsatu
     ''' 条件 or 明細一覧 is not blank. Returns False on blank input, no match, or any exception.
     ''' </summary>
     Public Function kaishi_条件及び登録単価チェック(ByRef dicPrm As Dictionary(Of String, Object)) As Boolean
+        ' Innsatu_ViewModel reads the Application's properties when made: one is made on a host's first call.
+        ApplicationSub.VB6_Application_Create()
         Dim ret As Boolean = False
         Dim strPdf明細 As String
         Dim strメモリ明細 As String

@@ -24,6 +24,9 @@ Namespace H2.Sekisan
             ''  {MODE=[クリップボードから貼り付け],必須=[必須項目配列],可能=[可能項目配列]}
             ''************************************************************************************************
 
+            ' The PDF modes' view models and the Catch below read the Application's properties: one is made on a
+            ' host's first call, as the other entries do.
+            ApplicationSub.VB6_Application_Create()
             Dim bolReturn As Boolean = False
             If Not IsNothing(Global_Variable) Then
                 Global_Variable = TryCast(Windows.Application.Current.Properties("variable"), H2Classes.Model.Global_Variable)

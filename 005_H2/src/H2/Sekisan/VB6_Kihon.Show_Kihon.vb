@@ -10,8 +10,8 @@ Namespace H2.Sekisan
         ''' Getパラメータセンタ設定値優先. It reads "モード" and hands the call on:
         ''' Progress needs no start-up; every other mode runs the COM start-up (ApplicationSub), points the
         ''' connection at the host's data ("data", .tmp = design database), loads the design document
-        ''' ("sekkeisyono") when it changed, then: 新規 / 変更 / HK_Web起動 open 002's basic-settings window (centred
-        ''' on the host's window, 親Left/親Top/親Width/親Height), 基本情報取得, 単価取得_テーブル名指定 and
+        ''' ("sekkeisyono") when it changed and the mode reads it, then: 新規 / 変更 / HK_Web起動 open 002's
+        ''' basic-settings window (centred on the host's window, 親Left/親Top/親Width/親Height), 基本情報取得, 単価取得_テーブル名指定 and
         ''' パラメータセンタ設定値優先取得 return text in the dictionary, and the search modes
         ''' (Global_Const_マスター選択モード) go to 検索エンジン起動_初期化処理. Results and "errormessage" are
         ''' written into gdicPrm.
@@ -93,7 +93,8 @@ Namespace H2.Sekisan
 
         ''' <summary>
         ''' COM start-up for the modes that show windows or read data: shared state, program kind and mode of
-        ''' the host, its database ("data") and, when the design document or data path changed, the document.
+        ''' the host, its database ("data") and, for the modes that read it, the design document when it or the
+        ''' data path changed.
         ''' </summary>
         Private Function Kihon_Startup(ByRef gdicPrm As Dictionary(Of String, Object)) As Boolean
             Dim dic As New SkClasses.Common.Dictionary
@@ -131,6 +132,12 @@ Namespace H2.Sekisan
                 End If
             End If
 
+            ' Only the windows, 基本情報取得 and the search modes read the design document: the others answer without
+            ' one (Getパラメータセンタ設定値優先 passes no "sekkeisyono").
+            Select Case CStr(dic.ValueGet(gdicPrm, "モード", ""))
+                Case "パラメータセンタ設定値優先取得", "単価取得_テーブル名指定", "IN_JidouPrmHosyu"
+                    Return True
+            End Select
             If _vm_T030_設計書 Is Nothing OrElse getBln設計書の切り替え(gdicPrm) = False Then
                 _設計書ID = CInt(dic.ValueGet(gdicPrm, "sekkeisyono", 0))
                 _前回DataPath = strData

@@ -154,6 +154,8 @@ Namespace H2.Sekisan
                 ' Beep is the only sign of failure the user gets, because the exception is not
                 ' rethrown.
                 Beep()
+                ' The log is kept in the Application's properties: one is made on a host's first call.
+                ApplicationSub.VB6_Application_Create()
                 Dim logh = TryCast(System.Windows.Application.Current.Properties("filelog"), SkClasses.Common.SkLog.SKFileLog)
                 If logh IsNot Nothing Then
                     Call logh.Append(ex.ToString(), System.Diagnostics.EventLogEntryType.Error)
@@ -216,6 +218,8 @@ Namespace H2.Sekisan
                 End If
             Catch ex As Exception
                 Beep()
+                ' The log is kept in the Application's properties: one is made on a host's first call.
+                ApplicationSub.VB6_Application_Create()
                 Dim logh = TryCast(System.Windows.Application.Current.Properties("filelog"), SkClasses.Common.SkLog.SKFileLog)
                 If logh IsNot Nothing Then
                     Call logh.Append(ex.ToString(), System.Diagnostics.EventLogEntryType.Error)
@@ -291,6 +295,8 @@ Namespace H2.Sekisan
                 End If
             Catch ex As Exception
                 Beep()
+                ' The log is kept in the Application's properties: one is made on a host's first call.
+                ApplicationSub.VB6_Application_Create()
                 Dim logh = TryCast(System.Windows.Application.Current.Properties("filelog"), SkClasses.Common.SkLog.SKFileLog)
                 If logh IsNot Nothing Then
                     Call logh.Append(ex.ToString(), System.Diagnostics.EventLogEntryType.Error)
