@@ -153,14 +153,19 @@ Namespace H2Classes.Model
             Return dic
         End Function
 
+        ''' <summary>The 基準テーブル of the basic prices of the reference rank (基準優先順 1-20, else rank 1).</summary>
+        Public Function get基準_TankaKijyunTable() As String
+            Dim rank As Integer
+            If Not Integer.TryParse(基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
+            Return CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+        End Function
+
         ''' <summary>
         ''' The unit-price kind (単価種類No) of the unit-price table of the reference rank (基準優先順, else rank 1) in the list of
         ''' unit-price names; 0 when the rank names no table in the list. 002's and 004's region pickers list that kind's regions.
         ''' </summary>
         Public Function get基準_単価種類No() As Integer
-            Dim rank As Integer
-            If Not Integer.TryParse(基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
-            Dim table As String = CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+            Dim table As String = get基準_TankaKijyunTable()
             Dim hit As Row_TankaName = New H2Classes.ViewModel.ViewModel_Tanka()._lstTankaName.FirstOrDefault(Function(n) Not String.IsNullOrEmpty(table) AndAlso n.TankaKijyunTable = table)
             Return If(hit Is Nothing, 0, hit.TankaSyuruiNo)
         End Function
@@ -171,9 +176,7 @@ Namespace H2Classes.Model
         ''' else the newest before it, else the newest. "" when the rank names no table in the list.
         ''' </summary>
         Public Function get基準_採用単価区分(ByVal int単価適用日 As Integer) As String
-            Dim rank As Integer
-            If Not Integer.TryParse(基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
-            Dim table As String = CStr(CallByName(Me, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+            Dim table As String = get基準_TankaKijyunTable()
             If String.IsNullOrEmpty(table) Then Return ""
             Dim lst = New H2Classes.ViewModel.ViewModel_Tanka()._lstTankaName.Where(Function(n) n.TankaKijyunTable = table).ToList()
             Dim hit As Row_TankaName = lst.FirstOrDefault(Function(n) n.TableName_年月 = int単価適用日)

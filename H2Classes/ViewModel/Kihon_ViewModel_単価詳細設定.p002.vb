@@ -50,9 +50,7 @@ Namespace H2Classes.ViewModel
             If String.IsNullOrEmpty(strKeyWord_発注者) OrElse int単価適用日 <= 0 Then Return False
             Dim names As List(Of Row_TankaName) = Tanka()._lstTankaName
             For Each p In 単価パターン一覧().Where(Function(r) r.KeyWord = strKeyWord_発注者)
-                Dim rank As Integer
-                If Not Integer.TryParse(p.基準優先順, rank) OrElse rank < 1 OrElse rank > 20 Then rank = 1
-                Dim table As String = CStr(CallByName(p, "Kiso" & rank.ToString("00") & "TankaKijyunTable", CallType.Get))
+                Dim table As String = p.get基準_TankaKijyunTable()
                 If names.Any(Function(n) n.TankaKijyunTable = table AndAlso n.TableName_年月 = int単価適用日 AndAlso
                                              (String.IsNullOrEmpty(str単価区分ID) OrElse n.TableName_地区コード = str単価区分ID)) Then
                     単価パターン適用(p, clt単価詳細設定_基礎, clt単価詳細設定_損料, dat歩掛年月日)
