@@ -17,7 +17,9 @@ Partial Public Class h2_innsatu_ExecelOutPut
     ''' Builds every sheet of the output book in FpSpread1: the cover books as they are, and for each report its
     ''' template (FpSpread2) once per page, filled page by page by dispPage, with a page break after every page and
     ''' the print range of the sheet. For the special form 発注者エクセルに上書き the client's workbook is asked for and
-    ''' written into instead of the template; a cancelled choice leaves gintEsc = 2, which ends Kaishi.
+    ''' written into instead of the template; a cancelled choice leaves gintEsc = 2, which ends Kaishi. In split-site
+    ''' output a 点在 report gets a sheet per site n, "<テンプレート名>【工事n】" as Innsatu_View_Excel names it, from that
+    ''' site's items (点在PageKomoku); its cover books, one per site in d's order, are named so too.
     ''' </summary>
     Private Sub dispPage_All()
         Try
@@ -39,7 +41,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
                 Dim intNo As Integer = _H2_Insatu_ViewModel1.TemplateNoOfFile(strFile, True, _パターンID, _dic帳票, _lstTemplateProperty)
                 For Each sv As SheetView In spCover.Sheets.Cast(Of SheetView).ToList
                     spCover.Sheets.Remove(sv)
-                    AddOutputSheet(sv, If(intNo >= 0, _lstTemplateProperty(intNo).テンプレート名, sv.SheetName), intNo)
+                    AddOutputSheet(sv, If(intNo >= 0, _lstTemplateProperty(intNo).テンプレート名 & If(点在工事数(_lstTemplateProperty(intNo)) > 0, "【工事" & (_dicSheetTemplateNo.Values.Where(Function(v) v = intNo).Count + 1) & "】", ""), sv.SheetName), intNo)
                 Next
                 spCover.Dispose()
             Next
@@ -51,72 +53,77 @@ Partial Public Class h2_innsatu_ExecelOutPut
                 If intNo < 0 Then Continue For
                 Dim recTemplateProperty As TemplateProperty = _lstTemplateProperty(intNo)
 
-                Dim dicPageKomoku As Dictionary(Of Integer, String) = _H2_Insatu_ViewModel1.dicPageKomokuAll_get(_dicPageKomokuAll, recTemplateProperty.テンプレートID, New Dictionary(Of Integer, String))
-                If dicPageKomoku.Count = 0 Then Continue For
+                Dim int工事数 As Integer = 点在工事数(recTemplateProperty)
+                ' d lists a 点在 report's book once per site: it is built, for every site, at the first of them.
+                If int工事数 > 0 AndAlso _dicSheetTemplateNo.ContainsValue(intNo) Then Continue For
+                For intSite As Integer = If(int工事数 > 0, 1, 0) To int工事数
+                    Dim dicPageKomoku As Dictionary(Of Integer, String) = If(intSite > 0, 点在PageKomoku(intSite, recTemplateProperty.テンプレートID), _H2_Insatu_ViewModel1.dicPageKomokuAll_get(_dicPageKomokuAll, recTemplateProperty.テンプレートID, New Dictionary(Of Integer, String)))
+                    If dicPageKomoku.Count = 0 Then Continue For
 
-                FpSpread2.OpenExcel(strFile)
-                If FpSpread2.Sheets.Count = 0 Then Continue For
+                    FpSpread2.OpenExcel(strFile)
+                    If FpSpread2.Sheets.Count = 0 Then Continue For
 
-                Dim str読込Path As String = ""
-                Dim mySheetView As SheetView
-                If clsCalc.PrmGet(recTemplateProperty.定義情報, "特殊な様式").Trim = "発注者エクセルに上書き" Then
-                    '発注者から与えられたエクセルに書き込む
-                    If Not File指定読込("発注者エクセルに上書き", _str発注者エクセルに上書きPath, str読込Path, "発注者の内訳書エクセルを指定してください") Then Exit Sub
-                    _str発注者エクセルに上書きPath = str読込Path
-                    _str特殊な様式 = "発注者エクセルに上書き"
-                    Dim spClient As New FpSpread
-                    spClient.OpenExcel(str読込Path)
-                    If spClient.Sheets.Count = 0 Then Continue For
-                    mySheetView = spClient.Sheets(0)
-                    spClient.Sheets.Remove(mySheetView)
-                    spClient.Dispose()
-                Else
-                    mySheetView = CopySheet(FpSpread2.Sheets(0))
-                End If
-                AddOutputSheet(mySheetView, recTemplateProperty.テンプレート名, intNo)
-                Dim intTabindex As Integer = FpSpread1.Sheets.IndexOf(mySheetView)
-
-                Dim intPage数 As Integer = dicPageKomoku.Count
-                Dim lstPageStart As New List(Of Integer)
-                Dim intLastRow As Integer = 0
-                For Each intPageNo As Integer In dicPageKomoku.Keys
-                    Dim intSrcStart As Integer
-                    Dim intSrcEnd As Integer
-                    Dim intDstStart As Integer
-                    If Not PageBlock(recTemplateProperty, intPageNo, intPage数, intSrcStart, intSrcEnd, intDstStart) Then Continue For
-                    If str読込Path = "" AndAlso intDstStart <> intSrcStart Then
-                        CopyRows(FpSpread2.Sheets(0), mySheetView, intSrcStart, intSrcEnd, intDstStart)
+                    Dim str読込Path As String = ""
+                    Dim mySheetView As SheetView
+                    If clsCalc.PrmGet(recTemplateProperty.定義情報, "特殊な様式").Trim = "発注者エクセルに上書き" Then
+                        '発注者から与えられたエクセルに書き込む
+                        If Not File指定読込("発注者エクセルに上書き", _str発注者エクセルに上書きPath, str読込Path, "発注者の内訳書エクセルを指定してください") Then Exit Sub
+                        _str発注者エクセルに上書きPath = str読込Path
+                        _str特殊な様式 = "発注者エクセルに上書き"
+                        Dim spClient As New FpSpread
+                        spClient.OpenExcel(str読込Path)
+                        If spClient.Sheets.Count = 0 Then Continue For
+                        mySheetView = spClient.Sheets(0)
+                        spClient.Sheets.Remove(mySheetView)
+                        spClient.Dispose()
+                    Else
+                        mySheetView = CopySheet(FpSpread2.Sheets(0))
                     End If
-                    lstPageStart.Add(intDstStart)
-                    intLastRow = Math.Max(intLastRow, intDstStart + intSrcEnd - intSrcStart)
-                Next
+                    AddOutputSheet(mySheetView, recTemplateProperty.テンプレート名 & If(intSite > 0, "【工事" & intSite & "】", ""), intNo)
+                    Dim intTabindex As Integer = FpSpread1.Sheets.IndexOf(mySheetView)
 
-                Dim dic合計対象セル As New Dictionary(Of String, String)
-                Dim Data(Math.Max(mySheetView.RowCount, intLastRow + 1), Math.Max(mySheetView.ColumnCount, 1)) As String
-                For Each intPageNo As Integer In dicPageKomoku.Keys
-                    If Not dispPage(intPageNo, intPage数, intTabindex, dicPageKomoku(intPageNo), recTemplateProperty, "", New Dictionary(Of Integer, Double), intPage数,
-                                    recTemplateProperty.テンプレート名, dicPageKomoku, dic合計対象セル, Data, bln偶数ページ挿入_する_２頁ごとの改頁, 0, str読込Path) Then
-                        If H2_Insatu.gintEsc = 2 Then Exit Sub
+                    Dim intPage数 As Integer = dicPageKomoku.Count
+                    Dim lstPageStart As New List(Of Integer)
+                    Dim intLastRow As Integer = 0
+                    For Each intPageNo As Integer In dicPageKomoku.Keys
+                        Dim intSrcStart As Integer
+                        Dim intSrcEnd As Integer
+                        Dim intDstStart As Integer
+                        If Not PageBlock(recTemplateProperty, intPageNo, intPage数, intSrcStart, intSrcEnd, intDstStart) Then Continue For
+                        If str読込Path = "" AndAlso intDstStart <> intSrcStart Then
+                            CopyRows(FpSpread2.Sheets(0), mySheetView, intSrcStart, intSrcEnd, intDstStart)
+                        End If
+                        lstPageStart.Add(intDstStart)
+                        intLastRow = Math.Max(intLastRow, intDstStart + intSrcEnd - intSrcStart)
+                    Next
+
+                    Dim dic合計対象セル As New Dictionary(Of String, String)
+                    Dim Data(Math.Max(mySheetView.RowCount, intLastRow + 1), Math.Max(mySheetView.ColumnCount, 1)) As String
+                    For Each intPageNo As Integer In dicPageKomoku.Keys
+                        If Not dispPage(intPageNo, intPage数, intTabindex, dicPageKomoku(intPageNo), recTemplateProperty, "", New Dictionary(Of Integer, Double), intPage数,
+                                        recTemplateProperty.テンプレート名, dicPageKomoku, dic合計対象セル, Data, bln偶数ページ挿入_する_２頁ごとの改頁, 0, str読込Path) Then
+                            If H2_Insatu.gintEsc = 2 Then Exit Sub
+                        End If
+                    Next
+
+                    '改ページ（各ページの先頭行）
+                    lstPageStart.Sort()
+                    For i As Integer = 1 To lstPageStart.Count - 1
+                        CheckAndSetRowPageBreak(mySheetView, lstPageStart(i))
+                    Next
+
+                    '印刷範囲
+                    Dim intColEnd As Integer = mySheetView.ColumnCount
+                    Dim strCol As String = ""
+                    If Not String.IsNullOrWhiteSpace(recTemplateProperty.Excel出力列) AndAlso recTemplateProperty.Excel出力列.Contains(":") Then
+                        strCol = Split(recTemplateProperty.Excel出力列, ":")(1)
+                    Else
+                        Dim strRow As String = ""
+                        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲1 & ":", ":")(1), strCol, strRow)
                     End If
+                    If ColumnNumber(strCol) > 0 Then intColEnd = ColumnNumber(strCol)
+                    _Innsatu_ViewModel.Excel_Printer_余白_高速化(_dic定数, mySheetView, bln偶数ページ挿入_する_２頁ごとの改頁, 1, intColEnd, 1, Math.Max(intLastRow + 1, mySheetView.RowCount))
                 Next
-
-                '改ページ（各ページの先頭行）
-                lstPageStart.Sort()
-                For i As Integer = 1 To lstPageStart.Count - 1
-                    CheckAndSetRowPageBreak(mySheetView, lstPageStart(i))
-                Next
-
-                '印刷範囲
-                Dim intColEnd As Integer = mySheetView.ColumnCount
-                Dim strCol As String = ""
-                If Not String.IsNullOrWhiteSpace(recTemplateProperty.Excel出力列) AndAlso recTemplateProperty.Excel出力列.Contains(":") Then
-                    strCol = Split(recTemplateProperty.Excel出力列, ":")(1)
-                Else
-                    Dim strRow As String = ""
-                    _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲1 & ":", ":")(1), strCol, strRow)
-                End If
-                If ColumnNumber(strCol) > 0 Then intColEnd = ColumnNumber(strCol)
-                _Innsatu_ViewModel.Excel_Printer_余白_高速化(_dic定数, mySheetView, bln偶数ページ挿入_する_２頁ごとの改頁, 1, intColEnd, 1, Math.Max(intLastRow + 1, mySheetView.RowCount))
             Next
 
             SplitExcel改ページ制限超過Sheet()
@@ -126,6 +133,33 @@ Partial Public Class h2_innsatu_ExecelOutPut
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Sites a 点在 report (工事の点在=点在) is built for in split-site output: d's passes 1 to 点在設計番号, the last
+    ''' of which it leaves in _dic定数; 0 for any other report or output.
+    ''' </summary>
+    Private Function 点在工事数(recTemplateProperty As TemplateProperty) As Integer
+        Dim clsDic As New SkClasses.Common.Dictionary
+        If New SkClasses.Common.SkStringMath.SkStringData().PrmGet(recTemplateProperty.定義情報, "工事の点在") <> "点在" OrElse Not IsNumeric(clsDic.ValueGet(_dic定数, "点在設計番号", "")) Then Return 0
+        Return CInt(clsDic.ValueGet(_dic定数, "点在設計番号", ""))
+    End Function
+
+    ''' <summary>
+    ''' Page items of a 点在 report for site intSite, which d keeps in _dicPageKomokuAll_点在高速化用 under
+    ''' "<site>_<テンプレートID>". When d moved them to its work folder (gblnDicKoumoku退避F; the entry then holds only
+    ''' blank items) they are read back from "<site>_<テンプレートID>.txt" there, records "page,items[ページ区切]".
+    ''' </summary>
+    Private Function 点在PageKomoku(intSite As Integer, strTemplateID As String) As Dictionary(Of Integer, String)
+        Dim strKey As String = intSite & "_" & strTemplateID
+        Dim dicPageKomoku As Dictionary(Of Integer, String) = _H2_Insatu_ViewModel1.dicPageKomokuAll_get(_dicPageKomokuAll_点在高速化用, strKey, New Dictionary(Of Integer, String))
+        If _H2_Insatu_ViewModel1.dicPageKomokuAll_get(_dicPageKomokuAll_点在高速化用, strKey, New Dictionary(Of Integer, Object)).Count = 0 Then Return dicPageKomoku
+        Dim strText As String = ""
+        Call New SkClasses.Common.SkFile.SkFile().Textfile_Input(System.IO.Path.Combine(_strTemplateExcelFileWorkPath, strKey & ".txt"), strText)
+        For Each strRecord As String In Split(strText, "[ページ区切]" & vbCrLf)
+            If strRecord.Contains(",") Then dicPageKomoku(CInt(Split(strRecord, ",")(0))) = strRecord.Substring(strRecord.IndexOf(",") + 1)
+        Next
+        Return dicPageKomoku
+    End Function
 
     ''' <summary>
     ''' Rows of one page: the template rows it is copied from (0-based, first and last) and the row it starts at in

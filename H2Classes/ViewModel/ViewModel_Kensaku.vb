@@ -536,11 +536,11 @@ Namespace H2Classes.ViewModel
             Return ret
         End Function
 
-        ''' <summary>As lst検索対象_to_lstKensakuTaisyoMeisai, with 階層名 taken from dic階層All by each line's 階層No.</summary>
+        ''' <summary>As lst検索対象_to_lstKensakuTaisyoMeisai, with 階層名, where a line has none, taken from dic階層All by its 階層No.</summary>
         Public Function lst検索対象_to_lstKensakuTaisyoMeisai_階層変換対応版(ByVal lst As List(Of 検索対象), ByVal dic階層All As Dictionary(Of Integer, String)) As List(Of KensakuTaisyoMeisai_Model)
             Dim ret = lst検索対象_to_lstKensakuTaisyoMeisai(lst)
             For i = 0 To ret.Count - 1
-                If dic階層All IsNot Nothing AndAlso dic階層All.ContainsKey(lst(i).階層No) Then ret(i).階層名 = dic階層All(lst(i).階層No)
+                If String.IsNullOrEmpty(ret(i).階層名) AndAlso dic階層All IsNot Nothing AndAlso dic階層All.ContainsKey(lst(i).階層No) Then ret(i).階層名 = dic階層All(lst(i).階層No)
             Next
             Return ret
         End Function
@@ -589,8 +589,8 @@ Namespace H2Classes.ViewModel
         End Function
 
         ''' <summary>
-        ''' 名称・規格 (A011) and unit (A014) of a detail from its parameters (M900: 名称_規格, "[:]" between name and spec, and
-        ''' 単位) as Kiniri's 候補読込 takes them, where M900 holds them; 名称 and 単位 follow them. A freshly built list
+        ''' 名称・規格 (A011), unit (A014) and hierarchy name (階層名) of a detail from its parameters (M900: 名称_規格, "[:]"
+        ''' between name and spec, 単位 and 階層) as Kiniri's 候補読込 takes them, where M900 holds them; 名称 and 単位 follow them. A freshly built list
         ''' (ViewModel_マスター検索.DataSetRow_To_KensakuTaisyoMeisai_Model) and its read-back both take them here.
         ''' </summary>
         Public Shared Sub M900名称単位(ByVal m As KensakuTaisyoMeisai_Model)
@@ -599,6 +599,7 @@ Namespace H2Classes.ViewModel
             If str名称規格 <> "" Then m.A011 = sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf))
             Dim str単位 As String = sk.PrmGet(m.M900, "単位")
             If str単位 <> "" Then m.A014 = str単位
+            If sk.PrmGet(m.M900, "階層") <> "" Then m.階層名 = sk.PrmGet(m.M900, "階層")
             m.名称 = m.A011 : m.単位 = m.A014
         End Sub
 

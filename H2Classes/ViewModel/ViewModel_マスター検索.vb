@@ -17,7 +17,7 @@ Namespace H2Classes.ViewModel
 
         ''' <summary>
         ''' A master row as a search entry: every column whose name starts with an entry field name (A001_…, L002_…,
-        ''' M900_…) fills that field; name and spec (A011), unit (A014), 名称 and 単位 are taken from M900 where it holds
+        ''' M900_…) fills that field; name and spec (A011), unit (A014), 名称, 単位 and 階層名 are taken from M900 where it holds
         ''' them, as the read-back of the kept text takes them (ViewModel_Kensaku.M900名称単位).
         ''' </summary>
         Public Overridable Function DataSetRow_To_KensakuTaisyoMeisai_Model(ByVal row As DataRow) As KensakuTaisyoMeisai_Model

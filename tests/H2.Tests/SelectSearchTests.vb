@@ -13,13 +13,13 @@ Imports Xunit
 ''' </summary>
 Public Class SelectSearchTests
 
-    ''' <summary>A small 基礎単価 master text: three T116 details written line by line as the list writes them; gives the freshly built details.</summary>
+    ''' <summary>A small 基礎単価 master text: three T116 details written line by line as the list writes them, and their hierarchy names as the list writes its "_dic階層" file; gives the freshly built details.</summary>
     Private Shared Function マスターテキスト作成(ByVal txt As String) As List(Of KensakuTaisyoMeisai_Model)
         Dim ds As New DataSet_Hyoujyun
         Dim details = {
-            ({"D0100010", "コード=B3K00007;名称_規格=生コンクリート[:]18-8-40 高炉;単位=m3;一覧定義名=生コン,舗装"}),
-            ({"D0100020", "コード=B3K00008;名称_規格=生コンクリート[:]21-8-40 高炉;単位=m3"}),
-            ({"D0100030", "コード=B3K00009;名称_規格=生コンクリート[:]18-8-40 高炉;単位=t;一覧定義名=舗装"})}
+            ({"D0100010", "コード=B3K00007;名称_規格=生コンクリート[:]18-8-40 高炉;単位=m3;一覧定義名=生コン,舗装;階層=生コン"}),
+            ({"D0100020", "コード=B3K00008;名称_規格=生コンクリート[:]21-8-40 高炉;単位=m3;階層=生コン"}),
+            ({"D0100030", "コード=B3K00009;名称_規格=生コンクリート[:]18-8-40 高炉;単位=t;一覧定義名=舗装;階層=舗装"})}
         Dim i As Integer = 0
         For Each d In details
             i += 1
@@ -48,13 +48,15 @@ Public Class SelectSearchTests
                 vmKensaku.テキストファイル_行書出し(sw, mdlKensaku, "D", dic階層All, intKaisouCount)
             Next
         End Using
+        File.WriteAllLines(txt.Replace(".txt", "") & "_dic階層.txt", dic階層All.Select(Function(k) k.Value & vbTab & k.Key.Substring(k.Key.IndexOf("_") + 1)), System.Text.Encoding.GetEncoding("shift_jis"))
         Return fresh
     End Function
 
     ''' <summary>
     ''' The master text is kept for the next run: the list keeps the file only when its first line splits into 11 tab
     ''' fields (Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版; else it deletes and rebuilds it) and reads it back
-    ''' with the names and units the freshly built details have (both from their parameters), which the hierarchy view shows.
+    ''' with the names, units and hierarchy names the freshly built details have (all from their parameters), which the
+    ''' hierarchy view shows; a list definition's condition with 階層= finds the details under that hierarchy in both.
     ''' A keyword search finds the master's rows its words and unit name, though the caller hands the engine no
     ''' candidates: the engine takes the details the list read from the master text. The rows become result rows
     ''' that carry the detail's ID (what the chosen row hands back), name and spec, unit and code. A search by list
@@ -70,8 +72,12 @@ Public Class SelectSearchTests
             Assert.Equal(11, Split(File.ReadLines(txt, System.Text.Encoding.GetEncoding("shift_jis")).First, vbTab).Length)
             Dim lst検索対象 As New List(Of 検索対象)
             Call New ViewModel_Kensaku().テキストファイル_To_KensakuTaisyoMeisai_Model(txt, lst検索対象, "T116_基礎単価_明細")
-            Dim 名称単位 = Function(m As KensakuTaisyoMeisai_Model) String.Join("|", m.A010, m.A011, m.A014, m.名称, m.単位)
+            Dim 名称単位 = Function(m As KensakuTaisyoMeisai_Model) String.Join("|", m.A010, m.A011, m.A014, m.名称, m.単位, m.階層名)
             Assert.Equal(fresh.Select(名称単位).ToArray, lst検索対象.Select(名称単位).ToArray)
+            Dim vm As New ViewModel_Kensaku
+            For Each lst In {vm.lstKensakuTaisyoMeisai_to_lst検索対象(fresh), lst検索対象}
+                Assert.Equal({"D0100010", "D0100020"}, vm.一覧定義検索実行(lst, "キーワード=生コンクリート;階層=生コン", "", "", "", Nothing, DirectCast(store("T116_基礎単価_明細_dic階層"), Dictionary(Of Integer, String))).Select(Function(m) m.A010).ToArray)
+            Next
             ' A detail of the hierarchy view (Select_ViewModel_Data_基礎単価.addlstMeisai): its ID, name and unit, under its parent.
             Dim tree = New ViewModel_マスター検索_基礎単価().KensakuTaisyoMeisai_Model_To_Row_Select_検索結果(fresh(1))
             Assert.Equal({"D0100020", "生コンクリート" & vbCrLf & "21-8-40 高炉", "m3", "10"}, {tree.ID, tree.Name, tree.単位, tree.Kaisou_ParentID})
@@ -109,6 +115,7 @@ Public Class SelectSearchTests
         Finally
             ViewModel_Kensaku.検索対象保存先 = Nothing
             File.Delete(txt)
+            File.Delete(txt.Replace(".txt", "") & "_dic階層.txt")
         End Try
     End Sub
 
@@ -129,6 +136,7 @@ Public Class SelectSearchTests
             Assert.Empty(vm.二分探索による検索("B3K00099", lst検索対象, Nothing, Nothing, New Row_Select_検索キーワード))
         Finally
             File.Delete(txt)
+            File.Delete(txt.Replace(".txt", "") & "_dic階層.txt")
         End Try
     End Sub
 

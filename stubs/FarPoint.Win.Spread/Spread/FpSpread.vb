@@ -59,7 +59,12 @@ Namespace FarPoint.Win.Spread
         End Function
 
         Public Function SaveExcel(fileName As String, Optional flags As FarPoint.Excel.ExcelSaveFlags = Nothing) As Boolean
-            SpreadExcel.Save(Me, fileName)
+            Try
+                SpreadExcel.Save(Me, fileName)
+            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                ' A file that cannot be written (in use, read-only, folder missing): the IO error as the InnerException.
+                Throw New Exception(ex.Message, ex)
+            End Try
             Return True
         End Function
 

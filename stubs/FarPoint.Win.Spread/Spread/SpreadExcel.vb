@@ -6,6 +6,10 @@ Namespace FarPoint.Win.Spread
 
     Friend Module SpreadExcel
 
+        ' A lone row reference ("R[-2]", no C part) used as a value (next to an operator, or the whole formula), which
+        ' Excel reads at the formula cell's own column (implicit intersection); ClosedXML would read the row's first cell.
+        Private ReadOnly LoneRow As New Text.RegularExpressions.Regex("(?<=(^|[-+*/^&=<>])\s*)R(\[-?\d+\]|\d+)(?![\w\[(:!])|(?<![\w.!:\]])R(\[-?\d+\]|\d+)(?=\s*([-+*/^&=<>]|$))")
+
         Public Sub Open(spread As FpSpread, fileName As String)
             spread.Sheets.Clear()
             ' Through a stream, since ClosedXML refuses a file name with another extension than its own (the program's .xls).
@@ -61,7 +65,7 @@ Namespace FarPoint.Win.Spread
                 For Each c In sv.CellMap.Values
                     Dim xc = ws.Cell(c.Row.Index + 1, c.Column.Index + 1)
                     If Not String.IsNullOrEmpty(c.Formula) Then
-                        xc.FormulaR1C1 = c.Formula
+                        xc.FormulaR1C1 = LoneRow.Replace(c.Formula, "$0C")
                     ElseIf c.Value IsNot Nothing Then
                         xc.Value = XLCellValue.FromObject(c.Value)
                     End If

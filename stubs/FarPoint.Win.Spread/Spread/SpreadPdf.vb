@@ -73,7 +73,12 @@ Namespace FarPoint.Win.Spread
                 s.PermitExtractContent = (p And FarPoint.PDF.PdfPermissions.AllowCopy) <> 0
                 s.PermitAnnotations = (p And FarPoint.PDF.PdfPermissions.AllowAnnotations) <> 0
             End If
-            doc.Save(fileName)
+            Try
+                doc.Save(fileName)
+            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                ' A file that cannot be written (in use, read-only, folder missing): the IO error as the InnerException.
+                Throw New Exception(ex.Message, ex)
+            End Try
         End Sub
 
     End Module

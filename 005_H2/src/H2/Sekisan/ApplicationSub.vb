@@ -70,14 +70,7 @@ Namespace H2.Sekisan
         ''' </summary>
         Public Function Application_Startup_Global(ByVal properties As IDictionary) As Boolean
             Try
-                If TypeOf properties("eventlog") IsNot SKEventLog Then properties("eventlog") = New SKEventLog
-                If TypeOf properties("filelog") IsNot SKFileLog Then
-                    Dim filelog As New SKFileLog
-                    filelog.strLogFile = Global_Variable.GetLogFilePath()
-                    Dim folder = IO.Path.GetDirectoryName(filelog.strLogFile)
-                    If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
-                    properties("filelog") = filelog
-                End If
+                Set_Logs(properties)
                 If TypeOf properties("messagelog") IsNot SKMessageLog Then properties("messagelog") = New SKMessageLog
                 If TypeOf properties("variable") IsNot Global_Variable Then properties("variable") = New Global_Variable
                 ' The culture the windows format dates with ("ggyy年MM月" gives 平成31年04月): Japanese with its era calendar.
@@ -110,6 +103,20 @@ Namespace H2.Sekisan
             If System.Windows.Application.Current Is Nothing Then
                 Dim app As New System.Windows.Application()
                 app.ShutdownMode = System.Windows.ShutdownMode.OnExplicitShutdown
+            End If
+            ' The view models read the loggers when made (Innsatu_ViewModel's fields), and their Catch writes to them.
+            Set_Logs(Props)
+        End Sub
+
+        ''' <summary>The loggers ("eventlog", "filelog" into today's log file); entries already there are kept.</summary>
+        Public Shared Sub Set_Logs(ByVal properties As IDictionary)
+            If TypeOf properties("eventlog") IsNot SKEventLog Then properties("eventlog") = New SKEventLog
+            If TypeOf properties("filelog") IsNot SKFileLog Then
+                Dim filelog As New SKFileLog
+                filelog.strLogFile = Global_Variable.GetLogFilePath()
+                Dim folder = IO.Path.GetDirectoryName(filelog.strLogFile)
+                If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
+                properties("filelog") = filelog
             End If
         End Sub
 

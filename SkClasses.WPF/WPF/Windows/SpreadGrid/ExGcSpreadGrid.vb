@@ -42,7 +42,6 @@ Namespace SkClasses.WPF.Windows.SpreadGrid
                 .Add(copyRowMenuItem)
                 .Add(cutRowMenuItem)
                 .Add(pasteRowMenuItem)
-                .Add(New Separator)
                 .Add(insertRowMenuItem)
                 .Add(removeRowMenuItem)
             End With
