@@ -139,9 +139,9 @@ Partial Public Class h2_innsatu_ExecelOutPut
     ''' of which it leaves in _dic定数; 0 for any other report or output.
     ''' </summary>
     Private Function 点在工事数(recTemplateProperty As TemplateProperty) As Integer
-        Dim clsDic As New SkClasses.Common.Dictionary
-        If New SkClasses.Common.SkStringMath.SkStringData().PrmGet(recTemplateProperty.定義情報, "工事の点在") <> "点在" OrElse Not IsNumeric(clsDic.ValueGet(_dic定数, "点在設計番号", "")) Then Return 0
-        Return CInt(clsDic.ValueGet(_dic定数, "点在設計番号", ""))
+        Dim str点在設計番号 As String = New SkClasses.Common.Dictionary().ValueGet(_dic定数, "点在設計番号", "")
+        If New SkClasses.Common.SkStringMath.SkStringData().PrmGet(recTemplateProperty.定義情報, "工事の点在") <> "点在" OrElse Not IsNumeric(str点在設計番号) Then Return 0
+        Return CInt(str点在設計番号)
     End Function
 
     ''' <summary>

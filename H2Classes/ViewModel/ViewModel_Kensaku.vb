@@ -599,7 +599,8 @@ Namespace H2Classes.ViewModel
             If str名称規格 <> "" Then m.A011 = sk.KeywordHenkanToWord(str名称規格.Replace("[:]", vbCrLf))
             Dim str単位 As String = sk.PrmGet(m.M900, "単位")
             If str単位 <> "" Then m.A014 = str単位
-            If sk.PrmGet(m.M900, "階層") <> "" Then m.階層名 = sk.PrmGet(m.M900, "階層")
+            Dim str階層 As String = sk.PrmGet(m.M900, "階層")
+            If str階層 <> "" Then m.階層名 = str階層
             m.名称 = m.A011 : m.単位 = m.A014
         End Sub
 
