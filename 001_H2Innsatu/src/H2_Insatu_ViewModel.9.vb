@@ -578,6 +578,14 @@ Partial Public Class H2_Insatu_ViewModel
         End Try
     End Function
 
+    ''' <summary>The number form: the column letters as a number (A = 1) and the row as a number ("B3" gives 2 and 3).</summary>
+    Public Function ExcelColRowBunkatu(ByVal strZahyoMojiretu As String, ByRef intCol As Integer, ByRef intRow As Integer) As Boolean
+        Dim strCol As String = "", strRow As String = ""
+        ExcelColRowBunkatu = ExcelColRowBunkatu(strZahyoMojiretu, strCol, strRow)
+        intCol = New SkClasses.Common.SkExcel().ExcelColChrToNo(strCol)
+        intRow = Val(strRow)
+    End Function
+
 #End Region
 #End Region
 

@@ -177,12 +177,12 @@ Partial Public Class h2_innsatu_ExecelOutPut
         If String.IsNullOrWhiteSpace(str範囲) OrElse Not str範囲.Contains(":") Then Return False
         Dim intRowS As Integer = 0
         Dim intRowE As Integer = 0
-        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(0), "", intRowS)
-        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(1), "", intRowE)
+        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(0), 0, intRowS)
+        _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(str範囲, ":")(1), 0, intRowE)
         ' For the 施工パッケージ condition a page runs to the end of 出力範囲2 (as RowOffset計算 counts it).
         If recTemplateProperty.帳票種類 <> 1 AndAlso recTemplateProperty.出力範囲2 <> "" AndAlso recTemplateProperty.出力範囲2.Contains(":") AndAlso
             New SkClasses.Common.SkStringMath.SkStringData().PrmGet(recTemplateProperty.定義情報, "出力範囲2の出力条件").Contains("施工パッケージ") Then
-            _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲2, ":")(1), "", intRowE)
+            _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲2, ":")(1), 0, intRowE)
         End If
         If intRowS < 1 OrElse intRowE < intRowS Then Return False
         intSrcStart = intRowS - 1

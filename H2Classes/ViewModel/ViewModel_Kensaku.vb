@@ -545,12 +545,16 @@ Namespace H2Classes.ViewModel
             Return ret
         End Function
 
+        ''' <summary>The details as 検索対象; 階層No numbers the hierarchy names in order of first appearance, as テキストファイル_行書出し numbers them when the lists write these details in this order.</summary>
         Public Function lstKensakuTaisyoMeisai_to_lst検索対象(ByVal lst As List(Of KensakuTaisyoMeisai_Model)) As List(Of 検索対象)
             Dim ret As New List(Of 検索対象)
             If lst Is Nothing Then Return ret
+            Dim dic階層 As New Dictionary(Of String, Integer)
             For Each m In lst
                 Dim t As New 検索対象
                 Copy(m, t)
+                If Not dic階層.ContainsKey(If(m.階層名, "")) Then dic階層.Add(If(m.階層名, ""), dic階層.Count)
+                t.階層No = dic階層(If(m.階層名, ""))
                 ret.Add(t)
             Next
             Return ret

@@ -219,4 +219,20 @@ Public Class InnsatuViewModelTests
         Assert.Equal("2", dicA004("U9"))      ' no 明細ID: grouped by the user ID
     End Sub
 
+    ''' <summary>
+    ''' A template range split as the first-commit callers split it (g.vb's TemplateRangeAdjust, dispPage_GyoHeight,
+    ''' Excel数式配置: Integer variables for column and row): "B3:F10" gives columns 2 to 6 (5 wide) and rows 3 to 10;
+    ''' a caller holding the column as text still gets the letters.
+    ''' </summary>
+    <Fact>
+    Public Sub ExcelColRowBunkatu_IntegerVariablesGetColumnAndRowNumbers()
+        Dim intColFrom, intRowFrom, intColTo, intRowTo As Integer
+        NewViewModel().ExcelColRowBunkatu("B3", intColFrom, intRowFrom)
+        NewViewModel().ExcelColRowBunkatu("$F$10", intColTo, intRowTo)
+        Assert.Equal({2, 3, 6, 10}, {intColFrom, intRowFrom, intColTo, intRowTo})
+        Dim strCol As String = "", strRow As String = ""
+        NewViewModel().ExcelColRowBunkatu("AB40", strCol, strRow)
+        Assert.Equal("AB|40", strCol & "|" & strRow)
+    End Sub
+
 End Class

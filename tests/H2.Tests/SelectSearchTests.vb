@@ -13,13 +13,14 @@ Imports Xunit
 ''' </summary>
 Public Class SelectSearchTests
 
-    ''' <summary>A small 基礎単価 master text: three T116 details written line by line as the list writes them, and their hierarchy names as the list writes its "_dic階層" file; gives the freshly built details.</summary>
+    ''' <summary>A small 基礎単価 master text: four T116 details (the last without hierarchy) written line by line as the list writes them, and their hierarchy names as the list writes its "_dic階層" file; gives the freshly built details.</summary>
     Private Shared Function マスターテキスト作成(ByVal txt As String) As List(Of KensakuTaisyoMeisai_Model)
         Dim ds As New DataSet_Hyoujyun
         Dim details = {
             ({"D0100010", "コード=B3K00007;名称_規格=生コンクリート[:]18-8-40 高炉;単位=m3;一覧定義名=生コン,舗装;階層=生コン"}),
             ({"D0100020", "コード=B3K00008;名称_規格=生コンクリート[:]21-8-40 高炉;単位=m3;階層=生コン"}),
-            ({"D0100030", "コード=B3K00009;名称_規格=生コンクリート[:]18-8-40 高炉;単位=t;一覧定義名=舗装;階層=舗装"})}
+            ({"D0100030", "コード=B3K00009;名称_規格=生コンクリート[:]18-8-40 高炉;単位=t;一覧定義名=舗装;階層=舗装"}),
+            ({"D0300010", "コード=C0001;名称_規格=生コンクリート[:]試験練り;単位=m3"})}
         Dim i As Integer = 0
         For Each d In details
             i += 1
@@ -56,7 +57,8 @@ Public Class SelectSearchTests
     ''' The master text is kept for the next run: the list keeps the file only when its first line splits into 11 tab
     ''' fields (Select_ViewModel_Base.getItemsSource_Meisai_テキスト対応版; else it deletes and rebuilds it) and reads it back
     ''' with the names, units and hierarchy names the freshly built details have (all from their parameters), which the
-    ''' hierarchy view shows; a list definition's condition with 階層= finds the details under that hierarchy in both.
+    ''' hierarchy view shows; a list definition's condition with 階層= finds the details under that hierarchy in both,
+    ''' with or without the kept hierarchy names, and a detail without hierarchy written after them gets none (nor by code).
     ''' A keyword search finds the master's rows its words and unit name, though the caller hands the engine no
     ''' candidates: the engine takes the details the list read from the master text. The rows become result rows
     ''' that carry the detail's ID (what the chosen row hands back), name and spec, unit and code. A search by list
@@ -75,8 +77,12 @@ Public Class SelectSearchTests
             Dim 名称単位 = Function(m As KensakuTaisyoMeisai_Model) String.Join("|", m.A010, m.A011, m.A014, m.名称, m.単位, m.階層名)
             Assert.Equal(fresh.Select(名称単位).ToArray, lst検索対象.Select(名称単位).ToArray)
             Dim vm As New ViewModel_Kensaku
+            Dim dic階層 = DirectCast(store("T116_基礎単価_明細_dic階層"), Dictionary(Of Integer, String))
             For Each lst In {vm.lstKensakuTaisyoMeisai_to_lst検索対象(fresh), lst検索対象}
-                Assert.Equal({"D0100010", "D0100020"}, vm.一覧定義検索実行(lst, "キーワード=生コンクリート;階層=生コン", "", "", "", Nothing, DirectCast(store("T116_基礎単価_明細_dic階層"), Dictionary(Of Integer, String))).Select(Function(m) m.A010).ToArray)
+                For Each dic In {dic階層, Nothing}
+                    Assert.Equal({"D0100010", "D0100020"}, vm.一覧定義検索実行(lst, "キーワード=生コンクリート;階層=生コン", "", "", "", Nothing, dic).Select(Function(m) m.A010).ToArray)
+                Next
+                Assert.True(String.IsNullOrEmpty(vm.二分探索による検索("C0001", lst, Nothing, dic階層, New Row_Select_検索キーワード With {.コード = "C0001"}).Single.階層名))
             Next
             ' A detail of the hierarchy view (Select_ViewModel_Data_基礎単価.addlstMeisai): its ID, name and unit, under its parent.
             Dim tree = New ViewModel_マスター検索_基礎単価().KensakuTaisyoMeisai_Model_To_Row_Select_検索結果(fresh(1))
@@ -103,7 +109,7 @@ Public Class SelectSearchTests
             Assert.Equal("B3K00007", rows(0).単価コード)
 
             ' The master's candidates stay with the caller for its next search; the kept details are not changed.
-            Assert.Equal(3, kiniri.lstTankahyoItiran_Master.Count)
+            Assert.Equal(4, kiniri.lstTankahyoItiran_Master.Count)
             Assert.True(String.IsNullOrEmpty(DirectCast(store("T116_基礎単価_明細"), List(Of 検索対象))(0).A001))
 
             ' The 一覧定義 viewer's search: no keyword, the rows of one list definition (一覧定義名 of their parameters).
