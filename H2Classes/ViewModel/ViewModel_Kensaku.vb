@@ -553,8 +553,9 @@ Namespace H2Classes.ViewModel
             For Each m In lst
                 Dim t As New 検索対象
                 Copy(m, t)
-                If Not dic階層.ContainsKey(If(m.階層名, "")) Then dic階層.Add(If(m.階層名, ""), dic階層.Count)
-                t.階層No = dic階層(If(m.階層名, ""))
+                Dim 階層名 As String = If(m.階層名, "")
+                If Not dic階層.ContainsKey(階層名) Then dic階層.Add(階層名, dic階層.Count)
+                t.階層No = dic階層(階層名)
                 ret.Add(t)
             Next
             Return ret
