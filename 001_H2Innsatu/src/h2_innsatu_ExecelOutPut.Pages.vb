@@ -164,7 +164,8 @@ Partial Public Class h2_innsatu_ExecelOutPut
     ''' <summary>
     ''' Rows of one page: the template rows it is copied from (0-based, first and last) and the row it starts at in
     ''' the output sheet, by the same offsets dispPage writes the items at (RowOffset計算): 出力範囲1 for every page, and
-    ''' 出力範囲2 for the pages after the first of a 工種別内訳 form (帳票種類 1).
+    ''' 出力範囲2 for the pages after the first of a 工種別内訳 form (帳票種類 1), its last page taking 出力範囲3 when that
+    ''' is set, as the preview and 行の高さ調整 do.
     ''' </summary>
     Private Function PageBlock(recTemplateProperty As TemplateProperty, intPageNo As Integer, intPage数 As Integer,
                                ByRef intSrcStart As Integer, ByRef intSrcEnd As Integer, ByRef intDstStart As Integer) As Boolean
@@ -174,6 +175,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
         If Not RowOffset計算(recTemplateProperty, intPageNo, intPage数, intRowOffset, intRowOffset1, intRowMax) Then Return False
         Dim str範囲 As String = recTemplateProperty.出力範囲1
         If recTemplateProperty.帳票種類 = 1 AndAlso intPageNo > 1 Then str範囲 = recTemplateProperty.出力範囲2
+        If recTemplateProperty.帳票種類 = 1 AndAlso intPageNo > 1 AndAlso intPageNo = intPage数 AndAlso Not String.IsNullOrWhiteSpace(recTemplateProperty.出力範囲3) Then str範囲 = recTemplateProperty.出力範囲3
         If String.IsNullOrWhiteSpace(str範囲) OrElse Not str範囲.Contains(":") Then Return False
         Dim intRowS As Integer = 0
         Dim intRowE As Integer = 0
