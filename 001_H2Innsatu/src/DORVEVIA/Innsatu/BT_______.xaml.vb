@@ -52,7 +52,8 @@ Namespace Global.H2.Innsatu
 
         ''' <summary>
         ''' Builds the cover page, then for Printer, Excel or PDF writes it to strFilePath in the
-        ''' work folder. Returns 2 when gintEsc is 2, otherwise 1. intRuisekiPageNo is read but not
+        ''' work folder. Returns 2 when gintEsc is 2 or the Excel post-processing of the cover fails,
+        ''' otherwise 1. intRuisekiPageNo is read but not
         ''' advanced here.
         ''' </summary>
         Public Function Disp_Preview_Hyoshi(ByRef intRuisekiPageNo As Integer, strSyuturyokuMode As String, recTemplateProperty As TemplateProperty, strNo As String, ByRef strFilePath As String) As Integer
@@ -184,10 +185,12 @@ Namespace Global.H2.Innsatu
                         ExcelApp.Quit()
                         mershal.ReleaseComObject(ExcelApp)
                     Catch ex As Exception
-                        ' Failures here are logged, not shown, and the function still returns 1
-                        ' with strFilePath set.
+                        ' Failures here are logged and shown, and the function returns 2 so the
+                        ' incompletely processed file is not output.
                         myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
                         myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+                        MessageBox.Show(ex.Message)
+                        Return 2
                     Finally
                         ' Placed in Finally so it is reached even when an Excel step throws.
                         prosseccExcel.During_Terminate("Excel", startTime)
