@@ -97,7 +97,9 @@ Namespace Global.H2.Innsatu
                 Next
                 Return True
             Catch ex As Exception
-
+                myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+                myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+                System.Windows.MessageBox.Show("明細種別_明細種類_設定_表示 に失敗しました")
             End Try
             Return False
         End Function
