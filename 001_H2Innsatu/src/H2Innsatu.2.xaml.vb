@@ -330,6 +330,15 @@ Partial Public Class d
 
             _strOldPatternID = ""
 
+            '選択行のパターンIDを削除する
+            Dim strDelPatternID As String = Trim(Mid(Split(_strMouseHitRow_PatternID, ";")(0), Len("パターンID=") + 1))
+            If strDelPatternID <> "" AndAlso _dicコード付替.ContainsKey(strDelPatternID) = True Then
+                _dicコード付替.Remove(strDelPatternID)
+            End If
+            If _コード付替パターンID = strDelPatternID Then
+                _コード付替パターンID = ""
+            End If
+
             ' While _intCodeTukekaeF is 1 the grid is being rebuilt. It is set back to 0 right
             ' after the rebuild.
             _intCodeTukekaeF = 1
