@@ -42,6 +42,10 @@ Partial Public Class H2_HiroshimaUtiwake
         Dim dec契約保証費 As Decimal = 0
 
         For i = 1 To MAX_KOJIHI_COUNT
+            dec工事価格 = 0
+            dec消費税 = 0
+            dec工事費計 = 0
+            dec契約保証費 = 0
             If HirosimaUtiwakeSekkeisyo.Is広島市経費区分出力 Then
                 If Get経費金額(GcSp, ColIndex, i, "工事価格", HirosimaUtiwakeSekkeisyo, dec工事価格) Then
                     dec合計工事価格 += dec工事価格
