@@ -230,7 +230,7 @@ Partial Public Class H2_HiroshimaUtiwake
         Dim bln旅費 As Boolean = False
         Try
             '直接人件費
-            If Get経費金額(GcSp, ColIndex, 設計番号, "旅費交通費", HirosimaUtiwakeSekkeisyo, dec直接経費) = False Then
+            If Get経費金額(GcSp, ColIndex, 設計番号, "旅費交通費", HirosimaUtiwakeSekkeisyo, dec直接経費) = True Then
                 bln旅費 = True
             End If
             If bln旅費 = True Then
