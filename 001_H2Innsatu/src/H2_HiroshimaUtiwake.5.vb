@@ -276,15 +276,15 @@ Partial Public Class H2_HiroshimaUtiwake
                 Return True
         End Select
         Try
-            ' This rewrites the caller's incoming value. It survives only when no row matches
-            ' below, in which case False is returned.
-            Select Case str職種名称
+            ' An old trade name in the search key is mapped to its current name before the
+            ' lookups below.
+            Select Case strKey名称
                 Case "機械設備製作工標準賃金"
-                    str職種名称 = "機械設備製作工"
+                    strKey名称 = "機械設備製作工"
                 Case "交通誘導員A"
-                    str職種名称 = "交通誘導警備員A"
+                    strKey名称 = "交通誘導警備員A"
                 Case "交通誘導員B"
-                    str職種名称 = "交通誘導警備員B"
+                    strKey名称 = "交通誘導警備員B"
             End Select
             Dim rowT114 = (From row In T114労務費
                 Where row.A004_基礎単価標準ID = strKey名称).FirstOrDefault
@@ -306,11 +306,13 @@ Partial Public Class H2_HiroshimaUtiwake
             End If
             For Each r12 In T114労務費
                 Dim str名称 As String = StrConv(r12.A011_名称, VbStrConv.Narrow)
-                ' A match on the exact name does not replace the © sign, unlike the other lookups.
+                ' A match on the exact name replaces the © sign, like the other lookups.
                 If str名称 = strKey Then
                     str職種名称 = sData.PrmGet(r12.M900_M_予備1, "親職種名称")
                     If String.IsNullOrWhiteSpace(str職種名称) Then
                         str職種名称 = r12.A011_名称
+                    ElseIf str職種名称.Contains("©"c) Then
+                        str職種名称 = str職種名称.Replace("©", "(C)")
                     End If
                     Return True
                 End If
