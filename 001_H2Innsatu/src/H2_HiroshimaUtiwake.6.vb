@@ -271,7 +271,10 @@ Partial Public Class H2_HiroshimaUtiwake
         Try
 
             Dim strKey As String = Nothing
-            If GetMeisaiKey(intRowIndex, strKey) = False Then Return True
+            If GetMeisaiKey(intRowIndex, strKey) = False Then
+                strNewValue = strValue
+                Return False
+            End If
 
             Dim dicOriginal As Dictionary(Of String, Object)
             Select Case strFieldName
