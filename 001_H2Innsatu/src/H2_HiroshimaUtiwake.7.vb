@@ -396,7 +396,7 @@ Partial Public Class H2_HiroshimaUtiwake
                             返却文字列 = "様式第３号（労務賃金調書）（水道施設工事）"
 
                         Case "Sheet：誓約書"
-                            返却文字列 = "様式４（誓約書）"
+                            返却文字列 = "様式第４号（誓約書）"
 
                         Case "工事費内訳書.xls"
                             返却文字列 = strKomokuMei
@@ -449,7 +449,7 @@ Partial Public Class H2_HiroshimaUtiwake
                             返却文字列 = "様式１（表紙）"
 
                         Case "Sheet：工事費内訳書"
-                            返却文字列 = "様式３（地域維持業務費の内訳及び植栽管理業務の施工体制）"
+                            返却文字列 = "様式２（地域維持業務費の内訳及び地域維持業務の施工体制）"
 
                         Case "Sheet：労務賃金調書"
                             返却文字列 = "様式３（労務賃金調書）"
