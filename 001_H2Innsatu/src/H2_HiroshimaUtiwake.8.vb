@@ -397,7 +397,7 @@ Partial Public Class H2_HiroshimaUtiwake
         builder.Append(ｽｸﾗｯﾌﾟ積上line41)
         builder.Append("[改行]")
 
-        Dim 諸経費対象外積上line42 As String = "項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集-=;出力順=50"
+        Dim 諸経費対象外積上line42 As String = "項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=50"
         builder.Append(諸経費対象外積上line42)
         builder.Append("[改行]")
 
