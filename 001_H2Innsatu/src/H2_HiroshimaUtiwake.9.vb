@@ -158,7 +158,7 @@ Partial Public Class H2_HiroshimaUtiwake
         sb.Append("[改行]")
         sb.Append("項目名=ｽｸﾗｯﾌﾟ積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=49")
         sb.Append("[改行]")
-        sb.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集-=;出力順=50")
+        sb.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=50")
         sb.Append("[改行]")
         sb.Append("項目名=工事価格;出力=True;明細種別=経費明細;階層の深さ=0;コード_編集=;名称編集=* *工事価格* *;規格編集=;数量編集=-;単位編集=-;出力順=51")
         sb.Append("[改行]")
@@ -223,6 +223,7 @@ Partial Public Class H2_HiroshimaUtiwake
         sb.Append("[改行]")
         sb.Append("[改行]")
         sb.Append("項目名=【参考】法定福利費概算額;出力=False;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=【参考】法定福利費概算額;規格編集=;数量編集=-;単位編集=-;出力順=63")
+        sb.Append("[改行]")
         ' This Select runs whether or not the estimate is combined. Mode 0 shows 合算工事合計 and
         ' 合算契約保証費, and any other mode appends the same two rows hidden.
         Select Case _工事費計出力項目Mode
