@@ -214,6 +214,7 @@ Public Class H2_InsatuSttei_Frame
             If strReturn <> "" Then Exit Sub
         Else
             MessageBox.Show("保守モードが不正です⇒" & _strMode)
+            Exit Sub
         End If
 
         ' This must be set before DialogResult, because setting DialogResult closes the window and
