@@ -188,7 +188,6 @@ Partial Public Class H2_insatu_Hikaku
                 TextBlock_工事名1.Text = _recU030_Kijyun_00.A021_工事名1
             End If
         End If
-        TextBlock_工事名1.Text = _recU030_Kijyun_00.A021_工事名1
 
         iPro = 20 : RaiseEvent ProgressBaer_changed(iPro, "2/10  " & iPro & "%")
         If gintEsc = 2 Then Return True
@@ -446,10 +445,9 @@ Partial Public Class H2_insatu_Hikaku
             mod00.付替コード = rc.PrmGet(mod00.strM900, "orgCode")
         Next
 
-        ' The key prefix is "定数_積算" plus 積算No + 1. For example, 積算No 0 gives "定数_積算1", which is
-        ' six characters. The loop below compares exactly six characters, so keys match only while
-        ' 積算No + 1 is a single digit; 積算No 9 gives a seven-character prefix and nothing is
-        ' compared.
+        ' The key prefix is "定数_積算" plus 積算No + 1. For example, 積算No 0 gives "定数_積算1". The
+        ' loop below matches keys that start with the whole prefix and do not continue with
+        ' another digit.
         Dim strSokutei01 As String = "定数_積算" & (_dic定数_1("積算No") + 1).ToString.Trim
         Dim strSokutei02 As String = "定数_積算" & (_dic定数_2("積算No") + 1).ToString.Trim
 
@@ -460,15 +458,16 @@ Partial Public Class H2_insatu_Hikaku
 
         For Each pare In _dic定数_1
 
-            If pare.Key.Length > 6 AndAlso
-                (pare.Key.Substring(0, 6) = strSokutei01 And
+            If pare.Key.Length > strSokutei01.Length AndAlso
+                (pare.Key.StartsWith(strSokutei01, StringComparison.Ordinal) And
+                Not Char.IsDigit(pare.Key(strSokutei01.Length)) And
                 Not pare.Key.Contains("最終計算種類")) Then
 
-                ' Replace removes every occurrence of the prefix, not only the leading one. For
+                ' Only the leading prefix is removed. For
                 ' example, "定数_積算1経費" becomes the display name "経費".
-                Dim name As String = Replace(pare.Key, pare.Key.Substring(0, 6), "")
+                Dim name As String = pare.Key.Substring(strSokutei01.Length)
 
-                Dim key02 As String = strSokutei02 & Replace(pare.Key, pare.Key.Substring(0, 6), "")
+                Dim key02 As String = strSokutei02 & name
 
                 ' Skips the item only when both estimates are blank. A key missing from the second
                 ' estimate reads as "". Values are compared as strings, so "100" and "100.0" count
