@@ -376,7 +376,7 @@ Partial Public Class H2_Insatu_Kansu
                         End If
                     End If
                 Else
-                    項目計算_標準_コード_内訳付替_標単オリジナル_特単付替_標基オリジナル_特基付替_損料オリジナル_枠(rec, rec_2, strValue, strCode1)
+                    項目計算_標準_コード_内訳付替_標単オリジナル_特単付替_標基オリジナル_特基付替_損料オリジナル_枠(rec, rec_2, strValue, strCode2)
                 End If
             End If
             strAtai = 基準枠による分岐_文字(strCode1, strCode2)
