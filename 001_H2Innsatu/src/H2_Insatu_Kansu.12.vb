@@ -568,11 +568,16 @@ Partial Public Class H2_Insatu_Kansu
             ' and the exception path both see it empty.
             If (LCase(StrConv(math.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), VbStrConv.Wide)) = LCase(StrConv("％", VbStrConv.Wide))) Then
 
-                If rec.U040_C020_係数 > 0 Then
+                Dim rec係数 As Row_U000_U040 = rec
+                If 印刷変数_枠() = Define.enmKikaku.Waku2 AndAlso Not rec_2 Is Nothing Then
+                    rec係数 = rec_2
+                End If
 
-                    strTEMP = M900から値の取り出し(rec, "諸雑費対象額", "")
+                If rec係数.U040_C020_係数 > 0 Then
+
+                    strTEMP = M900から値の取り出し(rec係数, "諸雑費対象額", "")
                     If IsNumeric(strTEMP) Then
-                        strAtai = (rec.U040_C020_係数 * 100).ToString
+                        strAtai = (rec係数.U040_C020_係数 * 100).ToString
                     End If
                 End If
 
@@ -641,7 +646,10 @@ Partial Public Class H2_Insatu_Kansu
             Select
                 a
 
-        Dim rec_LinqTable As Row_U000_U040 = LinqTable.FirstOrDefault
+        Dim rec_LinqTable As Row_U000_U040 = Nothing
+        If Not rec_2 Is Nothing Then
+            rec_LinqTable = LinqTable.FirstOrDefault
+        End If
         If Not rec_LinqTable Is Nothing Then
             If Not rec_LinqTable.U040_I040_設計区分 Is Nothing Then
                 setting2 = rec_LinqTable.U040_I040_設計区分
