@@ -39,11 +39,10 @@ Partial Public Class H2_Insatu_Kansu
 
             strData1 = DBフィールドから値の取り出し(rec, rec.U040_M900_M_予備2)
 
-            strData2 = skdata.PrmGet(strData1, "数量率")
+            strData2 = skdata.PrmGet(strData2, "数量率")
 
             If String.IsNullOrWhiteSpace(strData2) Then
                 If rec_2.U040_C020_係数.HasValue Then
-                    strData2 = rec_2.U040_C020_係数
                     If rec_2.U040_C020_係数 = 0 Then
                     Else
                         strData2 = rec_2.U040_C020_係数
@@ -188,8 +187,9 @@ RecTemplateKomokuProperty As TemplateKomokuProperty _
             If LCase(StrConv(skdata.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), VbStrConv.Wide, 0)) = LCase(StrConv("％", VbStrConv.Wide, 0)) Then
                 ' When the coefficient is Nothing, the comparison yields Nothing, which If treats
                 ' as False, so such rows keep the compared price.
-                If rec.U040_C020_係数 <> 0 Then
-                    strValue1 = M900から値の取り出し(rec, "諸雑費対象額", "")
+                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = 2, rec_2, rec)
+                If rec係数.U040_C020_係数 <> 0 Then
+                    strValue1 = M900から値の取り出し(rec係数, "諸雑費対象額", "")
                     If IsNumeric(strValue1) Then
                         strAtai = strValue1
                     Else
@@ -312,7 +312,7 @@ RecTemplateKomokuProperty As TemplateKomokuProperty _
 
         strData1 = DBフィールドから値の取り出し(rec, rec.U040_M900_M_予備2)
 
-        strValue2 = skdata.PrmGet(strData1, "単価率")
+        strValue2 = skdata.PrmGet(strData2, "単価率")
 
 
         strAtai = Me.基準枠による分岐_数値(strValue1, strValue2, rec, rec_2, 枠1と枠2が異なる時のみ出力する)
@@ -478,7 +478,8 @@ RecTemplateKomokuProperty As TemplateKomokuProperty _
             ' This mirrors the ％ rule in the unit price method, so a row whose price shows 諸雑費対象額
             ' also shows ％ as its unit.
             If LCase(StrConv(skdata.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), VbStrConv.Wide, 0)) = LCase(StrConv("％", VbStrConv.Wide, 0)) Then
-                If rec.U040_C020_係数 <> 0 Then
+                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = 2, rec_2, rec)
+                If rec係数.U040_C020_係数 <> 0 Then
                     strAtai = "％"
                 End If
 
