@@ -280,9 +280,8 @@ Partial Public Class H2_Insatu_Kansu
                     If rowT000.L001_設計書階層積算No = intSekisanNo Then
                         If rowT000.L004_設計書階層親No = rec.U000_L004_設計書階層親No Then
                             For Each rowT040 As DataSet_Sekkeisyo.T040Row In _dsSekkeisyo.T040
-                                ' In this branch the outer loop does not stop on a match, so the
-                                ' last matching sibling decides intKeta. The work-data branch
-                                ' below stops at the first.
+                                ' As in the work-data branch below, the outer loop stops at the
+                                ' first matching sibling, which decides intKeta.
                                 If rowT040.L001_積算No = intSekisanNo AndAlso rowT000.L002_設計書階層カウントNo = rowT040.L002_階層ID AndAlso Not rowT040.IsM032_M_予備1Null() AndAlso rowT040.M032_M_予備1.Contains("A011=その他") AndAlso rowT040.I011_集計 > 0 Then
                                     ' The last decimal digit of 集計 is the bit position, counted
                                     ' from the least significant bit as 1. For example, 集計 = 12
@@ -293,6 +292,9 @@ Partial Public Class H2_Insatu_Kansu
                                 End If
                             Next
                         End If
+                    End If
+                    If intKeta > 0 Then
+                        Exit For
                     End If
                 Next
             Else
