@@ -402,9 +402,9 @@ Partial Public Class H2_Insatu_Kansu
                 str1 = skdata.PrmGet(strRecValue, "処分費_表題金額")
                 str2 = skdata.PrmGet(strRecValue, "処分費_表題金額_2")
                 strAtai = 基準枠による分岐_数値(str1, str2, rec, rec_2, True)
-            ElseIf skdata.PrmGet(strRecValue, "管材費_単位当金額") <> "" Then
-                str1 = skdata.PrmGet(strRecValue, "管材費_単位当金額")
-                str2 = skdata.PrmGet(strRecValue, "管材費_単位当金額_2")
+            ElseIf skdata.PrmGet(strRecValue, "管材費_表題金額") <> "" Then
+                str1 = skdata.PrmGet(strRecValue, "管材費_表題金額")
+                str2 = skdata.PrmGet(strRecValue, "管材費_表題金額_2")
                 strAtai = 基準枠による分岐_数値(str1, str2, rec, rec_2, True)
             Else
                 項目計算_標準_表末合計金額_枠1_枠2(lstHyomatuProperty, strAtai, rec, rec_2, True, RecTemplateKomokuProperty)
