@@ -150,7 +150,7 @@ Partial Public Class H2_Insatu_Kansu
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
-            Return False
+            Return ""
         End Try
     End Function
 
@@ -254,7 +254,7 @@ Partial Public Class H2_Insatu_Kansu
                     intShosuLen_大 = 5
                 Case Else
                     System.Windows.MessageBox.Show("小数桁合わせのモードが不正です。⇒" & strMode)
-                    Return False
+                    Return ""
             End Select
 
             '型を取得
@@ -336,7 +336,7 @@ Partial Public Class H2_Insatu_Kansu
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
-            Return False
+            Return ""
         End Try
     End Function
 
@@ -526,7 +526,7 @@ Partial Public Class H2_Insatu_Kansu
                 If strKubun = "" Then
                     str2Work = getコード(rec_2)
                 Else
-                    If Not rec_2.U040_A000_カウントID Is Nothing AndAlso Not strKubun.Contains(rec_2.U040_A006_区分) Then
+                    If Not rec_2.U040_A000_カウントID Is Nothing AndAlso strKubun.Contains(rec_2.U040_A006_区分) Then
                         str2Work = getコード(rec_2)
                     End If
                 End If
