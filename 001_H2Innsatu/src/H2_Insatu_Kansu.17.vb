@@ -33,7 +33,7 @@ Partial Public Class H2_Insatu_Kansu
             get資料ページ(rec, strKubun, str資料ページ)
 
             Dim str資料ページ1 As String = ""
-            get資料ページ(rec, strKubun, str資料ページ1)
+            get資料ページ(rec_2, strKubun, str資料ページ1)
             strAtai = 基準枠による分岐_文字(str資料ページ, str資料ページ1)
 
             Return True
