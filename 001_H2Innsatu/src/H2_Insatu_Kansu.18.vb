@@ -250,16 +250,17 @@ Partial Public Class H2_Insatu_Kansu : Implements IDisposable
             Dim intIndex2 As Integer
 
             ' Masks each ｢...｣ span so parentheses inside it are not found by the caller. Each
-            ' pass removes one ｢ and replaces it, with the text up to the next ｣, by CR,
-            ' spaces and CR. The ｣ itself stays. Example: "ab｢(x)｣c" becomes "ab", CR, three
-            ' spaces, CR, "｣c". An ｢ with no ｣ after it ends the loop and is left as is.
+            ' pass removes one ｢ and replaces it, with the text up to the next ｣, by CR and
+            ' spaces, keeping the length. The ｣ itself stays. Example: "ab｢(x)｣c" becomes
+            ' "ab", CR, three spaces, "｣c". An ｢ with no ｣ after it ends the loop and is left
+            ' as is.
             Do While strText.IndexOf("｢") >= 0
                 intIndex1 = strText.IndexOf("｢")
                 strText1 = strText.Substring(strText.IndexOf("｢"))
                 If strText1.IndexOf("｣") < 0 Then Exit Do
                 intIndex2 = strText1.IndexOf("｣")
                 strText = strText.Substring(0, intIndex1) & vbCr &
-                          StrDup(intIndex2 - 1, " ") & vbCr &
+                          StrDup(intIndex2 - 1, " ") &
                           strText1.Substring(intIndex2)
             Loop
 
