@@ -212,7 +212,7 @@ Partial Public Class H2_Insatu_Kansu
             ' in any case, match the same branch. A new Case label needs the same conversion
             ' unless its literal is already full width.
             Select Case LCase(StrConv(strSyuturyoku, VbStrConv.Wide))
-                Case "0出力しない"
+                Case LCase(StrConv("0出力しない", VbStrConv.Wide))
                 ' This literal is all full-width Japanese, so it matches the converted text
                 ' without conversion.
                 Case "ページ番号出力指定"
