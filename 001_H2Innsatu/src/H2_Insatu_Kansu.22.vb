@@ -15,6 +15,9 @@ Partial Public Class H2_Insatu_Kansu
 
 #Region "class member"
 
+    Private Shared _datT154読込基準日 As Date? = Nothing
+    Private Shared _datT254読込基準日 As Date? = Nothing
+
 
 
 #End Region
@@ -35,9 +38,10 @@ Partial Public Class H2_Insatu_Kansu
             Select Case strA007
                 Case "0" 'ｸﾞﾘｯﾄﾞの内容は違うが帳票が同じ
                     ' Reload is skipped when the first loaded T154 row already has this standard
-                    ' ID. Only the ID is compared, not datD000.
+                    ' ID and the table was loaded for the same datD000.
                     If Innsatu_Global_Data._dsHyoujyun.T154.Count > 0 AndAlso
-                        strA001 = Innsatu_Global_Data._dsHyoujyun.T154(0).A004_単価表標準ID Then
+                        strA001 = Innsatu_Global_Data._dsHyoujyun.T154(0).A004_単価表標準ID AndAlso
+                        _datT154読込基準日.HasValue AndAlso _datT154読込基準日.Value = datD000 Then
                         Return True
                     End If
                     Dim _DM_単価 As New H2Classes.Model.DataManager_Hyoujyun(Global_Variable.CS_Hyoujyun)
@@ -45,6 +49,7 @@ Partial Public Class H2_Insatu_Kansu
                         ' Only the first matching T154 row supplies the count ID that keys the
                         ' T151 to T153 loads below.
                         strA000_単価表カウントID = Innsatu_Global_Data._dsHyoujyun.T154(0).A000_単価表カウントID
+                        _datT154読込基準日 = datD000
                         If _DM_単価.T151_FillBy_L000_A000_L003_I000_I001(Innsatu_Global_Data._dsHyoujyun, 0, strA000_単価表カウントID, 0, 11, 0) Then
                             Innsatu_Global_Data._dicT151.Clear()
                             cntRows = 0
@@ -88,13 +93,15 @@ Partial Public Class H2_Insatu_Kansu
                 ' Same steps as Case "0", against the user tables T251 to T254.
                 Case "Z" 'ｸﾞﾘｯﾄﾞの内容は違うが帳票が同じ
                     If Innsatu_Global_Data._dsUser.T254.Count > 0 AndAlso
-                                strA001 = Innsatu_Global_Data._dsUser.T254(0).A004_単価表標準ID Then
+                                strA001 = Innsatu_Global_Data._dsUser.T254(0).A004_単価表標準ID AndAlso
+                                _datT254読込基準日.HasValue AndAlso _datT254読込基準日.Value = datD000 Then
                         Return True
                     End If
                     Dim _DM_User As New H2Classes.Model.DataManager_User(Global_Variable.CS_User)
                     If _DM_User.T254_Fill_L000_A004_AND_UNDER_D000_AND_ORVER_D001(Innsatu_Global_Data._dsUser,
                                                0, strA001, datD000, datD000) Then
                         strA000_単価表カウントID = Innsatu_Global_Data._dsUser.T254(0).A000_単価表カウントID
+                        _datT254読込基準日 = datD000
                         If _DM_User.T251_FillBy_L000_A000_L003_I000_I001(Innsatu_Global_Data._dsUser, 0, strA000_単価表カウントID, 0, 11, 0) Then
                             Innsatu_Global_Data._dicT251.Clear()
                             cntRows = 0
