@@ -142,7 +142,7 @@ Partial Public Class H2_Insatu_Kansu
         Stop
         Try
             If IsNumeric(strAtai) Then
-                If CInt(strAtai) = 0 Then
+                If CDbl(strAtai) = 0 Then
                     strAtai = "" '未実施とする
                 End If
             Else
