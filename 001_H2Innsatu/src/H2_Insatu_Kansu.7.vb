@@ -121,10 +121,10 @@ Partial Public Class H2_Insatu_Kansu
 				If 項目計算_標準_明細被集対象12_係数付き_枠(recU000_U040_Waku_1, recU000_U040_Waku_2, recTemplateProperty, str係数, strAtai) Then
 					Return True
 				End If
-				' After the message, execution carries on into the Select Case. No case label
-				' starts with this prefix, so Case Else reports the same keyword again as
-				' undefined.
+				' After the message, the function returns True, as the cases below do after a
+				' helper failure, so the Select Case is skipped.
 				System.Windows.MessageBox.Show("項目計算式のエラーです " + str項目計算式キーワード)
+				Return True
 			End If
 
 			' Each label goes through the same width and case conversion as the keyword, so
