@@ -193,7 +193,7 @@ Partial Public Class H2_Insatu_ViewModel
                             If IsNumeric(ra.value) Then
                                 ' Decimal places are applied only when the current value's
                                 ' text contains "."; other numbers get "#,##0".
-                                If (Range(cT, r).value.ToString.Contains(".")) Then
+                                If (ra.value.ToString.Contains(".")) Then
                                     Dim str項目名 As String = st.PrmGet(strKomokuTemplate, "項目名", "[;]")
                                     ' Grand totals and names containing both 金額 and 計 share
                                     ' the 金額 digit setting.
