@@ -169,6 +169,7 @@ Partial Public Class H2_Insatu_ViewModel : Implements INotifyPropertyChanged, ID
                     myMershal.ReleaseComObject(myXlsRange)
                 End If
             End If
+            Excelセル結合 = True
         Catch ex As System.Exception
             ' Errors are only logged as warnings and are not rethrown.
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
@@ -183,11 +184,12 @@ Partial Public Class H2_Insatu_ViewModel : Implements INotifyPropertyChanged, ID
     ''' SourceXls.Workbooksのコピー
     ''' </summary>
     Public Function ExcelSheetCopy(ByRef oXls As Object, ByRef strFilePath As String) As Object
+        Dim Wb As Object = Nothing
         Try
             ' Handles only zero or one open workbook. With none, the template file itself is
             ' opened and returned. With one, the template's first worksheet is copied in and the
             ' existing workbook is returned.
-            Dim Wb As Object = oXls.Workbooks
+            Wb = oXls.Workbooks
             Dim oWb As Object
             Dim iCount As Integer = Wb.count
             Dim xlsSheets, oSheets As Microsoft.Office.Interop.Excel.Worksheet
@@ -229,6 +231,7 @@ Partial Public Class H2_Insatu_ViewModel : Implements INotifyPropertyChanged, ID
                     ' caller.
                     .ReleaseComObject(Wb)
                 End With
+                Wb = Nothing
             Else
                 ' Two or more open workbooks are refused with a message, and Nothing is returned.
                 System.Windows.MessageBox.Show(" oXls.Workbooks.count=1　以外は対応していません。 oXls.Workbooks.count=" & iCount)
@@ -241,6 +244,11 @@ Partial Public Class H2_Insatu_ViewModel : Implements INotifyPropertyChanged, ID
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             System.Windows.MessageBox.Show(ex.Message)
             Return Nothing
+        Finally
+            If Wb IsNot Nothing Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+                Wb = Nothing
+            End If
         End Try
     End Function
 
