@@ -155,7 +155,7 @@ Partial Public Class H2_Insatu_ViewModel
                         ' into dic追加項目. Add throws if the caller's dictionary already holds that
                         ' field name, and then the whole read returns False.
                         If dic基本項目.ContainsKey(strItemNameTemp) Then
-                            dic備考.Add(strFieldNameTemp, ";" & dic基本項目(strItemNameTemp))
+                            dic備考.Add(strFieldNameTemp, "項目名=" & strItemNameTemp & ";" & dic基本項目(strItemNameTemp))
                         Else
                             dic追加項目.Add(strFieldNameTemp, "項目名=" & strItemNameTemp & ";項目値=" & Sk1.PrmGet(項目名, "項目値") & ";属性=追加項目")
                             dic備考.Add(strFieldNameTemp, "項目名=" & strItemNameTemp & ";項目値=" & Sk1.PrmGet(項目名, "項目値") & ";属性=追加項目")
@@ -330,9 +330,10 @@ Partial Public Class H2_Insatu_ViewModel
 
             If Not dic設定値.ContainsKey("任意登録項目") Then dic設定値.Add("任意登録項目", "")
             Dim Inner_Dic_strArray() As String
-            Inner_Dic_strArray = Split(CStr(dic設定値("任意登録項目")), "[改行]")
+            Inner_Dic_strArray = Split(Replace(CStr(dic設定値("任意登録項目")), "[改行]フィールド名", "[[改行]]フィールド名"), "[[改行]]")
 
-            For Each item1 As String In Inner_Dic_strArray
+            For i As Integer = 0 To Inner_Dic_strArray.Length - 1
+                Dim item1 As String = Inner_Dic_strArray(i)
 
                 Dim 項目名 As String = sk1.PrmGet(item1, "項目名")
                 If 項目名 = "" Then
@@ -340,9 +341,9 @@ Partial Public Class H2_Insatu_ViewModel
                 End If
 
                 If dic基本項目.ContainsKey(項目名) Then
-                    item1 = sk1.PrmSet(item1, "項目値=" & sk1.PrmGet(item1, "項目値"))
+                    Inner_Dic_strArray(i) = sk1.PrmSet(item1, "項目値=" & sk1.PrmGet(dic基本項目(項目名), "項目値"))
                 ElseIf dic追加項目.ContainsKey(項目名) Then
-                    item1 = sk1.PrmSet(item1, "項目値=" & sk1.PrmGet(item1, "項目値"))
+                    Inner_Dic_strArray(i) = sk1.PrmSet(item1, "項目値=" & sk1.PrmGet(dic追加項目(項目名), "項目値"))
                 End If
             Next
 
@@ -359,35 +360,36 @@ Partial Public Class H2_Insatu_ViewModel
             ' These item and field pairs must match the read side so that each edited value
             ' returns to the field it came from. 設計日 and the partial 備考_表紙 items are read but not
             ' listed here, so they are not written back.
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "初期値名称", "A008_初期値名称", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算1_タイトル", "A010_積算1_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算2_タイトル", "A011_積算2_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算3_タイトル", "A012_積算3_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算4_タイトル", "A013_積算4_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業名_タイトル", "A015_事業名_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名_タイトル", "A016_工事名_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所_タイトル", "A017_工事場所_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業名", "A020_事業名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名1", "A021_工事名1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名2", "A022_工事名2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所1", "A023_工事場所1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所2", "A024_工事場所2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "発注者名", "A025_発注者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業者名", "A026_事業者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "設計者名", "A029_設計者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "設計書番号", "A030_設計書番号", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事区分", "A031_工事区分", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "路線名", "A032_路線名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "代理人", "A033_代理人", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算表示", "A035_積算表示", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "備考_表紙", "M010_備考_表紙", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "入札備考", "M013_入札備考", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "備考", "M011_備考", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "入札日", "D018_入札日", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工期開始", "D012_工期開始", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工期終了", "D013_工期終了", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "起工年月日", "D011_起工年度", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
-            SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業年度", "D010_事業年度", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
+            Dim blnOk As Boolean = True
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "初期値名称", "A008_初期値名称", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算1_タイトル", "A010_積算1_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算2_タイトル", "A011_積算2_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算3_タイトル", "A012_積算3_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算4_タイトル", "A013_積算4_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業名_タイトル", "A015_事業名_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名_タイトル", "A016_工事名_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所_タイトル", "A017_工事場所_タイトル", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業名", "A020_事業名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名1", "A021_工事名1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事名2", "A022_工事名2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所1", "A023_工事場所1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事場所2", "A024_工事場所2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "発注者名", "A025_発注者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業者名", "A026_事業者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "設計者名", "A029_設計者名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "設計書番号", "A030_設計書番号", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工事区分", "A031_工事区分", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "路線名", "A032_路線名", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "代理人", "A033_代理人", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "積算表示", "A035_積算表示", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "備考_表紙", "M010_備考_表紙", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "入札備考", "M013_入札備考", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "備考", "M011_備考", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "入札日", "D018_入札日", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工期開始", "D012_工期開始", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "工期終了", "D013_工期終了", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "起工年月日", "D011_起工年度", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
+            blnOk = SekkeisyoKihonkoumoku_Update_sub(dic基本項目, "事業年度", "D010_事業年度", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
 
             Dim strArray1() As String
             Dim strTemp1 As String
@@ -414,7 +416,7 @@ Partial Public Class H2_Insatu_ViewModel
                     atai = sk1.PrmSet(atai, S1 & "=" & sk1.PrmGet(dic基本項目(S1), "項目値"))
                 End If
             Next
-            SekkeisyoKihonkoumoku_Update_sub_Atai(atai, "M900_M_予備2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
+            blnOk = SekkeisyoKihonkoumoku_Update_sub_Atai(atai, "M900_M_予備2", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) And blnOk
 
             '環境設定更新
             For Each d1 As KeyValuePair(Of String, String) In dic基本項目
@@ -426,7 +428,7 @@ Partial Public Class H2_Insatu_ViewModel
 
             Next
 
-            Return True
+            Return blnOk
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -452,7 +454,7 @@ Partial Public Class H2_Insatu_ViewModel
                     atai = sk1.KeywordHenkanToKey(atai)
                 End If
 
-                SekkeisyoKihonkoumoku_Update_sub_Atai(atai, strFiledMei, bln, dsSekkeisyo, dsSagyo)
+                If SekkeisyoKihonkoumoku_Update_sub_Atai(atai, strFiledMei, bln, dsSekkeisyo, dsSagyo) = False Then Return False
 
 
             End If
@@ -478,7 +480,7 @@ Partial Public Class H2_Insatu_ViewModel
                 DT030 = dsSagyo.U030
             End If
 
-            Field_Update(strAtai, strFiledMei, DT030, 0)
+            If Field_Update(strAtai, strFiledMei, DT030, 0) = False Then Return False
 
             Return True
         Catch ex As Exception
