@@ -70,7 +70,7 @@ Partial Public Class H2_Insatu_ViewModel
                             dsObj(intRecNo)(strFiledMei) = CDate(strAtai)
                         End If
                     End If
-                Case LCase("integer"), LCase("decimal"), LCase("double"), LCase("single")
+                Case LCase("integer"), LCase("int32"), LCase("decimal"), LCase("double"), LCase("single")
                     If Not IsNumeric(strAtai) Then
                         If Not IsDBNull(dsObj(intRecNo)(strFiledMei)) Then
                             dsObj(intRecNo)(strFiledMei) = System.DBNull.Value
@@ -210,9 +210,10 @@ Partial Public Class H2_Insatu_ViewModel
             ' If strパターンID is not a key, this throws, and the function logs the error and returns
             ' False.
             dcou.ValueSet(dcopit, strパターンID, dic帳票定義_コード付替.Item(strパターンID))
-            ' A failed serialization is only reported, and the save dialog still follows.
+            ' A failed serialization is reported, and the save stops there.
             If dcou.dicserialize(0, dcopit, csShiori) = False Then
                 MessageBox.Show(strTeigimei & "データのシリアライズに失敗しました")
+                Return False
             End If
             csFolder = System.IO.Path.GetDirectoryName(New SkClasses.Common.SkStringMath.SkStringData().PrmGet(Replace(Global_Variable.CS_User, Chr(34), ""), "Data Source", ";"))
 
