@@ -67,6 +67,7 @@ Partial Public Class H2_Insatu_ViewModel
                     Save_Sekeisyo_Sub(lstU000_U040_基準)
                     If Save_Sekeisyo_Jikou(intSekisanNo(0), dsSekkeisyo, dsSagyo, lstU000_U040_基準) = False Then
                         MessageBox.Show("設計書の保存データ作成に失敗しました")
+                        Return False
                     End If
                 Else
                     ' This path reads intSekisanNo(1), so the array needs at least two
@@ -74,6 +75,7 @@ Partial Public Class H2_Insatu_ViewModel
                     Save_Sekeisyo_Sub(lstU000_U040_対象)
                     If Save_Sekeisyo_Jikou(intSekisanNo(1), dsSekkeisyo, dsSagyo, lstU000_U040_対象) = False Then
                         MessageBox.Show("設計書の保存データ作成に失敗しました")
+                        Return False
                     End If
                 End If
 
@@ -84,17 +86,19 @@ Partial Public Class H2_Insatu_ViewModel
                     Save_Sekeisyo_Sub(lstU000_U040_基準)
                     If Save_Sekeisyo_Jikou(intSekisanNo(0), dsSekkeisyo, dsSagyo, lstU000_U040_基準) = False Then
                         MessageBox.Show("設計書の保存データ作成に失敗しました")
+                        Return False
                     End If
                 Else
                     Save_Sekeisyo_Sub(lstU000_U040_対象)
                     If Save_Sekeisyo_Jikou(intSekisanNo(1), dsSekkeisyo, dsSagyo, lstU000_U040_対象) = False Then
                         MessageBox.Show("設計書の保存データ作成に失敗しました")
+                        Return False
                     End If
                 End If
             End If
 
-            ' A failed save only shows a message and still returns True. False comes only from
-            ' an exception.
+            ' A failed save shows a message and returns False. An exception is only logged and
+            ' also returns False.
             Return True
 
         Catch ex As Exception
@@ -314,7 +318,7 @@ Partial Public Class H2_Insatu_ViewModel
     Private Function Hyoujyun_T130_M015(ByVal L000 As Integer, ByVal dsHyoujyun As H2Classes.Model.DataSet_Hyoujyun) As String
         ' Returns the first matching row's M015. The result is an empty string when no row
         ' exists or the value is null.
-        Dim Row = From T130 In dsHyoujyun.T130 Where T130.L000_設計書No = 1
+        Dim Row = From T130 In dsHyoujyun.T130 Where T130.L000_設計書No = L000
 
         If Row.Count > 0 AndAlso Not Row(0).IsM015_M_予備1Null Then
             Return Row(0).M015_M_予備1
@@ -332,7 +336,7 @@ Partial Public Class H2_Insatu_ViewModel
     Friend Function User_T230_M015(ByVal L000 As Integer, ByVal dsUser As H2Classes.Model.DataSet_User) As String
         ' Returns the first matching row's M015. The result is an empty string when no row
         ' exists or the value is null.
-        Dim Row = From T230 In dsUser.T230 Where T230.L000_設計書No = 1
+        Dim Row = From T230 In dsUser.T230 Where T230.L000_設計書No = L000
 
         If Row.Count > 0 AndAlso Not Row(0).IsM015_M_予備1Null Then
             Return Row(0).M015_M_予備1
