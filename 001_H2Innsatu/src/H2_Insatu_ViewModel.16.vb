@@ -237,8 +237,9 @@ Partial Public Class H2_Insatu_ViewModel
 
             dic親_New.Add("dic帳票", dic帳票_New)
             dic親_New.Add("dicコード付替", dicコード付替_New)
+            If dic親.ContainsKey("dic計算設定") Then dic親_New.Add("dic計算設定", dic親("dic計算設定"))
             ' Settings and individual information go only into the design document and user
-            ' strings. The standard string gets the filtered sections only.
+            ' strings. The standard string gets the filtered sections and the calculation settings only.
             If (strKey = "設計書" Or (strKey = "ユーザー")) AndAlso dic親.ContainsKey("dic設定値") Then
                 dic親_New.Add("dic設定値", dic親("dic設定値"))
                 If dic親.ContainsKey("dic個別情報") Then dic親_New.Add("dic個別情報", dic親("dic個別情報"))
@@ -264,7 +265,7 @@ Partial Public Class H2_Insatu_ViewModel
         Try
             ' Writes strPrm to the M015_M_予備1 field of the design document. Any exception is
             ' logged and reported as False.
-            SekkeisyoKihonkoumoku_Update_sub_Atai(strPrm, "M015_M_予備1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo)
+            If SekkeisyoKihonkoumoku_Update_sub_Atai(strPrm, "M015_M_予備1", blnSekkeisyo_Data, dsSekkeisyo, dsSagyo) = False Then Return False
             Return True
         Catch e As Exception
             myEventlog.WriteEntry(e.Message, EventLogEntryType.Warning, 1)
@@ -404,6 +405,7 @@ Partial Public Class H2_Insatu_ViewModel
         dic名称規格置換.Add("<賃>バックホウ(クローラ型)[/]山積0.8m3(平積0.6) 排出ガス対策型(第1,2,3次基準値)低騒音",
                             "<賃>ﾊﾞｯｸﾎｳ(ｸﾛｰﾗ型)[/]山積0.8m3(平積0.6) 排出ｶﾞｽ対策型(第1､2次基準値)低騒音")
         _Dictionary.ValueSet(dicPrm, "名称規格置換", dic名称規格置換)
+        Return True
 
     End Function
     Public Function 基本情報取得(recT030_項目_isNull As [Object], _
