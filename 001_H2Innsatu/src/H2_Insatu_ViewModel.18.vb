@@ -226,8 +226,8 @@ Partial Public Class H2_Insatu_ViewModel : Implements System.ComponentModel.INot
                             End If
                         End If
                     Next
-                    If bln付替 Then
-                        bln照合FFF = True
+                    If Not bln付替 Then
+                        bln照合FFF = False
                     End If
                 End If
                 If bln照合FFF Then
@@ -292,11 +292,11 @@ Partial Public Class H2_Insatu_ViewModel : Implements System.ComponentModel.INot
                                 If int00 <> int01 Then
                                     ' The message shows the raw child count and the filtered
                                     ' count for each side, e.g. "明細数=×:5(4)⇔6(5)".
-                                    recTreeview_00.Item = oP.PrmSet(oChild_01.Item, "明細数=×:" & recTreeview_00.Children.Count & "(" & int00 & ")" & "⇔" & oChild_01.Children.Count & "(" & int01 & ")")
+                                    recTreeview_00.Item = oP.PrmSet(recTreeview_00.Item, "明細数=×:" & recTreeview_00.Children.Count & "(" & int00 & ")" & "⇔" & oChild_01.Children.Count & "(" & int01 & ")")
                                     strChk = "×"
                                 End If
                                 If int02 <> int03 Then
-                                    recTreeview_00.Item = oP.PrmSet(oChild_01.Item, "明細の内訳数=×:明細の内訳行数計:" & int02 & "⇔" & int03)
+                                    recTreeview_00.Item = oP.PrmSet(recTreeview_00.Item, "明細の内訳数=×:明細の内訳行数計:" & int02 & "⇔" & int03)
                                     strChk = "×"
                                 End If
                             End If
@@ -365,7 +365,7 @@ Partial Public Class H2_Insatu_ViewModel : Implements System.ComponentModel.INot
                             If dicPrm("チェック_比較項目").contains("施工P条件") = True Then
                                 Dim strItem = oP.PrmGet(lstU000_U040_Kijyun_01(ix01).U040_M900_M_予備2, "条件チェック")
                                 If Not String.IsNullOrWhiteSpace(strItem) AndAlso strItem.Contains("正しく") = False Then
-                                    recTreeview_00.Item = oP.PrmSet(oChild_01.Item, "施工P条件=×:" & strItem)
+                                    recTreeview_00.Item = oP.PrmSet(recTreeview_00.Item, "施工P条件=×:" & strItem)
                                     strChk = "×"
                                 End If
                             End If
