@@ -378,9 +378,9 @@ Public Function TemplateRead(ByRef GcSpread1 As GrapeCity.Windows.SpreadGrid.GcS
 
         ' The file must be written first, because TemplateRead_Gcss opens it from the path set
         ' here through ByRef.
-        TemplateRead_fromField_toFile(strWorkExcelFolder, strExcelFilePath, strKanriubun, strPaternID, strTemplateID, strSize)
+        If Not TemplateRead_fromField_toFile(strWorkExcelFolder, strExcelFilePath, strKanriubun, strPaternID, strTemplateID, strSize) Then Return False
 
-        TemplateRead_Gcss(GcSpread1, strExcelFilePath)
+        If Not TemplateRead_Gcss(GcSpread1, strExcelFilePath) Then Return False
 
         Return True
 
@@ -407,6 +407,7 @@ Public Function TemplateRead_fromField_toFile(strWorkExcelFolderPath As String, 
         ' receives the definition data.
         If Not _ViewModel_Innsatu1.TemplateRead_fromField_toObj(strKanrikubun, strPaternID, strTemplateID, fsS, fsM, fsL, Nothing, dic定義) Then
             MessageBox.Show("テンプレートデータのフィールドからの読み込みに失敗しました")
+            Return False
         End If
 
         Dim strSizeNo As String = ""
@@ -423,9 +424,10 @@ Public Function TemplateRead_fromField_toFile(strWorkExcelFolderPath As String, 
                 fs = fsL
             Case Else
                 MessageBox.Show("テンプレートのサイズ指定が正しくありません")
+                Return False
         End Select
 
-        TemplateRead_fromObj_toFile(strSizeNo, strWorkExcelFolderPath, fs, strPaternID, strTemplateID)
+        If Not TemplateRead_fromObj_toFile(strSizeNo, strWorkExcelFolderPath, fs, strPaternID, strTemplateID) Then Return False
 
         ' This path must match the one TemplateRead_fromObj_toFile builds. For example, ID
         ' P01, template T5 and ミドルページ give "P01_T51.xls". There is no separator between the
