@@ -39,13 +39,13 @@ ByVal dic親 As Dictionary(Of String, Object)
             ' Each number becomes a file name suffix. For example, pattern P1 and template A give
             ' <folder>\P1_A0.xls up to P1_A3.xls. When a file is absent its array stays Nothing,
             ' and the stored column for that page is then kept unchanged.
-            TemplateSave_fromFile_toObj("0", strExcelFolderPath, bytfsE010, strPaternID, strTemplateID)
+            If TemplateSave_fromFile_toObj("0", strExcelFolderPath, bytfsE010, strPaternID, strTemplateID) = False Then Return False
             Dim bytfsE011 As Byte()
-            TemplateSave_fromFile_toObj("1", strExcelFolderPath, bytfsE011, strPaternID, strTemplateID)
+            If TemplateSave_fromFile_toObj("1", strExcelFolderPath, bytfsE011, strPaternID, strTemplateID) = False Then Return False
             Dim bytfsE012 As Byte()
-            TemplateSave_fromFile_toObj("2", strExcelFolderPath, bytfsE012, strPaternID, strTemplateID)
+            If TemplateSave_fromFile_toObj("2", strExcelFolderPath, bytfsE012, strPaternID, strTemplateID) = False Then Return False
             Dim bytfsE013 As Byte()
-            TemplateSave_fromFile_toObj("3", strExcelFolderPath, bytfsE013, strPaternID, strTemplateID)
+            If TemplateSave_fromFile_toObj("3", strExcelFolderPath, bytfsE013, strPaternID, strTemplateID) = False Then Return False
 
             Dim dic As New SkClasses.Common.Dictionary
             Dim strDictionary As String = ""
@@ -155,8 +155,8 @@ ByVal strToTemplateID As String
             Dim dicE010 As New Dictionary(Of String, Object)
             ' The source blobs and definition dictionary come back through ByRef arguments.
             If _ViewModel_Innsatu1.TemplateRead_fromField_toObj(strFromKanrikubun, strFromPaternID, strFromTemplateID, bytfsE010, bytfsE011, bytfsE012, bytfsE013, dicE010) = False Then
-                MessageBox.Show("テンプレートデータの保存に失敗しました")
-
+                MessageBox.Show("テンプレートデータの読み込みに失敗しました")
+                Return False
             End If
             Dim dic As New SkClasses.Common.Dictionary
 
@@ -181,6 +181,7 @@ ByVal strToTemplateID As String
 
             If TemplateSave_toField_fromObj(strToKanrikubun, strToPaternID, strToTemplateID, bytfsE010, bytfsE011, bytfsE012, bytfsE013, strDictionary) = False Then
                 MessageBox.Show("テンプレートデータの保存に失敗しました")
+                Return False
             End If
 
 
@@ -386,6 +387,13 @@ strToPaterID,
 strToTemplateID
 ) = False Then
                 MessageBox.Show("レコードのコピーに失敗しました。")
+                Return False
+            End If
+            If Not (strFromKanrikubun = strToKanrikubun And strFromPaterID = strToPaterID And strFromTemplateID = strToTemplateID) Then
+                If TemplateDelete_Rec(strFromKanrikubun, strFromPaterID, strFromTemplateID) = False Then
+                    MessageBox.Show("テンプレートの削除に失敗しました。")
+                    Return False
+                End If
             End If
 
             Return True
@@ -512,8 +520,9 @@ FromTop,
 FromLeft
     ) = False Then
                 MessageBox.Show("テンプレートサイズの取得に失敗しました。")
+                Return False
             End If
-            G2_SS_CellCopy(
+            Return G2_SS_CellCopy(
                 intSheetNo,
                 FromRows,
                 FromCols,
