@@ -187,21 +187,24 @@ Partial Public Class H2_Insatu_ViewModel
     End Function
 
     ''' <summary>
-    ''' The loop always counts up from intCol. It returns the first column at or after intCol whose
-    ''' cell has a left border, or intCol when none is found or on error.
+    ''' The loop counts from intCol in the direction given by intDir. It returns the first column
+    ''' from intCol in that direction whose cell has a left border, or intCol when none is found or
+    ''' on error.
     ''' </summary>
     Public Function G2_SS_CellBorderDetection(ByVal gcsp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid，ByRef intRow As Integer，ByRef intCol As Integer，ByRef intDir As Direction) As Integer
 
         Try
             Dim intColSearchEnd As Integer
+            Dim intStep As Integer = 1
             Select Case intDir
                 Case Direction.Left
                     intColSearchEnd = 0
+                    intStep = -1
                 Case Direction.Right
                     intColSearchEnd = gcsp.ColumnCount - 1
             End Select
 
-            For ii As Integer = intCol To intColSearchEnd
+            For ii As Integer = intCol To intColSearchEnd Step intStep
                 If gcsp(intRow, ii).BorderLeft IsNot Nothing Then
                     Return ii
                 End If
@@ -266,14 +269,14 @@ Partial Public Class H2_Insatu_ViewModel
     End Function
 
     ''' <summary>
-    ''' Only paths containing .xlsx, compared case-sensitively, are saved as Xlsx; any other path,
-    ''' .XLSX included, is saved as Xls. Every failure shows the file-in-use message.
+    ''' Only paths containing .xlsx, compared ignoring case, are saved as Xlsx; any other path is
+    ''' saved as Xls. Every failure shows the file-in-use message.
     ''' </summary>
     Public Function G2_SS_ToExcel(ByVal GcSp As GrapeCity.Windows.SpreadGrid.GcSpreadGrid，
                             ByVal strWorkExeclFileFullPath As String) As Boolean
         Try
             Dim SpreadSave As New GrapeCity.Windows.SpreadGrid.ExcelSaveSettings
-            If strWorkExeclFileFullPath.Contains(".xlsx") Then
+            If strWorkExeclFileFullPath.IndexOf(".xlsx", StringComparison.OrdinalIgnoreCase) >= 0 Then
                 SpreadSave.FileFormat = GrapeCity.Windows.SpreadGrid.ExcelFileFormat.Xlsx
             Else
                 SpreadSave.FileFormat = GrapeCity.Windows.SpreadGrid.ExcelFileFormat.Xls
@@ -303,10 +306,10 @@ Partial Public Class H2_Insatu_ViewModel
                 If strFileName = "" Then sfdPDFsave.FileName = "新しいファイル.pdf"
                 If strPath = "" Then
                     sfdPDFsave.InitialDirectory = "C:\w"
-                    sfdPDFsave.FileName = strFileName
+                    If strFileName <> "" Then sfdPDFsave.FileName = strFileName
                 End If
 
-                sfdPDFsave.ShowDialog()
+                If Not sfdPDFsave.ShowDialog().GetValueOrDefault() Then Return False
 
             Else
                 sfdPDFsave.FileName = strPath & "\" & strFileName
@@ -515,7 +518,7 @@ Partial Public Class H2_Insatu_ViewModel
                 Dim keyIndex As Integer = ostrValueatai2.IndexOf("]", bikouIndex)
                 ' When the title is not followed by [ or no ] follows, nothing is merged and the
                 ' list stays unchanged.
-                If ostrValueatai2(bikouIndex) <> "[" OrElse keyIndex < 0 Then
+                If keyIndex < 0 OrElse ostrValueatai2(bikouIndex) <> "[" Then
                     '同じtitleかつ新項目はstring.emptyの場合、何も返却せず
                     Return ""
                 End If
@@ -554,7 +557,7 @@ Partial Public Class H2_Insatu_ViewModel
                     Dim keyIndex As Integer = ostrValueatai2.IndexOf("]", bikouIndex)
                     ' A malformed title ends the whole pass with an empty result. Items already
                     ' updated earlier in this loop stay changed in strArray.
-                    If ostrValueatai2(bikouIndex) <> "[" OrElse keyIndex < 0 Then
+                    If keyIndex < 0 OrElse ostrValueatai2(bikouIndex) <> "[" Then
                         '同じtitleかつ新項目はstring.emptyの場合、何も返却せず
                         Return ""
                     End If
@@ -571,8 +574,11 @@ Partial Public Class H2_Insatu_ViewModel
                 Dim bexist As Boolean = False
                 For n = 0 To strArray.Count - 1
                     Dim str As String = strArray(n)
-                    ' The item is matched by its name appearing anywhere in the item text.
-                    If str.Contains(newName) Then
+                    ' The item is matched by its 項目名, or フィールド名 when 項目名 is empty, after
+                    ' trimming and lower-casing.
+                    Dim strName As String = SS.PrmGet(str, "項目名")
+                    If strName = "" Then strName = SS.PrmGet(str, "フィールド名")
+                    If Trim(LCase(strName)) = Trim(LCase(newName)) Then
                         strArray(n) = SS.PrmSet(str, "項目値=" & newVal)
                         bexist = True
                         Exit For
