@@ -233,7 +233,7 @@ Partial Public Class H2_Insatu_ViewModel
             ' cleared; otherwise a note is shown saying the definition has no level setting.
             If gcssTeigi(3, 4).Value = "True" Then
                 gcssTeigi(11, 1).Value = ""
-                gcssTeigi(11, 11).Value = ""
+                gcssTeigi(11, 12).Value = ""
             Else
                 gcssTeigi(11, 1).Value = "選択したコード付け替え定義はレベルの設定はありません。"
                 gcssTeigi(11, 12).Value = ""
