@@ -85,9 +85,9 @@ Partial Public Class H2_Insatu_ViewModel
             Call ExcelColRowBunkatu(Split(strSheetCoordinate, ":")(0), FromLeft, FromTop)
             ' For report type 2 the end cell always comes from 出力範囲2, whatever sheet was asked
             ' for. The area then runs from this sheet's start cell to the end of range 2. That
-            ' string gets no ";" replacement and no ":" check.
+            ' string gets the same ";" replacement but no ":" check.
             If recTemplateProperty.帳票種類 = 2 And Trim(recTemplateProperty.出力範囲2) <> "" Then
-                Call ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲2, ":")(1), FromCols, FromRows)
+                Call ExcelColRowBunkatu(Split(Replace(recTemplateProperty.出力範囲2, ";", ":"), ":")(1), FromCols, FromRows)
             Else
                 Call ExcelColRowBunkatu(Split(strSheetCoordinate, ":")(1), FromCols, FromRows)
             End If
