@@ -251,7 +251,7 @@ Partial Public Class H2_Insatu_ViewModel
                         '現時点で検索行はTreeviewErrコレクションのキー
                         If lstTreeView_Model IsNot Nothing AndAlso IsNumeric(Split(GcSS_00(intRow, "レコードID").Value, ",")(0)) Then
                             Dim intRecID As Integer = Split(GcSS_00(intRow, "レコードID").Value, ",")(0)
-                            Dim strTreeExp As String
+                            Dim strTreeExp As String = Nothing
                             ' The search starts at the last matched index. This assumes
                             ' dicTreeview_Err lists entries in the same order as the grid rows; an
                             ' entry positioned before the last match is never found for a later
