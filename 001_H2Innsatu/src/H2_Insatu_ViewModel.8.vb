@@ -187,6 +187,8 @@ Partial Public Class H2_Insatu_ViewModel
             Next
             Return True
         Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Return False
         End Try
     End Function
@@ -263,9 +265,10 @@ Partial Public Class H2_Insatu_ViewModel
             Dim SSD As New SkStringData
             recTreeView_Model = TreeViewItem_Serch(lstTreeView_model, intID)
             strPage = ""
-            ' An existing label starting with "P" or "p" keeps its text up to the first "_". An
-            ' empty label throws here and the method returns False.
-            If LCase(recTreeView_Model.Text.Substring(0, 1)) = LCase("P") Then
+            ' An existing label starting with a page prefix such as "P3_" keeps that prefix, unless
+            ' treeViewItem_Make_Heder adds a page prefix itself.
+            If (recTemplateProperty Is Nothing OrElse Not (recTemplateProperty.帳票種類 = 2 Or recTemplateProperty.帳票種類 = 1) OrElse CInt(gcss(intGyo, "累積ページ番号").Value) <= 0) AndAlso
+                    System.Text.RegularExpressions.Regex.IsMatch(recTreeView_Model.Text, "^[Pp][0-9]+_") Then
                 strPage = Split(recTreeView_Model.Text, "_")(0) & "_"
             End If
             strHeder = treeViewItem_Make_Heder(recTemplateProperty,
