@@ -126,7 +126,7 @@ Partial Public Class H2_Insatu_ViewModel
             If Not recTemplateProperty.出力範囲1.Contains(":") Then
                 System.Windows.MessageBox.Show("テンプレートの出力範囲の設定がなされていません")
                 Return False
-            ElseIf Split(recTemplateProperty.出力範囲1, ":").Count = 1 Then
+            ElseIf Split(recTemplateProperty.出力範囲1, ":").Count = 2 Then
                 'only 1ZahyoMojiretu
                 ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲1, ":")(0), intHaniColStart, intHaniRowStart)
                 ExcelColRowBunkatu(Split(recTemplateProperty.出力範囲1, ":")(1), intHaniColEnd, intHaniRowEnd)
@@ -149,9 +149,9 @@ Partial Public Class H2_Insatu_ViewModel
             End If
 
             intHaniRowStart = intRowStart
-            ' intRowCnt is end minus start, so the end used here is one row above the range's
-            ' end. "A5:H40" gives rows 5 to 39.
-            intHaniRowEnd = intRowStart + intRowCnt - 1
+            ' intRowCnt is end minus start, so the end used here is the range's
+            ' end. "A5:H40" gives rows 5 to 40.
+            intHaniRowEnd = intRowStart + intRowCnt
 
             ExcelCellsCopy(wSheetExcel, intHaniRowStart, intHaniRowEnd, intPage)
 
@@ -199,9 +199,9 @@ Partial Public Class H2_Insatu_ViewModel
 
                     Return False
                 End If
-                ' Each step moves the paste row on by (height + 1) * (ii + 1). With a height
-                ' of 35, the ten pastes land at rows 35, 71, 143, 251, 395 and so on.
-                intRowStart = intRowStart + (intHaniRowMid + 1) * (ii + 1)
+                ' Each step moves the paste row on by the height. With a height
+                ' of 35, the ten pastes land at rows 35, 70, 105, 140, 175 and so on.
+                intRowStart = intRowStart + intHaniRowMid
             Next
 
 
@@ -218,7 +218,7 @@ Partial Public Class H2_Insatu_ViewModel
             intHaniRowStart = intRowStart
             intHaniRowEnd = intRowStart + intHaniRowMid - 1
             'Second
-            intRowStart = intHaniRowEnd + 1 + intHaniRowMid
+            intRowStart = intHaniRowEnd + 1
 
             'next
             For ii = 1 To intPage \ 10
@@ -229,7 +229,7 @@ Partial Public Class H2_Insatu_ViewModel
 
                     Return False
                 End If
-                intRowStart = intRowStart + (intHaniRowMid + 1) * (ii + 1)
+                intRowStart = intRowStart + intHaniRowMid
             Next
 
             Return True
@@ -522,8 +522,8 @@ Partial Public Class H2_Insatu_ViewModel
             If Chr(Int((intCol - 1) / 26 ^ 3 - 1) Mod 26 + 1 + 64) <> "@" Then
                 strColRow = strColRow + Chr(Int((intCol - 1) / 26 ^ 3 - 1) Mod 26 + 1 + 64)
             End If
-            If Chr(Int((intCol - 1) / 26 ^ 2 - 1) Mod 26 + 1 + 64) <> "@" Then
-                strColRow = strColRow + Chr(Int((intCol - 1) / 26 ^ 2 - 1) Mod 26 + 1 + 64)
+            If intCol > 702 Then
+                strColRow = strColRow + Chr(Int((intCol - 703) / 26 ^ 2) Mod 26 + 1 + 64)
             End If
             If Chr(Int((intCol - 1) / 26 - 1) Mod 26 + 1 + 64) <> "@" Then
                 strColRow = strColRow + Chr(Int((intCol - 1) / 26 - 1) Mod 26 + 1 + 64)
