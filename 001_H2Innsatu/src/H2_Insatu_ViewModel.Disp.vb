@@ -153,8 +153,8 @@ Partial Public Class d
                 '#341
                 kumitateDic.ValueSet(_dic定数, "偶数ページ挿入", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "偶数ページ挿入"))
                 kumitateDic.ValueSet(_dic定数, "工事の点在", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "工事の点在"))
-                kumitateDic.ValueSet(_dic定数, "レベル指定セルのマージ", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "工レベル指定セルのマージ"))
-                kumitateDic.ValueSet(_dic定数, "変更設計で変更時のみ出力する", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "工レベル指定セルのマージ"))
+                kumitateDic.ValueSet(_dic定数, "レベル指定セルのマージ", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "レベル指定セルのマージ"))
+                kumitateDic.ValueSet(_dic定数, "変更設計で変更時のみ出力する", sm.PrmGet(_dic帳票(_パターンID)("定義情報"), "変更設計で変更時のみ出力する"))
             End If
 
             Dim intTabNo As Integer = 0
