@@ -388,8 +388,8 @@ Partial Public Class H2_Insatu_ViewModel
         Dim hitInfo As HitTestInfo = gcss.HitTest(e.GetPosition(gcss))
         If TypeOf hitInfo Is CellHitTestInfo Then
             Dim cellInfo As CellHitTestInfo = DirectCast(hitInfo, CellHitTestInfo)
-            If cellInfo.Area = SpreadArea.RowHeader Then
-                Return cellInfo.RowIndex
+            If cellInfo.Area = SpreadArea.ColumnHeader Then
+                Return cellInfo.ColumnIndex
             End If
         End If
         Return -1
