@@ -39,7 +39,7 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
             If Not (String.IsNullOrWhiteSpace(str明細種類リスト_取得)) Then
                 System.Windows.MessageBox.Show(str明細種類リスト_取得)
             End If
-            If str明細種類リスト_基準.Count = 0 Then
+            If str明細種類リスト_基準.Count = 0 OrElse String.IsNullOrWhiteSpace(str明細種類リスト_設定) Then
                 str明細種類リスト_基準 = {"1:工事", "2:種目", "3:科目", "4:中科目", "5:細目", "6:別紙明細", "7:代価表"}
             End If
             '工事 種目 科目 中科目 細目 別紙明細 代価表
