@@ -44,12 +44,12 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                 If dicL005.ContainsKey(intGroupNo) OrElse dicL005.ContainsKey(intGroupNo + 1000000) Then
                     ' One entry means the row is alone in its link group, so intLinkF is 0. Two or
                     ' more entries mark the row as linked.
-                    If Split(dicL005(intGroupNo), ",").Count <= 1 Then
+                    If Not dicL005.ContainsKey(intGroupNo) OrElse Split(dicL005(intGroupNo), ",").Count <= 1 Then
                         intLinkF = 0
                     Else
                         intLinkF = 1
                     End If
-                    If CodeLinkCheck(intReckey, intGroupNo, dicHyoWork, dicL005) = False Then
+                    If dicL005.ContainsKey(intGroupNo) AndAlso CodeLinkCheck(intReckey, intGroupNo, dicHyoWork, dicL005) = False Then
                         MessageBox.Show("linkコードの照合に失敗しました。")
                     End If
                     ' False means dicHyoWork now holds this row through a linked row, so no code
