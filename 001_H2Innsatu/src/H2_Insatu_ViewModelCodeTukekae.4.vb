@@ -181,9 +181,10 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                     End If
 
                     If tv.Children.Count > 0 Then
-                        ' The nested call's result is not checked; a failure below is logged
-                        ' there and this loop carries on.
-                        lstZenhyoListAll_DicKaiso_Make(dicKaiso, strHyoki, tv.Children, intSekeiNo, strMeisaiKubun, dicABC, intLevel_keihi)
+                        ' A failure below is logged there and ends this pass with False.
+                        If Not lstZenhyoListAll_DicKaiso_Make(dicKaiso, strHyoki, tv.Children, intSekeiNo, strMeisaiKubun, dicABC, intLevel_keihi) Then
+                            Return False
+                        End If
                     End If
                 End If
             Next
@@ -219,10 +220,11 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
             intLevel_Cyokuko = (gcSS.Cells(4, 4).Value)
             intLevel_Keihi = (gcSS.Cells(5, 4).Value)
             strTateYoko = gcSS.Cells(6, 4).Value
-            ' ABC direction requires level priority, so the grid cell is switched on here.
+            ' ABC direction requires level priority, so the grid cell and the returned value are switched on here.
             If Trim(LCase(strTateYoko)) = LCase("A-B-C") AndAlso LCase(strLevelYusen) = LCase("False") Then
                 MessageBox.Show("付け替え方法がABC形式の時、レベル優先指定は、「On」しておく必要があるので、設定を変更します。")
                 gcSS(3, 4).Value = True 'レベル優先する
+                strLevelYusen = "True"
             End If
 
             strCodeDoitu = gcSS.Cells(7, 4).Value
