@@ -244,9 +244,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         If Hirosimautiwake.内訳鑑出力項目簡略 Then
             Select Case Hirosimautiwake.帳票種類
                 Case 広島県内訳書種類.植栽管理業務
-                    ' The range is 4 rows, so it still reaches row 9 when the short layout colours
+                    ' The range is 1 row, matching the short layout, which colours
                     ' only row 6.
-                    GcSp.SetBorder(New CellRange(6, 5, 4, 1), New BorderLine(System.Windows.Media.Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Left)
+                    GcSp.SetBorder(New CellRange(6, 5, 1, 1), New BorderLine(System.Windows.Media.Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Left)
                     For lngColumn As Integer = 1 To 4
                         GcSp(6, lngColumn).Background = bgc
                     Next
