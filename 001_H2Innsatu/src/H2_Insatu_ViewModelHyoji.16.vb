@@ -850,6 +850,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                                     '①「選択条件一覧文字列」の行数のカウント変数を設け、ループの起点として使用する。
                                                     '②最初の改行に至る行数の数を算出
                                                     intPageBreakLevel = 0
+                                                    dicPageKomokuShusei.Clear()
                                                     ' For 明細書 the condition text is split over pages.
                                                     ' tatedori is the last table row, rsRowspan is the
                                                     ' number of text lines per row, and mensuu is the
@@ -892,11 +893,11 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                                         '次の改行を起点として「終了レコード1」までの行を入れる
                                                         Do While i < selectcount
                                                             strAryLine = ""
-                                                            For j As Integer = i To CInt(i + tatedori * rsRowspan)
+                                                            For j As Integer = i To CInt(i + tatedori * rsRowspan - 1)
                                                                 If j > strAry_SentakuJyoken.Length - 1 Then Exit For
                                                                 strAryLine &= strAry_SentakuJyoken(j) & vbLf
                                                             Next
-                                                            i = CInt(i + tatedori * rsRowspan + 1)
+                                                            i = CInt(i + tatedori * rsRowspan)
                                                             intPageBreakLevel = intPageBreakLevel + 1
                                                             strAryLine = strAryLine.TrimEnd(CChar(vbLf))
                                                             dicPageKomokuShusei.Add(intPageBreakLevel, strAryLine)
