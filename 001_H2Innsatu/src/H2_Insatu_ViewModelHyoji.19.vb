@@ -133,10 +133,10 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             GcSp.SetBorder(New CellRange(3, 0, 2, 2), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Top Or SetBorderOptions.Left Or SetBorderOptions.Bottom Or SetBorderOptions.Right)
             GcSp.SetBorder(New CellRange(5, 0, 2, 2), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Top Or SetBorderOptions.Left Or SetBorderOptions.Bottom Or SetBorderOptions.Right)
 
-            GcSp.SetBorder(New CellRange(3, 2, 1, 開始列 + 18), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
-            GcSp.SetBorder(New CellRange(4, 2, 1, 開始列 + 18), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
-            GcSp.SetBorder(New CellRange(5, 2, 1, 開始列 + 18), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
-            GcSp.SetBorder(New CellRange(6, 2, 1, 開始列 + 18), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
+            GcSp.SetBorder(New CellRange(3, 2, 1, 開始列 + 20), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
+            GcSp.SetBorder(New CellRange(4, 2, 1, 開始列 + 20), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
+            GcSp.SetBorder(New CellRange(5, 2, 1, 開始列 + 20), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
+            GcSp.SetBorder(New CellRange(6, 2, 1, 開始列 + 20), New BorderLine(Colors.Black, BorderLineStyle.Thin), SetBorderOptions.Bottom Or SetBorderOptions.Right Or SetBorderOptions.Left Or SetBorderOptions.Top Or SetBorderOptions.All)
             For ix As Integer = 0 To 10
                 ' A dotted left edge on each maximum column separates it from its minimum
                 ' column inside the pair.
@@ -221,7 +221,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 End With
 
                 For ix4 As Integer = 2 To 3
-                    For iy As Integer = 7 To maxrow
+                    For iy As Integer = 7 To maxrow + 6
                         Dim celltype As NumberCellType
                         celltype = New NumberCellType
                         celltype.SpinButtonVisibility = CellButtonVisibility.HiddenEditing
@@ -361,8 +361,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     End If
                     '最低額
                     If 広島内訳設計書Data.労務単価Min IsNot Nothing AndAlso 広島内訳設計書Data.労務単価Min.ContainsKey(row.A011_名称) Then
-                        If GcSp.ColumnCount < 27 Then
-                            GcSp.ColumnCount = 27
+                        If GcSp.ColumnCount < 26 Then
+                            GcSp.ColumnCount = 26
                         End If
                         GcSp.Cells(cnt, 3).Value = 広島内訳設計書Data.労務単価Min(row.A011_名称)
                     End If
