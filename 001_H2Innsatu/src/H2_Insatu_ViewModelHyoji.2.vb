@@ -241,7 +241,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             ' Available height is the header plus the detail area, with slot rows past 標準行数
             ' counted as zero. The footer and the first fixed row are excluded.
             d必要行の高さ合計 = d全ての行高さの累計 - (d項目の高さ合計未入力込み + d項目固定行開始行の高さ)
-            If i未入力明細非表示 Then
+            If i未入力明細非表示 OrElse i行数固定1ページ複数単価表 Then
                 For Each pagekey In dicPageKomoku
                     If is表示に合わせる Then
 
