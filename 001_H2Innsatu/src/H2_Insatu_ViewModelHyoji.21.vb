@@ -347,7 +347,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                     i親レコードID = -999
                                 End If
 
-                                strTemp = SkClass.PrmGet(strMeisaiData, "レベル1名称")
+                                strTemp = SkClass.PrmGet(strMeisaiData, "レベル１名称")
                                 Select Case strTemp
                                     Case "工事合計", "工事費計"
                                         If (広島内訳設計書Data.Dic工事費別出力設定 IsNot Nothing _
