@@ -235,9 +235,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 lst直工コード直接工事費.Add(Dec直工コードルート)
             End If
         End If
-        ' This leaves the last enumerated key here rather than -1. The 福山市水道 heading rows further
-        ' down therefore appear only after a 経費 row has set this back to -1.
-        Dec直工コードルート = tmp_key
+        ' Reset to -1, so the 福山市水道 heading rows further down are drawn before the first 直工 row,
+        ' and again after a 経費 row has set this back to -1.
+        Dec直工コードルート = -1
 
         Dim KingakAtaiKM As Object
         '明細ループ start
@@ -516,7 +516,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                         End If
 
                         Dim keikakuName As String
-                        keikakuName = cSS.PrmGet(strHeaderInfo, "レベル1名称")
+                        keikakuName = cSS.PrmGet(strHeaderInfo, "レベル１名称")
 
                         If keikakuName = "工事合計" OrElse
                           keikakuName = "工事費計" Then
