@@ -179,7 +179,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 ' Falls back to the remark key shared by all design documents when the
                 ' document-specific remark has no 経費帳票指定.
                 strSpeacialKey = "定数_積算" & CInt((dic定数("基準積算") + 1)).ToString.Trim & "経費区分備考"
-                str経費区分名 = prmData.PrmGet(CStr(dic定数(strSpeacialKey)), "経費帳票指定")
+                If dic定数.ContainsKey(strSpeacialKey) Then
+                    str経費区分名 = prmData.PrmGet(CStr(dic定数(strSpeacialKey)), "経費帳票指定")
+                End If
             End If
 
             ' The value may list several names separated by commas. The first one that has
@@ -203,12 +205,13 @@ Partial Public Class H2_Insatu_ViewModelHyoji
     Private Function get_SentakuText_WithDelimiter(ByRef strSentakuText As String) As String
         Try
             If strSentakuText = "" Then
-                Return CStr(True)
+                Return ""
             End If
 
             Dim i1Len As Integer = 75
             Dim strWork As String = ""
             '　CRの置換
+            strSentakuText = Replace(strSentakuText, vbCrLf, vbLf)
             strSentakuText = Replace(strSentakuText, vbCr, vbLf)
 
             For Each strText As String In Split(strSentakuText, vbLf)
