@@ -166,11 +166,10 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 
                     '2019/05/16 一覧表のレコード番号不正の補正
                     If lstU000_U040_Taisyo.Count > 0 Then
-                        ' A key missing from dicL002_L003 throws and hides the row. The mapped
-                        ' value only acts as a gate; the target list is indexed with lngCount
-                        ' itself.
+                        ' A key missing from dicL002_L003 throws and hides the row. The target
+                        ' list is indexed with the mapped value.
                         If dicL002_L003(lngCount) > -1 Then
-                            recU000_U040_Taisyo = lstU000_U040_Taisyo(lngCount)
+                            recU000_U040_Taisyo = lstU000_U040_Taisyo(dicL002_L003(lngCount))
                         End If
                     End If
 
@@ -296,11 +295,11 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                         For Each item As TemplateKomokuProperty In lstTemplateKomokuProperty
 
                             If item.セクション = "表末" & intCount.ToString Then
-                                ' This is parsed before the two checks below, so a coordinate with
-                                ' no numeric part after ":" throws and gives False.
-                                Dim intGyou As Integer = CType(Split(item.座標, ":")(1), Integer)
+                                ' The row is parsed after the two checks below, so a coordinate with
+                                ' no numeric part after ":" is skipped.
                                 If Split(item.座標, ":").Count = 2 Then
                                     If IsNumeric(Split(item.座標, ":")(1)) Then
+                                        Dim intGyou As Integer = CType(Split(item.座標, ":")(1), Integer)
                                         ' For B3K codes the closing rows must lie after kaisi, and
                                         ' for other codes at or before it. A code of exactly "B3K"
                                         ' takes the second branch.
