@@ -107,7 +107,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                         For Each chrstr In Split(cmn.PrmGet(recTemplateProperty.定義情報, "指定文字を名称に含む行を非表示"), ",")
                             ' Partial match against each trimmed comma-separated entry; only
                             ' expense rows are checked.
-                            If recU000_U040_Kijyun.U040_A011_名称.Contains(chrstr.Trim) Then
+                            If chrstr.Trim <> "" AndAlso recU000_U040_Kijyun.U040_A011_名称.Contains(chrstr.Trim) Then
                                 Return False
                             End If
                         Next
