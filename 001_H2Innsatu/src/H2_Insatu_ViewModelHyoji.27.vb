@@ -369,8 +369,8 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
 
-            ' Failures are logged here and then rethrown, so the caller sees the original
-            ' exception.
+            ' Exceptions are logged here and then rethrown, so the caller sees the original
+            ' exception. A sub-step that returns False is not reported.
             Throw
 
         End Try
@@ -504,6 +504,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     If strHyoji IsNot Nothing Then
 
                         strHyoji = strDicValue.KeywordHenkanToKey(strHyoji)
+                        blnFlg = False
 
                         '置換情報によりテンプレート　＝＞　エクセル
                         If recTemplateKomokuProperty.置換情報.Length > 0 Then
