@@ -209,7 +209,6 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                 boB000 = rec親.U040_B000_制御
                             End If
 
-                            boB000 = True
                             Dim newName As String = ""
                             Select Case strOyaAtai
                                 Case "名称"
