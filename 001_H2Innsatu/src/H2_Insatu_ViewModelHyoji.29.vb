@@ -69,7 +69,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     ' Only the first comma-separated range of 座標 is read, and the number after its
                     ' colon is taken as a row. A non-numeric value makes CDbl or CInt throw.
                     Dim dd() As String = Split(k.座標, ",")
-                    If Start明細行 > CDbl(Split(dd(0), ":")(1)) Then
+                    If Start明細行 = ヘダー行 OrElse Start明細行 > CDbl(Split(dd(0), ":")(1)) Then
                         Start明細行 = CInt(Split(dd(0), ":")(1))
                     End If
                 End If
@@ -82,24 +82,24 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         Next
 
         '明細1行
-        For i As Integer = Start明細行 To Start明細行 + _Komokuproperty.明細当行数 Step 1
+        For i As Integer = Start明細行 To Start明細行 + _Komokuproperty.明細当行数 - 1 Step 1
             c2intHeaderHeight = c2intHeaderHeight + gcss.Rows(i).Height
         Next
 
         'フッター行
-        For i As Integer = 終了行 To ヘダー行 Step 1
+        For i As Integer = Start明細行 + _Komokuproperty.明細当行数 To 終了行 Step 1
             c3intHeaderHeight = c3intHeaderHeight + gcss.Rows(i).Height
         Next
 
 
         'ページ高さを計算
-        c4intHeaderHeight = c1intHeaderHeight + (c2intHeaderHeight * (_Komokuproperty.開始 - _Komokuproperty.終了 + 1))
+        c4intHeaderHeight = c1intHeaderHeight + (c2intHeaderHeight * (_Komokuproperty.終了 - _Komokuproperty.開始 + 1))
         ' Cyohyou_HyoLength reads ヘダー高, 明細高 and フッター高 back, and Cyohyou_KaipageHantei reads ページ高.
         ' The key spellings must stay identical in all three places.
         recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "ヘダー高", c1intHeaderHeight)
         recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "明細高", c2intHeaderHeight)
-        recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "フッター高", c4intHeaderHeight)
-        recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "ページ高", c3intHeaderHeight)
+        recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "フッター高", c3intHeaderHeight)
+        recTemplateProperty.その他 = ss.PrmSet(recTemplateProperty.その他, "ページ高", c4intHeaderHeight)
 
         ' Always True; a bad range or row index surfaces as an exception instead.
         Return True
@@ -231,7 +231,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             ' strNo is the 1-based tab number, so the template index is strNo − 1. For example,
             ' "2" reads strTemplateID(1).
             c1_CtrlTemplateHyouhi._dic帳票定義 = dic帳票(strパターンID)(strTemplateID(CInt(strNo) - 1))
-            c1_CtrlTemplateHyouhi._strWorkExcelFileFullPath = strTemplateExcelFileWorkPath
+            c1_CtrlTemplateHyouhi._strWorkExcelFileFullPath = strWorkExcelFileFullPath
 
             c1_CtrlTemplateHyouhi._strTemplateExcelFileWorkPath = strTemplateExcelFileWorkPath
 
