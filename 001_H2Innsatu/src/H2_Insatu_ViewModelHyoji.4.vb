@@ -49,13 +49,13 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                         'シートNO
                         If Not Integer.TryParse(strInfoData(i), recPDFMeisaiInfo.sheetNo) Then
                             recPDFMeisaiInfo.MeisaiID = -1
-                            Continue For
+                            Exit For
                         End If
                     Case 2
                         'TableID
                         If Not Integer.TryParse(strInfoData(i), recPDFMeisaiInfo.TableID) Then
                             recPDFMeisaiInfo.MeisaiID = -1
-                            Continue For
+                            Exit For
                         End If
                     Case 3
                         '明細ID
@@ -156,13 +156,15 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         Dim ItemsPDF = From i In dicPDF.Values Select i
 
         Dim int印刷頁 As Integer = 0
+        Dim tmpSheetNo As Integer = 0
         For Each recPDF In dicPDF
-            ' The running print page is compared with the sheet number itself. Each time they
+            ' The previous record's sheet number is compared with the current one. Each time they
             ' differ, the page advances and page plus offset maps to that sheet number. With
             ' offset 10 and sheet numbers 1,1,2 this gives 11→1 and 12→2. Existing keys are
             ' overwritten.
-            If int印刷頁 <> recPDF.Value.sheetNo Then
+            If tmpSheetNo <> recPDF.Value.sheetNo Then
                 Dim intSheetNo As Integer = recPDF.Value.sheetNo
+                tmpSheetNo = recPDF.Value.sheetNo
                 int印刷頁 += 1
                 If dicPageKugiri.ContainsKey(int印刷頁 + intPageOffset) Then
                     dicPageKugiri(int印刷頁 + intPageOffset) = recPDF.Value.sheetNo
@@ -332,13 +334,14 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             Dim intRecCntPageGyo As Integer = 0
             ' Every page uses sheet number 1, so the template is filled as one continuous sheet.
             Dim intSheetNo As Integer = 1 'シート番号を全て1として、連続させる
-            ' The result of G2_Renzoku_Sub is not checked. It logs its own failures, and this
-            ' function still returns True.
-            Call G2_Renzoku_Sub(intRuisekiPageNo, intSheetNo, recTemplateProperty,
+            ' G2_Renzoku_Sub logs its own failures. When it fails, this function returns False.
+            If G2_Renzoku_Sub(intRuisekiPageNo, intSheetNo, recTemplateProperty,
                                   rowPagesTemplateKomokuProperty, strTemplateExcelFileWorkPath,
                                   strWorkExcelFileFullPath,
                                   intRecCntPageGyo, strTemplateID, gcSpreadGrid1, gcSpreadGrid3,
-                                 dicItiran, dicL002_L003, intSekisanNo, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U030, recGI_U030_1, strPaternID, dicPageKomoku, dicL005, dic定数, DsSekkeisyo, DsSagyo)
+                                 dicItiran, dicL002_L003, intSekisanNo, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U030, recGI_U030_1, strPaternID, dicPageKomoku, dicL005, dic定数, DsSekkeisyo, DsSagyo) = False Then
+                Return False
+            End If
             Dim tmpExcelFileName As String = strWorkExcelFileFullPath & Trim(intSheetNo) & ".xls"
             ' Grid lines are hidden on the filled grid so they do not show as part of the form.
             gcSpreadGrid3.HorizontalGridLine = New GrapeCity.Windows.SpreadGrid.BorderLine(Colors.Transparent, GrapeCity.Windows.SpreadGrid.BorderLineStyle.None)
