@@ -166,17 +166,17 @@ Partial Public Class H2_Insatu_ViewModelHyoji : Implements IDisposable, INotifyP
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                 '一覧表形式単表
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                Call G2_GetAtaiData_Tanhyou_一覧表形式(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, dicHyo, dicNameCode, intPageOffset, DsSekkeisyo, DsSagyo)
+                If Not G2_GetAtaiData_Tanhyou_一覧表形式(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, dicHyo, dicNameCode, intPageOffset, DsSekkeisyo, DsSagyo) Then Return False
 
             ElseIf recTemplateProperty.帳票種類 = 2 Then
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                 '内訳単価単表
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                Call G2_GetAtaiData_Tanhyou_内訳表単価表(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, dicHyo, dicNameCode, intPageOffset, dicL005, DsSekkeisyo, DsSagyo)
+                If Not G2_GetAtaiData_Tanhyou_内訳表単価表(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, dicHyo, dicNameCode, intPageOffset, dicL005, DsSekkeisyo, DsSagyo) Then Return False
 
             ElseIf (1 = recTemplateProperty.帳票種類) Then
                 '工種ごとの内訳単表
-                Call G2_GetAtaiData_Tanhyou_工種別内訳(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, DsSekkeisyo, DsSagyo)
+                If Not G2_GetAtaiData_Tanhyou_工種別内訳(intRuisekiPageNo, intSheetNo, GcSpTemplate, GcSp, recTemplateProperty, lstTemplateKomokuProperty, lstU000_U040_Kijyun, lstU000_U040_Taisyo, recGI_U0_00U040_Kijyun_Heder, recGI_U0_00U040_Taisyo_Heder, TblU000_U040, dicKaiso, dicItiran, dicL002_L003, intRecCntPageGyo, intRowOfsetOld, intColOfsetOld, dicPageKomoku, intPageOffsetOld, dicA004, DsSekkeisyo, DsSagyo) Then Return False
 
             ElseIf recTemplateProperty.帳票種類 = 0 Then
                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
