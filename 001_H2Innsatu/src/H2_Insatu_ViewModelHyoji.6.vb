@@ -71,6 +71,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                 Dic.CodeSort(Csort, dicSOrt, dicitiran)
 
             ElseIf SSData.PrmGet(recTemplateProperty.定義情報, "出力順").Contains("レベル順") Then
+                Dim MaxLev = 0
                 For Each Item As KeyValuePair(Of Decimal, String) In dicitiran
                     ' In level order, items that are neither 直工 nor 経費 keep their listing order at
                     ' the front. The loop below then appends, depth by depth, the 直工 items of that
@@ -78,6 +79,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     If Not SSData.PrmGet(Item.Value, "明細種別").Contains("直工") And
                                                             Not SSData.PrmGet(Item.Value, "明細種別").Contains("経費") Then
                         dicSOrt.Add(Item.Key, Item.Value)
+                    End If
+                    If IsNumeric(SSData.PrmGet(Item.Value, "階層の深さ")) = True AndAlso CInt(SSData.PrmGet(Item.Value, "階層の深さ")) > MaxLev Then
+                        MaxLev = CInt(SSData.PrmGet(Item.Value, "階層の深さ"))
                     End If
                 Next
                 Dim Lev = 0
@@ -106,10 +110,9 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     Next
 
                     ' Depths 0 to 6 are always scanned, even when empty. From depth 7 on, the
-                    ' first depth with no match ends the loop. With depths 0, 1, 3 and 8, depth 7
-                    ' is empty and stops the loop, so the depth-8 items are never added. 直工 or 経費
-                    ' items with a non-numeric depth are never added.
-                    If (Lev > 6) And LevExit = False Then
+                    ' first depth with no match beyond the deepest numeric depth in the listing
+                    ' ends the loop. 直工 or 経費 items with a non-numeric depth are never added.
+                    If (Lev > 6) And LevExit = False And Lev > MaxLev Then
                         Exit Do
                     End If
 
@@ -322,7 +325,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                         Not dicL002_L003.ContainsKey(Item.Key) OrElse
                                         (dicL002_L003(Item.Key) <= -1) OrElse
                                         lstU000_U040_Taisyo(dicL002_L003(Item.Key)).U040_A040_明細ユーザー集計区分.Contains("単価契約") OrElse
-                                        明細ユーザー集計区分判定(dicKaiso(dicL002_L003(Item.Key)), lstU000_U040_Taisyo(dicL002_L003(Item.Key)), lstU000_U040_Taisyo, dicKaiso, "単価契約", "単価契約_交通管理費") = False Then
+                                        明細ユーザー集計区分判定(dicKaiso(Item.Key), lstU000_U040_Taisyo(dicL002_L003(Item.Key)), lstU000_U040_Taisyo, dicKaiso, "単価契約", "単価契約_交通管理費") = False Then
                                     Continue For
                                 End If
                                 If lstU000_U040_Taisyo(dicL002_L003(Item.Key)).U040_A004_ユーザーID.Contains("SA") = False Then
@@ -518,6 +521,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                             MessageBox.Show(msg)
                         End If
                         Dim InsatuKansu As H2_Insatu_Kansu = New H2_Insatu_Kansu(_dic定数, 0, "")
+                        If Item.Key < 0 Then Continue For
                         Dim BBB As Row_U000_U040 = lstU000_U040_Kijyun(Item.Key)
 
                         If InsatuKansu.セクション出力条件_対象表(recTemplateProperty.対象表, BBB) = False Then Continue For 'A12-040-1(UPDATE-021)帳票印刷 内訳表 対象表=一枚目*で選択すると正常に動作しません
@@ -691,7 +695,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                                 strAddAtaiKome(4) = rowitem.項目計算式
                                             End If
                                         Next
-                                        For iHed = 0 To 3
+                                        For iHed = 0 To 4
                                             ' 追加する見出し等が合ことがあるため１つづつ処理する
                                             If intAddAtaiRow(iHed) > 0 Then
                                                 Dim WK明細種類 As String = ""
