@@ -320,13 +320,14 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                                             dicgakusyu.Add(reckeydata1.Key, reckeydata1.Value)
                                                         End If
                                                     Next
+                                                    Dim dicmoto As Dictionary(Of Decimal, String) = dickyari
                                                     dickyari = dicgakusyu
                                                     Dim cnt As Integer = 0
                                                     For Each value In dicgrp
                                                         Dim kinou As Decimal = 0
                                                         Dim reckey As String = ""
                                                         For Each key In Split(value.Value, ",")
-                                                            reckey = strwork.PrmSet(dickyari(CDec(key)), "階層の深さ=" & strGroupLevel)
+                                                            reckey = strwork.PrmSet(dicmoto(CDec(key)), "階層の深さ=" & strGroupLevel)
                                                             kinou += lstU000_U040_Kijyun(Convert.ToInt32(CDec(key))).U040_C012_金額
                                                         Next
                                                         reckey = strwork.PrmSet(reckey, "明細種別=直工明細")
@@ -350,6 +351,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                                 ' page starts with no rows.
                                                 recGI_U0_00U040_Kijyun_Heder = lstU000_U040_Kijyun(Convert.ToInt32(RecItem.Key))
                                                 dickyari.Clear()
+                                                dicgrp.Clear()
                                             End If
                                         End If
 
@@ -561,6 +563,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 
                         End If
                         dickyari.Clear()
+                        dicgrp.Clear()
                     End If
                 Next
 
