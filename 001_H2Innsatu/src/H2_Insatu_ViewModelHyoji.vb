@@ -377,7 +377,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             Else
                 ' Without stored heights, the grid is measured and hidden rows count as 0.
                 For rowCounter As Integer = t To pageRowsMaxCnt
-                    If rowCounter >= GcSpTemplate.RowCount Then
+                    If rowCounter > GcSpTemplate.RowCount Then
                         dbl_templateRow_Height = 0
                     ElseIf GcSpTemplate.Rows(rowCounter - 1).IsVisible = False Then
                         dbl_templateRow_Height = 0
