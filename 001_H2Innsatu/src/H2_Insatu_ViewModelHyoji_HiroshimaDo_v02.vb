@@ -241,7 +241,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                 End If
                                 If dec工事価格row明細 = d計上価格 Then
                                     'マーク文字解除
-                                    If GcSp.Cells(i行Index, 11).Foreground Is Brushes.Red Then
+                                    If TypeOf GcSp.Cells(i行Index, 11).Foreground Is SolidColorBrush AndAlso DirectCast(GcSp.Cells(i行Index, 11).Foreground, SolidColorBrush).Color = Colors.Red Then
                                         GcSp.Cells(i行Index, 11).Foreground = Nothing
                                     End If
                                 Else
