@@ -152,7 +152,7 @@ Public Class H2_Insatu_ViewModelPatern
             If Global_Variable.Program_Mode <> 1 AndAlso dic帳票定義("テンプレートID").contains("標準_経費_") = True Then
                 GcSSTeigi.Rows(intGyo).Height = 0
             Else
-                GcSSTeigi.Rows(intGyo).Height = GcSSTeigi.Rows(0).Height
+                If GcSSTeigi.Rows(0).Height > 0 Then GcSSTeigi.Rows(intGyo).Height = GcSSTeigi.Rows(0).Height
             End If
             GcSSTeigi(intGyo, 0).Text = dic帳票定義("テンプレートID")
             If dic帳票定義.ContainsKey("テンプレート名") = True Then
@@ -433,7 +433,7 @@ Public Class H2_Insatu_ViewModelPatern
                 GcSS_Teigi.Columns("社内備考").Width = 200
             End If
 
-            Return False
+            Return True
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning)
@@ -695,13 +695,13 @@ Public Class H2_Insatu_ViewModelPatern
         Else
             gcssTeigi.Columns("社内備考").Width = 0
         End If
+        gcssTeigi.CanUserAddRows = True '行追加を有効にする
         If dic.ValueGet(dic帳票パターン, "分類1", "") = "標準" OrElse sd.PrmGet(dic.ValueGet(dic帳票パターン, "社内備考", ""), "代理店") = "data" Then
             gcssTeigi.CanUserAddRows = False
         End If
         gcssTeigi.Locked = False
         For ii As Integer = 0 To gcssTeigi.RowCount - 1
             Dim col1 As SolidColorBrush = New SolidColorBrush
-            gcssTeigi.CanUserAddRows = True '行追加を有効にする
             ' Row colour is yellow for 標準 or 代理店=data, azure for ユーザー, and white otherwise.
             If gcssTeigi(ii, "分類1").Value = "標準" OrElse sd.PrmGet(gcssTeigi(ii, "社内備考").Value, "代理店") = "data" Then
                 col1.Color = Colors.LightYellow
@@ -1275,6 +1275,7 @@ Public Class H2_Insatu_ViewModelPatern
             FileDots.Add(New AtaiProperty With {.Index = CStr(0), .値 = strPatternDatFname})
 
             '圧縮ファイルの作成
+            If IO.File.Exists(strFname_zip) Then IO.File.Delete(strFname_zip)
             Call IO.Compression.ZipFile.CreateFromDirectory(strWorkDir, strFname_zip, IO.Compression.CompressionLevel.Optimal, False, Encoding.GetEncoding("Shift_JIS"))
             TemplateString = TemplateString & strFname_zip
 
@@ -1319,8 +1320,8 @@ Public Class H2_Insatu_ViewModelPatern
                 MessageBox.Show("空白です。再度登録してください。")
                 Return 2
             End If
-            ' Duplicates are checked against the ID as entered, before the 標準 prefix below is
-            ' added.
+            ' Duplicates are checked against the ID as entered, and again after the 標準 prefix
+            ' below is added.
             If dicID.ContainsKey(strID) Then
                 MessageBox.Show("ID 『" & strID & "』 は既に登録されています。" & vbCrLf & "再度入力してください。")
                 Return 2
@@ -1338,6 +1339,10 @@ Public Class H2_Insatu_ViewModelPatern
                 If strID.Length >= 2 AndAlso strID.Substring(0, 2) = "標準" Then
                 Else
                     strID = "標準" & strID
+                    If dicID.ContainsKey(strID) Then
+                        MessageBox.Show("ID 『" & strID & "』 は既に登録されています。" & vbCrLf & "再度入力してください。")
+                        Return 2
+                    End If
                 End If
             Else
                 If strID.Contains("標準") Then
@@ -1380,9 +1385,9 @@ Public Class H2_Insatu_ViewModelPatern
                 ' The copy routine is chosen by the grid's Name, so renaming either grid sends
                 ' this branch to the error message.
                 If gcss.Name = "GcSSCodeTukekaePatern" Then
-                    objH2ModelPatern.CodeTukekae_PaternCopy(dic帳票_コード付替, strFromPaternID, strToPaternID, strFrom管理区分, strTo管理区分, intRowIndex)
+                    If objH2ModelPatern.CodeTukekae_PaternCopy(dic帳票_コード付替, strFromPaternID, strToPaternID, strFrom管理区分, strTo管理区分, intRowIndex) = False Then Return False
                 ElseIf gcss.Name = "gcssPatern" Then
-                    objH2ModelPatern.TemplateCopy_Patern(dic帳票_コード付替, strWorkExcelFileFullPath, strFromPaternID, strToPaternID, strFrom管理区分, strTo管理区分, intRowIndex)
+                    If objH2ModelPatern.TemplateCopy_Patern(dic帳票_コード付替, strWorkExcelFileFullPath, strFromPaternID, strToPaternID, strFrom管理区分, strTo管理区分, intRowIndex) = False Then Return False
                 Else
                     MessageBox.Show("ＳＳが不正です　ありえない")
                 End If
