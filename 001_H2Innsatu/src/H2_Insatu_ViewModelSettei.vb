@@ -80,7 +80,7 @@ Public Class H2_Insatu_ViewModelSettei
                     If b(1) = "Number" Then
                         If IsNumeric(xxx) = False Then
                             xxx = "1"
-                            strSettei = z(0) & "=" & xxx & z(1)
+                            strSettei = z(0) & "=" & xxx & Mid(st, InStr(st, "[:]"))
                         End If
                     End If
 
@@ -166,7 +166,7 @@ Public Class H2_Insatu_ViewModelSettei
                     If b(1) = "Number" Then
                         If IsNumeric(xxx) = False Then
                             xxx = "1"
-                            strSettei = z(0) & "=" & xxx & z(1)
+                            strSettei = z(0) & "=" & xxx & Mid(st, InStr(st, "[:]"))
                         End If
                     End If
 
@@ -1123,13 +1123,15 @@ Public Class H2_Insatu_ViewModelSettei
                         ' A fiscal-year item is stored as a date. For example, "平成30年度"
                         ' becomes "30", then 30 + 1988 = 2018, then "2018/4/1". Because 1988
                         ' is numeric, + adds rather than concatenates. The rule also applies
-                        ' when the item name contains 年度 and the type has no _和暦年度 suffix.
-                        If gcssK(i, "項目名").Value.contains("年度") = True Or (Split(gcssK(i, "型").Value, "_").Count > 1 AndAlso Split(gcssK(i, "型").Value, "_")(1) = "和暦年度") Then
+                        ' when the item name contains 年度 and the type is not _西暦年度.
+                        If (gcssK(i, "項目名").Value.contains("年度") = True AndAlso Not (Split(gcssK(i, "型").Value, "_").Count > 1 AndAlso Split(gcssK(i, "型").Value, "_")(1) = "西暦年度")) Or (Split(gcssK(i, "型").Value, "_").Count > 1 AndAlso Split(gcssK(i, "型").Value, "_")(1) = "和暦年度") Then
+                            Dim intOffset As Integer = 1988
+                            If InStr(dm, "令和") > 0 Then intOffset = 2018
                             dm = Replace(dm, "年度", "")
                             dm = Replace(dm, "平成", "")
                             dm = Replace(dm, "令和", "")
                             If IsNumeric(dm) = True Then
-                                dm = Trim(CInt(dm + 1988)) & "/4/1"
+                                dm = Trim(CInt(dm + intOffset)) & "/4/1"
                             End If
                         ElseIf Split(gcssK(i, "型").Value, "_").Count > 1 AndAlso Split(gcssK(i, "型").Value, "_")(1) = "西暦年度" Then
                             dm = Replace(dm, "年度", "")
