@@ -160,7 +160,7 @@ Partial Public Class H2_HiroshimaUtiwake
         Template.Append("[改行]")
         ' This entry has no trailing marker. The next block supplies it, so any entry inserted
         ' here needs its own leading "[改行]".
-        Template.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集-=;出力順=50")
+        Template.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=50")
 
         ' Combined estimate documents take the mode-dependent totals. A single document takes the
         ' fixed block in the Else branch.
