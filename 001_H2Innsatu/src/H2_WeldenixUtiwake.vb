@@ -163,7 +163,7 @@ Partial Public Class H2_HiroshimaUtiwake
         strAppend.Append("[改行]")
         strAppend.Append("項目名=ｽｸﾗｯﾌﾟ積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=49")
         strAppend.Append("[改行]")
-        strAppend.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集-=;出力順=50")
+        strAppend.Append("項目名=諸経費対象外積上;出力=True;明細種別=経費明細;階層の深さ=1;コード_編集=;名称編集=;規格編集=;数量編集=-;単位編集=-;出力順=50")
 
         ' Only the labels of the per-estimate closing lines change here. Every branch appends the
         ' same seven entries at orders 51 to 57 with the same 出力 flags. For example, 工事合計 prints
