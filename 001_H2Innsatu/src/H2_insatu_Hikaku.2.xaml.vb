@@ -224,8 +224,8 @@ Partial Public Class H2_insatu_Hikaku
 
 
         Catch ex As Exception
-            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            If myEventlog IsNot Nothing Then myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            If myFilelog IsNot Nothing Then myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
