@@ -79,12 +79,13 @@ Partial Public Class H2_insatu_Hikaku
                 End If
             End If
 
-            RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
         Catch ex As Exception
             ' Exceptions are logged to the event log and the file log as warnings and are not
             ' shown to the user.
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        Finally
+            RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
         End Try
     End Sub
 
