@@ -151,13 +151,13 @@ Partial Public Class H2_insatu_Hikaku
             Dim intNextRecNo As Integer = -1
             Dim intNextListNo As Integer = 0
             Dim strNextTreeNode As String = ""
-            Dim intRecNo As Integer = 0
+            Dim intRecNo As Integer = -1
             Dim intListNo As Integer = 0
 
             Dim nowtime As String
             ' Works out the position of the current record within the error dictionary. The
             ' search treats the dictionary's enumeration order as the order of the items. If
-            ' no entry matches, the position stays 0.
+            ' no entry matches, the position stays -1.
             For i = 0 To dicTreeview_Err_カレント.Count - 1
                 If IsNumeric(myString.PrmGet(dicTreeview_Err_カレント.Values(i), "RecNo")) = True Then
                     If Recno_カレント = CInt(myString.PrmGet(dicTreeview_Err_カレント.Values(i), "RecNo")) Then
@@ -221,11 +221,11 @@ Partial Public Class H2_insatu_Hikaku
             ' Treeview_SelectedItemChanged_Sub runs.
             If GcSS_00 IsNot Nothing AndAlso IsNumeric(Split(GcSS_00(0, "レコードID").Value, ",")(0)) = True Then
                 新規ID = Split(GcSS_00(0, "レコードID").Value, ",")(0)
-                ' This loop has no Exit For, so the last matching entry decides which node
-                ' stays open in tree 00.
+                ' The first matching entry decides which node stays open in tree 00.
                 For Each kvp As KeyValuePair(Of Integer, String) In _dicTreeview_Err_00
                     If 新規ID = myString.PrmGet(kvp.Value, "RecNO") Then
                         strNextTreeNode = myString.PrmGet(kvp.Value, "TreeNode")
+                        Exit For
                     End If
                 Next
             End If
@@ -395,7 +395,8 @@ Partial Public Class H2_insatu_Hikaku
                     ' Otherwise it stays empty.
                     If IsNumeric(myString.PrmGet(vmTreeView_Model_Kari.Item, "RecNo")) = True AndAlso
                         CInt(myString.PrmGet(vmTreeView_Model_Kari.Item, "RecNo")) > -1 Then
-                        Prm_A004 = glstU000_U040_Kijyun_01(myString.PrmGet(vmTreeView_Model_Kari.Item, "RecNo")).U040_A004_ユーザーID
+                        Dim lstKijyun_カレント As List(Of H2Classes.Model.Row_U000_U040) = If(CheckBox_発注図書_2.IsChecked = True, glstU000_U040_Kijyun_01, glstU000_U040_Kijyun_00)
+                        Prm_A004 = lstKijyun_カレント(myString.PrmGet(vmTreeView_Model_Kari.Item, "RecNo")).U040_A004_ユーザーID
                     End If
                     Prm_Text = Prm_Text & vbTab & "A001" & ":" & myString.PrmGet(dicTreeview_Err_カレント.Values(intRecNo), "A001")
                     Prm_Text = Prm_Text & vbTab & "A004" & ":" & Prm_A004
@@ -484,8 +485,9 @@ Partial Public Class H2_insatu_Hikaku
         Dim strMode As String = "結果保存"
         Dim intID00 As Integer = 0
         Dim intID01 As Integer = 0
-        相違明細検索(strMode, intID00, intID01)
-        RibbonButton_結果一覧.Label = "保存完了"
+        If 相違明細検索(strMode, intID00, intID01) = True Then
+            RibbonButton_結果一覧.Label = "保存完了"
+        End If
     End Sub
 
     ''' <summary>
