@@ -494,6 +494,7 @@ Partial Public Class H2_insatu_Patern
             End If
 
         Catch ex As Exception
+            _intCopyF = 0
             MessageBox.Show("定義行の追加、変更に失敗しました")
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -786,6 +787,7 @@ Partial Public Class H2_insatu_Patern
             Exit Sub
 
         Catch ex As Exception
+            _intCopyF = 0
             MessageBox.Show("パターンの貼り付けに失敗しました")
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -1132,7 +1134,7 @@ Partial Public Class H2_insatu_Patern
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
-            Exit Sub
+            Throw
         Finally
             Me.Cursor = Cursors.Arrow
             gcssTeigi_RowMenuRemoveHandler()
@@ -1233,6 +1235,7 @@ Partial Public Class H2_insatu_Patern
         Dim gcssPatern As GrapeCity.Windows.SpreadGrid.GcSpreadGrid = CType(sender, GrapeCity.Windows.SpreadGrid.GcSpreadGrid)
         If gcssPatern.NewRowIndex = e.CellPosition.Row Then
             MessageBox.Show("新規行は直接作成できません。すでにある行をコピー、貼り付けしてから編集してください。")
+            e.Cancel = True
             Exit Sub
         End If
 
@@ -1283,6 +1286,7 @@ ByVal e As GrapeCity.Windows.SpreadGrid.SpreadCellEditEndedEventArgs)
     Private Sub GcSSTeigi_CellBeginEdit(sender As Object, e As SpreadCellBeginEditEventArgs)
         If e.CellPosition.Row = CType(sender, GrapeCity.Windows.SpreadGrid.GcSpreadGrid).NewRowIndex Then
             MessageBox.Show("新規行は直接作成できません。すでにある行をコピー、貼り付けしてから編集してください。")
+            e.Cancel = True
         End If
 
         If e.CellPosition.ColumnName = "テンプレートID" Then
@@ -1323,7 +1327,8 @@ ByVal e As GrapeCity.Windows.SpreadGrid.SpreadCellEditEndedEventArgs)
 
                 ' テンプレートID is the dictionary key, so a rename copies the entry under the new key
                 ' and removes the old one.
-                If _dic帳票(_strOldPatternID).ContainsKey(gcss(e.CellPosition.Row, "テンプレートID").Value) = False Then
+                If Trim(gcss(e.CellPosition.Row, "テンプレートID").Value) <> "" AndAlso
+                    _dic帳票(_strOldPatternID).ContainsKey(gcss(e.CellPosition.Row, "テンプレートID").Value) = False Then
                     Dim dic As New Dictionary(Of String, Object)
                     Dictinary.dicCopy(dic, _dic帳票(_strOldPatternID).item(_strTeigi_OldCellValue))
                     Dictinary.ValueSet(dic, "テンプレートID", gcss(e.CellPosition.Row, "テンプレートID").Value)
@@ -1353,9 +1358,13 @@ ByVal e As GrapeCity.Windows.SpreadGrid.SpreadCellEditEndedEventArgs)
                 End If
             End If
 
-            AddHandler _dtToolTip.Tick, AddressOf timer_tick
 
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("帳票定義IDの変更に失敗しました")
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        Finally
+            AddHandler _dtToolTip.Tick, AddressOf timer_tick
         End Try
 
     End Sub
