@@ -124,12 +124,13 @@ Partial Public Class H2_Insatu_ViewModel
                     If .Children.Count > 0 Then
 
                         ' A "×" in a child's 比較 is copied up to this node. In 発注図書 mode, a child
-                        ' whose subtree returned True is not counted or compared here.
+                        ' whose subtree returned True is counted but not compared here.
                         If 設計書比較_元_sub(strMode, recTreeview_01, lstTreeview_01, lstU000_U040_Kijyun_00, lstU000_U040_Kijyun_01, dicPrm) = True Then
                             If mySkString.PrmGet(recTreeview_01.Item, "比較") = "×" Then
                                 recTreeview_00.Item = mySkString.PrmSet(recTreeview_00.Item, "比較=×")
                             End If
                             If strMode <> "積上" Then
+                                int番号 += 1
                                 Continue For
                             End If
                         End If
