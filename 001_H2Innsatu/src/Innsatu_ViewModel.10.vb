@@ -136,7 +136,6 @@ Partial Public Class Innsatu_ViewModel
           Else
             newU000_040.U000_M900_M_予備1 = ""
           End If
-          newU000_040.U040_B000_制御 = ds_Sagyo.U040(RowU040).B000_制御
           ' Every column is checked with its IsXxxNull method before it is read, because reading a
           ' null column of a typed DataRow throws.
           If ds_Sagyo.U040(RowU040).IsB000_制御Null Then
