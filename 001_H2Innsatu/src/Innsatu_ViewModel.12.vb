@@ -414,7 +414,7 @@ Partial Public Class Innsatu_ViewModel
 
                 If item.Text.Contains("スタンド") Then
                     If dic軽油.ContainsKey(item.Level.ToString() & "_" & "スタンド") Then
-                        dic軽油(item.Level.ToString() & "_" & "スタンド") = ("スタンド" = item.Text)
+                        dic軽油(item.Level.ToString() & "_" & "スタンド") = item.Text
                     Else
                         dic軽油.Add(item.Level.ToString() & "_" & "スタンド", item.Text)
                     End If
