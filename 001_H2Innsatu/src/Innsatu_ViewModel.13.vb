@@ -85,7 +85,7 @@ Partial Public Class Innsatu_ViewModel
                 End If
                 If item.Text.Contains("パトロール") Then
                     If dic軽油.ContainsKey(item.Level.ToString & "_パトロール") Then
-                        dic軽油(item.Level.ToString & "_パトロール") = ("パトロール" = item.Text)
+                        dic軽油(item.Level.ToString & "_パトロール") = item.Text
                     Else
                         dic軽油.Add(item.Level.ToString & "_パトロール", item.Text)
                     End If
