@@ -90,8 +90,8 @@ Partial Public Class Innsatu_ViewModel
                                                 Dim k = n.U040_L002_階層ID.Value
                                                 ' Removes every row whose parent ID is k before
                                                 ' removing the row itself. This lookup matches
-                                                ' U000_L001 against intL000, not I010.
-                                                Delete_Teinyu_KeihiCyouseiList_From_lstU000_U040(lstU000_U040_To, intL000, I010, k)
+                                                ' U000_L001 against I010, as above.
+                                                Delete_Teinyu_KeihiCyouseiList_From_lstU000_U040(lstU000_U040_To, I010, I010, k)
                                                 lstU000_U040_To.Remove(n)
                                             Next
                                         End If
