@@ -340,13 +340,16 @@ Partial Public Class Innsatu_ViewModel
             Me.Save_To_DataSet("ユーザー", intKubun, strID, afユーザー)
 
             ' Templates are written after the dataset save. Each pattern is attempted even if an
-            ' earlier one fails, and the result does not change this method's return value.
+            ' earlier one fails, and any failure makes this method return False.
+            Dim blnPatternOK As Boolean = True
             For Each myPattern As KeyValuePair(Of String, Object) In dic帳票
-                Save_Cyouhyou_Patern(CType(myPattern.Value, Dictionary(Of String, Object)))
+                If Save_Cyouhyou_Patern(CType(myPattern.Value, Dictionary(Of String, Object))) = False Then
+                    blnPatternOK = False
+                End If
 
             Next
 
-            Return True
+            Return blnPatternOK
         Catch ex As Exception
             'ログ出力
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
@@ -386,6 +389,9 @@ Partial Public Class Innsatu_ViewModel
 
             Return True
         Catch ex As Exception
+            'ログ出力
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             Return False
         End Try
     End Function
