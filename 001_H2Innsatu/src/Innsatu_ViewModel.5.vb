@@ -11,10 +11,10 @@ Partial Public Class Innsatu_ViewModel
         Try
             Select Case strKanrikubun
                 Case "標準"
-                    Dim vRec = From aRow In _dsHyoujyun.T182
+                    Dim vRec = (From aRow In _dsHyoujyun.T182
                                Where Not aRow.IsT182_L000_テンプレートIDNull AndAlso aRow.T182_L000_テンプレートID = intL000 AndAlso
                                          Not aRow.IsT182_M010_パターンIDNull AndAlso aRow.T182_M010_パターンID = strPatternID AndAlso
-                                         Not aRow.IsT182_A003_テンプレートコードNull AndAlso aRow.T182_A003_テンプレートコード = strTemplateID
+                                         Not aRow.IsT182_A003_テンプレートコードNull AndAlso aRow.T182_A003_テンプレートコード = strTemplateID).ToList()
                     If vRec.Count > 0 Then
                         For i As Integer = 0 To vRec.Count - 1
                             If vRec(i) Is Nothing Then Continue For
@@ -25,10 +25,10 @@ Partial Public Class Innsatu_ViewModel
                         Return True
                     End If
                 Case "ユーザー"
-                    Dim vRec = From aRow In _dsUser.T282
+                    Dim vRec = (From aRow In _dsUser.T282
                                Where Not aRow.IsT282_L000_テンプレートIDNull AndAlso aRow.T282_L000_テンプレートID = intL000 AndAlso
                                          Not aRow.IsT282_M010_パターンIDNull AndAlso aRow.T282_M010_パターンID = strPatternID AndAlso
-                                         Not aRow.IsT282_A003_テンプレートコードNull AndAlso aRow.T282_A003_テンプレートコード = strTemplateID
+                                         Not aRow.IsT282_A003_テンプレートコードNull AndAlso aRow.T282_A003_テンプレートコード = strTemplateID).ToList()
                     If vRec.Count > 0 Then
                         For i As Integer = 0 To vRec.Count - 1
                             If vRec(i) Is Nothing Then Continue For
