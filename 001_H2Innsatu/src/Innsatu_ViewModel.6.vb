@@ -86,9 +86,8 @@ Partial Public Class Innsatu_ViewModel
                     '積算データ
                     Dim db_Sagyo_DataMgr As New DataManager_Sagyo(strCn_Sagyo)
 
-                    ' dicIndex_2 is only filled when this call loads U041. When the cached
-                    ' table already holds this 積算No, it stays empty and the U041 lookups below
-                    ' find nothing.
+                    ' dicIndex_2 is filled from U041, which is loaded first when the table is
+                    ' empty or holds another 積算No.
                     If dsSagyo.U041.Count = 0 Then
                         If db_Sagyo_DataMgr.U041_FillBy_L000_L001(dsSagyo, intSekkeiNo, int基礎データNo) Then
 
@@ -113,6 +112,13 @@ Partial Public Class Innsatu_ViewModel
                                     cnt += 1
                                 Next
                             End If
+                        Else
+                            For Each r In dsSagyo.U041
+                                If dicIndex.ContainsKey(r.L002_階層ID.ToString) Then
+                                    dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
+                                End If
+                                cnt += 1
+                            Next
                         End If
                     End If
 
@@ -129,6 +135,15 @@ Partial Public Class Innsatu_ViewModel
                                 cnt += 1
                             Next
                         End If
+                    Else
+                        cnt = 0
+                        For Each r In dsSagyo.U042
+                            dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
+                                        r.L002_階層ID.ToString & ControlChars.Cr &
+                                        r.I000_区分_0_定数変数_1_一覧_2_規格_3_条件_10_引継変数_13_引継条件_20_単価表_30_集計区分_40_ユーザー集計_50_特殊_60_経費_70_歩掛集計分類_80_市場単価労務歩掛_90_外注_100_水替え_110_明細ユーザー集計区分_120_主たる工種_130_ユニットプライス経費.ToString & ControlChars.Cr &
+                                        r.A001_Key_変数名_一覧名_規格順序_選択順, cnt)
+                            cnt += 1
+                        Next
                     End If
 
                     ' 課題No.35 原価管理表作成機能追加に関わる Ｒ３年度改良 AddStart 2021.03.22
@@ -300,13 +315,18 @@ Partial Public Class Innsatu_ViewModel
                             Next
                         End If
                     Else
-                        If dsSekkeisyo.T040(0).L001_積算No <> int基礎データNo Then
+                        If dsSekkeisyo.T041(0).L001_積算No <> int基礎データNo Then
                             If db_SekkeisyoDataMgr.T041_FillBy_L000_L001(dsSekkeisyo, intSekkeiNo, int基礎データNo) Then
                                 For Each r In dsSekkeisyo.T041
                                     dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
                                     cnt += 1
                                 Next
                             End If
+                        Else
+                            For Each r In dsSekkeisyo.T041
+                                dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
+                                cnt += 1
+                            Next
                         End If
                     End If
 
@@ -323,6 +343,15 @@ Partial Public Class Innsatu_ViewModel
                                 cnt += 1
                             Next
                         End If
+                    Else
+                        cnt = 0
+                        For Each r In dsSekkeisyo.T042
+                            dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
+                                        r.L002_階層ID.ToString & ControlChars.Cr &
+                                        r.I000_区分_0_定数変数_1_一覧_2_規格_3_条件_10_引継変数_13_引継条件_20_単価表_30_集計区分_40_ユーザー集計_50_特殊_60_経費_70_歩掛集計分類_80_市場単価労務歩掛_90_外注_100_水替え_110_明細ユーザー集計区分_120_主たる工種_130_ユニットプライス経費.ToString & ControlChars.Cr &
+                                        r.A001_Key_変数名_一覧名_規格順序_選択順, cnt)
+                            cnt += 1
+                        Next
                     End If
 
                     ' 課題No.35 原価管理表作成機能追加に関わる Ｒ３年度改良 AddStart 2021.03.22
@@ -452,7 +481,7 @@ Partial Public Class Innsatu_ViewModel
 
             End If
 
-            Return False
+            Return blnReturn
         Catch ex As Exception
             ' The full exception text goes to the event log; only the message goes to the file
             ' log.
