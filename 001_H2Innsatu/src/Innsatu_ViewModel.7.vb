@@ -66,12 +66,12 @@ Partial Public Class Innsatu_ViewModel
                                 Case "処分費"
                                     '何もしない
                                 Case Else
-                                    ' A specification is treated as plain "処分費" when exactly one
-                                    ' character comes before "処分費;", or when ";処分費;" appears past
-                                    ' the start. For example, "X処分費;場外" becomes "処分費".
-                                    If str規格.IndexOf("処分費;") = 1 Then
+                                    ' A specification is treated as plain "処分費" when it starts
+                                    ' with "処分費;", or when ";処分費;" appears anywhere in it.
+                                    ' For example, "処分費;場外" and ";処分費;場外" become "処分費".
+                                    If str規格.IndexOf("処分費;") = 0 Then
                                         str規格 = "処分費"                           '名称;処分費;場外搬出;場内積込
-                                    ElseIf str規格.IndexOf(";処分費;") > 0 Then
+                                    ElseIf str規格.IndexOf(";処分費;") >= 0 Then
                                         str規格 = "処分費"
                                     End If
                             End Select
