@@ -112,6 +112,8 @@ Public Class Innsatu_ViewModel_Excel
                                     ' sheets A and B gives A, B, Sheet, and a second file with
                                     ' C then gives A, B, C, Sheet.
                                     mySheet_Old.Copy(mySheet)
+                                    myXLS.ReleaseComObject(mySheet)
+                                    mySheet = mySheets(iDest)
                                     myViewModel_Excel.ExcelCopyPageSetup(mySheet_Old, mySheet)
                                     myXLS.ReleaseComObject(mySheet_Old)
                                     mySheet_Old = Nothing
@@ -139,6 +141,7 @@ Public Class Innsatu_ViewModel_Excel
                                     myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
                                 Finally
                                     myXLS.ReleaseComObject(myBook)
+                                    myBook = Nothing
                                 End Try
                             End If
                         Else
@@ -233,6 +236,14 @@ Public Class Innsatu_ViewModel_Excel
 
             Combine_File = True
         Catch ex As Exception
+            If Not myBook Is Nothing Then
+                Try
+                    myBook.Close(False)
+                Catch
+                End Try
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(myBook)
+                myBook = Nothing
+            End If
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)                 '2020/03/11
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)                      '2020/03/11
             Combine_File = False
