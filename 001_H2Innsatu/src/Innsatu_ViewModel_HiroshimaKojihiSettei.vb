@@ -50,10 +50,11 @@ Public Class Innsatu_ViewModel_HiroshimaKojihiSettei
         End Get
         Set(value As Boolean)
             _工事費出力Type_1 = value
-            ' Any assignment, True or False, switches to mode 0 when another mode is current. The
+            OnPropertyChanged(NameOf(工事費出力Type_1))
+            ' Assigning True switches to mode 0 when another mode is current. The
             ' list is refreshed after the switch, so leaving detail mode has already saved its
             ' choices.
-            If _工事費出力Type <> 0 Then
+            If value AndAlso _工事費出力Type <> 0 Then
                 工事費出力TypeChange(0)
                 OnPropertyChanged(NameOf(工事費出力Type_2))
                 OnPropertyChanged(NameOf(工事費出力Type_3))
@@ -73,7 +74,8 @@ Public Class Innsatu_ViewModel_HiroshimaKojihiSettei
         End Get
         Set(value As Boolean)
             _工事費出力Type_2 = value
-            If _工事費出力Type <> 1 Then
+            OnPropertyChanged(NameOf(工事費出力Type_2))
+            If value AndAlso _工事費出力Type <> 1 Then
                 工事費出力TypeChange(1)
                 OnPropertyChanged(NameOf(工事費出力Type_1))
                 OnPropertyChanged(NameOf(工事費出力Type_3))
@@ -92,7 +94,8 @@ Public Class Innsatu_ViewModel_HiroshimaKojihiSettei
         End Get
         Set(value As Boolean)
             _工事費出力Type_3 = value
-            If _工事費出力Type <> 2 Then
+            OnPropertyChanged(NameOf(工事費出力Type_3))
+            If value AndAlso _工事費出力Type <> 2 Then
                 工事費出力TypeChange(2)
                 OnPropertyChanged(NameOf(工事費出力Type_1))
                 OnPropertyChanged(NameOf(工事費出力Type_2))
