@@ -90,7 +90,7 @@ Public Class Innsatu_ViewModel_Keihi
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)                      '2020/03/11
         End Try
         ' Reached only after an exception has been logged.
-        Return True
+        Return False
     End Function
 
     ''' <summary>
