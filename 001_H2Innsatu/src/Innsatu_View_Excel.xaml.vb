@@ -425,6 +425,7 @@ Public Class Innsatu_View_Excel
                                         printSettiongPDF.ZoomFactor = gcSpread.PrintSettings.ZoomFactor
 
                                         gcSpread.SavePdf(strPdfFilePath, printSettiongPDF)
+                                        blnFileOut = True
                                     End If
                                 Next
                                 ' After the loop, strFilePath holds the name of the last numbered
@@ -464,11 +465,11 @@ Public Class Innsatu_View_Excel
                                 Dim miPage As New SkClasses.Win.SkGcSpread.SKGcSpreadPDFPrint
                                 Dim intZoom As Integer = 95
                                 Call miPage.PDFPrintFromExcel(strFiles, strFilePath, intZoom, arrReturnLandscape)
+                                blnFileOut = True
                                 If (Not arrReturnLandscape Is Nothing) Then Call arrReturnLandscape.Clear()
                             End If
                         End If
-                        ' blnFileOut ends True here whichever PDF route ran.
-                        blnFileOut = True
+                        ' blnFileOut is True here only when a PDF route wrote a file.
                         Me.DialogResult = True
                     End If
                 Case "2003To2007"
@@ -487,9 +488,11 @@ Public Class Innsatu_View_Excel
                     ' The .xlsx save happens only on Excel 12 or later.
                     If Global_Variable.Excel_Version >= 12 Then
                         BookExcel.SaveAs(strFilePath, Excel.XlFileFormat.xlOpenXMLWorkbook)
+                        blnFileOut = True
+                        Me.DialogResult = True
+                    Else
+                        Me.DialogResult = False
                     End If
-                    blnFileOut = True
-                    Me.DialogResult = True
             End Select
             ' Focus returns to the calling process when its ID was supplied.
             If intProcessID_h2_innsatu > -1 Then
