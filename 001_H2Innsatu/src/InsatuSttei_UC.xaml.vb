@@ -412,6 +412,7 @@ Partial Public Class g
     End Sub
     Private Sub gcssFiledKomoku_removeRowMenuItem_Click(sender As Object, e As RoutedEventArgs)
         CType(GcSSImage_01(GcSSImage_01.ActiveCellPosition.Row, GcSSImage_01.ActiveCellPosition.Column), Global.GrapeCity.Windows.SpreadGrid.Data.SpreadElement).Background = Nothing
+        GcSSFiledKomoku.Rows.Remove(_intPopUpMenuGyo_FiledKomoku, 1)
 
 
     End Sub
