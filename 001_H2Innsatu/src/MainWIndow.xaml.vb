@@ -29,6 +29,7 @@ Partial Public Class d
     ''' shown.
     ''' </summary>
     Private Function Disp_Preview_Hiroshima_Excel(ByVal strMode As String, ByVal strFileName As String) As Boolean
+        Dim excelApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Try
             Dim common As SkClasses.Common.SkExcel = New SkClasses.Common.SkExcel
             Dim strExcelFile1 As String = ""        '内訳書
@@ -102,7 +103,7 @@ Partial Public Class d
                 End If
             Next
 
-            Dim excelApp As New Microsoft.Office.Interop.Excel.Application
+            excelApp = New Microsoft.Office.Interop.Excel.Application
             excelApp.ScreenUpdating = False
             excelApp.Visible = False
 
@@ -137,7 +138,7 @@ Partial Public Class d
                     If Excel_SanshouList Is Nothing Then Excel_SanshouList = New Dictionary(Of String, String)
                     Excel_SanshouList.Clear()
                     For index_Properts As Integer = 1 To _lstTemplateProperty.Count - 1
-                        Excel_SanshouList.Add("誓約書", IO.Path.Combine(_strTemplateExcelFileWorkPath, "誓約書.xls"))
+                        Excel_SanshouList("誓約書") = IO.Path.Combine(_strTemplateExcelFileWorkPath, "誓約書.xls")
                     Next
                 End If
 
@@ -170,6 +171,7 @@ Partial Public Class d
             End If
             ' These grid settings apply only while saving. They are put back after the saves below
             ' (R1C1, frozen rows and columns, hidden headers).
+            Try
             GcSS_Hiroshima00.ReferenceStyle = GrapeCity.Windows.SpreadGrid.ReferenceStyle.A1
             GcSS_Hiroshima00.FrozenColumnCount = 0
             GcSS_Hiroshima00.FrozenRowCount = 0
@@ -236,6 +238,7 @@ Partial Public Class d
                 '-----------------------------------------------------
             End If
 
+            Finally
             HirosimaUtiwake_表紙入力項目WaterMarkSet(_HirosimaUtiwakeData.Is出力氏名, _HirosimaUtiwakeData.表紙TemplateProperty, True)
             GcSS_Hiroshima00.ReferenceStyle = GrapeCity.Windows.SpreadGrid.ReferenceStyle.R1C1
 
@@ -254,6 +257,7 @@ Partial Public Class d
                 GcSS_Hiroshima00.ColumnHeader.IsVisible = False
             End If
             GcSS_Hiroshima00.RowHeader.IsVisible = False
+            End Try
 
             '内訳書と工事費内訳書の差分を詰める（工事費内訳書を利用）----------------------------
             Dim sheets01 As Object
@@ -1063,6 +1067,7 @@ Partial Public Class d
                         wsSanshou1 = Nothing
                         ' Changes are written by the explicit Save. Close then discards nothing
                         ' further and raises no save prompt.
+                        excelApp.DisplayAlerts = False
                         CType(wbSanshou01, Microsoft.Office.Interop.Excel.Workbook).Save()
                         wbSanshou01.Close(SaveChanges:=False)
 
@@ -1192,6 +1197,17 @@ Partial Public Class d
             System.Threading.Thread.Sleep(1000)
             Dispatcher.BeginInvoke(New System.Action(Sub() exportPreviewOmnibusWindow2(strMode, strPageFilePath, strSaveFileName)), System.Windows.Threading.DispatcherPriority.Normal)
         Catch ex As Exception
+            If excelApp IsNot Nothing Then
+                Try
+                    excelApp.Quit()
+                Catch exQuit As Exception
+                    myEventlog.WriteEntry(exQuit.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+                    myFilelog.Append(exQuit.Message, EventLogEntryType.Warning, 1)
+                End Try
+                Dim _MershalApp As New SkClasses.Common.Runtime.Mershal
+                _MershalApp.ReleaseComObject(excelApp)
+                excelApp = Nothing
+            End If
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             MessageBox.Show(ex.Message)
