@@ -342,10 +342,10 @@ Partial Public Class d
                         Dim intHimoukeColCount As Integer
                         If Integer.TryParse(strValue, intHimoukeColCount) Then
                             If intHimoukeColCount < 10 Then
-                                ' Asks for confirmation when input exists at column 12 + n + 2,
-                                ' which is column 17 for n = 3. Counts of 10 or more and
+                                ' Asks for confirmation when input exists at column 12 + n + 3,
+                                ' which is column 18 for n = 3. Counts of 10 or more and
                                 ' non-numeric text skip the prompt but are still stored below.
-                                If CheckHiroshmaUtiwakeInputValue(GcSS_Hiroshima00, 12 + intHimoukeColCount + 2) = True Then
+                                If CheckHiroshmaUtiwakeInputValue(GcSS_Hiroshima00, 12 + intHimoukeColCount + 3) = True Then
                                     If MessageBox.Show("下請負人の列数を変更すると、下請負人の入力が消えます。変更してもよろしいですか？", "確認", MessageBoxButton.YesNo) = MessageBoxResult.No Then
                                         GcSS_HiroshimaTeigi.Cells(e.CellPosition.Row, e.CellPosition.Column).Text = _HirosimaUtiwakeData.下請負表示列数
                                         Exit Sub
