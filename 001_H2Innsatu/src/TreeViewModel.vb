@@ -128,7 +128,7 @@ Public Class TreeView_Model
     Private Function lstTreeView_Model_Item_Chiled(ByRef rec As TreeView_Model, ByRef strF As String) As Boolean
         For Each r As TreeView_Model In rec.Children
             If r._ID = Me._ParentID Then
-                If skData.PrmGet(r._Item, "比較") = "×" Then
+                If skData.PrmGet(Me._Item, "比較") = "×" Then
                     strF = "×"
                     r._Item = skData.PrmSet(r._Item, "比較=×")
                 Else
@@ -136,7 +136,7 @@ Public Class TreeView_Model
                     For Each k In strTmp
                         ' When a key mismatches, the parent is marked and the search ends
                         ' without the ○/× recheck below.
-                        If Split(skData.PrmGet(r.Item, k.Trim()), ":")(0) = "×" Then
+                        If Split(skData.PrmGet(Me._Item, k.Trim()), ":")(0) = "×" Then
                             strF = "×"
                             r._Item = skData.PrmSet(r._Item, "比較=×")
                             Return True
