@@ -329,10 +329,10 @@ Partial Public Class d
                                 Dim CellType_G As GrapeCity.Windows.SpreadGrid.GeneralCellType = TryCast(grid.Cells(colX, rowY).CellType, GrapeCity.Windows.SpreadGrid.GeneralCellType)
 
                                 If IsNothing(CellType_T) = False Then
+                                    celltype = CellType_T
                                     If celltype.TextWrapping = TextWrapping.Wrap Then
                                         celltype.Multiline = True
                                     End If
-                                    celltype = CellType_T
                                 End If
                                 If IsNothing(CellType_G) = False Then
                                     If CType(grid.Cells(colX, rowY).InheritedCellType, GrapeCity.Windows.SpreadGrid.GeneralCellType).TextWrapping = TextWrapping.Wrap Then
