@@ -34,10 +34,10 @@ Partial Public Class d
             Case 0
                 ' パターンがない時
                 With GcSSCodeTukekaePatern
-                    ' With nothing selected, the active row is used only if its index is above
-                    ' zero and its パターンID is a key of _dicコード付替. Otherwise dicSelect stays empty
+                    ' With nothing selected, the active row is used only if its index is not
+                    ' negative and its パターンID is a key of _dicコード付替. Otherwise dicSelect stays empty
                     ' and nothing is saved.
-                    If .ActiveRowIndex > 0 AndAlso .Item(.ActiveRowIndex, "パターンID").Value IsNot Nothing AndAlso _dicコード付替.ContainsKey(.Item(.ActiveRowIndex, "パターンID").Value) Then
+                    If .ActiveRowIndex >= 0 AndAlso .Item(.ActiveRowIndex, "パターンID").Value IsNot Nothing AndAlso _dicコード付替.ContainsKey(.Item(.ActiveRowIndex, "パターンID").Value) Then
                         Dim strID As String = .Item(.ActiveRowIndex, "パターンID").Value
                         dicSelect.Add(strID, _dicコード付替(strID))
                     End If
