@@ -165,7 +165,7 @@ End Class
 
 Enum TableID
     任意項目 = 20
-    t_0032_カード_dat_日付 = 31
+    t_0032_カード_dat_日付 = 32
     t_0030カード_tin_数値byte = 30
     t_0031_カード_mon_通貨 = 31
     t_0033_カード_sin_数値integer = 33
