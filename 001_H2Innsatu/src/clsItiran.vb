@@ -7,7 +7,7 @@ Public Class ZenhyoList
 
     Implements INotifyPropertyChanged
 
-    Private _出力 As String
+    Private _出力 As Boolean
 
     ''' <summary>
     ''' The 47 arguments are positional and many share a type, so two String or Integer arguments
