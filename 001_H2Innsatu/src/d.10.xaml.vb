@@ -352,6 +352,7 @@ Partial Public Class d
         ' Needs an active row in GcSSTeigi, because its index selects the template in
         ' _lstTemplateProperty.
         Dim intRCnt As Integer = GcSSTeigi.ActiveRowIndex
+        If intRCnt < 0 Then Exit Sub
 
         _H2_Insatu_ViewModel1.CheckBox_KeihiMeisaiJyun_Click(CheckBox_KeihiMeisaiJyun.IsChecked.Value, GcSS_00, _lstTemplateProperty(intRCnt))
 
