@@ -176,7 +176,7 @@ Partial Public Class d
 
                 ' Keys are numbered from 1, so index i is stored under the suffix i + 1.
                 For i = 0 To maxnoU
-                    If dic工事費情報.ContainsKey(i) Then
+                    If dic工事費情報 IsNot Nothing AndAlso dic工事費情報.ContainsKey(i) Then
                         lastKoujiHi10Str = dic工事費情報.Item(i)
                     Else
                         ' A missing index becomes the string "0", which is never blank. Gaps
