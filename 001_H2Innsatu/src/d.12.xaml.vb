@@ -62,7 +62,7 @@ Partial Public Class d
 
                                 ElseIf strBiko.Contains("維持管理業務") Then
                                     _HirosimaUtiwakeData.帳票種類 = 広島県内訳書種類.地域維持業務
-                                    ritem.Header = "様式３（地域維持業務費の内訳及び植栽管理業務の施工体制）・様式３（労務賃金調書）"
+                                    ritem.Header = "様式２（地域維持業務費の内訳及び地域維持業務の施工体制）・様式３（労務賃金調書）"
 
                                 Else
                                     ' 帳票種類 is not cleared in the reset above. Only these four
@@ -161,7 +161,9 @@ Partial Public Class d
                         Else
                             ' A 備考 that names neither format clears the output level and shows
                             ' TabItem_HiroshimaHyoshi. It then falls through to return False.
-                            _HirosimaUtiwakeData.Default帳票出力レベル = 0
+                            If Not _HirosimaUtiwakeData Is Nothing Then
+                                _HirosimaUtiwakeData.Default帳票出力レベル = 0
+                            End If
 
                             Me.TabItem_HiroshimaHyoshi.Visibility = Visibility.Visible
                         End If
