@@ -198,11 +198,12 @@ Partial Public Class d
     End Sub
 
     Private Function H2_innsatu_ExecellOutPut_実行(strMode As String, oXls As Microsoft.Office.Interop.Excel.Application, strFilePathAll_表紙 As String, strFilePathAll_表紙以外 As String) As Boolean
+        Dim A40 As h2_innsatu_ExecelOutPut = Nothing
         Try
 
             Dim smath As New SkStringMath.SkStringMath
             Dim dic As New SkClasses.Common.Dictionary
-            Dim A40 As New h2_innsatu_ExecelOutPut
+            A40 = New h2_innsatu_ExecelOutPut
             ''' 定義情報を直接引数に渡さないと読めない為に全て再設定する
 
             Dim sc As Integer = TabControl1.SelectedIndex
@@ -244,7 +245,7 @@ Partial Public Class d
 
                 dic.ValueSet(_dic定数, "偶数ページ挿入", prm.PrmGet(_dic帳票(_パターンID)("定義情報"), "偶数ページ挿入"))
                 dic.ValueSet(_dic定数, "工事の点在", prm.PrmGet(_dic帳票(_パターンID)("定義情報"), "工事の点在"))
-                dic.ValueSet(_dic定数, "レベル指定セルのマージ", prm.PrmGet(_dic帳票(_パターンID)("定義情報"), "工レベル指定セルのマージ"))
+                dic.ValueSet(_dic定数, "レベル指定セルのマージ", prm.PrmGet(_dic帳票(_パターンID)("定義情報"), "レベル指定セルのマージ"))
                 dic.ValueSet(_dic定数, "変更設計で変更時のみ出力する", prm.PrmGet(_dic帳票(_パターンID)("定義情報"), "変更設計で変更時のみ出力する"))
 
             End If
@@ -299,6 +300,9 @@ Partial Public Class d
 
             Return True
         Catch ex As Exception
+            If A40 IsNot Nothing Then
+                A40.Dispose()
+            End If
             Return False
         End Try
 
