@@ -335,7 +335,9 @@ Partial Public Class d
             Me.RibbonButton_HiroshimaUtiwake_MeisaiOutputInitialize.Command = Me.command_Hiroshima_Meisaioutputcheck_Initialize
 
         Catch ex As System.Exception
-
+            System.Windows.MessageBox.Show(ex.Message)
+            If myEventlog IsNot Nothing Then myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            If myFilelog IsNot Nothing Then myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
 
     End Sub
