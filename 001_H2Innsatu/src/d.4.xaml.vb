@@ -343,7 +343,7 @@ Partial Public Class d
                         If i > intTensaiIndexOld AndAlso i > 0 Then
                             Dim t_tensai As String() = Split(strTensaiIndex, "[,]")
                             For Each tensaiID As String In t_tensai
-                                If dcPage.Key.Contains(tensaiID) Then
+                                If dcPage.Key.Contains(tensaiID) AndAlso Not _dicPageKomokuAll_点在高速化用.ContainsKey(i.ToString & "_" & dcPage.Key) Then
                                     ' The order of these checks decides the value type when a
                                     ' key matches more than one name: integer page numbers,
                                     ' text, row heights as Double, and text otherwise.
@@ -415,16 +415,6 @@ Partial Public Class d
                 End If
 
             End If
-            ' Split-site keys are removed after output so the next run starts clean. Only
-            ' design numbers 1 to 30 are removed.
-            cDic.ValueSet(_dic定数, "点在設計番号", "")
-
-            For i As Integer = 1 To 30
-                If _dic定数.ContainsKey("点在設計_工事名_" & i.ToString) Then _dic定数.Remove("点在設計_工事名_" & i.ToString)
-                If _dic定数.ContainsKey("点在設計_工事合計_" & i.ToString) Then _dic定数.Remove("点在設計_工事合計_" & i.ToString)
-                If _dic定数.ContainsKey("点在設計_本工事費計_" & i.ToString) Then _dic定数.Remove("点在設計_本工事費計_" & i.ToString)
-            Next
-
 #Region "変換"
         Catch ex As Exception
 
@@ -439,6 +429,16 @@ Partial Public Class d
             RemoveHandler _H2_Insatu_ViewModel1.Update_ProgressChanged, AddressOf Update_ProgressChanged '----- 2020/12/4 追加 -----
             RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change '----- 2020/12/20 追加 -----
             RemoveHandler GcSSCodeTukekaePatern.MouseRightButtonDown, AddressOf GcSSCodeTukekaePatern_PreviewMouseRightButtonDown
+            ' Split-site keys are removed after output so the next run starts clean. Only
+            ' design numbers 1 to 30 are removed.
+            Dim cDicEnd As New SkClasses.Common.Dictionary
+            cDicEnd.ValueSet(_dic定数, "点在設計番号", "")
+
+            For i As Integer = 1 To 30
+                If _dic定数.ContainsKey("点在設計_工事名_" & i.ToString) Then _dic定数.Remove("点在設計_工事名_" & i.ToString)
+                If _dic定数.ContainsKey("点在設計_工事合計_" & i.ToString) Then _dic定数.Remove("点在設計_工事合計_" & i.ToString)
+                If _dic定数.ContainsKey("点在設計_本工事費計_" & i.ToString) Then _dic定数.Remove("点在設計_本工事費計_" & i.ToString)
+            Next
             _H2_Insatu_ViewModel1.GamenIsEnable(True, Grid_View, Ribbon, TabControl0, TabControl1, StackPanel_ChyohyoPatern, Grid_ChyohyoPaternHenko)
             gintEsc = 0
         End Try
