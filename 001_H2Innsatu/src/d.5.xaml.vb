@@ -103,6 +103,7 @@ Partial Public Class d
             Dim strOutputFile = _strOutputPath & "\" & strFileName & ext '-- 2024.09.20
 
             ' Only the first workbook in the collection is saved, to the work path.
+            Try
             oBook = oXls.Workbooks
             oBook2 = oBook(1)
             _H2_Insatu_ViewModel1.ExcelClose(oXls, oBook2, _strTemplateExcelFileWorkPath & "\" & strFileName & ext) '/* 終了 */
@@ -124,6 +125,10 @@ Partial Public Class d
                 Call Diagnostics_Process.During_Terminate("Excel", dtestTime)
 
             End If
+            Catch
+                Call Diagnostics_Process.During_Terminate("Excel", dtestTime)
+                Throw
+            End Try
 
             strOutputFile = System.IO.Path.GetFileNameWithoutExtension(strOutputFile)
 
