@@ -294,6 +294,11 @@ ExitSub:
         If Microsoft.VisualBasic.IsNothing(e.NewValue) = False Then
 
 
+            ' Tabs above index 10 are not handled by tree jumps.
+            If _intScrollF <> 0 Or Me.TabControl1.SelectedIndex > 10 Then
+                Exit Sub
+            End If
+
             Try
                 Dim strPageNo As String
                 ' A new view model is created for each tree jump, separate from
@@ -302,10 +307,6 @@ ExitSub:
                 Dim intScGcSS As Integer '対象のシートを表示のスクロールバーの移動先行への変換方法－スプレットシート選択時
                 Dim intSScGcSS As Integer 'スピンコントールで移動先を指定した時に
 
-                ' Tabs above index 10 are not handled by tree jumps.
-                If _intScrollF <> 0 Or Me.TabControl1.SelectedIndex > 10 Then
-                    Exit Sub
-                End If
                 _intScrollF = 1
 
                 ' The result is appended to "GcSS_" to find the grid for the selected tab. Tab
