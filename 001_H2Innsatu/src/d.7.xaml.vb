@@ -180,6 +180,7 @@ Partial Public Class d
         Dim strTagData As String = RibbonButtonAll.Tag
         Dim clsTag As New SkClasses.Common.SkStringMath.SkStringData
         Dim strLargeimageSource As String = clsTag.PrmGet(strTagData, "LargeImageSource")
+        Dim bln高速出力F2 As Boolean = _bln高速出力F
 
         Try
 
@@ -303,7 +304,6 @@ PDF実行:
             ' The shared fast-output flag is overridden only for this output: it is forced off for
             ' the own PDF function, for "標準" mode or for a huge design document, and the saved
             ' value is put back afterwards.
-            Dim bln高速出力F2 As Boolean
             Dim strパラメータセンタ設定_優先順_印刷等出力機能設定_PDF出力時の As String = clsDic.valueGet2(_dic定数, "パラメータセンタ設定_優先順, 印刷等出力機能設定,PDF出力時のプリンターの指定", "")
             bln高速出力F2 = _bln高速出力F
             ' The mode is a nested lookup: the pattern ID comes from the constants, then that
@@ -336,6 +336,15 @@ PDF実行:
         Catch ex As Exception
             Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
             Me.myFilelog.Append(ex.Message, EventLogEntryType.Warning)
+            _bln高速出力F = bln高速出力F2
+            If objApp1 IsNot Nothing Then
+                Try
+                    objApp1.Quit()
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objApp1)
+                Catch
+                End Try
+                objApp1 = Nothing
+            End If
         Finally
             ' Resetting the escape flag keeps a cancel from carrying over to the next run.
             gintEsc = 0
