@@ -268,6 +268,7 @@ PROCESS:
             Me.Cursor = System.Windows.Input.Cursors.Arrow
 
         Catch ex As Exception
+            Me.Cursor = System.Windows.Input.Cursors.Arrow
             MessageBox.Show(" Syosai_Teigi　の処理に失敗しました。" & ex.Message)
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -307,8 +308,10 @@ PROCESS:
     ''' </summary>
     Private Sub GcSS_00_Check()
         Dim boolValue As Boolean = GcSS_00.Cells(GcSS_00.ActiveRowIndex, "出力").Value
-        ' Integer conversion of the first part; a non-numeric ID throws here.
-        Dim intRecID As Integer = Split(GcSS_00.Cells(GcSS_00.ActiveRowIndex, "レコードID").Value, ",")(0)
+        ' Integer conversion of the first part; a non-numeric ID is ignored.
+        Dim strRecID As String = Split(GcSS_00.Cells(GcSS_00.ActiveRowIndex, "レコードID").Value, ",")(0)
+        If Not IsNumeric(strRecID) Then Exit Sub
+        Dim intRecID As Integer = strRecID
 
         Dim objBook_S = New H2_Insatu_ViewModel
 
