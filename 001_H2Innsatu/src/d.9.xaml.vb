@@ -130,13 +130,12 @@ Partial Public Class d
     End Sub
 
     Private Sub GcSSCodeTukekaePatern_CellEditEnded(sender As Object, e As SpreadCellEditEndedEventArgs)
+        ' Reentrancy guard. Any CellEditEnded raised while GcSSPaternCellEditEnded runs
+        ' returns at once. Finally resets the flag even when an exception is caught.
+        If _intCopyF = 1 Then
+            Exit Sub
+        End If
         Try
-
-            ' Reentrancy guard. Any CellEditEnded raised while GcSSPaternCellEditEnded runs
-            ' returns at once. Finally resets the flag even when an exception is swallowed.
-            If _intCopyF = 1 Then
-                Exit Sub
-            End If
 
             Dim viewModel As H2_Insatu_ViewModelPatern = New H2_Insatu_ViewModelPatern
             _intCopyF = 1
@@ -151,6 +150,8 @@ Partial Public Class d
             End If
 
         Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         Finally
             _intCopyF = 0
         End Try
@@ -230,6 +231,9 @@ Partial Public Class d
             _H2_Insatu_ViewModel1.GamenIsEnable(True, Me.Grid_View, Me.Ribbon, Me.TabControl0, Me.TabControl1, Me.StackPanel_ChyohyoPatern, Me.Grid_ChyohyoPaternHenko)
 
         Catch ex As Exception
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            _H2_Insatu_ViewModel1.GamenIsEnable(True, Me.Grid_View, Me.Ribbon, Me.TabControl0, Me.TabControl1, Me.StackPanel_ChyohyoPatern, Me.Grid_ChyohyoPaternHenko)
         Finally
             ' Runs on every path, including the No answers and early exits.
             Me.StackPanel_progress.Visibility = Visibility.Collapsed
