@@ -35,8 +35,8 @@ Partial Public Class d
             _H2_Insatu_ViewModel1.ExcelColRowBunkatu(Split(strHani, ":")(1), iCol1, iCol2)
             ' Bounds are taken as one-based. With iRow1 = 3 and iCol2 = 5, i runs 2, 3, 4.
             For i As Integer = iRow1 - 1 To iCol2 - 1
-                ' Only the unshifted index is checked against RowCount.
-                If gcSS.RowCount > i Then
+                ' Both the unshifted and the shifted index are checked against RowCount.
+                If gcSS.RowCount > i AndAlso gcSS.RowCount > i + intRowOffset Then
                     Select Case Trim(strMode)
                         Case "元に戻す"
                             If bln偶数ページ Then
