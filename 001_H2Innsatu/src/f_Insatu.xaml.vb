@@ -399,10 +399,14 @@ Partial Public Class d
                 Call _H2_Insatu_ViewModel1.Select_View_ComboBox_listSet(h2select_CodeTukekaePatern, _dicコード付替)
 
             Else
+                Me.IsEnabled = True
+                _intCodeTukekae_SelectionChangeF = 0
                 Exit Sub
             End If
 
         Catch ex As Exception
+            Me.IsEnabled = True
+            _intCodeTukekae_SelectionChangeF = 0
             ''エラーログ書き込み処理
             myEventlog.WriteEntry(ex.Message, _
                       EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
