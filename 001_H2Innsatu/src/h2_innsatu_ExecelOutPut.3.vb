@@ -168,6 +168,9 @@ Partial Public Class h2_innsatu_ExecelOutPut
             ' A page already taller than intPageHeight is left as it is and still counts as
             ' success.
             If sum < 0 Then
+                If bln改ページ = True Then
+                    CheckAndSetRowPageBreak(gcss, intRowOffset)
+                End If
                 Return True
             Else
                 'intRowOffsetで追加したRowの高さ
