@@ -138,6 +138,8 @@ Public Class H2_Insatu_Option
 
     Private Sub H2_Insatu_Option_Loaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Loaded
 
+        ControlConfigLoad()
+
         '帳票定義中のcsvファイルから各プロパティを取得
         Select Case _strMode
 
@@ -555,7 +557,7 @@ Public Class H2_Insatu_Option
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "経費明細金額0円行の出力=" & sks.PrmGet(str, "経費明細金額0円行の出力"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "経費明細の追加明細出力初期値=" & sks.PrmGet(str, "経費明細の追加明細出力初期値"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "メモ行の出力=" & sks.PrmGet(str, "メモ行の出力"))
-            dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "編集コード同一時の出力=" & sks.PrmGet(str, "編集コード同一時の出力"))
+            dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "編集コード同一時の出力=" & sks.PrmGet(dic帳票定義("定義情報"), "編集コード同一時の出力"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "運転単価表を除いて出力する=" & sks.PrmGet(str, "運転単価表を除いて出力する"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "指定文字を名称に含む行を非表示=" & sks.PrmGet(str, "指定文字を名称に含む行を非表示"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "指定文字に一致の名称行を非表示=" & sks.PrmGet(str, "指定文字に一致の名称行を非表示"))
@@ -581,7 +583,7 @@ Public Class H2_Insatu_Option
 
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "工事費単位で改ページする=" & sks.PrmGet(str, "工事費単位で改ページする"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "前の工種別内訳の設定を引き継ぐ=" & sks.PrmGet(str, "前の工種別内訳の設定を引き継ぐ"))
-            dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "工事の点在=" & sks.PrmGet(str, "工事の点在"))
+            dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "工事の点在=" & sks.PrmGet(dic帳票定義("定義情報"), "工事の点在"))
 
             Return True
 
@@ -614,6 +616,7 @@ Public Class H2_Insatu_Option
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "出力順=" & sks.PrmGet(str, "出力順"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "直工積上レベル=" & sks.PrmGet(str, "直工積上レベル"))
             dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "経費積上レベル=" & sks.PrmGet(str, "経費積上レベル"))
+            dic帳票定義("定義情報") = sks.PrmSet(dic帳票定義("定義情報"), "工事費単位で改ページする=" & sks.PrmGet(str, "工事費単位で改ページする"))
 
             Return True
 
@@ -697,8 +700,13 @@ Public Class H2_Insatu_Option
     End Function
 
     Private Sub timer_tick(sender As Object, e As EventArgs)
-        ' Tick never stops the timer, so while the pointer stays on the cell the tooltip is
-        ' reopened every 500 ms until MouseMove stops it.
+        ' While the pointer stays over the grid the tooltip is reopened every 500 ms until
+        ' MouseMove stops it. Once the pointer is off the grid, Tick stops the timer itself.
+        If _tip.PlacementTarget IsNot Nothing AndAlso Not _tip.PlacementTarget.IsMouseOver Then
+            _timer.Stop()
+            _tip.IsOpen = False
+            Return
+        End If
         If _timer.IsEnabled Then
             _tip.IsOpen = True
         End If
@@ -846,8 +854,8 @@ Public Class H2_Insatu_Option
     Private disposedValue As Boolean ' 重複する呼び出しを検出するには
 
     ''' <summary>
-    ''' Only drops references; the caller's dictionaries themselves are not cleared. Afterwards _tip
-    ''' and _timer are Nothing, so the grid mouse handlers must not run again.
+    ''' Stops the tooltip timer and drops references; the caller's dictionaries themselves are not
+    ''' cleared. Afterwards _tip and _timer are Nothing, so the grid mouse handlers must not run again.
     ''' </summary>
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
@@ -855,6 +863,9 @@ Public Class H2_Insatu_Option
             Me._dic帳票定義 = Nothing
             Me._dic定数 = Nothing
             Me._dic帳票定義 = Nothing
+            Me._timer.Stop()
+            RemoveHandler Me._timer.Tick, AddressOf timer_tick
+            Me._tip.IsOpen = False
             Me._tip = Nothing
             Me._timer = Nothing
         End If
