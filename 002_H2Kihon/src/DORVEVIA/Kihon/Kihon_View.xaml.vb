@@ -106,7 +106,7 @@ Partial Public Class d
                     tabitem_yomikomi.Style = 設定Value用タブItemStyle
                 End If
                 ' The row is 70 high when values are shown at the start, and 0 when they are not.
-                If _Kihon_ViewModel._ViewModel_環境設定.IH_PDFYomikomiValueVisble Then
+                If _Kihon_ViewModel._ViewModel_環境設定 IsNot Nothing AndAlso _Kihon_ViewModel._ViewModel_環境設定.IH_PDFYomikomiValueVisble Then
                     '' 初期表示で値を表示する場合
                     RowDefinition_設定内容.Height = New GridLength(70)
                 Else
