@@ -40,7 +40,7 @@ Imports SkClasses.WPF.Collections
                 ' Non-empty setting strings are kept ending in ";". Doubled separators from the
                 ' append or from PrmSet are then collapsed.
                 If Not String.IsNullOrWhiteSpace(NewStr) AndAlso Not NewStr.EndsWith(";") Then NewStr &= ";"
-                If NewStr.Contains(";;") Then
+                If NewStr IsNot Nothing AndAlso NewStr.Contains(";;") Then
                     NewStr = NewStr.Replace(";;", ";")
                 End If
                 RowT031.T031_M900_M_予備8 = NewStr
