@@ -43,7 +43,11 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Syuukei
 
         ' This is only the starting menu; the right-click handler swaps it for Nothing or back to
         ' this menu on each click.
-        Me.GcSpreadGrid_SyukeiHasusyori.ContextMenu = ContextMenu_RowsHeader_RightButtonDown
+        If Me.GcSpreadGrid_SyukeiHasusyori.Locked Then
+            Me.GcSpreadGrid_SyukeiHasusyori.ContextMenu = Nothing
+        Else
+            Me.GcSpreadGrid_SyukeiHasusyori.ContextMenu = ContextMenu_RowsHeader_RightButtonDown
+        End If
     End Sub
 
     ''' <summary>
@@ -60,7 +64,7 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Syuukei
                 Me.GcSpreadGrid_SyukeiHasusyori.Rows.Remove(Me.GcSpreadGrid_SyukeiHasusyori.SelectedRanges.Min().Row, Me.GcSpreadGrid_SyukeiHasusyori.SelectedRanges.Max().RowCount)
             End If
         Catch ex As Exception
-
+            MessageBox.Show("行を削除できませんでした。" & vbCrLf & vbCrLf & ex.Message, "エラー", MessageBoxButton.OK)
         End Try
     End Sub
 
