@@ -500,9 +500,9 @@ Imports SkClasses.Common.SkStringMath
                                         If int_Temp_単価適用日 < int単価適用日temp Then
 
                                             int_Temp_単価適用日 = int単価適用日temp
-                                            ' The whole segment, prefix included, becomes the
+                                            ' The part of the segment after "≦" becomes the
                                             ' lookup text.
-                                            strTemp = temp単価地区_value
+                                            strTemp = temp単価地区_value.Substring(temp単価地区_value.IndexOf("≦") + 1)
                                         End If
                                     End If
                                 End If
