@@ -11,17 +11,37 @@ Public Class ExListBox_CanUserListVisible
     Public Event ListBoxSelectedItemChanged As ListBoxSelectedItemChangedEventHandler
 
     ''' <summary>
-    ''' None of these registrations have a change callback. A XAML binding sets the value through
-    ''' SetValue and skips the CLR wrappers below, so such a value does not reach the inner CheckBox
-    ''' or ListBox.
+    ''' Each registration has a change callback. A XAML binding sets the value through SetValue
+    ''' and skips the CLR wrappers below, and the callback passes such a value on to the inner
+    ''' CheckBox or ListBox.
     ''' </summary>
-    Public Shared ReadOnly ListBoxItemSourceProperty As DependencyProperty = DependencyProperty.Register("ListBoxItemSource", GetType(IEnumerable), GetType(ExListBox_CanUserListVisible))
+    Public Shared ReadOnly ListBoxItemSourceProperty As DependencyProperty = DependencyProperty.Register("ListBoxItemSource", GetType(IEnumerable), GetType(ExListBox_CanUserListVisible), New PropertyMetadata(Nothing, New PropertyChangedCallback(AddressOf OnListBoxItemSourceChanged)))
 
-    Public Shared ReadOnly ListBoxTitleProperty As DependencyProperty = DependencyProperty.Register("ListBoxTitle", GetType(String), GetType(ExListBox_CanUserListVisible))
+    Public Shared ReadOnly ListBoxTitleProperty As DependencyProperty = DependencyProperty.Register("ListBoxTitle", GetType(String), GetType(ExListBox_CanUserListVisible), New PropertyMetadata(Nothing, New PropertyChangedCallback(AddressOf OnListBoxTitleChanged)))
 
-    Public Shared ReadOnly ListBoxSelectedItemProperty As DependencyProperty = DependencyProperty.Register("ListBoxSelectedItem", GetType(Object), GetType(ExListBox_CanUserListVisible))
+    Public Shared ReadOnly ListBoxSelectedItemProperty As DependencyProperty = DependencyProperty.Register("ListBoxSelectedItem", GetType(Object), GetType(ExListBox_CanUserListVisible), New PropertyMetadata(Nothing, New PropertyChangedCallback(AddressOf OnListBoxSelectedItemChanged)))
 
-    Public Shared ReadOnly ListBoxSelectedValueProperty As DependencyProperty = DependencyProperty.Register("ListBoxSelectedValue", GetType(Object), GetType(ExListBox_CanUserListVisible))
+    Public Shared ReadOnly ListBoxSelectedValueProperty As DependencyProperty = DependencyProperty.Register("ListBoxSelectedValue", GetType(Object), GetType(ExListBox_CanUserListVisible), New PropertyMetadata(Nothing, New PropertyChangedCallback(AddressOf OnListBoxSelectedValueChanged)))
+
+    Private Shared Sub OnListBoxItemSourceChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
+        DirectCast(d, ExListBox_CanUserListVisible).ListBox_ItemSource.ItemsSource = DirectCast(e.NewValue, IEnumerable)
+    End Sub
+
+    Private Shared Sub OnListBoxTitleChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
+        Dim ctl As ExListBox_CanUserListVisible = DirectCast(d, ExListBox_CanUserListVisible)
+        Dim current As Object = ctl.CheckBox_ListBoxVisible.Content
+        If current Is Nothing OrElse Not String.Equals(current.ToString(), CStr(e.NewValue)) Then
+            ctl.CheckBox_ListBoxVisible.Content = e.NewValue
+        End If
+    End Sub
+
+    Private Shared Sub OnListBoxSelectedItemChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
+        DirectCast(d, ExListBox_CanUserListVisible).ListBox_ItemSource.SelectedItem = e.NewValue
+    End Sub
+
+    Private Shared Sub OnListBoxSelectedValueChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
+        DirectCast(d, ExListBox_CanUserListVisible).ListBox_ItemSource.SelectedValue = e.NewValue
+    End Sub
 
     ''' <summary>
     ''' 選択されたアイテム（追加）
