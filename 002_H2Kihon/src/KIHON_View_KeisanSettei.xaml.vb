@@ -102,8 +102,8 @@ Public Class Kihon_View_KeisanSettei
             _Mode = "明細"
             Kihon_ViewModel_KeisanSettei = New Kihon_ViewModel_KeisanSettei_Meisai(_intSekkeisyoID, SekisanNo, MeisaiID)
             Me.DataContext = Kihon_ViewModel_KeisanSettei
-            MessageBox.Show($"明細プロパティの設定画面を表示する。{vbCrLf}　表示中の明細{vbCrLf}　　設計書ID={SekkeisyoID}、積算No={SekisanNo}、階層ID={MeisaiID}{vbCrLf} 設計書パス={Global_Variable.Sekkeisyo_Data}")
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -185,6 +185,7 @@ Public Class Kihon_View_KeisanSettei
             ' Dispose removes the handler from whichever view model is current.
             AddHandler Kihon_ViewModel_KeisanSettei.ShowKensakuパラメータセンタ設定表示, AddressOf ShowKensakuパラメータセンタ設定表示
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -235,6 +236,7 @@ Public Class Kihon_View_KeisanSettei
             End If
             AddHandler Kihon_ViewModel_KeisanSettei.ShowKensakuパラメータセンタ設定表示, AddressOf ShowKensakuパラメータセンタ設定表示
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -705,9 +707,8 @@ Public Class Kihon_View_KeisanSettei
 
 
         Catch ex As Exception
-            ' Every exception is caught and reported as cancellation. RunWorkerCompleted then
-            ' returns at its first line and never sees an e.Error for it.
-            e.Cancel = True
+            ' Rethrown so that RunWorkerCompleted receives it as e.Error.
+            Throw
 
         End Try
 
@@ -715,12 +716,13 @@ Public Class Kihon_View_KeisanSettei
     End Sub
 
     Private Sub _bgw船舶Load_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles _bgw船舶Load.RunWorkerCompleted
-        If e.Cancelled Then Exit Sub
         Try
+            If e.Cancelled Then Exit Sub
 
             If e.Error IsNot Nothing Then
                 myEventlog.WriteEntry(e.Error.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing) 'システムログ出力
                 myFilelog.Append(e.Error.Message, EventLogEntryType.Warning, 1)
+                Me.View_計算設定機械運転補正.Kihon_View_船舶供用係数_UC1.船舶船員供用係数取得Error表示()
                 Exit Sub
             End If
             Dim vm = TryCast(Me.DataContext, Kihon_ViewModel_KeisanSettei)
@@ -875,7 +877,8 @@ Public Class Kihon_View_KeisanSettei
                 Me.Kihon_View_設計書比較設定.Dispose()
                 Me.Kihon_View_設計書明細自動判定.Dispose()
                 Me.Kihon_View_直工機能設定.Dispose()
-                Me.Kihon_View_部材集計端数処理.Dispose()
+                Me.Kihon_View_単価表機能設定.Dispose()
+                Me.Kihon_View_基礎単価機能設定.Dispose()
                 Me.Kihon_View_印刷等出力機能設定.Dispose()
                 Me.Kihon_View_基本入力設定.Dispose()
                 Me.Kihon_View_自動読込設定.Dispose()

@@ -163,7 +163,13 @@ Public Class Kihon_View_KeisanSettei_SubWindow
 
     Private Sub Button_Syosai_Click(sender As Object, e As RoutedEventArgs)
         Dim ViewModel As Kihon_ViewModel_KeisainSettei_SubWindow = TryCast(Me.Grid_Root.DataContext, Kihon_ViewModel_KeisainSettei_SubWindow)
-        Dim KeisankSetteiWindow As New Kihon_View_KeisanSettei(ViewModel.設計書ID, ViewModel.積算No, ViewModel.階層ID)
+        Dim KeisankSetteiWindow As Kihon_View_KeisanSettei
+        Try
+            KeisankSetteiWindow = New Kihon_View_KeisanSettei(ViewModel.設計書ID, ViewModel.積算No, ViewModel.階層ID)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
         ' The current selections are copied before the detail dialog opens, so it works from
         ' the ViewModel's current state.
         ViewModel.Selected労務一括補正 = Me.ExListBox_労務費補正.ListBoxSelectedValue
