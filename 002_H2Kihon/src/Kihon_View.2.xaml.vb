@@ -31,9 +31,10 @@ Partial Public Class d
         Dim row As Row_KeisanSetteiMaster = e.Selected_KeisanSetteiMaster
         ' Detail data is loaded into the row before the dialog is built from it.
         viewmodel.getKeisanSetteiSyosai(row)
-        Dim v As New Kihon_View_KeisanSettei(row)
+        Dim v As Kihon_View_KeisanSettei = Nothing
 
         Try
+            v = New Kihon_View_KeisanSettei(row)
             v.Owner = e.OwnerWindow
             Dim v_result = v.ShowDialog
 
@@ -138,14 +139,15 @@ Partial Public Class d
 
     ''' <summary>
     ''' Two sources can set the message. An orderer mismatch is checked first, then a customised
-    ''' setting, which overwrites the mismatch text. The tooltip text is never cleared here, so its
-    ''' visibility below depends on text left by earlier runs.
+    ''' setting, which overwrites the mismatch text. The tooltip text is cleared at the start of
+    ''' each run.
     ''' </summary>
     Private Function Validation_Info_計算設定() As Boolean
 
         Try
 
             Dim strMessage As String = ""
+            Me.ToolTip_TextBlock_計算設定.Text = ""
 
             If Me.Select_View_ComboBox_Haccyuusya.SelectedItem Is Nothing Or Me._Kihon_ViewModel.Selected_計算設定 Is Nothing Then
             Else
@@ -294,7 +296,9 @@ Partial Public Class d
             ' Display rules starting with 福山市 return here. The unit-price date check and the reset
             ' of _bln歩掛年度_MouseUp_無効 further down are then skipped, so the flag keeps its previous
             ' value.
-            If Me._Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("福山市") Then
+            If Me._Kihon_ViewModel.Selected_発注者マスター IsNot Nothing AndAlso
+                Me._Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール IsNot Nothing AndAlso
+                Me._Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("福山市") Then
                 Return True
             End If
 
@@ -403,7 +407,8 @@ Partial Public Class d
             ' with the system's year.
             Me._bln歩掛年度_MouseUp_無効 = False
             If Me._Kihon_ViewModel.自動読込_歩掛年度チェック Then
-                Dim bln自動採用 As Boolean = Me._Kihon_ViewModel.Check自動読込歩掛年度(Me._Kihon_ViewModel.Selected_歩掛年月日.歩掛年月日, Me._Kihon_ViewModel.自動読込_歩掛年月日)
+                Dim bln自動採用 As Boolean = Me._Kihon_ViewModel.Selected_歩掛年月日 IsNot Nothing AndAlso
+                    Me._Kihon_ViewModel.Check自動読込歩掛年度(Me._Kihon_ViewModel.Selected_歩掛年月日.歩掛年月日, Me._Kihon_ViewModel.自動読込_歩掛年月日)
                 Dim rManager As New ResourceManager
                 If strメッセージ = "" Then
                     Me._Kihon_ViewModel.Selected_発注者マスター.Comments_BugakariNengetu = ""
