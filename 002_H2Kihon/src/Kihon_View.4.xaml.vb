@@ -292,6 +292,8 @@ Partial Public Class d
     End Sub
 
 
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
+
     Private Function 単価詳細設定_Validation_Info_OLD(ByVal strMessage_Kiso As String, ByVal strMessage_Sonryou As String) As Boolean
         Try
             '基礎　ツールチップ
@@ -329,11 +331,16 @@ Partial Public Class d
                 '入力　ToolTip
                 Me.Image_単価詳細設定.ToolTip = tltKiso
                 '画像をセット
-                Me.Image_単価詳細設定.Source =
-                    Interop.Imaging.CreateBitmapSourceFromHBitmap _
-                    (My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap(),
-                     IntPtr.Zero, Int32Rect.Empty,
-                     System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                Dim hBmpKiso As IntPtr = My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap()
+                Try
+                    Me.Image_単価詳細設定.Source =
+                        Interop.Imaging.CreateBitmapSourceFromHBitmap _
+                        (hBmpKiso,
+                         IntPtr.Zero, Int32Rect.Empty,
+                         System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                Finally
+                    DeleteObject(hBmpKiso)
+                End Try
 
                 Me.ExGcSpreadGrid_TankaSyusaiSettei_Kiso.BorderBrush _
                     = New SolidColorBrush(Colors.Red)
@@ -363,11 +370,16 @@ Partial Public Class d
                 '入力　ToolTip
                 Me.Image_TankaSyousaiSettei_Sonryou.ToolTip = tltSonryou
                 '画像をセット
-                Me.Image_TankaSyousaiSettei_Sonryou.Source =
-                    Interop.Imaging.CreateBitmapSourceFromHBitmap(
-                        My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap(),
-                        IntPtr.Zero, Int32Rect.Empty,
-                        System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                Dim hBmpSonryou As IntPtr = My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap()
+                Try
+                    Me.Image_TankaSyousaiSettei_Sonryou.Source =
+                        Interop.Imaging.CreateBitmapSourceFromHBitmap(
+                            hBmpSonryou,
+                            IntPtr.Zero, Int32Rect.Empty,
+                            System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                Finally
+                    DeleteObject(hBmpSonryou)
+                End Try
 
 
                 Me.ExGcSpreadGrid_TankaSyusaiSettei_Sonryou.BorderBrush _
@@ -464,6 +476,8 @@ Partial Public Class d
                 Me.ComboBox_歩掛年度_履歴.SelectedItem = _Kihon_ViewModel_歩掛年月日.lst歩掛年度_履歴.First
                 AddHandler Me.ComboBox_歩掛年度_履歴.SelectionChanged, AddressOf ComboBox_歩掛年月日_履歴_SelectionChanged
             End If
+
+            Return True
 
         Catch ex As Exception
             Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
