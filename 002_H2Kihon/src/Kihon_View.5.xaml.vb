@@ -185,17 +185,16 @@ Partial Public Class d
     End Sub
 
     ''' <summary>
-    ''' The command needs a selected 発注者 and 単価適用日, and 工種別歩掛 must be in use for this ViewModel.
+    ''' The command needs a selected 発注者, 単価適用日 and 歩掛年度, and 工種別歩掛 must be in use for this ViewModel.
     ''' </summary>
     Private Sub CanBukakariSyosaiOpenExecute(sender As Object, e As System.Windows.Input.CanExecuteRoutedEventArgs)
         If Me.Select_View_ComboBox_Haccyuusya.SelectedItem Is Nothing Then
             e.CanExecute = False
         ElseIf Me.ComboBox_TankaTekiyoubi.SelectedValue Is Nothing Then
             e.CanExecute = False
+        ElseIf Me.ComboBox_歩掛年度.SelectedValue Is Nothing Then
+            e.CanExecute = False
         Else
-            If Me.ComboBox_歩掛年度.SelectedValue Is Nothing Then
-                e.CanExecute = False
-            End If
 
             If _Kihon_ViewModel_歩掛年月日 IsNot Nothing Then
                 If _Kihon_ViewModel_歩掛年月日.IsKousyuBetuBukakari() Then
