@@ -148,6 +148,10 @@ Partial Public Class d
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, SkEventlogCategory.フォームTable)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, SkEventlogCategory.フォームTable)
+            Dispatcher.BeginInvoke(Sub()
+                                       RemoveHandler TabControl_Kihon.SelectionChanged, AddressOf TabControl_Kihon_SelectionChanged
+                                       AddHandler TabControl_Kihon.SelectionChanged, AddressOf TabControl_Kihon_SelectionChanged
+                                   End Sub, Windows.Threading.DispatcherPriority.Loaded)
         End Try
     End Sub
     ''' <summary>
