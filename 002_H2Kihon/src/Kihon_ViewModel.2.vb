@@ -39,20 +39,25 @@ Partial Public Class Kihon_ViewModel
                 '単価詳細コレクション作成
                 Dim _Kihon_ViewModel_単価詳細設定 = New H2Classes.ViewModel.Kihon_ViewModel_単価詳細設定
                 ' Handlers come off first so that filling the collections does not fire the change
-                ' handler. They go back on only when the update succeeds.
+                ' handler. They go back on once the update returns, whatever its result.
                 RemoveHandler Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.CollectionChanged, AddressOf Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                 RemoveHandler Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.CollectionChanged, AddressOf Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                 Dim updateDate As Date
                 Dim 歩掛年月日 As Date
                 ' The new local instance does the update, but the collections it fills are the
                 ' field's.
-                If _Kihon_ViewModel_単価詳細設定.単価パターン名による単価詳細設定の更新(Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎,
-                                                                                 Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料,
-                                                                                 item.T031_A015_単価パターン名称,
-                                                                                 updateDate, 歩掛年月日) Then
-                    item.T031_D000_歩掛年月日 = 歩掛年月日
+                Dim updated As Boolean
+                Try
+                    updated = _Kihon_ViewModel_単価詳細設定.単価パターン名による単価詳細設定の更新(Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎,
+                                                                                     Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料,
+                                                                                     item.T031_A015_単価パターン名称,
+                                                                                     updateDate, 歩掛年月日)
+                Finally
                     AddHandler Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.CollectionChanged, AddressOf Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                     AddHandler Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.CollectionChanged, AddressOf Me._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
+                End Try
+                If updated Then
+                    item.T031_D000_歩掛年月日 = 歩掛年月日
 
                     ' The item's detail settings are replaced as a whole by the rebuilt
                     ' collections.
@@ -82,7 +87,7 @@ Partial Public Class Kihon_ViewModel
                                           lst積算ID(idx),
                                           lst単価パターン名(idx),
                                           lst単価パターン更新日(idx).ToShortDateString),
-                            EventLogEntryType.Error, 0)
+                            EventLogEntryType.Information, 0)
                     Next
                 End If
             End If
