@@ -314,6 +314,8 @@ Partial Public Class Kihon_ViewModel
 
 
         Catch ex As Exception
+            Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             Return Nothing
         End Try
 
@@ -386,6 +388,8 @@ Partial Public Class Kihon_ViewModel
 
 
         Catch ex As Exception
+            Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            Me.myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             Return Nothing
         Finally
             mySkStringData = Nothing
