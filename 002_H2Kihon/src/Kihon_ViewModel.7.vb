@@ -514,7 +514,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_KeisanSettei = Visibility.Visible
                             End If
                         End If
-                        If Not String.IsNullOrEmpty(rowKeisanSettei.Comments) Then
+                        If Not String.IsNullOrEmpty(rowKeisanSettei.Rule) AndAlso Not String.IsNullOrEmpty(rowKeisanSettei.Comments) Then
                             strMessage &= vbCrLf & rowKeisanSettei.Comments
                             Visibility_KeisanSettei = Visibility.Visible
                         End If
@@ -557,7 +557,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_KeisanSettei = Visibility.Visible
                             End If
                         End If
-                        If Not String.IsNullOrEmpty(rowKeisanSettei.Comments) Then
+                        If Not String.IsNullOrEmpty(rowKeisanSettei.Rule) AndAlso Not String.IsNullOrEmpty(rowKeisanSettei.Comments) Then
                             strMessage &= vbCrLf & rowKeisanSettei.Comments
                             Visibility_KeisanSettei = Visibility.Visible
                         End If
