@@ -19,7 +19,7 @@ Partial Public Class H2_Insatu_Kansu
         Try
 
             If IsNumeric(strAtai) = True Then
-                If CInt(strAtai) = 0 Then
+                If CDbl(strAtai) = 0 Then
                     strAtai = ""
                 End If
             Else
@@ -533,7 +533,7 @@ Partial Public Class H2_Insatu_Kansu
             '日本語の大文字と小文字を半角同一扱いとする Strconv
             If LCase(StrConv(skdata.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), vbWide)) = LCase(StrConv("％", vbWide)) Then
                 If rec_Atai.U040_C020_係数 <> 0 Then
-                    If IsNumeric(M900から値の取り出し(rec, "諸雑費対象額", "")) Then
+                    If IsNumeric(M900から値の取り出し(rec_Atai, "諸雑費対象額", "")) Then
                         bolSyuturyokuF = True
                     Else
                         bolSyuturyokuF = False
