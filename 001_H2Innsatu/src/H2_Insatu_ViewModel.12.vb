@@ -319,9 +319,8 @@ Partial Public Class H2_Insatu_ViewModel
 
                 dic設定値("任意登録項目") = str任意登録項目
 
-                ' Unlike the tab overload, this splits on every [改行], so each line break
-                ' starts a new entry.
-                Dim strArr As String() = Split(str任意登録項目, "[改行]")
+                ' As in the tab overload, only a [改行] followed by フィールド名 starts a new entry.
+                Dim strArr As String() = Split(Replace(str任意登録項目, "[改行]フィールド名", "[[改行]]フィールド名"), "[[改行]]")
                 Dim csData As New SkClasses.Common.SkStringMath.SkStringData
 
 
