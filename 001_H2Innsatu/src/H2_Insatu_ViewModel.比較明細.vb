@@ -75,7 +75,7 @@ Partial Public Class H2_Insatu_ViewModel
                                       str項目 As String, strValue00 As String, strValue01 As String, ByRef strChk As String)
         If If(strValue00, "").Trim = If(strValue01, "").Trim Then Exit Sub
         Dim oP As New SkClasses.Common.SkStringMath.SkStringData
-        recTreeview_00.Item = oP.PrmSet(oChild_01.Item, str項目 & "=×:" & strValue00 & "⇔" & strValue01)
+        recTreeview_00.Item = oP.PrmSet(recTreeview_00.Item, str項目 & "=×:" & strValue00 & "⇔" & strValue01)
         strChk = "×"
     End Sub
 
