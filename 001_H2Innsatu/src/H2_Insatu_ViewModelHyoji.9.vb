@@ -392,7 +392,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 
                 ' The minimum wage is looked up by the raw name A011_名称, not by the display name.
                 If 広島内訳設計書Data.労務単価Min IsNot Nothing AndAlso 広島内訳設計書Data.労務単価Min.ContainsKey(row.A011_名称) Then
-                    If GcSp.ColumnCount < 27 Then GcSp.ColumnCount = 27
+                    If GcSp.ColumnCount < 26 Then GcSp.ColumnCount = 26
                     GcSp.Cells(intCount, 3).Value = 広島内訳設計書Data.労務単価Min.Item(row.A011_名称)
                 End If
 
