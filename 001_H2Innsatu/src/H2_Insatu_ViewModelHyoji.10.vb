@@ -227,7 +227,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                     dcGetValue = 0
                                 End If
                                 If dcGetValue = dcValue Then
-                                    If GcSp.Cells(I, 11).Element.Foreground Is Brushes.Red Then
+                                    If TypeOf GcSp.Cells(I, 11).Element.Foreground Is SolidColorBrush AndAlso DirectCast(GcSp.Cells(I, 11).Element.Foreground, SolidColorBrush).Color = Colors.Red Then
                                         GcSp.Cells(I, 11).Element.Foreground = Nothing
                                     End If
                                 Else
