@@ -497,7 +497,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 								If Integer.TryParse(str親レコードID, int親ID) = False Then
 									int親ID = -999    'ルートノード
 								End If
-								Dim str現状の合算経費名 As String = sk_math.PrmGet(strKaisoValue, "レベル1名称")
+								Dim str現状の合算経費名 As String = sk_math.PrmGet(strKaisoValue, "レベル１名称")
 								Dim str名称編集 As String = Nothing
 
 								Select Case str現状の合算経費名

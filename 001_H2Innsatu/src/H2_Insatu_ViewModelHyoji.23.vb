@@ -449,7 +449,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                     str親ID = sc.PrmGet(strMeisaiInfo, "親レコードID")
                     If Not Integer.TryParse(str親ID, intID直工根) Then intID直工根 = -999
 
-                    Dim repLevel1名称 As String = sc.PrmGet(strMeisaiInfo, "レベル1名称")
+                    Dim repLevel1名称 As String = sc.PrmGet(strMeisaiInfo, "レベル１名称")
                     Select Case repLevel1名称
                         Case "工事合計", "工事費計"
                             ' The setting key is built from the design number, e.g. "工事費計出力_2".
