@@ -214,12 +214,12 @@ Partial Public Class H2_insatu_Hikaku
 #Region "Treeview"
 
     Private Sub Treeview_SelectedItemChanged(sender As Object, e As RoutedPropertyChangedEventArgs(Of Object))
+        ' Setting IsSelected on tree items below raises SelectedItemChanged again. While
+        ' _intScrollF is nonzero those nested events are ignored, and Finally puts it back to
+        ' 0. Tabs above index 10 are not handled.
+        If _intScrollF <> 0 Or TabControl1.SelectedIndex > 10 Then Exit Sub   '見積をのぞく
         Try
             Dim HVM = New H2_Insatu_ViewModel
-            ' Setting IsSelected on tree items below raises SelectedItemChanged again. While
-            ' _intScrollF is nonzero those nested events are ignored, and Finally puts it back to
-            ' 0. Tabs above index 10 are not handled.
-            If _intScrollF <> 0 Or TabControl1.SelectedIndex > 10 Then Exit Sub   '見積をのぞく
             _intScrollF = 1
             If e.NewValue Is Nothing Then Exit Sub
             Dim aatree = TryCast(sender, TreeView)
@@ -562,10 +562,11 @@ Partial Public Class H2_insatu_Hikaku
             End If
 
 
-            RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        Finally
+            RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
         End Try
     End Sub
 
