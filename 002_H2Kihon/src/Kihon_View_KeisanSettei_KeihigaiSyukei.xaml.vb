@@ -88,7 +88,11 @@ Public Class Kihon_View_KeisanSettei_KeihigaiSyukei
             ContextMenu_RowsHeader_RightButtonDown.Items.Add(removeRowMenuItem)
         End If
 
-        Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.ContextMenu = ContextMenu_RowsHeader_RightButtonDown
+        If Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.Locked Then
+            Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.ContextMenu = Nothing
+        Else
+            Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.ContextMenu = ContextMenu_RowsHeader_RightButtonDown
+        End If
     End Sub
 
     Public Sub New()
@@ -115,6 +119,7 @@ Public Class Kihon_View_KeisanSettei_KeihigaiSyukei
 
             End If
         Catch ex As Exception
+            MessageBox.Show("行を削除できませんでした。" & vbNewLine & vbNewLine & ex.Message, "エラー", MessageBoxButton.OK)
         End Try
     End Sub
 
