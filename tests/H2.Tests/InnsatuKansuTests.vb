@@ -1,3 +1,5 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
 Imports H2.Innsatu
 Imports H2Classes.Model
 Imports SkClasses.Common.SkStringMath
@@ -5,7 +7,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Rules of the printing item calculations (H2_Insatu_Kansu) that need no WPF type: the parts-row key of
-''' 項目計算_標準_部材集計_sub, and the two text helpers its pieces call (小数桁合わせ, 取り消し).
+''' 項目計算_標準_部材集計_sub, the two text helpers its pieces call (小数桁合わせ, 取り消し), the row a frame-2 print
+''' reads its code and quantity rate from, and where a number title's format is cut.
 ''' </summary>
 Public Class InnsatuKansuTests
 
@@ -53,6 +56,54 @@ Public Class InnsatuKansuTests
         Assert.Equal("ab", sd.取り消し("a「x」b", "「", "」"))
         Assert.Equal("a", sd.取り消し("a\rest", "\", ";"))
         Assert.Equal("plain", sd.取り消し("plain", "「", "」"))
+    End Sub
+
+    ''' <summary>
+    ''' H2_Insatu_Kansu's field initialisers read Application.Current (WPF), so it is made without them; the
+    ''' parameter reader and the print constants (base frame 1, both frames estimated) are set by hand.
+    ''' </summary>
+    Private Shared Function NewKansu(waku As Integer) As H2_Insatu_Kansu
+        Dim k = DirectCast(FormatterServices.GetUninitializedObject(GetType(H2_Insatu_Kansu)), H2_Insatu_Kansu)
+        Dim f = BindingFlags.Instance Or BindingFlags.NonPublic
+        GetType(H2_Insatu_Kansu).GetField("skdata", f).SetValue(k, New SkStringData)
+        GetType(H2_Insatu_Kansu).GetField("_dic定数", f).SetValue(k, New Dictionary(Of String, Object) From {{"枠", waku}, {"基準枠", 1}, {"積算枠1", 0}, {"積算枠2", 1}})
+        Return k
+    End Function
+
+    ''' <summary>Calls a private method of k; ByRef results come back in args.</summary>
+    Private Shared Function Calc(k As H2_Insatu_Kansu, name As String, args() As Object) As Object
+        Return GetType(H2_Insatu_Kansu).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(k, args)
+    End Function
+
+    Private Shared Function Row(kubun As String, userId As String, m900 As String) As Row_U000_U040
+        Return New Row_U000_U040 With {.U000_L002_設計書階層カウントNo = 1, .U040_A000_カウントID = "1", .U040_A006_区分 = kubun,
+                                       .U040_A004_ユーザーID = userId, .U040_M900_M_予備2 = m900}
+    End Function
+
+    <Fact>
+    Public Sub KanagawaCode_Frame2_PrintsTheSecondRowsCode()
+        Dim args As Object() = {Row("A", "A1", ""), Row("A", "A2", ""), Nothing, "", "", Nothing}
+        Calc(NewKansu(2), "項目計算_神奈川_コード_県土整備局_名称", args)
+        Assert.Equal("A2", args(4))
+    End Sub
+
+    <Fact>
+    Public Sub QuantityRate_Frame2WithoutRateAndZeroCoefficient_PrintsBlank()
+        Dim rec_2 = Row("A", "A2", "")
+        rec_2.U040_C020_係数 = 0
+        Dim args As Object() = {Row("A", "A1", "数量率=1.5"), rec_2, Nothing, "", "", False, False, New TemplateKomokuProperty}
+        Calc(NewKansu(2), "項目計算_標準_明細数量率_枠1_枠2", args)
+        Assert.Equal("", args(4))
+    End Sub
+
+    <Fact>
+    Public Sub NumberTitle_BracketedSpanBeforeParentheses_CutsAtTheRealParentheses()
+        Dim k = NewKansu(1)
+        Dim title As String = "ab｢(x)｣c(###)d"
+        Dim args As Object() = {title, Calc(k, "項目計算_数値入力", {title}), "", "", ""}
+        Calc(k, "項目計算_数値入力フォーマット", args)
+        Assert.Equal("ab｢(x)｣c(", args(2))
+        Assert.Equal(")d", args(4))
     End Sub
 
 End Class

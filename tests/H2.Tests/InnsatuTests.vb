@@ -1,11 +1,12 @@
 Imports System.Runtime.Serialization
 Imports H2.Innsatu
+Imports H2Classes.Model
 Imports Xunit
 
 ''' <summary>
 ''' Printing rules of part 001 (H2.Innsatu) that need no WPF type: the Excel range and colour
 ''' helpers the Excel writer uses, the unit-price text of the cover sheet, and the Hiroshima
-''' new-form breakdown's wording and output levels. H2_HiroshimaUtiwake's constructor reads
+''' new-form breakdown's wording, output levels, trade names and expense templates. H2_HiroshimaUtiwake's constructor reads
 ''' Application.Current (WPF), so its instance is made without running the constructor.
 ''' </summary>
 Public Class InnsatuTests
@@ -61,6 +62,29 @@ Public Class InnsatuTests
         get単価詳細設定文字("損料単価:損料R06", kinds, names)
         Assert.Equal("基礎単価、損料単価", kinds)
         Assert.Equal("労務単価R06、損料R06", names)
+    End Sub
+
+    <Fact>
+    Public Sub HiroshimaForm_OldTradeName_FindsTheRenamedLabourRow()
+        Dim u = NewUtiwake(広島県内訳書種類.土木)
+        u.T114労務費 = New List(Of Row_T114) From {
+            New Row_T114 With {.A004_基礎単価標準ID = "R001", .A011_名称 = "交通誘導警備員A", .M900_M_予備1 = "", .A015_キーワード = ""}}
+        Dim name As String = ""
+        Assert.True(u.Get労務職種名称("交通誘導員A", name))
+        Assert.Equal("交通誘導警備員A", name)
+    End Sub
+
+    <Fact>
+    Public Sub HiroshimaForm_FukuyamaCivilTemplate_RecordsAreSeparateAndWellFormed()
+        Dim recs = Split(NewUtiwake(広島県内訳書種類.福山市土木).Get帳票Template経費情報_福山市_土木(), "[改行]")
+        Assert.Contains(recs, Function(r) r.StartsWith("項目名=合算工事合計;"))
+        Assert.Contains(recs, Function(r) r.StartsWith("項目名=諸経費対象外積上;") AndAlso r.Contains(";単位編集=-;"))
+    End Sub
+
+    <Fact>
+    Public Sub HiroshimaForm_BuildingCommissionTemplate_BusinessPriceIsOneRecord()
+        Dim recs = Split(NewUtiwake(広島県内訳書種類.業務委託建築営繕).Get帳票Template経費情報_業務委託建築(), "[改行]")
+        Assert.Contains(recs, Function(r) r.StartsWith("項目名=業務価格;") AndAlso r.EndsWith(";出力順=51"))
     End Sub
 
 End Class

@@ -7,8 +7,8 @@ Imports Xunit
 ''' Output keys of the printing part (H2Classes.ViewModel.SeKeisyo) on an in-memory design document: the line
 ''' list, the depth and root of a line, and the tables with the lines each holds that the unit-price table
 ''' statements walk (明細レコード番号); and the print view model's table list (全表一覧), the lines of the
-''' level-unit check, the split of a document's lines by estimate with the frame keys of dic定数, and the template
-''' slots of a pattern. H2_Insatu_ViewModel's instance fields read Application.Current (WPF), so it is made without
+''' level-unit check, the split of a document's lines by estimate with the frame keys of dic定数, the template
+''' slots of a pattern, the free entries of the basic items, and which lines and compared records the preview shows. H2_Insatu_ViewModel's instance fields read Application.Current (WPF), so it is made without
 ''' running its initialisers.
 ''' </summary>
 Public Class InnsatuViewModelTests
@@ -233,6 +233,56 @@ Public Class InnsatuViewModelTests
         Dim strCol As String = "", strRow As String = ""
         NewViewModel().ExcelColRowBunkatu("AB40", strCol, strRow)
         Assert.Equal("AB|40", strCol & "|" & strRow)
+    End Sub
+
+    ''' <summary>
+    ''' A free entry (任意登録項目) named after a basic item but stored under another field name keeps its item name
+    ''' when the read rebuilds it, so reading again still finds the basic item and adds no extra item.
+    ''' </summary>
+    <Fact>
+    Public Sub KihonkoumokuRead_FreeEntryOfABasicItemStaysThatItem()
+        Dim vm = NewViewModel()
+        GetType(H2.Innsatu.H2_Insatu_ViewModel).GetField("_ViewModel_Innsatu1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(vm, New ViewModel_Innsatu)
+        Dim ds As New DataSet_Sekkeisyo
+        ds.T030.AddT030Row(ds.T030.NewT030Row())
+        Dim dic設定値 As New Dictionary(Of String, Object) From {{"任意登録項目", "フィールド名=F1;項目名=事業名;項目値=x"}}
+        Dim dic基本項目 As New Dictionary(Of String, String), dic追加項目 As New Dictionary(Of String, String)
+
+        Assert.True(vm.SekkeisyoKihonkoumoku_Read(dic設定値, ds, Nothing, New Dictionary(Of String, Object), dic基本項目, dic追加項目, True))
+        Assert.True(vm.SekkeisyoKihonkoumoku_Read(dic設定値, ds, Nothing, New Dictionary(Of String, Object), dic基本項目, dic追加項目, True))
+        Assert.Empty(dic追加項目)
+    End Sub
+
+    Private Shared Function CallHyoji(vm As H2.Innsatu.H2_Insatu_ViewModelHyoji, method As String, args As Object()) As Object
+        Return GetType(H2.Innsatu.H2_Insatu_ViewModelHyoji).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vm, args)
+    End Function
+
+    Private Shared Function NewHyoji() As H2.Innsatu.H2_Insatu_ViewModelHyoji
+        Return DirectCast(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(H2.Innsatu.H2_Insatu_ViewModelHyoji)), H2.Innsatu.H2_Insatu_ViewModelHyoji)
+    End Function
+
+    ''' <summary>A trailing comma in 指定文字を名称に含む行を非表示 hides only the named rows, not every expense row.</summary>
+    <Fact>
+    Public Sub HideByName_TrailingCommaKeepsOtherExpenseRows()
+        Dim tp As New H2.Innsatu.TemplateProperty With {.帳票種類 = "1", .定義情報 = "指定文字を名称に含む行を非表示=契約保証費,;"}
+        Dim rec As New Row_U000_U040 With {.U040_A006_区分 = "A", .U040_A011_名称 = "共通仮設費", .U040_C010_数量 = 1D, .U040_C012_金額 = 100D}
+        Dim args As Object() = {tp, 0, "明細種別=経費積上;階層の深さ=1", rec, New Dictionary(Of String, String), New List(Of Row_U000_U040) From {rec},
+                                100, New Dictionary(Of Integer, Integer), New List(Of Row_U000_U040), rec, New Dictionary(Of Decimal, String)}
+        Assert.True(CBool(CallHyoji(NewHyoji(), "Syosaijyoho_SyuturyokuHantei", args)))
+    End Sub
+
+    ''' <summary>A table-end row (key 12000000) of a comparison takes the compared record that dicL002_L003 maps its parent to.</summary>
+    <Fact>
+    Public Sub TableEndRow_TakesTheMappedComparedRecord()
+        Dim vm = NewHyoji()
+        vm._dic定数 = New Dictionary(Of String, Object) From {{"基準枠", 1}}
+        Dim kijyun As New List(Of Row_U000_U040) From {New Row_U000_U040, New Row_U000_U040}
+        Dim taisyo As New List(Of Row_U000_U040) From {New Row_U000_U040, New Row_U000_U040, New Row_U000_U040}
+        Dim tp As New H2.Innsatu.TemplateProperty With {.帳票種類 = "2", .定義情報 = ""}
+        Dim args As Object() = {"親レコードID=1", 12000000, 0, tp, "", "", "", "", "親レコードID=1", kijyun, Nothing, taisyo, Nothing,
+                                New Dictionary(Of Integer, Integer) From {{1, 2}}}
+        Assert.Equal(1, CInt(CallHyoji(vm, "MeisaisyuturyokuHantei", args)))
+        Assert.Same(taisyo(2), args(12))
     End Sub
 
 End Class

@@ -1,6 +1,9 @@
+Imports System.Data
+Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports FarPoint.Win.Spread
 Imports H2.Innsatu
+Imports H2Classes.Model
 Imports Xunit
 
 ''' <summary>
@@ -8,7 +11,8 @@ Imports Xunit
 ''' output sheet the print settings of the pattern through Innsatu_ViewModel.Excel_Printer_余白_高速化. The form
 ''' itself cannot be loaded under Mono (its fields are WPF types), so the settings rule is run on a sheet directly.
 ''' Innsatu_ViewModel's field initializers read Application.Current (WPF), so it is made without its constructor. Also
-''' the name of the written file, and which report each work book handed to the page build belongs to.
+''' the name of the written file, which report each work book handed to the page build belongs to, and two rules of
+''' the same view model: removing a template's definitions and the 規格 text put before a disposal item.
 ''' </summary>
 Public Class InnsatuWriterTests
 
@@ -68,6 +72,30 @@ Public Class InnsatuWriterTests
         Assert.Equal(-1, vm.TemplateNoOfFile("/w/P01_T1成果.xls", True, "P01", dic帳票, lst))
         Assert.Equal(0, vm.TemplateNoOfFile("/w/P01_T10.xls", False, "P01", dic帳票, lst))
         Assert.Equal(1, vm.TemplateNoOfFile("/w/P01_T100.xls", False, "P01", dic帳票, lst))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteTeigi_MarksEveryMatchingUserTemplateRowDeleted()
+        Dim ds As New DataSet_User
+        For i As Integer = 1 To 2
+            Dim r = ds.T282.NewT282Row()
+            r.T282_L000_テンプレートID = "2" : r.T282_M010_パターンID = "P1" : r.T282_A003_テンプレートコード = "T1"
+            ds.T282.AddT282Row(r)
+        Next
+        ds.AcceptChanges()
+        Dim vm = NewViewModel()
+        GetType(Innsatu_ViewModel).GetField("_dsUser", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(vm, ds)
+        Dim delete = GetType(Innsatu_ViewModel).GetMethod("Delete_Teigi", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Assert.True(CBool(delete.Invoke(vm, New Object() {"ユーザー", 2, "P1", "T1"})))
+        Assert.All(ds.T282.Rows.Cast(Of DataRow)(), Sub(r) Assert.Equal(DataRowState.Deleted, r.RowState))
+    End Sub
+
+    <Fact>
+    Public Sub KikakuFront_DisposalListStartingWithTheFee_GetsTheDisposalText()
+        Dim front = GetType(Innsatu_ViewModel).GetMethod("Get_KikakuFront", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim dic As New Dictionary(Of String, Object) From {{"規格_処分費", "処分費=【処分】"}}
+        Assert.Equal("【処分】", front.Invoke(NewViewModel(), New Object() {dic, New String() {"", "処分費;場外", "", ""}, "A", CShort(0)}))
+        Assert.Equal("【処分】", front.Invoke(NewViewModel(), New Object() {dic, New String() {"", ";処分費;場外", "", ""}, "A", CShort(0)}))
     End Sub
 
 End Class
