@@ -88,54 +88,22 @@ Partial Public Class Innsatu_ViewModel
 
                     ' dicIndex_2 is filled from U041, which is loaded first when the table is
                     ' empty or holds another 積算No.
-                    If dsSagyo.U041.Count = 0 Then
-                        If db_Sagyo_DataMgr.U041_FillBy_L000_L001(dsSagyo, intSekkeiNo, int基礎データNo) Then
-
-                            For Each r In dsSagyo.U041
-                                If dicIndex.ContainsKey(r.L002_階層ID.ToString) Then
-                                    ' Key is hierarchy ID, 区分 and 区分行 joined by CR, e.g. "12"
-                                    ' CR "6" CR "1". Rows outside dicIndex are skipped, but
-                                    ' cnt still counts them.
-                                    dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                End If
-                                cnt += 1
-                            Next
-                        End If
-                    Else
-                        If dsSagyo.U041(0).L001_積算No <> int基礎データNo Then
-                            If db_Sagyo_DataMgr.U041_FillBy_L000_L001(dsSagyo, intSekkeiNo, int基礎データNo) Then
-                                For Each r In dsSagyo.U041
-                                    If dicIndex.ContainsKey(r.L002_階層ID.ToString) Then
-
-                                        dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                    End If
-                                    cnt += 1
-                                Next
+                    If (dsSagyo.U041.Count > 0 AndAlso dsSagyo.U041(0).L001_積算No = int基礎データNo) OrElse
+                        db_Sagyo_DataMgr.U041_FillBy_L000_L001(dsSagyo, intSekkeiNo, int基礎データNo) Then
+                        For Each r In dsSagyo.U041
+                            If dicIndex.ContainsKey(r.L002_階層ID.ToString) Then
+                                ' Key is hierarchy ID, 区分 and 区分行 joined by CR, e.g. "12"
+                                ' CR "6" CR "1". Rows outside dicIndex are skipped, but
+                                ' cnt still counts them.
+                                dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
                             End If
-                        Else
-                            For Each r In dsSagyo.U041
-                                If dicIndex.ContainsKey(r.L002_階層ID.ToString) Then
-                                    dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                End If
-                                cnt += 1
-                            Next
-                        End If
+                            cnt += 1
+                        Next
                     End If
 
                     ' U042 is loaded for the whole estimate, so its key begins with 積算No. It
                     ' is only tested with ContainsKey.
-                    If dsSagyo.U042.Count = 0 Then
-                        If db_Sagyo_DataMgr.U042_FillBy_L000(dsSagyo, intSekkeiNo) Then
-                            cnt = 0
-                            For Each r In dsSagyo.U042
-                                dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
-                                            r.L002_階層ID.ToString & ControlChars.Cr &
-                                            r.I000_区分_0_定数変数_1_一覧_2_規格_3_条件_10_引継変数_13_引継条件_20_単価表_30_集計区分_40_ユーザー集計_50_特殊_60_経費_70_歩掛集計分類_80_市場単価労務歩掛_90_外注_100_水替え_110_明細ユーザー集計区分_120_主たる工種_130_ユニットプライス経費.ToString & ControlChars.Cr &
-                                            r.A001_Key_変数名_一覧名_規格順序_選択順, cnt)
-                                cnt += 1
-                            Next
-                        End If
-                    Else
+                    If dsSagyo.U042.Count > 0 OrElse db_Sagyo_DataMgr.U042_FillBy_L000(dsSagyo, intSekkeiNo) Then
                         cnt = 0
                         For Each r In dsSagyo.U042
                             dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
@@ -307,43 +275,17 @@ Partial Public Class Innsatu_ViewModel
                     Dim db_SekkeisyoDataMgr As New DataManager_Sekkeisyo(strCn_Sekkeisyo)
                     ' Unlike the work-data branch, every T041 row is indexed, whether or not
                     ' its hierarchy ID is in dicIndex.
-                    If dsSekkeisyo.T041.Count = 0 Then
-                        If db_SekkeisyoDataMgr.T041_FillBy_L000_L001(dsSekkeisyo, intSekkeiNo, int基礎データNo) Then
-                            For Each r In dsSekkeisyo.T041
-                                dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                cnt += 1
-                            Next
-                        End If
-                    Else
-                        If dsSekkeisyo.T041(0).L001_積算No <> int基礎データNo Then
-                            If db_SekkeisyoDataMgr.T041_FillBy_L000_L001(dsSekkeisyo, intSekkeiNo, int基礎データNo) Then
-                                For Each r In dsSekkeisyo.T041
-                                    dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                    cnt += 1
-                                Next
-                            End If
-                        Else
-                            For Each r In dsSekkeisyo.T041
-                                dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
-                                cnt += 1
-                            Next
-                        End If
+                    If (dsSekkeisyo.T041.Count > 0 AndAlso dsSekkeisyo.T041(0).L001_積算No = int基礎データNo) OrElse
+                        db_SekkeisyoDataMgr.T041_FillBy_L000_L001(dsSekkeisyo, intSekkeiNo, int基礎データNo) Then
+                        For Each r In dsSekkeisyo.T041
+                            dicIndex_2.Add(r.L002_階層ID.ToString & ControlChars.Cr & r.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価.ToString & ControlChars.Cr & r.L004_区分行.ToString, cnt)
+                            cnt += 1
+                        Next
                     End If
 
-                    If dsSekkeisyo.T042.Count = 0 Then
-                        If db_SekkeisyoDataMgr.T042_FillBy_L000(dsSekkeisyo, intSekkeiNo) Then
-                            ' cnt is reset before indexing T042. Until this point it continues
-                            ' from the T041 count.
-                            cnt = 0
-                            For Each r In dsSekkeisyo.T042
-                                dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
-                                            r.L002_階層ID.ToString & ControlChars.Cr &
-                                            r.I000_区分_0_定数変数_1_一覧_2_規格_3_条件_10_引継変数_13_引継条件_20_単価表_30_集計区分_40_ユーザー集計_50_特殊_60_経費_70_歩掛集計分類_80_市場単価労務歩掛_90_外注_100_水替え_110_明細ユーザー集計区分_120_主たる工種_130_ユニットプライス経費.ToString & ControlChars.Cr &
-                                            r.A001_Key_変数名_一覧名_規格順序_選択順, cnt)
-                                cnt += 1
-                            Next
-                        End If
-                    Else
+                    If dsSekkeisyo.T042.Count > 0 OrElse db_SekkeisyoDataMgr.T042_FillBy_L000(dsSekkeisyo, intSekkeiNo) Then
+                        ' cnt is reset before indexing T042. Until this point it continues
+                        ' from the T041 count.
                         cnt = 0
                         For Each r In dsSekkeisyo.T042
                             dicU042.Add(r.L001_積算No.ToString & ControlChars.Cr &
