@@ -89,7 +89,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_Keihikubun = Windows.Visibility.Visible
                             End If
                         End If
-                        If rowKeihiKubun.Comments <> "" Then
+                        If rowKeihiKubun.Rule <> "" AndAlso rowKeihiKubun.Comments <> "" Then
                             strMessage = strMessage & vbCrLf & rowKeihiKubun.Comments
                             Visibility_Keihikubun = Windows.Visibility.Visible
                         End If
@@ -145,7 +145,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_Keihikubun = Windows.Visibility.Visible
                             End If
                         End If
-                        If rowKeihiKubun.Comments <> "" Then
+                        If rowKeihiKubun.Rule <> "" AndAlso rowKeihiKubun.Comments <> "" Then
                             strMessage = strMessage & vbCrLf & rowKeihiKubun.Comments
                             Visibility_Keihikubun = Windows.Visibility.Visible
                         End If
@@ -238,7 +238,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_CyouhyouPattern = Windows.Visibility.Visible
                             End If
                         End If
-                        If rowCyouhyouPattern.Comments <> "" Then
+                        If rowCyouhyouPattern.Rule <> "" AndAlso rowCyouhyouPattern.Comments <> "" Then
                             strMessage = strMessage & vbCrLf & rowCyouhyouPattern.Comments
                             Visibility_CyouhyouPattern = Windows.Visibility.Visible
                         End If
@@ -288,7 +288,7 @@ Partial Public Class Kihon_ViewModel
                                 Visibility_CyouhyouPattern = Windows.Visibility.Visible
                             End If
                         End If
-                        If rowCyouhyouPattern.Comments <> "" Then
+                        If rowCyouhyouPattern.Rule <> "" AndAlso rowCyouhyouPattern.Comments <> "" Then
                             strMessage = strMessage & vbCrLf & rowCyouhyouPattern.Comments
                             Visibility_CyouhyouPattern = Windows.Visibility.Visible
                         End If
