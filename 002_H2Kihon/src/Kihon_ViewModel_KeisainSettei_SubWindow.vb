@@ -481,8 +481,8 @@ Public Class Kihon_ViewModel_KeisainSettei_SubWindow
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "賃料夜間割増率", .区分 = "補正設定②", .ID = 1404, .親ID = 14})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "賃料休日割増率", .区分 = "補正設定②", .ID = 1405, .親ID = 14})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "冬期補正", .区分 = "補正設定②", .ID = 1406, .親ID = 14})
-            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "通勤補正", .区分 = "補正設定②", .ID = 1406, .親ID = 14})
-            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "機械賃貸長期割引", .区分 = "補正設定②", .ID = 1406, .親ID = 14})
+            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "通勤補正", .区分 = "補正設定②", .ID = 1407, .親ID = 14})
+            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "機械賃貸長期割引", .区分 = "補正設定②", .ID = 1408, .親ID = 14})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 1, .項目名 = "集計端数処理設定", .区分 = "集計端数処理", .ID = 15, .親ID = 1})
             Dim Row_Koumoku_15 As New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "損料単価補正", .区分 = "補正設定②", .ID = 16, .親ID = 1}
             .Add(Row_Koumoku_15)
