@@ -37,6 +37,10 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     ''' is set, and the handler is attached to the new instance.
     ''' </summary>
     Private Sub エイリアス関数Collection更新()
+        If _エイリアス関数Collection IsNot Nothing Then
+            RemoveHandler _エイリアス関数Collection.ItemPropertyChanged, AddressOf エイリアス関数Collection_ItemPropertyChanged
+            _エイリアス関数Collection.Clear()
+        End If
         If _エイリアス関数全表示 = False Then
             Dim col = _lstエイリアス関数.Where(Function(a) a.表示)
             _エイリアス関数Collection = New ItemPropertyChangedObservableCollection(Of AliasFunction)(col)
@@ -103,16 +107,16 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     ''' <summary>
     ''' Serializes the alias functions as "ｴﾘｱｽ関数{L003_Index}={formula};", plus
     ''' "ｴﾘｱｽ関数Lock{L003_Index}=1;" for each locked item. For example, index 3 with formula A*2
-    ''' and locked gives "ｴﾘｱｽ関数3=A*2;ｴﾘｱｽ関数Lock3=1;". Only the displayed collection is read, so
-    ''' items hidden by the 表示 filter are left out of the result.
+    ''' and locked gives "ｴﾘｱｽ関数3=A*2;ｴﾘｱｽ関数Lock3=1;". The full list is read, so items hidden
+    ''' by the 表示 filter are kept in the result.
     ''' </summary>
     Public Function Getエイリアス関数設定値() As String
         Dim Str引出EX_Set As New System.Text.StringBuilder("")
 
         Str引出EX_Set.Clear()
         Try
-            If _エイリアス関数Collection IsNot Nothing Then
-                For Each item In _エイリアス関数Collection
+            If _lstエイリアス関数 IsNot Nothing Then
+                For Each item In _lstエイリアス関数
                     ' A blank formula writes no formula entry, but the lock entry below is
                     ' still written for a locked item.
                     If String.IsNullOrWhiteSpace(item.設計書計算式) = False Then
@@ -200,7 +204,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         End Select
     End Sub
 
-    Private Sub _部材集計端数処理設定Collection_ItemPropertyChanged(sender As Object, args As SkClasses.WPF.Collections.ItemPropertyChangedEventArgs)
+    Private Sub _部材集計端数処理設定Collection_ItemPropertyChanged(sender As Object, args As SkClasses.WPF.Collections.ItemPropertyChangedEventArgs) Handles _部材集計端数処理設定Collection.ItemPropertyChanged
         部材集計端数処理設定Changed(sender, args)
     End Sub
 
