@@ -128,6 +128,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             Return 経費対象外集計
         End Get
         Set(value As Boolean)
+            If _経費対象外集計Meisai Is Nothing Then Return
             _経費対象外集計Meisai.設定値 = value.ToString()
         End Set
     End Property
