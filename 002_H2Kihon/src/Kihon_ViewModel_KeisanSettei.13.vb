@@ -252,6 +252,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     Public Property 計算設定明細_港湾供用係数ランク As String
         Get
             ' Returns Nothing when no 港湾_船舶供用係数 row exists.
+            If Me._KeisanSettei_MeisaiCollection Is Nothing Then Return Nothing
             Dim meisai As H2Classes.Model.Row_KeisanSettei_Meisai = Me._KeisanSettei_MeisaiCollection.Where(Function(row) row.名称_ID = "港湾_船舶供用係数").FirstOrDefault
             If meisai Is Nothing Then
                 Return Nothing
@@ -260,6 +261,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             End If
         End Get
         Set(value As String)
+            If Me._KeisanSettei_MeisaiCollection Is Nothing Then Return
             Dim meisai As H2Classes.Model.Row_KeisanSettei_Meisai = Me._KeisanSettei_MeisaiCollection.Where(Function(row) row.名称_ID = "港湾_船舶供用係数").FirstOrDefault
             ' With no such row, the value is dropped. The setter raises no change
             ' notification.
