@@ -252,7 +252,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             Else
                 ' Outside Program_Mode 1, this group is shown when Get表示設定CountFor設定レベル for
                 ' Program_Kubu at level 2 returns more than zero.
-                If ViewModel_基礎単価検索機能設定 Is Nothing = False AndAlso ViewModel_基礎単価検索機能設定.Get表示設定CountFor設定レベル(Global_Variable.Program_Kubu, 2) > 0 Then
+                If Global_Variable Is Nothing = False AndAlso ViewModel_基礎単価検索機能設定 Is Nothing = False AndAlso ViewModel_基礎単価検索機能設定.Get表示設定CountFor設定レベル(Global_Variable.Program_Kubu, 2) > 0 Then
                     Return System.Windows.Visibility.Visible
                 Else
                     Return System.Windows.Visibility.Collapsed
@@ -348,7 +348,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             Else
                 ' Same rule as 基礎単価検索機能設定: outside Program_Mode 1, visibility depends on the
                 ' level-2 count for Program_Kubu.
-                If ViewModel_単価表機能設定 Is Nothing = False AndAlso ViewModel_単価表機能設定.Get表示設定CountFor設定レベル(Global_Variable.Program_Kubu, 2) > 0 Then
+                If Global_Variable Is Nothing = False AndAlso ViewModel_単価表機能設定 Is Nothing = False AndAlso ViewModel_単価表機能設定.Get表示設定CountFor設定レベル(Global_Variable.Program_Kubu, 2) > 0 Then
                     Return System.Windows.Visibility.Visible
                 Else
                     Return System.Windows.Visibility.Collapsed
