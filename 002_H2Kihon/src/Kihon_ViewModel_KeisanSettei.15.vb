@@ -59,13 +59,17 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         Dim bffound As Boolean = False
         For ix = _検索完了Index + 1 To _keisanKomokuKensakuSource.Count - 1
             vmResult = _keisanKomokuKensakuSource(ix)
-            If (vmResult.項目名 Like KensakuKey) = True Then
-                bffound = True
-            ElseIf Not String.IsNullOrWhiteSpace(vmResult.キーワード) AndAlso (vmResult.キーワード Like KensakuKey) = True Then
-                bffound = True
-            Else
-                bffound = False
-            End If
+            Try
+                If (vmResult.項目名 Like KensakuKey) = True Then
+                    bffound = True
+                ElseIf Not String.IsNullOrWhiteSpace(vmResult.キーワード) AndAlso (vmResult.キーワード Like KensakuKey) = True Then
+                    bffound = True
+                Else
+                    bffound = False
+                End If
+            Catch ex As ArgumentException
+                Return Nothing
+            End Try
 
             If bffound Then
                 _検索Index = ix
