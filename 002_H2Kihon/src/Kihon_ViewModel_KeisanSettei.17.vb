@@ -386,6 +386,8 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 							Case "単価率_端数処理"
 								strKey1 = "単価率丸め桁"
 								strKey2 = "単価率端数処理"
+							Case Else
+								Continue For
 						End Select
 						If Get端数丸め桁端数処理(strValue1, strValue2, rKeisansettei, H2_hasusyoriCollection) Then
 							If Integer.TryParse(strValue1, intHasu) Then
