@@ -20,7 +20,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei : Implements INotifyPropertyCh
     Protected Function GetRow_KeisanSettei_Meisai(strKomoku As String, dic設定Prm As Dictionary(Of String, Object)) As Row_KeisanSettei_Meisai
         Dim dic As New SkClasses.Common.Dictionary
         Dim sds As New SkClasses.Common.SkStringMath.SkStringData
-        ' Any exception here makes the method return Nothing.
+        ' Any exception here is passed on to the caller.
         Try
             ' The digit items are created once and then shared with GetKeisanSettei_Dic_明細.
             If _明細金額端数処理桁Items Is Nothing Then
@@ -168,7 +168,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei : Implements INotifyPropertyCh
 
             Return dr96
         Catch ex As Exception
-
+            Throw
         End Try
         Return Nothing
     End Function
