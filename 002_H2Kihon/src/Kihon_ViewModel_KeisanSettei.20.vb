@@ -298,6 +298,9 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                 rowkeisanSettei_Meisai = Nothing
                                 rowkeisanSettei_Meisai = Get計算設定明細(strName_ID, ls_Row_KeisanSettei_Meisai)
                                 If IsNothing(rowkeisanSettei_Meisai) Then
+                                    If Get明細種類置換え名称(r明細種類, aliasName) = False Then
+                                        aliasName = r明細種類
+                                    End If
                                     rowkeisanSettei_Meisai = New Row_KeisanSettei_Meisai With {.設定値 = "", .名称 = strName_ID, .名称_ID = strName_ID, .分類１ = strKihonName,
                                             .分類２ = strkeisan,
                                             .分類３ = "諸雑費有効桁",
