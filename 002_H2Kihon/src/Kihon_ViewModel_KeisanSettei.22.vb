@@ -191,8 +191,8 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                     .分類３ = itemBunrui.分類３
                     .名称 = itemBunrui.名称
                     .項目名 = "明細_単価"
-                    .端数処理 = Get設定(itemBunrui.名称 & "_明細_数量_端数処理", 計算設定明細Collection)
-                    .Add設定値("端数処理", GetKeisanSettei_Meisai(itemBunrui.名称 & "_明細_数量_端数処理", 計算設定明細Collection))
+                    .端数処理 = Get設定(itemBunrui.名称 & "_明細_単価_端数処理", 計算設定明細Collection)
+                    .Add設定値("端数処理", GetKeisanSettei_Meisai(itemBunrui.名称 & "_明細_単価_端数処理", 計算設定明細Collection))
                 End With
                 hasuList.Add(row明細In明細単価端数処理)
             Next
