@@ -31,6 +31,8 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             If _lstItemAll Is Nothing Then
                 RowCount = 0    '1行目から確認
                 _lstItemAll = New List(Of Row_Settei_Base)
+            Else
+                _lstItemAll.Clear()
             End If
 
             For Each Syurui As String In WorkVM.設定グループ名一覧
@@ -421,7 +423,7 @@ C000ChkTbl_Err:
         Catch ex As Exception
             ' An unexpected exception is reported to the caller as -1.
             iErrNo = -1
-            strErrMes = "処理に不具合があります。"
+            strErrMesA = "処理に不具合があります。"
             If Not myFilelog Is Nothing Then
                 myFilelog.Append(ex.Message, EventLogEntryType.Error, 0)
             End If
