@@ -293,8 +293,10 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                         Tx3 = Tx3 & " "
                     End If
                 Else
-                    Tx1 = Tx1 & " "
-                    Tx3 = Tx3 & " "
+                    If Right(Tx1, 1) <> " " Then
+                        Tx1 = Tx1 & " "
+                        Tx3 = Tx3 & " "
+                    End If
                 End If
                 Tx1 = Tx1 & txt
                 Tx3 = Tx3 & txt
