@@ -101,9 +101,9 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 End If
             End If
         Catch ex As Exception
-            ' Erc keeps the value reached when the exception was thrown, and the exception's
-            ' number and message are recorded only if that value is 0.
-            If Erc = 0 Then
+            ' Erc holds -1 or 0 when the exception is thrown, and is then replaced by the
+            ' exception's number while its message is recorded.
+            If Erc <= 0 Then
                 Erc = Err.Number
                 Msg &= ex.Message
             End If
@@ -127,7 +127,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     Public Sub C000ChkKan(La0 As Integer, La1 As Integer, Tx0 As String, ByRef Tx1 As String, ByRef Tx2 As String, TxA As String,
                     ByRef Erc As Integer, Dsp As Integer, ByRef Msg As String)
         ' Work on copies. Erc and Msg are written back only at the end. An exception is
-        ' swallowed, and Erc then returns whatever wErc held, starting from the caller's Erc.
+        ' caught, and a zero wErc then becomes the exception's number, with its message added.
         Dim wErc As Integer = Erc
         Dim wMsg As String = Msg
         Dim Sck As String = ""
@@ -506,9 +506,13 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 End If
             End If
         Catch ex As Exception
+            If wErc = 0 Then
+                wErc = IIf(Err.Number <> 0, Err.Number, 2 - 3)
+                wMsg &= ex.Message
+            End If
             P_EndSUb.Invoke
         End Try
-        ' Every Exit Try and the swallowed exception reach here. Tx1 and Tx2 may already be
+        ' Every Exit Try and the caught exception reach here. Tx1 and Tx2 may already be
         ' partly collapsed when an error is returned.
         Msg = wMsg
         Erc = wErc
