@@ -147,6 +147,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 Loop
             Next ii
         Catch ex As Exception
+            wErc = -1
             returnAction.Invoke
         End Try
         ' If no check sets wErc, the caller's Erc comes back unchanged.
