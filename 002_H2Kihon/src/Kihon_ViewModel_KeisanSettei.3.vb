@@ -346,7 +346,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             ' and the second field is the rounding position. Example: "有効桁,3" gives 端数処理有効桁 = 3
             ' and 端数処理丸め桁 = 0.
             If str設計式.Trim.StartsWith("有効桁") Then
-                If Integer.TryParse(Split(str設計式, ",")(1), 桁) Then
+                If Integer.TryParse(Split(str設計式 & ",", ",")(1), 桁) Then
                     cc.端数処理有効桁 = 桁
                 Else
                     cc.端数処理有効桁 = -1
@@ -354,7 +354,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 cc.端数処理丸め桁 = 0
             Else
                 cc.端数処理有効桁 = -1
-                If Integer.TryParse(Split(str設計式, ",")(1), 桁) Then
+                If Integer.TryParse(Split(str設計式 & ",", ",")(1), 桁) Then
                     cc.端数処理丸め桁 = 桁
                 Else
                     cc.端数処理丸め桁 = 0
@@ -408,7 +408,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
             Dim 桁 As Integer
             If str設計式.Trim.StartsWith("有効桁") Then
-                If Integer.TryParse(Split(str設計式, ",")(1), 桁) Then
+                If Integer.TryParse(Split(str設計式 & ",", ",")(1), 桁) Then
                     cc.端数処理有効桁 = 桁
                 Else
                     cc.端数処理有効桁 = -1
@@ -416,7 +416,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 cc.端数処理丸め桁 = 0
             Else
                 cc.端数処理有効桁 = -1
-                If Integer.TryParse(Split(str設計式, ",")(1), 桁) Then
+                If Integer.TryParse(Split(str設計式 & ",", ",")(1), 桁) Then
                     cc.端数処理丸め桁 = 桁
                 Else
                     cc.端数処理丸め桁 = 0
@@ -466,10 +466,10 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
         Dim dt As Date
         ' Unset or early dates, below the cutoff, fall back to a fixed date so the rank tables are
         ' still filtered by a valid effective date.
-        If _歩掛年月日 < CDate("2000/1/1") Then
+        If dtm < CDate("2000/1/1") Then
             dt = CDate("2013/4/1")
         Else
-            dt = _歩掛年月日
+            dt = dtm
         End If
 
         DS_ご本人 = New H2Classes.Model.DataSet_Hyoujyun
