@@ -331,11 +331,13 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             OnPropertyChanged("内訳レベル表示")
             If _tvm_計算設定_端数処理_直工内訳Nまで IsNot Nothing Then
                 If value = 0 Then
-                    _tvm_計算設定_端数処理_直工内訳Nまで.名称更新("対象内訳無し")
-                    _tvm_計算設定_端数処理_直工内訳N以降.名称更新("全ての内訳　")
+                    _tvm_計算設定_端数処理_直工内訳Nまで.名称更新("対象内訳無し" & " （設定　直１）")
+                    _tvm_計算設定_端数処理_直工内訳N以降.名称更新("全ての内訳　" & " （設定　直２）")
+                    _tvm_計算設定_端数処理_直工内訳Nまで._Visible = False
                 Else
-                    _tvm_計算設定_端数処理_直工内訳Nまで.名称更新(String.Format("レベル{0}まで", value - 1))
-                    _tvm_計算設定_端数処理_直工内訳N以降.名称更新(String.Format("レベル{0}以降", value))
+                    _tvm_計算設定_端数処理_直工内訳Nまで.名称更新(String.Format("レベル{0}まで" & " （設定　直１）", value - 1))
+                    _tvm_計算設定_端数処理_直工内訳N以降.名称更新(String.Format("レベル{0}以降" & " （設定　直２）", value))
+                    _tvm_計算設定_端数処理_直工内訳Nまで._Visible = True
                 End If
             End If
             RaiseEvent 内訳レベル明細サンプルCollectionChanged(Me, New EventArgs)
@@ -368,11 +370,13 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             ' "レベルN以降", and 0 gives the no-target wording.
             If _tvm_計算設定_端数処理_共通仮設費内訳Nまで IsNot Nothing Then
                 If value = 0 Then
-                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで.名称更新("対象内訳無し")
-                    _tvm_計算設定_端数処理_共通仮設費内訳N以降.名称更新("全ての内訳　")
+                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで.名称更新("対象内訳無し" & " （設定　間１）")
+                    _tvm_計算設定_端数処理_共通仮設費内訳N以降.名称更新("全ての内訳　" & " （設定　間２）")
+                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで._Visible = False
                 Else
-                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで.名称更新(String.Format("レベル{0}まで", value - 1))
-                    _tvm_計算設定_端数処理_共通仮設費内訳N以降.名称更新(String.Format("レベル{0}以降", value))
+                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで.名称更新(String.Format("レベル{0}まで" & " （設定　間１）", value - 1))
+                    _tvm_計算設定_端数処理_共通仮設費内訳N以降.名称更新(String.Format("レベル{0}以降" & " （設定　間２）", value))
+                    _tvm_計算設定_端数処理_共通仮設費内訳Nまで._Visible = True
                 End If
             End If
             RaiseEvent 内訳レベル明細サンプルCollectionChanged(Me, New EventArgs)
