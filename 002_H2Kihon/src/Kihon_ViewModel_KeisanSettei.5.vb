@@ -589,7 +589,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                 ' Only 細目 and 別紙明細 get a 明細_単価 node, and 細目, 別紙明細 and 代価表 get a 基礎単価・損料単価 node.
                 Select Case cnt
                     Case 4, 5
-                        .Add(New TreeViewModel_計算設定_端数処理("", "8" & cnt & 5, "8" & cnt, 4, 1, False, "明細_単価", Nothing, "明細種類別", False, "", "", "", "明細_単価", $"{aryStr(cnt)}_明細_単価") With {.内訳種類 = aryStr(cnt)})
+                        .Add(New TreeViewModel_計算設定_端数処理("", "8" & cnt & 3, "8" & cnt, 4, 1, False, "明細_単価", Nothing, "明細種類別", False, "", "", "", "明細_単価", $"{aryStr(cnt)}_明細_単価") With {.内訳種類 = aryStr(cnt)})
                 End Select
                 Select Case cnt
                     Case 4, 5, 6
