@@ -106,7 +106,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei : Implements INotifyPropertyCh
                     _tvm_計算設定_端数処理_共通仮設費内訳N以降 = New TreeViewModel_計算設定_端数処理("", "21", "2", 3, 1, False, String.Format("レベル{0}以降 （設定　間２）", 共通仮設費階層レベル), Nothing, "A", False, "共通仮設費_内訳表_左大_N階層", "", "", "", "", "A", "#FF90EE90") With {.キーワード = "間接費 共通仮設費 内訳表"}
                 End If
                 .Add(_tvm_計算設定_端数処理_共通仮設費内訳N以降)
-                _tvm_計算設定_端数処理_共通仮設費内訳N = New TreeViewModel_計算設定_端数処理("", "23", "2", 4, 1, False, String.Format("キーワード指定", 直工階層レベル), Nothing, "A", False, "共通仮設費_内訳表_キーワード指定", "", "", "", "", "A", "") With {.キーワード = "直接工事費 内訳表"}
+                _tvm_計算設定_端数処理_共通仮設費内訳N = New TreeViewModel_計算設定_端数処理("", "23", "2", 4, 1, False, String.Format("キーワード指定", 直工階層レベル), Nothing, "A", False, "共通仮設費_内訳表_キーワード指定", "", "", "", "", "A", "") With {.キーワード = "間接費 共通仮設費 内訳表"}
                 _tvm_計算設定_端数処理_共通仮設費内訳N._Visible = True
                 .Add(_tvm_計算設定_端数処理_共通仮設費内訳N)
                 ' As with "12", the list position here is index 0, and order 1 puts this row
@@ -225,7 +225,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei : Implements INotifyPropertyCh
                         ' 細目, 別紙明細 and 代価表 (i = 4 to 6) get a 基礎単価・損料単価 row at sibling order
                         ' 6.
                         If 4 <= i AndAlso i <= 6 Then
-                            .Add(New TreeViewModel_計算設定_端数処理("", "8" & i & 5, "8" & i, 6, 2, False, "基礎単価・損料単価", Nothing, "明細種類別", False, "", "", "", "基礎単価・損料単価", String.Format("{0}_{1}", sItems1(i), "基礎単価・損料単価")) With {.内訳種類 = sItems1(i)})
+                            .Add(New TreeViewModel_計算設定_端数処理("", "8" & i & 6, "8" & i, 6, 2, False, "基礎単価・損料単価", Nothing, "明細種類別", False, "", "", "", "基礎単価・損料単価", String.Format("{0}_{1}", sItems1(i), "基礎単価・損料単価")) With {.内訳種類 = sItems1(i)})
                         End If
                     Next
 
