@@ -55,7 +55,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
             If aaaa IsNot Nothing Then
                 aaaa.設定値 = value.ToString
             End If
-            OnPropertyChanged("マイナス端数処理")
+            OnPropertyChanged("マイナス金額端数処理")
             ' 端数処理後数値 depends on this setting, so bound views must re-read it.
             OnPropertyChanged("端数処理後数値")
         End Set
