@@ -150,10 +150,10 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
 
             _vm_T030_設計書 = vm設計書T030
             _vm_T031_設計書_積算 = vm設計書T031
-        End If
 
-        Dim ss As New SkClasses.Common.SkStringMath.SkStringData
-        明細種類リスト = ss.KeywordHenkanToKey(ss.Get_dicserializeValue(vm設計書T030._T030_設計書.T030_M900_パラメータセンタ設定, "直工機能設定", "明細種類リスト"))
+            Dim ss As New SkClasses.Common.SkStringMath.SkStringData
+            明細種類リスト = ss.KeywordHenkanToKey(ss.Get_dicserializeValue(vm設計書T030._T030_設計書.T030_M900_パラメータセンタ設定, "直工機能設定", "明細種類リスト"))
+        End If
 
         Load計算設定説明()
 
