@@ -97,6 +97,8 @@ TryCast(System.Windows.Application.Current.Properties("eventlog"), SkClasses.Com
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
+            AddHandler _clt単価詳細設定_基礎.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
+            AddHandler _clt単価詳細設定_損料.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
             Return False
         End Try
     End Function
@@ -131,6 +133,8 @@ TryCast(System.Windows.Application.Current.Properties("eventlog"), SkClasses.Com
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
+            AddHandler _clt単価詳細設定_基礎.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
+            AddHandler _clt単価詳細設定_損料.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
             Return False
         End Try
     End Function
@@ -276,7 +280,7 @@ TryCast(System.Windows.Application.Current.Properties("eventlog"), SkClasses.Com
             Case Else
                 Return False
         End Select
-
+        Return True
     End Function
 
     ''' <summary>
@@ -297,13 +301,14 @@ TryCast(System.Windows.Application.Current.Properties("eventlog"), SkClasses.Com
     Friend Function _clt単価詳細設定_Validation_ALL() As Boolean
         Dim row As H2Classes.Model.row_単価詳細設定
 
+        _clt単価詳細設定_Validation_ALL = True
         For Each row In _clt単価詳細設定_基礎
-            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaSyuruiNo", "基礎")
-            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaKijyunTable", "基礎")
+            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaSyuruiNo", "基礎") And _clt単価詳細設定_Validation_ALL
+            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaKijyunTable", "基礎") And _clt単価詳細設定_Validation_ALL
         Next
         For Each row In _clt単価詳細設定_損料
-            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaSyuruiNo", "損料")
-            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaKijyunTable", "損料")
+            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaSyuruiNo", "損料") And _clt単価詳細設定_Validation_ALL
+            _clt単価詳細設定_Validation_ALL = _clt単価詳細設定_Validation_row(row, "TankaKijyunTable", "損料") And _clt単価詳細設定_Validation_ALL
         Next
 
     End Function
@@ -687,6 +692,10 @@ TryCast(System.Windows.Application.Current.Properties("eventlog"), SkClasses.Com
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, SkClasses.Common.SkLog.EventLogID.EventID.Message)
+            AddHandler _clt単価詳細設定_基礎.ItemPropertyChanged, AddressOf _clt単価詳細設定_ItemPropertyChanged
+            AddHandler _clt単価詳細設定_損料.ItemPropertyChanged, AddressOf _clt単価詳細設定_ItemPropertyChanged
+            AddHandler _clt単価詳細設定_基礎.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
+            AddHandler _clt単価詳細設定_損料.CollectionChanged, AddressOf _clt単価詳細設定_CollectionChanged
             Return False
         End Try
         AddHandler _clt単価詳細設定_基礎.ItemPropertyChanged, AddressOf _clt単価詳細設定_ItemPropertyChanged
