@@ -218,7 +218,7 @@ Public Class Kihon_ViewModel_明細種類別端数処理
                 End If
             ElseIf Not String.IsNullOrWhiteSpace(kvp.Value) Then
                 strResult = strResult & str条件式
-                strResult = strResult & " " & kvp.Value & ", "
+                strResult = strResult & " " & If(kvp.Value = "処理しない", "数値", kvp.Value) & ", "
                 str括弧 = str括弧 & ")"
             End If
         Next
