@@ -308,9 +308,9 @@ Partial Public Class Kihon_View_BukakariSyosai
             ' when the view model already forces them visible.
             If (Keyboard.Modifiers And ModifierKeys.Control) = ModifierKeys.Control Then
                 Me.歩掛年月Column.IsVisible = Not Me.歩掛年月Column.IsVisible
-                ' Locked flips with IsVisible, so the shown column is editable and the hidden one
+                ' Locked follows IsVisible, so the shown column is editable and the hidden one
                 ' is locked again.
-                Me.歩掛年月Column.Locked = Not Me.歩掛年月Column.Locked
+                Me.歩掛年月Column.Locked = Not Me.歩掛年月Column.IsVisible
                 Me.歩掛年月Column3.IsVisible = Me.歩掛年月Column.IsVisible
                 ''Window幅を自動調整
                 If Me.歩掛年月Column.IsVisible Then
