@@ -24,6 +24,7 @@ Public Class Kihon_View_KeisanSettei_HasuuSyori_Kikaisetsubi
             Me.currentVM.Row_KeisanSettei_Header = Row_KeisanSettei_Header
             Kihon_View_KeisanSettei_HasuuSyori_Base1.DataContext = Me.currentVM
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
