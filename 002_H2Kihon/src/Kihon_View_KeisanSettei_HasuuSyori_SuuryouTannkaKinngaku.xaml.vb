@@ -276,10 +276,9 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_SuuryouTannkaKinngaku
 
                 ' FindRowIndex holds a column index in both branches.
                 FindRowIndex = Me.GcSpreadGrid_MeisaiSyosai_Header.Columns("単位当たり金額").Index
-                Me.GcSpreadGrid_MeisaiSyosai_Header.ActiveCellPosition = New GrapeCity.Windows.SpreadGrid.CellPosition(0, FindRowIndex)
-                Me.GcSpreadGrid_MeisaiSyosai_Header.ActiveCell.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#2CFF4500"))
-
                 If GcSpreadGrid_MeisaiSyosai_Header.RowCount > 0 Then
+                    Me.GcSpreadGrid_MeisaiSyosai_Header.ActiveCellPosition = New GrapeCity.Windows.SpreadGrid.CellPosition(0, FindRowIndex)
+                    Me.GcSpreadGrid_MeisaiSyosai_Header.ActiveCell.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#2CFF4500"))
                     Me.GcSpreadGrid_MeisaiSyosai_Header.Cells(0, "単位当たり金額").Background = New SolidColorBrush(ColorConverter.ConvertFromString("#2CFF4500"))
                 End If
             Else
@@ -298,8 +297,8 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_SuuryouTannkaKinngaku
                     If e.項目名 = 端数処理設定対象.明細_数量.ToString("F") Then
 
                         '数量は分類２に対応する行にする
-                        Dim TargetRowIndex As Integer
-                        ' If no row's 名称 equals 分類２, TargetRowIndex stays 0 and the first row is
+                        Dim TargetRowIndex As Integer = -1
+                        ' If no row's 名称 equals 分類２, TargetRowIndex stays -1 and nothing new is
                         ' highlighted. Without a "名称" column every name is "", so only an empty
                         ' 分類２ matches. e.row_KeisanSettei_HasuSyori is not Nothing here, because
                         ' the 数量 case exits earlier when it is.
@@ -316,6 +315,9 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_SuuryouTannkaKinngaku
                                 Exit For
                             End If
                         Next
+                        If TargetRowIndex < 0 Then
+                            Return
+                        End If
                         '上記順番を変変えてはいけない。
                         _activeCellRange_明細詳細 = New GrapeCity.Windows.SpreadGrid.CellRange(TargetRowIndex, FindRowIndex, 1, 1)
 
