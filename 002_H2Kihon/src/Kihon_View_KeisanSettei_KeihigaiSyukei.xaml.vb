@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Input
@@ -115,7 +116,16 @@ Public Class Kihon_View_KeisanSettei_KeihigaiSyukei
             If MessageBox.Show("選択された行を削除します。" & vbNewLine & vbNewLine & "よろしいですか？",
                                                "確認", MessageBoxButton.OKCancel) = MessageBoxResult.OK Then
 
-                Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.Rows.Remove(Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.SelectedRanges.Min().Row, Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.SelectedRanges.Max().RowCount)
+                Dim selectedRows As New List(Of Integer)
+                For Each r As CellRange In Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.SelectedRanges
+                    For k As Integer = 0 To r.RowCount - 1
+                        If Not selectedRows.Contains(r.Row + k) Then selectedRows.Add(r.Row + k)
+                    Next
+                Next
+                selectedRows.Sort()
+                For i As Integer = selectedRows.Count - 1 To 0 Step -1
+                    Me.GcSpreadGrid_KeihigaiSyukeiHasusyori.Rows.Remove(selectedRows(i), 1)
+                Next
 
             End If
         Catch ex As Exception
