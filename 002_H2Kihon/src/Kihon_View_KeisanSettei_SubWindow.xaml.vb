@@ -47,11 +47,15 @@ Public Class Kihon_View_KeisanSettei_SubWindow
     Private Sub Kihon_View_KeisanSettei_SubWindow_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Dim ViewModel As Kihon_ViewModel_KeisainSettei_SubWindow = TryCast(Me.Grid_Root.DataContext, Kihon_ViewModel_KeisainSettei_SubWindow)
 
+        If Not Me.DialogResult.GetValueOrDefault() Then
+            Return
+        End If
+
         ViewModel.Selected労務一括補正 = Me.ExListBox_労務費補正.ListBoxSelectedValue
         ViewModel.Selected明細ユーザー集計区分 = Me.ExListBox_処分費補正.ListBoxSelectedValue
 
-        ' Every close passes through here, Cancel included, so the list selections are saved
-        ' even when DialogResult is False. The lists are not bound, so their values are copied
+        ' Every close passes through here, but the list selections are saved only when
+        ' DialogResult is True. The lists are not bound, so their values are copied
         ' into the ViewModel first.
         If ViewModel.Save明細行計算設定() Then
             Me.DataPropertyString = ViewModel.DataPropertyString
