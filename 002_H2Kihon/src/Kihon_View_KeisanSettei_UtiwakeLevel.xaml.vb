@@ -34,6 +34,7 @@ Public Class Kihon_View_KeisanSettei_UtiwakeLevel
     ''' </summary>
     Private Sub Kihon_View_KeisanSettei_UtiwakeLevel_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If _OKClose Then
+            _OKClose = False
             Dim tmp1 As Integer
             If Integer.TryParse(Me.GcSpreadGrid_内訳レベル設定.Cells(0, 1).Text, tmp1) Then
                 _vmKeisanSettei.直工階層レベル = tmp1
