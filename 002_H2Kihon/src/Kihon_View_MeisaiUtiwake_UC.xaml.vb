@@ -32,7 +32,7 @@ Partial Public Class Kihon_View_MeisaiUtiwake_UC
 
             Try
                 Dim _col As Integer = 0
-                Dim _sameRow As Integer
+                Dim _sameRow As Integer = -1
 
                 ' The previous detail highlight is cleared before the new one is applied, so
                 ' only one setting is ever tinted.
@@ -131,9 +131,11 @@ Partial Public Class Kihon_View_MeisaiUtiwake_UC
                                                 Exit For
                                             End If
                                         Next
-                                        ' If no row matches, _sameRow keeps its Integer
-                                        ' default of 0, so the first row is highlighted
-                                        ' instead.
+                                        ' If no row matches, _sameRow stays -1 and nothing
+                                        ' new is tinted.
+                                        If _sameRow < 0 Then
+                                            Return
+                                        End If
                                         _activeCellRange_明細詳細 = New GrapeCity.Windows.SpreadGrid.CellRange(_sameRow, _col, 1, 1)
                                     Case "B"
                                         For _row = 0 To GcSpreadGrid_MeisaiSyosai.RowCount - 1
@@ -168,6 +170,9 @@ Partial Public Class Kihon_View_MeisaiUtiwake_UC
                                                 End If
                                             End If
                                         Next
+                                        If _sameRow < 0 Then
+                                            Return
+                                        End If
                                         _activeCellRange_明細詳細 = New GrapeCity.Windows.SpreadGrid.CellRange(_sameRow, _col, 1, 1)
                                     Case Else
                                         ' Other parent types fall back to the whole column.
