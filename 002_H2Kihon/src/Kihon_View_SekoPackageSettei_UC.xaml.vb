@@ -730,7 +730,7 @@ Public Class Kihon_View_SekoPackageSettei_UC
                 Dim mTemplate = mvm.Get施工パッケージ設定テンプレート(str名称_ID)
 
 
-                If mTemplate IsNot Nothing AndAlso mTemplate.設定Type = "ParameterStringBuilder".ToLower Then
+                If mTemplate IsNot Nothing AndAlso mTemplate.設定Type IsNot Nothing AndAlso mTemplate.設定Type.ToLower = "ParameterStringBuilder".ToLower Then
                     If mvm.ItemSettei_ViewModel IsNot Nothing AndAlso mvm.ItemSettei_ViewModel.ParameterStringBuilderUC IsNot Nothing Then
                         Dim cell = Me.GcSpreadGrid_施工P設定.Cells(intRowIndex, "設定値")
                         If cell IsNot Nothing AndAlso cell.Value IsNot Nothing AndAlso TypeOf cell.Value Is Row_Settei_Base Then
