@@ -44,7 +44,7 @@ Public Class Kihon_View_Sonota
     ''' <param name="e"></param>
     Private Sub menuSonota_MenuItem_Add_Click(sender As Object, e As RoutedEventArgs)
         Try
-            If ComboBox_A020.Items.Add(ComboBox_A020.Text) = -1 Then
+            If ComboBox_A020.Items.Add(ComboBox_A020.Text) <> -1 Then
                 MsgBox("追加しました")
             End If
         Catch ex As Exception
