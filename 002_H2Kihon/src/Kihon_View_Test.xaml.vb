@@ -28,7 +28,7 @@ Partial Public Class Kihon_View_Test
       GcSpreadGrid3.ItemsSource = x.GetList_TankaName_最新地区のみ()
 
     Catch ex As Exception
-
+      MessageBox.Show(ex.ToString())
     End Try
 
   End Sub
