@@ -580,11 +580,11 @@ Partial Public Class Kihon_View_複数設計書
 
 
             ' Required entries are checked only when there is more than one section. The loop
-            ' always stops one row short of the end, whatever loopCount is. 経費区分名 is checked only
+            ' covers the first loopCount rows. 経費区分名 is checked only
             ' in new/edit mode.
             If loopCount > 1 Then   '１行は合計行なので
                 Dim isOK = True
-                For r As Integer = 0 To Me.ExGcSpreadGrid1.Rows.Count - 2   '合計行を含まない・・・一行は必ず入っている
+                For r As Integer = 0 To loopCount - 1   '合計行を含まない・・・一行は必ず入っている
                     If String.IsNullOrWhiteSpace(CType(Me.ExGcSpreadGrid1, GcSpreadGrid)(r, "工事費番号").Value) Then
                         CType(ExGcSpreadGrid1, GcSpreadGrid)(r, "工事費番号").Background = New SolidColorBrush(Colors.PeachPuff)
                         isOK = False
@@ -687,7 +687,7 @@ Partial Public Class Kihon_View_複数設計書
                     '最終子設計書ﾌﾗｸﾞが立っているものを最後の設計書とする・・・（Updateした直後のクリア
                     Dim row_T031_Masterは最終子設計書 = (From c In _T030_設計書インスタンス.childViewModel_T031_設計書_積算.lstT031_複数設計書_表題 Where c.T031_L001_積算ID = 130000 + int工事費番号 * 10).FirstOrDefault
                     If Not row_T031_Masterは最終子設計書 Is Nothing Then
-                        If int工事費番号 = Me.ExGcSpreadGrid1.Rows.Count - 2 Then '合計行を含まない
+                        If int工事費番号 = loopCount - 1 Then '合計行を含まない
                             row_T031_Masterは最終子設計書.T031_M900_M_予備8 = "最終子設計書ﾌﾗｸﾞ=1;"
                         Else
                             row_T031_Masterは最終子設計書.T031_M900_M_予備8 = ""
@@ -738,10 +738,11 @@ Partial Public Class Kihon_View_複数設計書
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
 
+            Return False
         End Try
 
-        ' False is returned only for a missing design-document instance or failed required checks.
-        ' Exceptions are logged and still return True.
+        ' False is returned for a missing design-document instance, failed required checks or a
+        ' logged exception.
         Return True
     End Function
 
@@ -845,7 +846,7 @@ Partial Public Class Kihon_View_複数設計書
         End Function
         Friend Function IsValid_Sub(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal Value As String) As Boolean
 
-            If Value Is Nothing AndAlso Value = "" Then
+            If Value Is Nothing OrElse Value = "" Then
                 Me.ErrorMessage = "必須項目です。"
 
                 Return False  '初期化で引っかかる・・・
