@@ -218,7 +218,7 @@ Public Class Kihon_View_積算_変更出来高設計書_編集
         ' Passes one more than the highest existing 積算ID, and gives the options window this
         ' dialog's own slot ID.
         Dim wnd As New Kihon_View_積算_表示オプション(Me._設計書ViewModel, _
-                _設計書ViewModel.childViewModel_T031_設計書_積算.lstT031_設計書_積算.Select(Function(a) a.T031_L001_積算ID).Max + 1, Me._入力支援モード) With {._create積算ID = Me._create積算ID}
+                _設計書ViewModel.childViewModel_T031_設計書_積算.lstT031_設計書_積算.Select(Function(a) a.T031_L001_積算ID).DefaultIfEmpty(0).Max + 1, Me._入力支援モード) With {._create積算ID = Me._create積算ID}
         wnd.ShowDialog()
 
         If wnd.DialogResult = True Then
