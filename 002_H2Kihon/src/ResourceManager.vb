@@ -8,6 +8,10 @@ Public Class ResourceManager
     Public Sub New()
 
     End Sub
+
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")>
+    Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
+    End Function
     ''' <summary>
     ''' Names match without regard to case. Names not listed here are passed to
     ''' H2Classes.WPF.Design.ResourceManager. Any failure, including a null name, is logged and
@@ -16,10 +20,17 @@ Public Class ResourceManager
     Public Function CreateBitmapSource(strResourceName As String) As System.Windows.Media.ImageSource
         Try
             Select Case strResourceName.ToLower
-                Case "warnig"
+                Case "warning", "warnig"
                     ' This resource is a bitmap, so it converts through an HBITMAP. The other
                     ' listed resources are icons and convert from their icon handle.
-                    Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Warning.GetHbitmap(), IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                    Using bmp As System.Drawing.Bitmap = My.Resources.Warning
+                        Dim hBitmap As IntPtr = bmp.GetHbitmap()
+                        Try
+                            Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                        Finally
+                            DeleteObject(hBitmap)
+                        End Try
+                    End Using
                 Case "cab"
                     Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHIcon(My.Resources.cab.Handle, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
                 Case "delete_16x"
