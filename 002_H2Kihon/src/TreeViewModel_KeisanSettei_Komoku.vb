@@ -139,8 +139,8 @@ Public Class TreeViewModel_KeisanSettei_Komoku
     Public Sub ParentNodeAllExpand()
         Dim p As TreeViewModel_KeisanSettei_Komoku = Me.Parent
         Do Until p Is Nothing
-            If Me.Parent.IsExpanded = False Then
-                Me.Parent.IsExpanded = True
+            If p.IsExpanded = False Then
+                p.IsExpanded = True
             End If
 
             p = p.Parent
