@@ -209,8 +209,9 @@ Public Class TreeViewModel_計算設定_端数処理
 
     Public Sub 名称更新(new名称 As String)
         名称 = new名称
-        ' The notification goes out under the name "_Text", so only bindings on that name refresh.
-        OnPropertyChanged("_Text")
+        ' The notification goes out under the names "名称" and "Text", so bindings on either refresh.
+        OnPropertyChanged("名称")
+        OnPropertyChanged("Text")
 
     End Sub
 
