@@ -871,8 +871,11 @@ Public Class VB6_KikaiSetubi
             Return HasuuKeisan_Objc.端数処理計算(sdicPrm)
 
         Catch ex As Exception
-            ' Unlike Show_HasuuSyori, an error here shows no message and sets no ErrorMessage, so
-            ' the caller only sees False.
+            ' Unlike Show_HasuuSyori, an error here shows no message. The error text is put in
+            ' ErrorMessage and False is returned.
+            If sdicPrm IsNot Nothing Then
+                sdicPrm.Item("ErrorMessage") = ex.Message
+            End If
             Return False
         End Try
 
