@@ -254,11 +254,14 @@ Partial Public Class d
                     Dim order発注日 As Date = #3/1/2014#
                     select_Instance = _Kihon_ViewModel.Selected_発注者マスター.get経費区分()
                     Dim _viewModel_発注区分 As H2Classes.ViewModel.ViewModel_Keihikubun = New H2Classes.ViewModel.ViewModel_Keihikubun(order発注日)
-                    Dim selected経費区分マスタ As H2Classes.Model.Row_Select_Base = Select_View_ComboBox_経費区分.ViewModel.getItemRow(select_Instance.ID, _Kihon_ViewModel.Selected_歩掛年月日.歩掛年月日)
-                    select_Instance.Name = selected経費区分マスタ.Name
 
                     ' A default without an ID falls back to the current selection.
-                    If select_Instance.ID = Nothing Then select_Instance = _Kihon_ViewModel.Selected_経費区分
+                    If select_Instance.ID = Nothing Then
+                        select_Instance = _Kihon_ViewModel.Selected_経費区分
+                    Else
+                        Dim selected経費区分マスタ As H2Classes.Model.Row_Select_Base = Select_View_ComboBox_経費区分.ViewModel.getItemRow(select_Instance.ID, _Kihon_ViewModel.Selected_歩掛年月日.歩掛年月日)
+                        If selected経費区分マスタ IsNot Nothing Then select_Instance.Name = selected経費区分マスタ.Name
+                    End If
                 Else
                     select_Instance = _Kihon_ViewModel.Selected_経費区分
                 End If
@@ -286,6 +289,7 @@ Partial Public Class d
                                                      End Sub), System.Windows.Threading.DispatcherPriority.Loaded)
             End If
         Catch ex As Exception
+            blnComboBox_TankaTekiyoubi切り替え中 = False
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
@@ -311,7 +315,7 @@ Partial Public Class d
                 If _bln未確定発注者_自動読込 OrElse _bln自動読込成功 Then
                     ' Auto-load step 4 passes the district name. This path returns before the
                     ' selected row's Memo is set.
-                    If changeCombo_自動読み込み(4, "手動設定", _Kihon_ViewModel.Selected_単価適用日, _Kihon_ViewModel.Selected_単価地区.Name) = True Then
+                    If changeCombo_自動読み込み(4, "手動設定", _Kihon_ViewModel.Selected_単価適用日, If(_Kihon_ViewModel.Selected_単価地区 Is Nothing, Nothing, _Kihon_ViewModel.Selected_単価地区.Name)) = True Then
                         KihonYomikomiCompleteCheck()
                         _bln未確定発注者_自動読込 = False
                     Else
@@ -334,9 +338,9 @@ Partial Public Class d
                 End If
 
                 '広島県単価：選択した単価地区コンボボックスの中にMemoプロパティがあればそこに単価適用日を保持する
-                Select_View_ComboBox_単価地区.SelectedItem.Memo = _Kihon_ViewModel.Selected_単価適用日
+                If Select_View_ComboBox_単価地区.SelectedItem IsNot Nothing Then Select_View_ComboBox_単価地区.SelectedItem.Memo = _Kihon_ViewModel.Selected_単価適用日
 
-                ' Cascade step 5 runs only after the Memo holds the current price date.
+                ' With a district selected, cascade step 5 runs only after its Memo holds the current price date.
                 changeCombo_広島佐賀(5,
                         _Kihon_ViewModel.Selected_発注者マスター,
                         _Kihon_ViewModel.Selected_計算設定,
@@ -365,6 +369,7 @@ Partial Public Class d
         If Select_View_ComboBox_週休2日補正.IsKeyboardFocusWithin = False Then Return
         If blnComboBox_週休2日の補正_切り替え中 = True Then Return
         blnComboBox_週休2日の補正_切り替え中 = True
+        Try
         Dim select_Instance As H2Classes.Model.Global_Const_発注者マスター.週休補正 = Select_View_ComboBox_週休2日補正.GetSelected週休2日補正()
         ' The cascade runs only when a correction is selected. It uses the orderer master's
         ' default expense category rather than the current selection.
@@ -411,6 +416,11 @@ Partial Public Class d
         Me.Dispatcher.BeginInvoke(New Action(Sub()
                                                  blnComboBox_週休2日の補正_切り替え中 = False
                                              End Sub), System.Windows.Threading.DispatcherPriority.Loaded)
+        Catch ex As Exception
+            blnComboBox_週休2日の補正_切り替え中 = False
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+        End Try
     End Sub
 
     ''' <summary>
