@@ -80,7 +80,7 @@ Partial Public Class d
                 If Me._Kihon_ViewModel.Selected_歩掛年月日 IsNot Nothing Then
                     Dim lst As IEnumerable(Of Row_歩掛年月日) = From x In Me._Kihon_ViewModel_歩掛年月日.lst歩掛年月日全て Select x
                     If Me._Kihon_ViewModel.Selected_歩掛年月日.表示区分.Contains("全て") Then
-                        lst = From x In lst Where s.CompareString(x.歩掛年月日, Me._Kihon_ViewModel_歩掛年月日.GetBukakariNengetuByBukakariRule(Me._Kihon_ViewModel.Selected_単価適用日, Me._Kihon_ViewModel.Selected_発注者マスター))
+                        lst = From x In lst Where s.CompareString(x.歩掛年月日, Me._Kihon_ViewModel_歩掛年月日.GetBukakariNengetuByBukakariRule(Me._Kihon_ViewModel.Selected_単価適用日, Me._Kihon_ViewModel.Selected_発注者マスター)) >= 0
                     Else
                         lst = From x In lst Where x.歩掛年度 = Me._Kihon_ViewModel.Selected_歩掛年月日.歩掛年度
                     End If
