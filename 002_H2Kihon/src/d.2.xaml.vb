@@ -96,7 +96,9 @@ Partial Public Class d
                 Case CollectionChangedAction.Move
                     ' On Move the collection is reordered with the grid's old and new start
                     ' indexes, keeping the two in the same order.
-                    Me._Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_M900_単価詳細設定_手動更新 = True
+                    If Me._Kihon_ViewModel.T030_設計書インスタンス IsNot Nothing Then
+                        Me._Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_M900_単価詳細設定_手動更新 = True
+                    End If
                     Me._Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._bln手動更新 = True
                     Me._Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.Move_clt単価詳細設定("基礎", e.OldStartingIndex, e.NewStartingIndex)
 
@@ -118,7 +120,9 @@ Partial Public Class d
                     End If
 
                 Case CollectionChangedAction.Move
-                    Me._Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_M900_単価詳細設定_手動更新 = True
+                    If Me._Kihon_ViewModel.T030_設計書インスタンス IsNot Nothing Then
+                        Me._Kihon_ViewModel.T030_設計書インスタンス.childViewModel_T031_設計書_積算.activeT031_設計書_積算.T031_M900_単価詳細設定_手動更新 = True
+                    End If
                     Me._Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._bln手動更新 = True
                     Me._Kihon_ViewModel._Kihon_ViewModel_単価詳細設定.Move_clt単価詳細設定("損料", e.OldStartingIndex, e.NewStartingIndex)
 
