@@ -275,7 +275,6 @@ Partial Public Class d
                                                                a.ID.Contains(";" & str適用開始 & ";") OrElse
                                                                a.ID.Contains(";" & str適用開始)).Count > 0 Then
                         elmMeisai.KeyWord = "対象"
-                    Else
                         Is対象ある = True
                     End If
 
@@ -442,10 +441,14 @@ Partial Public Class d
                 ' Without an orderer ID, no correction list can be built, so the method returns
                 ' False.
                 If _Kihon_ViewModel.Selected_発注者マスター Is Nothing OrElse _Kihon_ViewModel.Selected_発注者マスター.ID Is Nothing Then
+                    AddHandler Select_View_ComboBox_週休2日補正.SelectionChanged, AddressOf Select_View_ComboBox_週休2日補正_SelectionChanged
                     Return False
                 End If
 
-                Dim strID_県コード As String = _Kihon_ViewModel.Selected_発注者マスター.ID.Substring(1, 2)
+                Dim strID_県コード As String = ""
+                If _Kihon_ViewModel.Selected_発注者マスター.ID.Length > 2 Then
+                    strID_県コード = _Kihon_ViewModel.Selected_発注者マスター.ID.Substring(1, 2)
+                End If
                 Dim lst週休補正 As List(Of 週休補正) = Nothing
 
                 lst週休補正 = New H2Classes.ViewModel.ViewModel_Haccyuusya().Get_lst週休補正("国交省", date歩掛年月日, _Kihon_ViewModel.Selected_発注者マスター.表示するフラグ, strID_県コード)
