@@ -25,7 +25,7 @@ Partial Public Class d
         'プログラム区分別色設定
         If Global_Variable IsNot Nothing AndAlso Global_Variable.Isプログラム区分別色設定有り Then
             ' For Program_Kubu 17 or 19 the themed branch is skipped and the fixed blue and white
-            ' colours below apply. The item-list handler skips only 17.
+            ' colours below apply. The item-list handler skips the same values.
             If Global_Variable.Program_Kubu = 17 OrElse Global_Variable.Program_Kubu = 19 Then
 
             Else
@@ -56,7 +56,7 @@ Partial Public Class d
 
         'プログラム区分別色設定
         If Global_Variable IsNot Nothing AndAlso Global_Variable.Isプログラム区分別色設定有り Then
-            If Global_Variable.Program_Kubu = 17 Then
+            If Global_Variable.Program_Kubu = 17 OrElse Global_Variable.Program_Kubu = 19 Then
 
             Else
                 Dim LabelForegroundSolidBorderBrush As System.Windows.Media.SolidColorBrush = TryFindResource("LabelForegroundSolidBorderBrush")
