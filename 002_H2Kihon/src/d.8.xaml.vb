@@ -155,6 +155,8 @@ Partial Public Class d
         Catch ex As Exception
             ' Errors are only logged, so the window stays open with whatever part of the load has
             ' completed.
+            RemoveHandler ComboBox_CyohyoTeigi.SelectionChanged, AddressOf ComboBox_CyohyoTeigi_SelectionChanged
+            AddHandler ComboBox_CyohyoTeigi.SelectionChanged, AddressOf ComboBox_CyohyoTeigi_SelectionChanged
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
         End Try
@@ -208,7 +210,7 @@ Partial Public Class d
             ' grid.
             If Not TypeOf GcSpreadGrid_工事情報.ItemsSource Is ItemPropertyChangedObservableCollection(Of H2Classes.Model.Row_工事情報) Then Exit Sub
 
-            Dim value As String = GcSpreadGrid_xlViewer.ActiveCell.Value.ToString
+            Dim value As String = Convert.ToString(GcSpreadGrid_xlViewer.ActiveCell.Value)
 
             Dim n As Integer
             ' The loop does not stop at the first match. Every row mapped to the edited preview
@@ -296,8 +298,8 @@ Partial Public Class d
             ' Only the counts are set, from the corner positions. For example, columns 1 to 8 and
             ' rows 1 to 40 give 40 rows and 8 columns.
             If intTopLeftRow > 0 AndAlso intTopLeftCol > 0 Then
-                GcSpreadGrid_xlViewer.RowCount = intBotRightRow - intTopLeftRow + 1
-                GcSpreadGrid_xlViewer.ColumnCount = intBotRightCol - intTopLeftCol + 1
+                GcSpreadGrid_xlViewer.RowCount = intBotRightRow
+                GcSpreadGrid_xlViewer.ColumnCount = intBotRightCol
             End If
 
         Catch ex As Exception
