@@ -88,9 +88,9 @@ Partial Public Class d
                             End If
                         End If
                     End If
-                ElseIf 該当歩掛年月日 = False AndAlso (_Kihon_ViewModel.Selected_単価適用日.ToString.Length = 6 AndAlso _Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("広島市")) And _Kihon_ViewModel.Selected_発注者マスター.歩掛年度ルール = "広島市委託" _
+                ElseIf 該当歩掛年月日 = False AndAlso ((_Kihon_ViewModel.Selected_単価適用日.ToString.Length = 6 AndAlso _Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("広島市")) And _Kihon_ViewModel.Selected_発注者マスター.歩掛年度ルール = "広島市委託" _
                        And ((201812 <= _Kihon_ViewModel.Selected_単価適用日 And (DemandYmd.Month = 12 Or (1 <= DemandYmd.Month And DemandYmd.Month <= 7))) Or (201712 <= _Kihon_ViewModel.Selected_単価適用日 And _Kihon_ViewModel.Selected_単価適用日 <= 201811 And (DemandYmd.Month = 12 Or (1 <= DemandYmd.Month And DemandYmd.Month <= 6)))) _
-                       Or (_Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("福山市") And DemandYmd.Month <> 3) Then '2017/12から2018/07までもしくは2017/12から2018/06まではありえない。2017/12以降は必ず歩掛年月がある。
+                       Or (_Kihon_ViewModel.Selected_発注者マスター.表示設定_ルール.StartsWith("福山市") And DemandYmd.Month <> 3)) Then '2017/12から2018/07までもしくは2017/12から2018/06まではありえない。2017/12以降は必ず歩掛年月がある。
                     appropriate_year = Nothing
                 ElseIf (該当歩掛年月日 = True OrElse 歩掛によるルール適用する()) Then
                     Dim 歩掛年月日ルール As New Row_歩掛年月日
