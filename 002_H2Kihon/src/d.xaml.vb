@@ -106,6 +106,7 @@ Partial Public Class d
                     Dim ViewModel_単価詳細設定 = New H2Classes.ViewModel.Kihon_ViewModel_単価詳細設定
                     RemoveHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                     RemoveHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
+                    Try
                     ' Returns True when a saved price pattern was applied. It also fills the
                     ' pattern name, its update date and the 歩掛 date into the three trailing
                     ' variables.
@@ -134,8 +135,10 @@ Partial Public Class d
                         _Kihon_ViewModel.Selected_発注者マスター.単価パターン名称_設計書保存用 = ""
                         _Kihon_ViewModel.Selected_発注者マスター.単価パターン更新日_設計書保存用 = Nothing
                     End If
+                    Finally
                     AddHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
                     AddHandler _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料.CollectionChanged, AddressOf _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_CollectionChanged
+                    End Try
 #End Region
                 End If
 
@@ -359,7 +362,9 @@ Partial Public Class d
                 If _GcSpreadGrid.Name.IndexOf("Sonryou") < 0 Then
                     Return New ObservableCollection(Of row_単価詳細設定)
                 End If
+                Return _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_損料
             End If
+            Return _Kihon_ViewModel._Kihon_ViewModel_単価詳細設定._clt単価詳細設定_基礎
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
