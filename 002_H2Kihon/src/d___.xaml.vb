@@ -171,6 +171,10 @@ Partial Public Class d
             End If
 
         Catch ex As Exception
+            Me.myFilelog.Append(ex.Message, EventLogEntryType.Error, 0)
+            If Me._bln進捗アニメ表示 Then
+                KihonJohoYomikomiProgressShow("中断", "", "")
+            End If
         End Try
     End Sub
 #End Region
@@ -233,7 +237,7 @@ Partial Public Class d
                 Dim lzhFiles As Byte()
                 Using fs As New System.IO.FileStream(strLhaFile, IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
                     ReDim lzhFiles(fs.Length - 1)
-                    fs.Read(lzhFiles, 0, Convert.ToInt32(fs.Length - 1))
+                    fs.Read(lzhFiles, 0, Convert.ToInt32(fs.Length))
                     fs.Close()
                 End Using
 
@@ -406,7 +410,7 @@ Partial Public Class d
                     sb表示文字.Append("subtext=")
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
                     sb表示文字.Append("設計書の解析開始:")
-                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
 
                 Case "基本読込開始"
                     sb表示文字.Append("実行番号=2;")
@@ -416,7 +420,7 @@ Partial Public Class d
                     sb表示文字.Append("subtext=")
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
                     sb表示文字.Append("基本情報及び経費情報の読込開始:")
-                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
 
                     sb表示文字.Append("発注図書の読込定義名:")
                     sb表示文字.AppendLine(strData)
@@ -443,7 +447,7 @@ Partial Public Class d
                     sb表示文字.Append("subtext=")
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
                     sb表示文字.Append("基本情報及び経費情報の読込完了:")
-                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
                     sb表示文字.Append(Me._Kihon_ViewModel.Get自動読込発注図書値進捗表示用(strData))
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
@@ -496,7 +500,7 @@ Partial Public Class d
                     End If
                     sb表示文字.AppendLine("-----------------------------------------------------------------------------------------")
                     sb表示文字.Append("経費区分の設定開始:")
-                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                    sb表示文字.AppendLine(System.DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
                     sb表示文字.Append(";")
 
                 Case Is = "基本情報確定内容"
@@ -558,7 +562,7 @@ Partial Public Class d
     ''' <param name="確定経費区分"></param>
     Private Function KihonYomikomi_KeihiKubunHantei(ByVal 発注者経費区分ルール As String, ByVal 経費区分キーワード As String, ByRef 確定経費区分 As String) As Boolean
 
-        ' The rule is wrapped in ";", but Contains still matches a keyword inside a longer entry.
+        ' The rule is wrapped in ";" so that a keyword matches only a whole entry.
         Dim str経費特殊区分ルール As String = ";" & 発注者経費区分ルール & ";"
 
         If String.IsNullOrWhiteSpace(経費区分キーワード) Then
@@ -573,9 +577,9 @@ Partial Public Class d
 
             Try
                 For Each Str As String In strArray
-                    ' An empty keyword item, as produced by a trailing "[,]", is contained in any
-                    ' rule, so it returns True with 確定経費区分 set to "".
-                    If str経費特殊区分ルール.Contains(Str) Then
+                    ' An empty keyword item, as produced by a trailing "[,]", matches only an
+                    ' empty rule entry.
+                    If str経費特殊区分ルール.Contains(";" & Str & ";") Then
                         確定経費区分 = Str
                         Return True
                     End If
