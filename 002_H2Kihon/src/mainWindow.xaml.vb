@@ -240,18 +240,20 @@ Partial Public Class d
             For Each t1 As DataSet_User.T230Row In temp2
                 Dim 設計書ID As Integer = t1.L000_設計書No
                 ' The count covers every T230 row with this design number, not just t1. A design
-                ' is imported only when none of its rows has an A008_初期値名称 value.
-                Dim rowCount As Integer = db.T230.Where(Function(C) C.IsA008_初期値名称Null = False).Where(Function(c) c.L000_設計書No = 設計書ID).Count
+                ' is imported only when every one of its rows has an A008_初期値名称 value.
+                Dim rowCount As Integer = db.T230.Where(Function(C) C.IsA008_初期値名称Null = True).Where(Function(c) c.L000_設計書No = 設計書ID).Count
 
                 If rowCount <= 0 Then
                     Dim addRow2 As New row_HaccyuusyaMaster
                     addRow2.HyoujyunUser = "Z"
 
                     '項目NO
-                    addKoumokuNO = (From C In db.T230
-                                    Where 20000000 <= C.L000_設計書No And
-                                       C.L000_設計書No <= 29999999
-                                    Order By C.L000_設計書No Descending).Select(Function(c) c.L000_設計書No).FirstOrDefault()
+                    If addCnt = 0 Then
+                        addKoumokuNO = (From C In db.T230
+                                        Where 20000000 <= C.L000_設計書No And
+                                           C.L000_設計書No <= 29999999
+                                        Order By C.L000_設計書No Descending).Select(Function(c) c.L000_設計書No).FirstOrDefault()
+                    End If
                     If addKoumokuNO = 0 Then
                         addKoumokuNO = 20000000
                     Else
@@ -579,10 +581,15 @@ Partial Public Class d
             End If
 
         Catch ex As Exception
-            ' Failures are only logged, with no message shown to the user. A missing dataset_user
+            ' Failures are logged and a message is shown to the user. A missing dataset_user
             ' makes db Nothing, and the first query then throws and ends up here.
-            Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
-            Me.myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            If Not myEventlog Is Nothing Then
+                Me.myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
+            End If
+            If Not myFilelog Is Nothing Then
+                Me.myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            End If
+            MessageBox.Show(Me, "旧単価パターンの読込に失敗しました。" & ex.Message)
         End Try
     End Sub
 
