@@ -679,7 +679,7 @@ Public Class Dictionary
                     Optional ByVal DefaultValue As Int64 = 0)
         Ret = DefaultValue
         Try
-            If dic.ContainsKey(strKey) AndAlso TypeOf dic(strKey) Is Int32 Then
+            If dic.ContainsKey(strKey) AndAlso (TypeOf dic(strKey) Is Int64 OrElse TypeOf dic(strKey) Is Int32) Then
                 Ret = dic(strKey)
             End If
         Catch ex As Exception
@@ -1003,7 +1003,7 @@ Public Class Dictionary
 
             For Each kvp In dic逆
                 dic1 = New Dictionary(Of String, Object)
-                If Not TypeOf kvp.Value Is String Then
+                If TypeOf kvp.Value Is Dictionary(Of String, Object) Then
                     dic1 = dic逆(kvp.Key)
                     If kvp.Key = Trim(strKey) Then
                         For Each kvp18 In dic1
@@ -1036,7 +1036,9 @@ Public Class Dictionary
                     intKaiso = 0
                 End If
                 strPrm = ""
-                dicserialize_sub(intKaiso, dic, strPrm, strDelimita1, strDelimita2, strDicKeyword)
+                If Not dicserialize_sub(intKaiso, dic, strPrm, strDelimita1, strDelimita2, strDicKeyword) Then
+                    Return False
+                End If
             End If
             Return True
         Catch ex As Exception
@@ -1070,7 +1072,9 @@ Public Class Dictionary
                     strPrm = strPrm & kvp276.Key & strDelimita & CStr(kvp276.Value)
                 Else
                     strPrm = strPrm & kvp276.Key & strDelimita & "[" & strDicKeyword & "]"
-                    dicserialize_sub(intKaiso, kvp276.Value, strPrm, strDelimita1, strDelimita2, strDicKeyword)
+                    If Not dicserialize_sub(intKaiso, kvp276.Value, strPrm, strDelimita1, strDelimita2, strDicKeyword) Then
+                        Return False
+                    End If
                 End If
                 strPrmAll = strPrmAll & strPrm
             Next
@@ -1082,8 +1086,7 @@ Public Class Dictionary
     Public Function dicserialize(intKaiso As Integer, dic As Dictionary(Of String, Object), ByRef strPrm As String) As Boolean
         Try
             strPrm = ""
-            dicserialize(intKaiso, dic, strPrm, ",", "区分", "Dic")
-            Return True
+            Return dicserialize(intKaiso, dic, strPrm, ",", "区分", "Dic")
         Catch ex As Exception
             Return False
         End Try
