@@ -13,21 +13,23 @@ Public Class JDFSetteiView
     Private Sub btnOK_Click(sender As Object, e As RoutedEventArgs) Handles btnOK.Click
 
         ' This must be set before Close so that the Closing handler runs the path check. The
-        ' settings are saved before that check runs.
+        ' settings are saved only after that check passes.
         IsOK = True
-        JDFdataViewModel.SaveJDFSettei()
 
         Me.Close()
 
     End Sub
     Private Sub JDFSetteiView_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        ' Only a close after OK is checked. Because IsOK stays True after a cancelled close, every
-        ' later close, Cancel included, is blocked until the data file path is filled in.
+        ' Only a close after OK is checked. A cancelled close resets IsOK, so a later Cancel
+        ' closes without the path check.
         If IsOK Then
             '2024.03.06追加 チェックとる
             If String.IsNullOrWhiteSpace(JDFdataViewModel.ctpdatvarPath) Then
                 MessageBox.Show("ctdatvar.txtファイルのパスを指定してください。")
                 e.Cancel = True
+                IsOK = False
+            Else
+                JDFdataViewModel.SaveJDFSettei()
             End If
         End If
     End Sub
