@@ -17,7 +17,7 @@ Public Class JDFPrintData
     Public Function GetJDFPrintDataText() As String
         Dim sJDFData As New System.Text.StringBuilder
         sJDFData.Clear()
-        sJDFData.Append("Title= ")
+        sJDFData.Append("Title=")
         If Not String.IsNullOrEmpty(Me.Title) Then sJDFData.Append(Me.Title)
         sJDFData.AppendLine()
 
