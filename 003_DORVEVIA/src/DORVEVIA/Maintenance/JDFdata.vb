@@ -93,7 +93,7 @@ Public Class JDFdata
         End Set
     End Property
 
-    Protected _WRITING_SPEED As Integer
+    Protected _WRITING_SPEED As Decimal
     Public Property WRITING_SPEED As Decimal
         Get
             Return _WRITING_SPEED
