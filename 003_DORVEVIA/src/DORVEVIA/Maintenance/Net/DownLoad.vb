@@ -279,10 +279,11 @@ Namespace DORVEVIA.Maintenance.Net
                 strErrorMessage = ex.Message
                 OKcount = -1
                 allOk = False
+                Return False
             End Try
 
             ' The result depends only on ALL_DLList having no incomplete entry. allOk and OKcount
-            ' never reach it, and a caught exception still returns this value.
+            ' never reach it, and a caught exception returns False before this line.
             Return Not ALL_DLList.Where(Function(c) c.flgComplate = False).Count > 0
 
         End Function
