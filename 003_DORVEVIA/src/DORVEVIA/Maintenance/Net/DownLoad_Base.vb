@@ -55,6 +55,9 @@ Namespace DORVEVIA.Maintenance.Net
                 Else
 
                     Dim sum = (From p In _DownLoadList Select p.BytesReceivedResumeOnly).Sum
+                    If Me._DownLoadList_TotalBytesToReceive - sum < 1 Then
+                        Return 0
+                    End If
                     ' Bytes kept from an earlier attempt are taken out of the total, so this is
                     ' the share of this session's work. With 1000 total, 400 resumed and 300 newly
                     ' received, it gives 300 / 600 = 50 %.
@@ -122,6 +125,7 @@ Namespace DORVEVIA.Maintenance.Net
         End Sub
 
         Public Sub New(ByVal connectionCont As Integer)
+            _connectionCont = connectionCont
         End Sub
 
         Public Function downloadParallelFile() As Boolean
