@@ -28,7 +28,7 @@ Public Class AttoMarkVersionToDateConverter
         Dim Result As Object
         ' Values that are not exactly 10 characters, or whose first 8 digits are not a valid date,
         ' return Nothing.
-        If (value.ToString.Length = 10) Then
+        If (value IsNot Nothing AndAlso value.ToString.Length = 10) Then
             Dim strDate As String
             ' A day of "00" becomes "01", so a version that gives only year and month still parses
             ' to the first of that month.
@@ -63,6 +63,10 @@ Module stringConverter
             dblMinute = Math.Floor(value / 60)
             ' Assigning to Integer rounds the remainder, e.g. 125 gives 2分5秒.
             dblSecond = (value Mod 60)
+            If dblSecond = 60 Then
+                dblMinute += 1
+                dblSecond = 0
+            End If
         Catch ex As Exception
             ' An overflow from a very large value falls back to 0, which returns an empty string.
             dblMinute = 0
