@@ -411,6 +411,7 @@ Public Class ct_Renkei
         My.MyWpfExtension.Computer.Registry.SetValue(regKey, "ダウンロードモード", downLoadMode)
         App_Properties.myEventlog.WriteEntry("ダウンロードモードをhttpへ切り替え", EventLogEntryType.Warning)
         App_Properties.myLogFile.Append("ダウンロードモードをhttpへ切り替え", EventLogEntryType.Warning)
+        Return True
     End Function
 
     Public Function getOEM_Registry_Name_Folder() As String
