@@ -102,7 +102,11 @@ Namespace My
                     ' reaches the same My.Windows property, the check above throws instead of
                     ' recursing without end.
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
-                    Return New T()
+                    Try
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 Else
                     ' An existing instance is handed back as is, so each window type has at most
                     ' one instance through My.Windows.
