@@ -400,7 +400,7 @@ Partial Public Class Master_View_KeisanSettei
         Select Case e.Action
             Case CollectionChangedAction.Reset
                 Me.FindResource("ReadOnlyCellBackGroudColor")
-                rowindex = e.NewStartingIndex
+                rowindex = 0
                 rowcount = Me.GcSpreadGrid_KeisanSetteiMaster.RowCount
                 If Me.GcSpreadGrid_KeisanSetteiMaster.RowCount > 0 Then
                     ' On Reset, the lock and background of every row is recomputed.
