@@ -75,8 +75,12 @@ Namespace My
                         s_WindowBeingCreated = New Global.System.Collections.Hashtable
                     End If
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
-                    ' The New constraint requires a public parameterless constructor.
-                    Return New T()
+                    Try
+                        ' The New constraint requires a public parameterless constructor.
+                        Return New T()
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 Else
                     Return instance
                 End If
