@@ -253,7 +253,7 @@ Namespace H2.Sekisan
 
                 Dim rows = From p In ds.U030 Where p.行No = wRowNo
                 'データの存在チェック
-                If rows.Count > 0 AndAlso (Not System.DBNull.Value.Equals(rows(0).M015_M_予備1.ToString())) Then
+                If rows.Count > 0 Then
                     rows(0).M015_M_予備1 = strPrm
                 End If
 
