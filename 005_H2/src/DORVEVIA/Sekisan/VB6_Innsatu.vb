@@ -84,7 +84,14 @@ Partial Public Class VB6_Innsatu
             tmpScriptingDictionary.Add(tmpTmp_Dictionary.Key, tmpTmp_Dictionary.Value)
         End While
 
-        Return Show_Innsatu(tmpScriptingDictionary)
+        Dim ret As Boolean = Show_Innsatu(tmpScriptingDictionary)
+
+        sdicPrm_OrderedDictionary.Clear()
+        For Each tmpKey As Object In tmpScriptingDictionary.Keys
+            sdicPrm_OrderedDictionary.Add(tmpKey, tmpScriptingDictionary.Item(tmpKey))
+        Next
+
+        Return ret
 
     End Function
 
