@@ -163,7 +163,7 @@ Namespace H2.Sekisan
                         Dim sbSubText As New System.Text.StringBuilder("")
                         sbSubText.AppendLine("-----------------------------------------------------------------------------------------")
                         sbSubText.Append("明細の自動読込開始:")
-                        sbSubText.AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                        sbSubText.AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
                         Dim gstr中断非表示 As String = sbSubText.ToString
                         If String.IsNullOrEmpty(gstr中断非表示) Then
                             gclsProgressVM.CreatFile("実行番号=4;処理中番号=5;text=" & gstr進行中表示文 & ";", True)
@@ -184,7 +184,7 @@ Namespace H2.Sekisan
                         With sbSubText
                             .AppendLine("-----------------------------------------------------------------------------------------")
                             .Append("経費区分の設定終了:")
-                            .AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
+                            .AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
                             .AppendLine("設定した経費区分条件")
                             ' Rows are split on vbCr only, so with vbCrLf input each following row
                             ' keeps a leading vbLf. The Trim calls below remove it from the
@@ -222,18 +222,17 @@ Namespace H2.Sekisan
 
                     Case "自動計上開始"
                         Dim sbSubText As New System.Text.StringBuilder("")
+                        With sbSubText
+                            .AppendLine("-----------------------------------------------------------------------------------------")
+                            .Append("自動計上開始:")
+                            .AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 HH時mm分ss秒"))
+                        End With
                         Dim gstr中断非表示 As String = sbSubText.ToString
                         If String.IsNullOrEmpty(gstr中断非表示) Then
                             gclsProgressVM.CreatFile("実行番号=5;text=自動計上をしています。;", True)
                         Else
                             gclsProgressVM.CreatFile("実行番号=5;text=自動計上をしています。;" & "subtext=" & gstr中断非表示 & ";", True)
                         End If
-
-                        With sbSubText
-                            .AppendLine("-----------------------------------------------------------------------------------------")
-                            .Append("自動計上開始:")
-                            .AppendLine(DateTime.Now.ToString("yyyy年MM月dd日 hh時mm分ss秒"))
-                        End With
 
                     Case "更新"
 
@@ -304,7 +303,12 @@ Namespace H2.Sekisan
                 Call gdic.Add(gobjテーブル列.Key, gobjテーブル列.Value)
             Next
 
-            Return Show_Kihon(gdic)
+            Dim blnRet As Boolean = Show_Kihon(gdic)
+            sdicPrm_OrderedDictionary.Clear()
+            For Each gobjKey As Object In gdic.Keys
+                sdicPrm_OrderedDictionary.Add(gobjKey, gdic.Item(gobjKey))
+            Next
+            Return blnRet
 
         End Function
 
