@@ -31,17 +31,17 @@ Namespace H2.Sekisan
                     Case "close_13"
                         ' Int32Rect.Empty and FromEmptyOptions convert the whole bitmap at its
                         ' stored size.
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Close_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.Close_13)
                     Case "mainte_13"
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Mainte_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.Mainte_13)
                     Case "mypage_13"
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.MyPage_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.MyPage_13)
                     Case "sekisan_13"
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Sekisan_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.Sekisan_13)
                     Case "splashscreen_13"
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.SplashScreen_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.SplashScreen_13)
                     Case "startup_menu_13"
-                        Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(My.Resources.StartUp_Menu_13.GetHbitmap(), System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                        Return ToBitmapSource(My.Resources.StartUp_Menu_13)
 
                     Case Else
                         ' The name is passed on with its original casing.
@@ -57,6 +57,21 @@ Namespace H2.Sekisan
                 Me._myMessagelog.Show(ex.Message, EventLogEntryType.Warning, 1)
                 Return Nothing
             End Try
+        End Function
+
+        <System.Runtime.InteropServices.DllImport("gdi32.dll")>
+        Private Shared Function DeleteObject(ByVal hObject As System.IntPtr) As Boolean
+        End Function
+
+        Private Shared Function ToBitmapSource(ByVal bmp As System.Drawing.Bitmap) As ImageSource
+            Using bmp
+                Dim hBitmap As System.IntPtr = bmp.GetHbitmap()
+                Try
+                    Return Global.System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, System.IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions)
+                Finally
+                    DeleteObject(hBitmap)
+                End Try
+            End Using
         End Function
     End Class
 End Namespace
