@@ -72,19 +72,21 @@ Namespace H2.Sekisan
                                         intR = strData_w.IndexOf("]", intS)
                                         If intL < 0 Then
                                             strIn = strData_w
+                                            strDel = strData_w
                                             Exit Do
                                         End If
                                         ' A "[" in the second-to-last position leaves no room for
                                         ' a known tag, so scanning stops.
                                         If intL = strData_w.Length - 2 Then
                                             strIn = strData_w
+                                            strDel = strData_w
                                             Exit Do
                                         End If
-                                        If intS = 0 Then
-                                            If intR < 0 Then
-                                                strIn = strData_w
-                                                Exit Do
-                                            End If
+                                        intR = strData_w.IndexOf("]", intL)
+                                        If intR < 0 Then
+                                            strIn = strData_w
+                                            strDel = strData_w
+                                            Exit Do
                                         End If
                                         strIn = strData_w.Substring(intL, intR - intL + 1)
                                         If strKomoku_all.Contains(strIn) = True Then
@@ -95,6 +97,7 @@ Namespace H2.Sekisan
                                         ' part of the value, and the search resumes after its "]".
                                         intS = intR + 1
                                         If intS >= strData_w.Length Then
+                                            strDel = strData_w
                                             Exit Do
                                         End If
                                     Loop While True
@@ -220,7 +223,7 @@ Namespace H2.Sekisan
                         '半角スペースも複数あるとややこしいので、2つ以上あるところは１つに編集する
                         strLine = Replace(strLine, "  ", " ")
                         '先頭の【番号】部分をカットする
-                        Dim linetemp As String = Replace(strLine, Split(strLine, " ")(0), "").Trim()
+                        Dim linetemp As String = strLine.Substring(Split(strLine, " ")(0).Length).Trim()
                         '残りを連結する
 
                         dic.Add(Split(strLine, " ")(0).Trim(), linetemp)
@@ -312,7 +315,7 @@ Namespace H2.Sekisan
                         '半角スペースも複数あるとややこしいので、2つ以上あるところは１つに編集する
                         strLine = Replace(strLine, "  ", " ")
                         '先頭の【番号】部分をカットする
-                        Dim linetemp As String = Replace(strLine, Split(strLine, " ")(0), "").Trim()
+                        Dim linetemp As String = strLine.Substring(Split(strLine, " ")(0).Length).Trim()
                         '残りを連結する
 
                         dic.Add(Split(strLine, " ")(0).Trim(), linetemp)
