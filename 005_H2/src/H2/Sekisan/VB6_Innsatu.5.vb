@@ -223,7 +223,7 @@ Partial Public Class VB6_Innsatu
             End If
         Next
 
-        ob.ValueSet(tmpdic, "定義名", str定義ID)
+        ob.ValueSet(tmpdic, "定義名", str定義名)
         ob.ValueSet(tmpdic, "経費明細情報", str経費明細情報)
         ob.ValueSet(tmpdic, "設定情報", str設定情報)
         ob.ValueSet(dic帳票パターン, str定義ID, tmpdic)
