@@ -256,7 +256,7 @@ Partial Public Class VB6_Innsatu
                             DirPath_設計書DB = cDic.ValueGet(gdicPrm, "data", "")
                         End If
                     Else
-                        If Not IsNothing(gdicPrm("モード")) AndAlso (gdicPrm("モード").StartsWith("既積算設計書") = True OrElse gdicPrm("モード").StartsWith("既存設計書キー作成") = True) Then
+                        If gdicPrm.ContainsKey("モード") AndAlso Not IsNothing(gdicPrm("モード")) AndAlso (gdicPrm("モード").StartsWith("既積算設計書") = True OrElse gdicPrm("モード").StartsWith("既存設計書キー作成") = True) Then
                             DirPath_設計書DB = cDic.ValueGet(gdicPrm, "設計書mdb", "")
                         Else
                             DirPath_設計書DB = cDic.ValueGet(gdicPrm, "data", "")
@@ -337,8 +337,8 @@ Partial Public Class VB6_Innsatu
 
             Dim rtn As Boolean
 
-            ' Both sides of Or are evaluated, so モード must be present here.
-            If (gdicPrm.ContainsKey("モード") AndAlso gdicPrm("モード").trim = "設計書自動読込") Or (gdicPrm("モード").trim = "自動積み上げ") Then
+            ' Both values are tested only when モード is present.
+            If gdicPrm.ContainsKey("モード") AndAlso (gdicPrm("モード").trim = "設計書自動読込" OrElse gdicPrm("モード").trim = "自動積み上げ") Then
                 rtn = cVM.Yobidashi_Shiborikomi() 'WPF Ver2
 
             ElseIf (gdicPrm.ContainsKey("モード") AndAlso gdicPrm("モード").trim = "詳細表示") Then
@@ -375,7 +375,7 @@ Partial Public Class VB6_Innsatu
                 ' A011 becomes empty.
                 cDic.ValueSet(gdicPrm, "階層", Split(strA011, "[:]")(0))
                 If Split(strA011, "[:]").Count > 1 Then
-                    gdicPrm("A011") = [cStr].skReplace([cStr].skReplace(strA011, "[:]", ""), Split(strA011, "[:]")(0), "")
+                    gdicPrm("A011") = [cStr].skReplace(strA011.Substring(strA011.IndexOf("[:]") + 3), "[:]", "")
                 Else
                     gdicPrm("A011") = ""
                 End If
