@@ -186,6 +186,7 @@ Partial Public Class VB6_Kihon
                                 If bln高速検索 Then
                                     Dim dic_T156 As Object = Application.Current.Properties("T156_単価表_明細_dic階層")
                                     lst検索結果 = vm_kiniri.二分探索_T156(keyword.コード, _dicパラメータセンタ設定_優先順)
+                                    lst = _ViewModel_Kensaku.lst検索対象_to_lstKensakuTaisyoMeisai(lst検索結果)
                                 Else
                                     System.Windows.MessageBox.Show("この処理は使用しない")
                                     ' 通常検索
@@ -199,6 +200,7 @@ Partial Public Class VB6_Kihon
                                 If bln高速検索 Then
                                     Dim dic_T116 As Object = Application.Current.Properties("T116_基礎単価_明細_dic階層")
                                     lst検索結果 = vm_kiniri.二分探索_T116(keyword.コード, _dicパラメータセンタ設定_優先順)
+                                    lst = _ViewModel_Kensaku.lst検索対象_to_lstKensakuTaisyoMeisai(lst検索結果)
                                 Else
                                     System.Windows.MessageBox.Show("この処理は使用しない")
                                     ' 通常検索
