@@ -80,7 +80,11 @@ Namespace My
                         s_WindowBeingCreated = New Global.System.Collections.Hashtable
                     End If
                     s_WindowBeingCreated.Add(GetType(T), Nothing)
-                    Return New T
+                    Try
+                        Return New T
+                    Finally
+                        s_WindowBeingCreated.Remove(GetType(T))
+                    End Try
                 Else
                     Return instance
                 End If
