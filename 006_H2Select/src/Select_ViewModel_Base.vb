@@ -586,6 +586,8 @@ Public MustInherit Class Select_ViewModel_Base
 
                     End If
                 End If
+            Else
+                lst検索対象 = myViewModelKensaku.lstKensakuTaisyoMeisai_to_lst検索対象(TryCast(Application.Current.Properties(_検索対象_明細_ModelName), List(Of KensakuTaisyoMeisai_Model)))
             End If
 
             'AI単価設定
