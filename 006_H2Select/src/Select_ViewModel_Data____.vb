@@ -52,9 +52,8 @@ Public Class Select_ViewModel_Data_単価表
                     'ユーザー単価表 'FHO16
                     If dm.T156_FillBy_L000_L002_L004(_ds_Hyoujyun, 0, 7, 0, False) = False Then Return False
 
-                    ' After the fill, the query is rebuilt over the whole table, so the 設計書No = 0
-                    ' condition set above does not apply on this path.
-                    cmp2 = _ds_Hyoujyun.T156
+                    ' After the fill, the query is rebuilt with the 設計書No = 0 condition set above.
+                    cmp2 = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 0)
                 End If
             Else
                 ' Both bounds are inclusive. An entry whose start month equals 歩掛年月日 is included.
@@ -65,7 +64,7 @@ Public Class Select_ViewModel_Data_単価表
                     'ユーザー単価表 'FHO16
                     If dm.T156_FillBy_L000_L002_L004(_ds_Hyoujyun, 0, 7, 0, False) = False Then Return False
 
-                    cmp2 = _ds_Hyoujyun.T156.Where(Function(a) a.D000_運用開始年月 <= 歩掛年月日 And a.D001_有効終了年月 >= 歩掛年月日)
+                    cmp2 = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 0).Where(Function(a) a.D000_運用開始年月 <= 歩掛年月日 And a.D001_有効終了年月 >= 歩掛年月日)
                 End If
             End If
 
@@ -101,7 +100,7 @@ Public Class Select_ViewModel_Data_単価表
                 Else
                     ' AndAlso binds tighter than Or, so this reads as (parent 7 and an allowed
                     ' name) or (another parent and a standard level-2 name).
-                    cmp2 = cmp2.Where(Function(a) (a.IsM010_階層名Null = False) AndAlso (a.L002_親No = 7 AndAlso lstユーザー階層.Contains(a.M010_階層名)) Or (a.L002_親No <> 7 AndAlso 標準階層名.Contains(a.M010_階層名)))
+                    cmp2 = cmp2.Where(Function(a) (a.IsM010_階層名Null = False) AndAlso (a.L002_親No = 7 AndAlso lstユーザー階層.Contains(a.M010_階層名)) Or (a.L002_親No <> 7 AndAlso a.IsM010_階層名Null = False AndAlso 標準階層名.Contains(a.M010_階層名)))
                 End If
 
             End If
@@ -514,6 +513,8 @@ L0:
             ' pending changes.
             If dmu.T256_Update(_ds_User) Then
                 _ds_User.T256.AcceptChanges()
+            Else
+                Return False
             End If
 
 
@@ -551,6 +552,7 @@ L0:
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            Throw
         End Try
 
     End Sub
