@@ -94,7 +94,7 @@ Public Class Select_ViewModel_Data_損料単価
                                      Where (Not a.IsM010_階層名Null AndAlso (a.L002_親No = 7 AndAlso dicKenHyoujikaisou.Contains(a.M010_階層名))) Or (Not a.L002_親No = 7)
                     Else
                         query_tree = From a In query_tree
-                                     Where (Not a.IsM010_階層名Null AndAlso (a.L002_親No = 7 AndAlso dicKenHyoujikaisou.Contains(a.M010_階層名))) Or (a.L002_親No <> 7 AndAlso lst標準2.Contains(a.M010_階層名))
+                                     Where (Not a.IsM010_階層名Null AndAlso (a.L002_親No = 7 AndAlso dicKenHyoujikaisou.Contains(a.M010_階層名))) Or (a.L002_親No <> 7 AndAlso Not a.IsM010_階層名Null AndAlso lst標準2.Contains(a.M010_階層名))
                     End If
                 End If
             End If
