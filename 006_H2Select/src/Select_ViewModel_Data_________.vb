@@ -47,14 +47,14 @@ Public Class Select_ViewModel_Data_単価表_機械運転
 
             Dim dataMgr_hyoujyun As New DataManager_Hyoujyun(CS_Hyoujyun)
             Dim lstTvModel_Kaisou As New List(Of TreeView_Model)
-            Dim rows = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 0)
+            Dim rows = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 1)
             If 歩掛年月日 = Nothing Then
                 '指定無し
                 If Application.Current.Properties(T156Fill_Meisai_機械運転) = False Then
                     ' The fill runs only while the application property is False. A failed fill
                     ' returns False and leaves lstKaisou as Nothing, so a later call tries again.
                     If Not dataMgr_hyoujyun.T156_FillBy_L000_L004(_ds_Hyoujyun, 1, 0, False) Then Return False
-                    rows = _ds_Hyoujyun.T156
+                    rows = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 1)
                 End If
             Else
                 ' The date range is inclusive at both ends: a row is kept when its start is on or
@@ -62,7 +62,7 @@ Public Class Select_ViewModel_Data_単価表_機械運転
                 rows = rows.Where(Function(a) a.D000_運用開始年月 <= 歩掛年月日 And a.D001_有効終了年月 >= 歩掛年月日)
                 If Application.Current.Properties(T156Fill_Meisai_機械運転) = False Then
                     If Not dataMgr_hyoujyun.T156_FillBy_L000_L004(_ds_Hyoujyun, 1, 0, False) Then Return False
-                    rows = _ds_Hyoujyun.T156.Where(Function(a) a.D000_運用開始年月 <= 歩掛年月日 And a.D001_有効終了年月 >= 歩掛年月日)
+                    rows = _ds_Hyoujyun.T156.Where(Function(c) c.L000_設計書No = 1).Where(Function(a) a.D000_運用開始年月 <= 歩掛年月日 And a.D001_有効終了年月 >= 歩掛年月日)
                 End If
             End If
             ' Only rows with L004 = 0 reach the tree.
@@ -93,7 +93,7 @@ Public Class Select_ViewModel_Data_単価表_機械運転
                     Else
                         ' With level-2 names, rows outside parent 7 must also match one of those
                         ' names.
-                        rows = rows.Where(Function(a) (Not a.IsM010_階層名Null AndAlso (a.L002_親No = 7 AndAlso lstユーザー優先階層.Contains(a.M010_階層名))) Or (a.L002_親No <> 7 AndAlso 標準階層_2.Contains(a.M010_階層名)))   'データ本体にもあったという指定を追加
+                        rows = rows.Where(Function(a) (Not a.IsM010_階層名Null AndAlso (a.L002_親No = 7 AndAlso lstユーザー優先階層.Contains(a.M010_階層名))) Or (a.L002_親No <> 7 AndAlso Not a.IsM010_階層名Null AndAlso 標準階層_2.Contains(a.M010_階層名)))   'データ本体にもあったという指定を追加
                     End If
                 End If
             End If
