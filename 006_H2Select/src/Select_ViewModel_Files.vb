@@ -14,8 +14,9 @@ Public Class Select_ViewModel_Files : Implements System.ComponentModel.INotifyPr
             Return _FilePaths
         End Get
         Set(ByVal value As System.Collections.ObjectModel.ObservableCollection(Of pdfFile))
-            ' Replacing the collection does not reset the tracked "ｺﾌﾞﾘｽ" files.
+            ' Replacing the collection also resets the tracked "ｺﾌﾞﾘｽ" files.
             _FilePaths = value
+            _lstCobrisFile = Nothing
             'RaiseEvent実行
             RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("ListFilePaths"))
         End Set
@@ -113,7 +114,7 @@ Public Class Select_ViewModel_Files : Implements System.ComponentModel.INotifyPr
                 Return arrFilePath
 
             Else
-                Return lngCnt.Split("|")
+                Return lngCnt.Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries)
 
             End If
 
@@ -217,6 +218,7 @@ Public Class Select_ViewModel_Files : Implements System.ComponentModel.INotifyPr
 
                     For Each objCurrent2 As pdfFile In Me._FilePaths
                         If objCurrent2.FilePath.ToLower = objCurrent.ToLower Then
+                            _lstCobrisFile.Remove(objNew)
                             If Not _lstCobrisFile.Contains(objCurrent2) Then
                                 _lstCobrisFile.Add(objCurrent2)
                             End If
