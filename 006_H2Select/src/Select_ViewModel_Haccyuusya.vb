@@ -250,6 +250,8 @@ Public Class Select_ViewModel_Haccyuusya
                                                 Line._ID, Line._ParentID, Line._Line, Line._Level, Line._Expand, Line._Text, Line._Item,
                                                 tv.ToList, Line._Visible, "")
 
+                        tvSorted = tvSorted.ToList()
+
                         If tvSorted.Count > 0 Then
                             If lst階層 Is Nothing Then
                                 lst階層 = tvSorted
@@ -543,10 +545,10 @@ Public Class Select_ViewModel_Haccyuusya
                 newT246Row.L000_設計書No = 2
 
                 ' The new ID is one past the highest user ID, e.g. 10000 and 10003 present gives
-                ' 10004. With no such row, Max throws and the method returns "".
+                ' 10004. With no such row, 10000 is taken as the highest, so the new ID is 10001.
                 R = (From Line As DataSet_User.T246Row In dsUser.T246
                      Where Line.L000_設計書No = 2 AndAlso Line.L001_カウントNo >= 10000
-                     Select Line.L001_カウントNo).Max + 1
+                     Select Line.L001_カウントNo).DefaultIfEmpty(10000).Max + 1
 
                 newT246Row.L001_カウントNo = R
 
