@@ -253,12 +253,13 @@ Public Class Select_ViewModel_KeihiKubun
             lstKaisou = lstTVM
 
         Catch ex As Exception
-            ' Errors are only logged, and the method still returns True. Whatever was added
+            ' Errors are logged, and the method returns False. Whatever was added
             ' before the failure stays in the bound lists.
             myEventlog.WriteEntry(ex.Message,
                                  Diagnostics.EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message,
                                  Diagnostics.EventLogEntryType.Warning, 1)
+            Return False
 
         End Try
 
