@@ -87,8 +87,8 @@ Public Class Select_ViewModel_KeisanSettei
                         rowKeisanSettei.Name = myT130Row.A008_初期値名称
                         rowT030.T030_A008_初期値名称 = myT130Row.A008_初期値名称
                     Else
-                        rowKeisanSettei.Name = "標準 : " & rowKeisanSettei.ID
-                        rowT030.T030_A008_初期値名称 = "標準 : " & rowKeisanSettei.ID
+                        rowKeisanSettei.Name = "標準 : " & myT130Row.L000_設計書No
+                        rowT030.T030_A008_初期値名称 = "標準 : " & myT130Row.L000_設計書No
                     End If
                     ' ID takes the stored name before any display name replaces Name, so ID keeps
                     ' the stored name.
@@ -122,7 +122,7 @@ Public Class Select_ViewModel_KeisanSettei
                     End If
 
                     '絞込キーワードを取得
-                    If Not myT130Row.IsM900_M_予備2Null Then
+                    If Not myT130Row.IsM900_M_予備2Null AndAlso lstT131 IsNot Nothing AndAlso Not lstT131.IsM900_M_予備9Null Then
                         '２０２４／１０／　順調変換
                         Dim keywordStringData = New SkClasses.Common.SkStringMath.SkStringData()
                         Dim tmpM900 = keywordStringData.PrmGet(lstT131.M900_M_予備9, "パラメータセンタ設定")
@@ -159,7 +159,7 @@ Public Class Select_ViewModel_KeisanSettei
                         rowKeisanSettei.Name = myT230Row.A008_初期値名称
                         rowT030.T030_A008_初期値名称 = myT230Row.A008_初期値名称
                     Else
-                        rowKeisanSettei.Name = "ユーザー : " & rowKeisanSettei.ID
+                        rowKeisanSettei.Name = "ユーザー : " & myT230Row.L000_設計書No
                     End If
                     rowKeisanSettei.ID = rowKeisanSettei.Name
 
@@ -192,7 +192,7 @@ Public Class Select_ViewModel_KeisanSettei
 
                     '２０２４／０３／２３
                     '絞込キーワードを取得
-                    If Not myT230Row.IsM900_M_予備2Null Then
+                    If Not myT230Row.IsM900_M_予備2Null AndAlso T231Row IsNot Nothing AndAlso Not T231Row.IsM900_M_予備9Null Then
                         '２０２４／１０／　順調変換
                         Dim keywordStringData = New SkClasses.Common.SkStringMath.SkStringData()
                         Dim tmpM900 = keywordStringData.PrmGet(T231Row.M900_M_予備9, "パラメータセンタ設定")
@@ -207,6 +207,7 @@ Public Class Select_ViewModel_KeisanSettei
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            Return False
 
         End Try
         Return True
@@ -301,8 +302,8 @@ Public Class Select_ViewModel_KeisanSettei
     Private Function DataSet_RemoveRow(row_KeisanSetteiMaster As Row_KeisanSetteiMaster) As Boolean
         Try
             If row_KeisanSetteiMaster.HyoujyunUser = "0" Then
-                If _dm_Hyoujyun.Delete_T130_L000(_dsHyoujyun, row_KeisanSetteiMaster.ID) Then
-                    If _dm_Hyoujyun.Delete_T131_L000(_dsHyoujyun, row_KeisanSetteiMaster.ID) Then
+                If _dm_Hyoujyun.Delete_T130_L000(_dsHyoujyun, row_KeisanSetteiMaster.Row_T030_設計書.設計書No) Then
+                    If _dm_Hyoujyun.Delete_T131_L000(_dsHyoujyun, row_KeisanSetteiMaster.Row_T030_設計書.設計書No) Then
                         Return True
                     Else
                         Return False
@@ -311,8 +312,8 @@ Public Class Select_ViewModel_KeisanSettei
                     Return False
                 End If
             Else
-                If _dm_User.Delete_T230_L000(_ds_User, row_KeisanSetteiMaster.ID) Then
-                    If _dm_User.Delete_T231_L000(_ds_User, row_KeisanSetteiMaster.ID) Then
+                If _dm_User.Delete_T230_L000(_ds_User, row_KeisanSetteiMaster.Row_T030_設計書.設計書No) Then
+                    If _dm_User.Delete_T231_L000(_ds_User, row_KeisanSetteiMaster.Row_T030_設計書.設計書No) Then
                         Return True
                     Else
                         Return False
