@@ -271,7 +271,7 @@ Public Class Select_ViewModel_Kensaku_基礎単価
                                                                     ElseIf row.資料名.Contains("積算資料") Then
                                                                         row.単価種類 = "積算資料"
                                                                     Else
-                                                                        If row.単価 Is Nothing Then
+                                                                        If row.単価 Is Nothing OrElse db_tanka = 0 Then
                                                                             row.単価種類 = "見積単価"
                                                                         Else
                                                                             row.単価種類 = 採用単価種類.TankaSyuruiName
@@ -326,7 +326,7 @@ Public Class Select_ViewModel_Kensaku_基礎単価
                                                     End If
 
                                                     Dim vm_tanka As New H2Classes.ViewModel.ViewModel_Tanka
-                                                    Dim str_yuusenjun_table_sirial As String
+                                                    Dim str_yuusenjun_table_sirial As String = Nothing
                                                     ' Only the first setting whose Order equals sw_table
                                                     ' is used. 単価適用日の切り替え passes this collection to
                                                     ' ルールによる単価詳細設定の更新, so the match depends on the last
