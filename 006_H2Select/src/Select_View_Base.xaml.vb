@@ -192,7 +192,7 @@ Public Class Select_View_Base
                 ' Without a hierarchy, each line of column 1 is measured with a font 3 smaller
                 ' than the grid's FontSize. Column 1 and the control only ever grow to the longest
                 ' line, never shrink.
-                Dim font = New System.Drawing.Font(Me.GcSpreadGrid_Meisai.FontFamily.ToString, CType(Me.GcSpreadGrid_Meisai.FontSize - 3, Single))
+                Using font = New System.Drawing.Font(Me.GcSpreadGrid_Meisai.FontFamily.ToString, CType(Me.GcSpreadGrid_Meisai.FontSize - 3, Single))
                 Dim maxlen = 0
                 For Each cell In Me.GcSpreadGrid_Meisai.Rows
                     Dim tmp = Split(cell.Cells.Item(1).Value, vbCrLf)
@@ -204,6 +204,7 @@ Public Class Select_View_Base
                     Me.GcSpreadGrid_Meisai.Columns(1).Width = maxlen
                     Me.Width = maxlen
                 End If
+                End Using
             End If
 
         End Set
@@ -211,7 +212,7 @@ Public Class Select_View_Base
     Private _filterRule_Now As String
     ''' <summary>
     ''' This restores the default layout (540 | 5 | *, width 885). If nothing is selected, the first
-    ''' item of the current source is selected; the cast assumes ItemsSource is a List(Of
+    ''' item of the current source is selected; the cast assumes ItemsSource is an IEnumerable(Of
     ''' Row_Select_Base).
     ''' </summary>
     Private Sub filterRule_Now解除(value As String)
@@ -226,7 +227,7 @@ Public Class Select_View_Base
                 Me.Width = 885
                 _filterRule_Now = value
                 If Me.GcSpreadGrid_Meisai.SelectedItem Is Nothing And Me.GcSpreadGrid_Meisai.ItemsSource IsNot Nothing Then
-                    Dim keylst = CType(Me.GcSpreadGrid_Meisai.ItemsSource, List(Of Row_Select_Base))
+                    Dim keylst = CType(Me.GcSpreadGrid_Meisai.ItemsSource, IEnumerable(Of Row_Select_Base))
                     SelectedItem = keylst.First
                 Else
                     SelectedItem = Me.GcSpreadGrid_Meisai.SelectedItem
@@ -281,7 +282,7 @@ Public Class Select_View_Base
             If Me.GcSpreadGrid_Meisai.ItemsSource Is Nothing Then
                 cnt = 0
             Else
-                cnt = CType(Me.GcSpreadGrid_Meisai.ItemsSource, List(Of Row_Select_Base)).Count
+                cnt = CType(Me.GcSpreadGrid_Meisai.ItemsSource, IEnumerable(Of Row_Select_Base)).Count
             End If
             Return cnt
         End Get
@@ -296,7 +297,8 @@ Public Class Select_View_Base
             If Me.GcSpreadGrid_Meisai.ItemsSource Is Nothing Then
                 lst = Nothing
             Else
-                lst = CType(Me.GcSpreadGrid_Meisai.ItemsSource, List(Of Row_Select_Base))
+                lst = TryCast(Me.GcSpreadGrid_Meisai.ItemsSource, List(Of Row_Select_Base))
+                If lst Is Nothing Then lst = CType(Me.GcSpreadGrid_Meisai.ItemsSource, IEnumerable(Of Row_Select_Base)).ToList
             End If
             Return lst
         End Get
@@ -390,7 +392,7 @@ Public Class Select_View_Base
                 If Me.GcSpreadGrid_Meisai.SelectedItem IsNot Nothing Then
                     Dim row As Row_Select_Base = Me.GcSpreadGrid_Meisai.SelectedItem
                     Me.SelectedItem_ID = row.ID
-                    Me.SelectedItem_HyoujyunUser = row.HyoujyunUser
+                    Me.SelectedItem_HyoujyunUser = row.Kaisou_HyoujyunUser
                 End If
 
 
@@ -498,6 +500,7 @@ Public Class Select_View_Base
 
     Friend Select_ViewModel_Kensaku_Controller1 As Select_ViewModel_Kensaku_Controller
     Friend FocusedControlName As String
+    Private _defaultRowHeight As Double = Double.NaN
 
     ''' <summary>
     ''' With an empty filterRule_Now the given list is shown as is. Otherwise the argument is
@@ -550,6 +553,8 @@ Public Class Select_View_Base
             If Me.GcSpreadGrid_Meisai.ItemsSource IsNot Nothing Then
                 Dim lstTemp = TryCast(Me.GcSpreadGrid_Meisai.ItemsSource, List(Of Row_Select_Base))
                 If lstTemp IsNot Nothing Then
+                    If Double.IsNaN(_defaultRowHeight) Then _defaultRowHeight = Me.GcSpreadGrid_Meisai.DefaultRowHeight
+                    Me.GcSpreadGrid_Meisai.DefaultRowHeight = _defaultRowHeight
                     For Each v In lstTemp
                         If v.Name.Split(vbCrLf).Length > 1 Then
                             ' Every row gets the height of the first multi-line name, at 20 per
