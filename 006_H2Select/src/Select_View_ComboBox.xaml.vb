@@ -152,10 +152,10 @@ Public Class Select_View_ComboBox
             Return pop1.IsOpen
         End Get
         Set(ByVal value As Boolean)
-            ' The popup is toggled from its current state. The assigned value is only stored
-            ' in _IsDropDownOpen_default.
+            ' The popup is toggled from its current state only when it differs from the
+            ' assigned value, which is also stored in _IsDropDownOpen_default.
             _IsDropDownOpen_default = value
-            Call DropDownOpen()
+            If pop1.IsOpen <> value Then Call DropDownOpen()
         End Set
     End Property
     Private _IsDropDownOpen_default As Boolean = False
@@ -192,10 +192,10 @@ Public Class Select_View_ComboBox
 
     Public Property ColumnViewColumnCount As Integer
         Get
-            Return Select_View_Base1.ExColumnView_Kaisou.ColumnsCount = 1
+            Return Select_View_Base1.ExColumnView_Kaisou.ColumnsCount
         End Get
         Set(ByVal value As Integer)
-            Select_View_Base1.ExColumnView_Kaisou.ColumnsCount = 1
+            Select_View_Base1.ExColumnView_Kaisou.ColumnsCount = value
         End Set
     End Property
 
@@ -204,7 +204,7 @@ Public Class Select_View_ComboBox
             Return Select_View_Base1.ExColumnView_Kaisou.Width
         End Get
         Set(ByVal value As Double)
-            Select_View_Base1.ExColumnView_Kaisou.Width = Integer.Parse(value)
+            Select_View_Base1.ExColumnView_Kaisou.Width = value
             If Select_View_Base1.ExColumnView_Kaisou.ColumnsCount = 1 Then
                 ' With a single column, the outer grid column and the inner spread grid must
                 ' take the same width.
@@ -217,7 +217,7 @@ Public Class Select_View_ComboBox
                     For index = 0 To ColumnViewGrid1.Children.Count - 1
                         If ColumnViewGrid1.Children(index).GetType Is GetType(ExGcSpreadGrid) Then
                             Dim ColumnViewGcSpreadGrid1 As ExGcSpreadGrid = ColumnViewGrid1.Children(index)
-                            ColumnViewGcSpreadGrid1.Width = Integer.Parse(value)
+                            ColumnViewGcSpreadGrid1.Width = value
                             ' Only columns 1 and 2 are auto-fitted.
                             ColumnViewGcSpreadGrid1.AutoFitColumns(New Integer() {1, 2})
                         End If
@@ -350,6 +350,7 @@ Public Class Select_View_ComboBox
             pop1.IsOpen = False
             RaiseEvent SelectionChanged(Me, New System.EventArgs)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "", MessageBoxButton.OK, MessageBoxImage.Error)
 
         End Try
 
