@@ -146,6 +146,7 @@ Partial Public Class Select_View_Dummy
         End If
         Dim winKey As String = ""
         manager.Load(sorcename, winKey, _GakusyuPath, "")
+        _ConfigSource = manager.configsorce
         ' With no saved entries, the height becomes 95% of the screen that overlaps the window
         ' most, e.g. 1080 → 1026.
         If manager.configsorce.Count < 1 Then
