@@ -33,6 +33,7 @@ Public Class Select_View_Files
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
         Me._select_viewmodel_Files = select_viewmodel_Files
+        Me.Title = strTitle
         Me.SetItemsSource(Me._select_viewmodel_Files)
 
     End Sub
