@@ -256,7 +256,7 @@ Public Class Select_ViewModel_Kensaku_損料単価
                                                                         ElseIf row_損料単価.資料名.Contains("積算資料") Then
                                                                             row_損料単価.単価種類 = "積算資料"
                                                                         Else
-                                                                            If row_損料単価.単価.HasValue = False Then
+                                                                            If row_損料単価.単価.GetValueOrDefault() = 0 Then
                                                                                 row_損料単価.単価種類 = "見積単価"
                                                                             Else
                                                                                 row_損料単価.単価種類 = row_tankasyurui.TankaSyuruiName
