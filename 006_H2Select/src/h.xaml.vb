@@ -117,7 +117,7 @@ Partial Public Class Select_View_UserControl
                     msg += String.Concat(n.ToString.PadRight(2), ".", do_kaisouname)
                     ' This check uses the count of all records, including those out of range; Trim
                     ' below removes any trailing line break.
-                    If n < t.Length - 1 Then
+                    If n < t.Length Then
                         msg += String.Format("{0}",
                                              vbCrLf)
                     End If
