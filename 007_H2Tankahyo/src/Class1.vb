@@ -10,14 +10,15 @@ Public Class Class1
             psi.CreateNoWindow = True
             ' Redirecting output requires UseShellExecute False, or Process.Start throws.
             psi.UseShellExecute = False
-            Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
             ' Blocks until the script closes its output stream.
             Dim results As String = p.StandardOutput.ReadToEnd()
             System.Windows.Forms.MessageBox.Show(results)
             Console.WriteLine(results)
+            End Using
 
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show("1111")
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
     End Sub
