@@ -314,7 +314,7 @@ Imports SkClasses.Common
 
                 End If
                 If TabItem_条件.Visibility = Visibility.Hidden Then
-                    TabItem_条件.IsEnabled = False
+                    TabItem_条件.IsEnabled = True
                     TabItem_条件.Visibility = Visibility.Visible
                 End If
                 If Not TabItem1.Header = "明細" Then
