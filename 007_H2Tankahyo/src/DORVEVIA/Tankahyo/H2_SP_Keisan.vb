@@ -119,6 +119,10 @@ Imports SkClasses.Common.SkStringMath
                         If Calc.CompareKisoCode(kvp.Value, skData.PrmGet(value, "A011")) And kvp.Value <> "" Then
                             strKisoSinkiCode = kvp.Key
                             DAIHYOU_code = skData.PrmGet(kvp4_2_1.Value, "A012")
+                            Dim _kisoList = Calc.KisoKensaku(DAIHYOU_code, lstKisotanka, "", dic設定)
+                            If _kisoList.Count() > 0 Then
+                                DAIHYOU_code = _kisoList.First().A001
+                            End If
                             DAIHYOU_key = skData.PrmGet(kvp4_2_1.Value, "A010")
 
                             Exit For
@@ -141,9 +145,9 @@ Imports SkClasses.Common.SkStringMath
                                 strKisoSinkiCode = kvp.Key
                                 DAIHYOU_code = skData.PrmGet(kvp4_2_1.Value, "A012")
                                 DAIHYOU_key = skData.PrmGet(kvp4_2_1.Value, "A010")
-                                ' The match is copied into gdict421, so later items in this loop
-                                ' and later calls find it in the first search.
-                                H2_SP_Yobidashi.gdict421.Add(kvp4_2_1.Key, kvp4_2_1.Value)
+                                ' The match is copied into gdict421, replacing any entry already
+                                ' stored under the same key.
+                                H2_SP_Yobidashi.gdict421(kvp4_2_1.Key) = kvp4_2_1.Value
                                 Exit For
                             End If
 
