@@ -517,7 +517,7 @@ Partial Public Class H2_SP_Yobidashi
                         str一覧の基準_一覧判定用 = cViewModel.GetHacyuJyokenValue_MojiSeiri(str一覧の基準_一覧判定用)
                         str積上基準_一覧判定用 = cViewModel.GetHacyuJyokenValue_MojiSeiri(str積上基準_一覧判定用)
                         If Not String.IsNullOrWhiteSpace(str指定コード) AndAlso str標準コード = str指定コード Then
-                            lll = 1
+                            str文字列比較結果 = str標準コード
                         Else
                             ' Candidate names (名称 規格 単位 of every list entry) are built once, on
                             ' first need, and reused for every later comparison.
@@ -538,7 +538,7 @@ Partial Public Class H2_SP_Yobidashi
                             str文字列比較結果 = h2spはJYokenを使用条件絞込のために使用するh2spビュアの機能を使用する.文字列比較による判定(lst, "", str一覧の基準_一覧判定用, str一覧の基準_一覧判定用, str条件_発注者, buflistnew)
 
                         End If
-                        ' str文字列比較結果 keeps the previous entry's value unless this entry ran
+                        ' str文字列比較結果 is set for every entry, either by the code match or by
                         ' 文字列比較による判定.
                         If Not String.IsNullOrWhiteSpace(str文字列比較結果) Then
                             ' A second hit, across any PDF row and any list entry, is treated as
