@@ -169,7 +169,7 @@ GOT_SUB2:
                 Dim str条件レベル_work = ""
                 For Each str条件項目 In Split(gstrPDF条件_Work, "[改行]")
                     If Not String.IsNullOrWhiteSpace(str条件項目) Then
-                        If str条件項目.Substring(0, 1) <> strCurrentTitle.Substring(0, 1) Then
+                        If str条件項目.Trim().Substring(0, 1) <> strCurrentTitle.Substring(0, 1) Then
                             If Not String.IsNullOrWhiteSpace(str条件レベル_work) Then
                                 str条件レベル_work = str条件レベル_work & "[改行]"
                             End If
@@ -229,7 +229,7 @@ GOT_SUB2:
                             Dim str84 As String = sd.ValueGet(kvp明細.Value, "規格", "")
                             Dim strM900 As String = sd.ValueGet(kvp明細.Value, "条件", "")
                             If Not String.IsNullOrWhiteSpace(str20 & " " & str84) Then
-                                If (str20 & " " & str84).Contains(str発注明細キーワード) Then
+                                If StrConv(str20 & " " & str84, VbStrConv.Wide).Contains(str発注明細キーワード) Then
                                     ' Exit For leaves only the inner loop, so a higher rank found
                                     ' later replaces a lower one, and later detail rows can
                                     ' replace it again. For example, detail text containing "3次"
