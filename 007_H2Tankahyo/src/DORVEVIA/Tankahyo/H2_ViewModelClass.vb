@@ -40,8 +40,7 @@ Partial Public Class H2_ViewModelClass
             Dim dblTmsizanteisuuryou As Decimal
             Dim dblTismsusuryou2 As Decimal
             Dim dblTismjitusiyou2 As Decimal
-            ' Assigned only at 573 and never reset per row, so the test at 665 can see a value
-            ' from an earlier row.
+            ' Assigned at 573 and reset to 0 at the start of each row.
             Dim dblSanteiSuuryou As Double
 
             Dim strHyouziKubun As String = ""
@@ -128,8 +127,8 @@ Partial Public Class H2_ViewModelClass
                         If CDbl(dicKoseiHosei(Mid(strKKubun, 2) & "Xr")) <> 0 Then
                             dickxr.Add(Mid(strKKubun, 2) & "Xr", "その他")
                         End If
-                        strKKubun = Mid(dicCode2_sort.Key, 1, 2)
                     End If
+                    strKKubun = Mid(dicCode2_sort.Key, 1, 2)
                 Else
                     strKKubun = Mid(dicCode2_sort.Key, 1, 2)
                 End If
@@ -169,6 +168,7 @@ Partial Public Class H2_ViewModelClass
                     str適用 = ""
                     str小数変換 = 0
                     intT010_端数処理 = 0
+                    dblSanteiSuuryou = 0
 
                     strTukekaeCode_1 = Nothing
 
@@ -305,10 +305,11 @@ Partial Public Class H2_ViewModelClass
                                 dblT040_M014 = 0
                             End If
                         Else
-                            ' On a non-numeric comparison price only a message is shown, and
-                            ' dblT040_M014 is not assigned.
+                            ' On a non-numeric comparison price a message is shown, and
+                            ' dblT040_M014 is set to 0.
                             If IsNumeric(e.PrmGet(kvp.Value, "比較単価", vbTab)) = False Then
                                 MessageBox.Show("比較単価　が正しくありません→" & e.PrmGet(kvp.Value, "比較単価", vbTab))
+                                dblT040_M014 = 0
                             Else
                                 dblT040_M014 = CDec(e.PrmGet(kvp.Value, "比較単価", vbTab))
                             End If
@@ -1096,7 +1097,7 @@ Partial Public Class H2_ViewModelClass
             lstTankahyou_Add(lstTankahyou_Meisai, intRow_T040, str単位_編集, strTukekae_kubun, strTukekae_sizai, strTukekae_keihi, str品名, "", 0, dblTismsusuryou, 1, str単位,
                                           dblSyozappiSuuryou, dblTismjitusiyou, "端数処理", 0, 0, str拾い数量, strJyokenKakitu, strTish_tani2, strTanka, strT010KizonCode, "", strHyouziKubun, str摘要, dbl見積単価, str適用, str小数変換, intT010_端数処理, "", "", "", intJyoken_code_convert, strS223_dll)
 
-            p.T040_Data_Set(strT040Data, strTukekae_keihi, str品名, "", str単位, 1, Str(dblSyozappiSuuryou), Str(dblTismjitusiyou), "", "", "", strTanka, strT010KizonCode, str小数変換, "")
+            p.T040_Data_Set(strT040Data, str適用, str品名, "", str単位, 1, Str(dblSyozappiSuuryou), Str(dblTismjitusiyou), "", "", "", strTanka, strT010KizonCode, str小数変換, "")
             dicT040.Add("T040_" & Trim(Str(intRow_T040)), strT040Data)
 
             '//諸雑費の補正はproperty.Tankaにてここで書き込み・・・①-1【現場諸雑費】
