@@ -39,7 +39,7 @@ Partial Public Class View_Hosyu_Jyoken
                         Dim str選択項目 As String = ""
                         ' The candidate list for this row is shown in TextBlock_編集 only when a
                         ' 基準項目名 has already been chosen.
-                        vm.Make_Dic選択項目(e.CellPosition.Row, e.CellPosition.Column, _lstJyokenClass, str選択項目)
+                        vm.Make_Dic選択項目(GcSpreadGrid_CsvPlus.Cells(e.CellPosition.Row, "条件番号").Value, "基準項目名", _lstJyokenClass, str選択項目)
                         Me.TextBlock_編集.Text = str選択項目
                     End If
                 End If
