@@ -122,6 +122,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
                             Dim rec一覧定義 As New KensakuTaisyoMeisai_Model
 
                             rec一覧定義.A001 = rec結果.A010
+                            rec一覧定義.A010 = rec結果.A010
                             rec一覧定義.A006 = "D"
                             ' A007 is "0" only when A010 is longer than two characters and its
                             ' second character is "0". "10123" gives "0", while "12345" and "10"
@@ -215,7 +216,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
             Dim str_A010 As String = CStr(GcSpreadGrid_コード_一覧定義.ActiveCell.Value)
             ' Substring(3) needs at least three characters. A three-character code searches with
             ' an empty string.
-            If str_A010.Trim.Length >= 3 Then
+            If str_A010 IsNot Nothing AndAlso str_A010.Trim.Length >= 3 Then
                 List一覧表定義_tmp = 検索(str_A010.Trim.Substring(3), List一覧表定義_tmp, "")
             End If
 
