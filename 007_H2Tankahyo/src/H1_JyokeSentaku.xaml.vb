@@ -133,6 +133,7 @@ Partial Public Class H2_JyokeSentaku
         Try
             If System.Windows.Clipboard.ContainsText = False Then
                 MessageBox.Show("テキストデータがコピーされていません")
+                Return ""
             End If
             Dim temp As String = System.Windows.Clipboard.GetText()
             Console.WriteLine(temp)
@@ -146,8 +147,8 @@ Partial Public Class H2_JyokeSentaku
             For i As Integer = 0 To value.Count - 1 '読込ファイルの行数分繰り返し
                 '値のある列名数
                 If value(i).Contains("名称") Then
-                    ' Data starts after the last line containing 名称, so a data row whose name
-                    ' contains that word moves the header down.
+                    ' Data starts after the line containing 名称 that completes the header;
+                    ' later lines that contain that word are read as data.
                     intStartGuou = i + 1
                     strタイトル行 = value(i)
                     For Each title As String In Strings.Split(strヘッダ名, ",")
@@ -159,10 +160,11 @@ Partial Public Class H2_JyokeSentaku
                             End If
                         Next
                     Next
+                    If intCount = Strings.Split(strヘッダ名, ",").Count Then Exit For
                 End If
             Next
-            ' The count is summed over every line containing 名称, so a second header line or a
-            ' repeated column name makes it differ from five and the paste is rejected. A header
+            ' The count is summed over the lines containing 名称 up to the header, so a repeated
+            ' column name makes it differ from five and the paste is rejected. A header
             ' of 名称, 規格, 数量, 単価 and 備考 separated by tabs gives exactly 5. The 掛率 columns are
             ' optional and not counted.
             If intCount <> Strings.Split(strヘッダ名, ",").Count Then
