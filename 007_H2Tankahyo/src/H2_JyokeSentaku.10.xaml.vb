@@ -151,7 +151,7 @@ Partial Public Class H2_JyokeSentaku
                         MessageBox.Show("フィールド名が不正です　⇒" & strFildName)
                 End Select
 
-                If Len(strCpoyTxt) = 0 Then
+                If intY = -1 Then
                     strCpoyTxt = strVal
                 Else
                     ' A tab joins cells while consecutive selected cells share a row, and a
@@ -246,7 +246,7 @@ Partial Public Class H2_JyokeSentaku
                         MessageBox.Show("フィールド名が不正です　⇒" & strFildName)
                 End Select
 
-                If Len(strCpoyTxt) = 0 Then
+                If intY = -1 Then
                     strCpoyTxt = strVal
                 Else
                     If intR = intY Then
@@ -292,7 +292,7 @@ Partial Public Class H2_JyokeSentaku
         ContextMenu_FontSizeSetteiVisibiltyChange(_ContextMenu1, Visibility.Visible)
         ContextMenu_CopySetteiVisibiltyChange(_ContextMenu1, Visibility.Visible)
         ContextMenu_SyosaiVisibiltyChange(_ContextMenu1, Visibility.Visible)
-        If CType(sender, DataGrid).Items.Count > 0 Then
+        If CType(sender, DataGrid).Items.Count > 0 AndAlso CType(sender, DataGrid).CurrentCell.Item IsNot Nothing Then
             ' _intMeisaiGyo is the zero-based index into the backing list, taken from 行.
             _intMeisaiGyo = CType(sender, DataGrid).CurrentCell.Item.行 - 1
             Dim intR As Integer = -1
