@@ -251,10 +251,6 @@ Partial Public Class H2_JyokeSentaku
                 End If
 
 
-                oH2_ViewModelClass.Gakusyu_直接単入力_指定コード_削除(wk_codeoriginal)
-
-
-
                 '学習キー バックアップ作成
                 '以下のLabel_単価入力処理で学習キーが初期化されてしまうため、バックアップ行う。
                 Dim aGakusyuBackup As New Dictionary(Of String, String)
@@ -263,6 +259,9 @@ Partial Public Class H2_JyokeSentaku
                 ' swapped back in on every False return, so a failed entry leaves no learning
                 ' changes behind.
                 Call New SkClasses.Common.Dictionary().dicCopy(aGakusyuBackup, gdicGakusyu)
+
+                oH2_ViewModelClass.Gakusyu_直接単入力_指定コード_削除(wk_codeoriginal)
+
                 If Label_単価入力("明細", dgrMeisai.CurrentItem.行 - 1) = False Then
                     '学習キー 復元
                     gdicGakusyu = aGakusyuBackup
