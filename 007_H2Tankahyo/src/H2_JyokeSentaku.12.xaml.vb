@@ -248,9 +248,9 @@ Partial Public Class H2_JyokeSentaku
         Dim bl追加 As Boolean = False
         For i As Integer = 0 To arr更新パラメータ.Count - 1
             If Not String.IsNullOrWhiteSpace(arr更新パラメータ(i)) Then
-                ' Only entries that split on "=" into exactly two parts are compared by name. All
+                ' Only entries that split on "=" into at least two parts are compared by name. All
                 ' others are left as they are.
-                If Split(arr更新パラメータ(i), "=").Count = 2 Then
+                If Split(arr更新パラメータ(i), "=").Count >= 2 Then
                     If Split(arr更新パラメータ(i), "=")(0) = str機能名 Then
                         arr更新パラメータ(i) = str機能名 & "=" & str変更文字列 & ";設定レベル=" & str設定レベル
                         bl追加 = True
