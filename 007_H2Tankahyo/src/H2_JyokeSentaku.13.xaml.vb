@@ -262,9 +262,9 @@ Partial Public Class H2_JyokeSentaku
     End Sub
     Private Sub dgrMeisai_DoubleClick(sender As Object, e As EventArgs)
 
-        ' The row is read before the null check below. Rows whose 施工パッケージ明細集計 value contains "する"
+        ' The row, when one is current, is read before the null check below. Rows whose 施工パッケージ明細集計 value contains "する"
         ' cannot be opened.
-        Dim tmp As String = skData.PrmGet(CStr(Me.dgrMeisai.CurrentItem.M900), "施工パッケージ明細集計")
+        Dim tmp As String = If(Me.dgrMeisai.CurrentItem Is Nothing, "", skData.PrmGet(CStr(Me.dgrMeisai.CurrentItem.M900), "施工パッケージ明細集計"))
         If tmp.Contains("する") Then
             System.Windows.MessageBox.Show("支給品などが指定された明細行の単価は変更できません。")
             Exit Sub
