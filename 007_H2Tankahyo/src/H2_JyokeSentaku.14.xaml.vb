@@ -172,6 +172,7 @@ Partial Public Class H2_JyokeSentaku
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            _intComboBox_賃料補正_SelectionChanged_F = 0
             MessageBox.Show("ComboBox_賃料補正_SelectionChanged に失敗しました " & vbCrLf & ex.Message)
         End Try
     End Sub
@@ -227,6 +228,7 @@ Partial Public Class H2_JyokeSentaku
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            _intComboBox_賃料長期補正_SelectionChanged_F = 0
             MessageBox.Show("ComboBox_賃料長期補正_SelectionChanged に失敗しました " & vbCrLf & ex.Message)
         End Try
     End Sub
@@ -281,6 +283,7 @@ Partial Public Class H2_JyokeSentaku
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            _intComboBox_損率補正_SelectionChanged_F = 0
             MessageBox.Show("ComboBox_損率補正_SelectionChanged に失敗しました " & vbCrLf & ex.Message)
         End Try
     End Sub
@@ -333,6 +336,7 @@ Partial Public Class H2_JyokeSentaku
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            _intComboBox_鉄筋工補正_SelectionChanged_F = 0
             MessageBox.Show("ComboBox_鉄筋工補正_SelectionChanged に失敗しました " & vbCrLf & ex.Message)
         End Try
     End Sub
