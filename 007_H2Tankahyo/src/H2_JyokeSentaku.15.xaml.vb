@@ -160,6 +160,7 @@ Partial Public Class H2_JyokeSentaku
             ' recalculation has run in "再計算" mode.
             Dim K As String = H2_SP_Yobidashi.gstrMode '変更前を保持
             H2_SP_Yobidashi.gstrMode = "再計算" '変更
+            Try
 
             ' "最終計算" is "True" only around the recalculation calls and is set back to "False"
             ' right after.
@@ -171,9 +172,11 @@ Partial Public Class H2_JyokeSentaku
                 clsViewModel.Saikensan_sub("", _strHacyusya, _lstJyoken, _lstTankahyoShiki, _lstTankahyoHyodai, _lstTankahyoMeisai, _lstTankahyoHensu, _lstKisoTanka, _lstJyokenMeisai, _IsEnableItiranSentakuGakysyu, _strJyoken, _intMaxRow_Jyoken,
                                               _dicSelectedJoken, _dicHosei, _dicShiki_Hosei_Moji, _dicAtaiKijyun, _dicAtaiTiku, _dic設定, H2_SP_Yobidashi.gdic発注者別_基準単価)
             End If
+            Finally
             _dic設定("最終計算") = "False"
 
             H2_SP_Yobidashi.gstrMode = K '戻す
+            End Try
 
             '表題
             clsViewModel.Make_MeisyoKikaku(_lstTankahyoHyodai, _lstJyokenMeisai, _lstTankahyoMeisai, _dic設定)
