@@ -258,7 +258,7 @@ Partial Public Class H2_JyokeSentaku
                                     strMsg = "見積単価"
                                     t040.m014 = ""
 
-                                    t040.m900 = skData.PrmGet(t040.m900, "直接単価入力=")
+                                    t040.m900 = skData.PrmSet(t040.m900, "直接単価入力=")
 
                                 End If
 
@@ -271,7 +271,7 @@ Partial Public Class H2_JyokeSentaku
                                     t040.m014 = str単価入力学習
                                     H2_SP_Yobidashi.gdicGakusyu(skData.PrmGet(t040.m900, "SPKijyun_Code")) = "直接単価入力=" & t040.m014
 
-                                    t040.m900 = skData.PrmGet(t040.m900, "見積単価=")
+                                    t040.m900 = skData.PrmSet(t040.m900, "見積単価=")
 
                                 End If
 
@@ -282,11 +282,13 @@ Partial Public Class H2_JyokeSentaku
 
                             ' The stored entry holds M900 as a tab-separated field. It is read,
                             ' edited and written back so the other fields are preserved.
-                            dummy = skData.PrmGet(H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString), "M900", vbTab)
+                            If t040.A001 = tmpRow Then
+                                dummy = skData.PrmGet(H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString), "M900", vbTab)
 
-                            dummy = skData.PrmSet(dummy, "spTanka=" & strMsg)
+                                dummy = skData.PrmSet(dummy, "spTanka=" & strMsg)
 
-                            H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString) = skData.PrmSet(H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString), "M900=" & dummy, vbTab)
+                                H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString) = skData.PrmSet(H2_SP_Yobidashi.gdicT040("T040_" & (int行_m040 + 1).ToString), "M900=" & dummy, vbTab)
+                            End If
                         End If
 
                     End If
