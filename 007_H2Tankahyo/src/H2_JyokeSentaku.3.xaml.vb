@@ -117,15 +117,16 @@ Partial Public Class H2_JyokeSentaku
 
                                             Dim a1 As String = Split(Split(item.Value, "[,]")(2), "_")(0)
                                             Dim a2 As String = q2.Substring(1)
+                                            Dim str_項目名 As String = If(dic対応表.ContainsKey(q2.Substring(0, 1)), Split(dic対応表(q2.Substring(0, 1)), "[,]")(0), "データなし")
 
                                             ' AndAlso binds tighter than OrElse. The label is
                                             ' added when the third field's number equals the
                                             ' code's number, or when the first field contains 入力.
                                             If (IsNumeric(a1) AndAlso IsNumeric(a2)) AndAlso CInt(a1) = CInt(a2) _
                                                         OrElse Split(item.Value, "[,]")(0).Contains("入力") Then
-                                                q2 = q2.Substring(0, 1) & point & Split(dic対応表(q2.Substring(0, 1)), "[,]")(0) & " = " & q2.Substring(1) & point & Split(item.Value, "[,]")(0)
+                                                q2 = q2.Substring(0, 1) & point & str_項目名 & " = " & q2.Substring(1) & point & Split(item.Value, "[,]")(0)
                                             Else
-                                                q2 = q2.Substring(0, 1) & point & Split(dic対応表(q2.Substring(0, 1)), "[,]")(0) & " = " & q2.Substring(1)
+                                                q2 = q2.Substring(0, 1) & point & str_項目名 & " = " & q2.Substring(1)
                                             End If
                                             Exit For
                                         End If
