@@ -269,9 +269,7 @@ Partial Public Class H2_JyokeSentaku
                             For i As Integer = 0 To strArry.Length() - 1
                                 If String.IsNullOrWhiteSpace(strArry(i)) = False Then
                                     If strArry(i).Contains("鉄筋工") AndAlso strArry(i).Contains("労務補正") Then
-                                        If i <> strArry.Length - 1 Then
-                                            lstW2_.Add(strArry(i))
-                                        End If
+                                        lstW2_.Add(strArry(i))
                                     Else
                                         lstW_.Add(strArry(i))
                                     End If
