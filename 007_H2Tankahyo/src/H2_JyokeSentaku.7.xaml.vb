@@ -100,7 +100,7 @@ Partial Public Class H2_JyokeSentaku
                         ' non-empty and not "完了") OrElse (list count is not 1 and its first
                         ' J1_name is set). Adding a term without parentheses changes which side it
                         ' belongs to.
-                        If H2_SP_Yobidashi.gstrPDF条件_Work.Length > 0 AndAlso H2_SP_Yobidashi.gstrPDF条件_Work <> "完了" OrElse (_lstJyoken.Count <> 1 AndAlso (Not String.IsNullOrWhiteSpace(_lstJyoken(0).J1_name))) Then
+                        If H2_SP_Yobidashi.gstrPDF条件_Work.Length > 0 AndAlso H2_SP_Yobidashi.gstrPDF条件_Work <> "完了" OrElse (_lstJyoken.Count > 1 AndAlso (Not String.IsNullOrWhiteSpace(_lstJyoken(0).J1_name))) Then
                             If TabControl1.Items(1).Header <> "条件無" Then ''20190409
                                 '条件設定用ボタンを押した後にもう一度「最終処理」を実施するケースを想定
                                 Dim isKanryo As Boolean = True
@@ -151,6 +151,7 @@ Partial Public Class H2_JyokeSentaku
                                                     Exit For
                                                 End If
                                                 Dim 基準構成比 As Decimal = CDec(skData.skReplace(item.value("基準構成比"), "%", ""))
+                                                isKanryo = False
                                                 ' Entries are matched in order. The search for each
                                                 ' entry starts just after the row matched for the
                                                 ' previous one, so rows must appear in the same
@@ -267,7 +268,7 @@ Partial Public Class H2_JyokeSentaku
                                             ' Lines are paired with display lines by their first
                                             ' character. The display side is narrowed first so
                                             ' half-width and full-width forms compare equal.
-                                            If line.Substring(0, 1) = Strings.StrConv(line2, VbStrConv.Narrow, 0).Substring(0, 1) Then
+                                            If Not String.IsNullOrEmpty(line2) AndAlso line.Substring(0, 1) = Strings.StrConv(line2, VbStrConv.Narrow, 0).Substring(0, 1) Then
                                                 If line2.Contains("瀝青材料の材料単価") Then
                                                     For Each objItem In _lstJyokenMeisai
                                                         If objItem.タイトル.Contains("瀝青材料種類") Then
