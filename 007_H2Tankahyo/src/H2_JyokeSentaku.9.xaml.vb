@@ -66,8 +66,8 @@ Partial Public Class H2_JyokeSentaku
                     GoTo gt_List小型車割増
                 End If
             End If
-            ' Conditions with fewer than four fields have no detail choice, so the box is hidden.
-            If Split(dgrJyoken.Items(intGyou).選択条件, "[,]").Count < 4 Then
+            ' Conditions with fewer than five fields have no detail choice, so the box is hidden.
+            If Split(dgrJyoken.Items(intGyou).選択条件, "[,]").Count < 5 Then
                 CType(sender, ComboBox).Visibility = System.Windows.Visibility.Collapsed
                 CType(sender, ComboBox).IsEditable = False  'falseにしないとCombobox内のTextboxがフォーカスを取りnullになる。
                 Exit Sub
@@ -444,7 +444,7 @@ gt_List小型車割増:
                 ' Long entries, with more than six fields, get field 5 replaced. Shorter entries
                 ' are matched on the first two characters of the title and replaced as a whole.
                 If Split(jyo.選択条件, "[,]").Count > 6 Then
-                    If myVM.CompareKisoCode(Split(jyo.選択条件, "[,]")(1), skData.PrmGet(_lstTankahyoMeisai(_intMeisaiGyo).M900, "SPKijyun_DCode")) = True Then
+                    If myVM.CompareKisoCode(Split(jyo.選択条件, "[,]")(1), skData.PrmGet(_lstTankahyoMeisai(intRow).M900, "SPKijyun_DCode")) = True Then
                         Dim strAry() = Split(jyo.選択条件, "[,]")
                         strAry(5) = strSyuturyokuzyoukenOptional ' 中項目名
                         jyo.選択条件 = Join(strAry, "[,]")
