@@ -24,8 +24,8 @@ Partial Public Class H2_JyokeSentaku
             dicT040scr.Add(item.Key, item.Value)
         Next
 
-        ' This is declared outside the row loop and never reset. Once one row sets it, every later
-        ' row that reaches the check is also skipped.
+        ' This is declared outside the row loop and reset for each row that reaches the check, so
+        ' only the row that sets it is skipped.
         Dim blnNissuMimanSpKubunExist As Boolean = False
 
         For Each item02 In dicT040scr
@@ -49,6 +49,7 @@ Partial Public Class H2_JyokeSentaku
                 'もし、追加された新規入力行にSP区分の１日未満の表記が存在する場合は、I000で母体か新規かを判定しないで領域１の値をセットする。 2022/08/03
                 If (_dic設定("１日未満補正自動設定機能使用フラグ").contains("する") = True) Then
                     Dim strT040SpKubun As String = skData.PrmGet(skData.PrmGet(strT040sonota, "M900", vbTab), "spKubun")
+                    blnNissuMimanSpKubunExist = False
                     ' Only the first １日未満補正 row is examined. Any other 選択条件 leaves the flag as it
                     ' was.
                     For Each item In _lstJyokenMeisai
