@@ -818,9 +818,9 @@ Partial Public Class KisoTanka
                 Return "__32px"
             Else
                 If _区分.Trim = "D" Or _区分.Trim = "E" Then
-                    Return _区分 & _I020.ToString & "_32px"
+                    Return _区分.Trim & _I020.ToString & "_32px"
                 Else
-                    Return _区分 & "_32px"
+                    Return _区分.Trim & "_32px"
                 End If
             End If
         End Get
