@@ -50,10 +50,14 @@ Public Class H2_SP_Data
                     ' title is already a key, Add throws and nothing is replaced.
                     copy.Add(Split(dic条件置換_タイトル(kvp.Key).Trim, "[,]")(2), kvp.Value)
                 End If
-                If dic条件置換_選択.ContainsKey(kvp.Key) Then
-                    ' Option entries are looked up by the incoming key, and that key's value in
-                    ' the copy is overwritten with field 2, trimmed.
-                    copy(kvp.Key) = Split(dic条件置換_選択(kvp.Key), "[,]")(2).Trim
+                If kvp.Value IsNot Nothing AndAlso dic条件置換_選択.ContainsKey(kvp.Value) Then
+                    ' Option entries are looked up by the incoming value, and that entry's value in
+                    ' the copy (under its renamed key, if any) is overwritten with field 2, trimmed.
+                    Dim strKey As String = kvp.Key
+                    If dic条件置換_タイトル.ContainsKey(kvp.Key) Then
+                        strKey = Split(dic条件置換_タイトル(kvp.Key).Trim, "[,]")(2)
+                    End If
+                    copy(strKey) = Split(dic条件置換_選択(kvp.Value), "[,]")(2).Trim
                 End If
             Next
 
