@@ -87,7 +87,7 @@ Partial Public Class H2_SP_HacyusyabetuData
                 str発注者別_追加データ置換 = String.Concat(str発注者別_追加データ置換, vbCrLf, str基準_発注者別_追加)
             End If
 
-            Data_発注者別(str発注者名, dic発注者別_基準単価, dicT041, dic発注者別_追加データ置換, str単価表コード, str基準_標準, str発注者別_基準単価, str発注者別_追加データ置換, dic設定)
+            If Data_発注者別(str発注者名, dic発注者別_基準単価, dicT041, dic発注者別_追加データ置換, str単価表コード, str基準_標準, str発注者別_基準単価, str発注者別_追加データ置換, dic設定) = False Then Return False
 
             Return True
         Catch ex As Exception
@@ -149,10 +149,10 @@ Partial Public Class H2_SP_HacyusyabetuData
             'dic基準単価_標準は発注者別設定がVB一部のため標準を取得する
             If String.IsNullOrWhiteSpace(str基準_標準) = False Then
                 ' Lines of text are read into "単価=..;A001=.." entries.
-                Call Data_基準単価(str基準_標準, dic基準単価_標準)
+                If Data_基準単価(str基準_標準, dic基準単価_標準) = False Then Return False
             End If
 
-            Call Data_基準単価(str基準_発注者別, dic発注者別_基準単価)
+            If Data_基準単価(str基準_発注者別, dic発注者別_基準単価) = False Then Return False
 
             If String.IsNullOrWhiteSpace(str発注者名) = False _
                 AndAlso str発注者名.Contains("EH東京都") Then
@@ -196,7 +196,7 @@ Partial Public Class H2_SP_HacyusyabetuData
             dic発注者別_基準単価 = dic基準単価_標準
 
             ' Rows are numbered from T041_1000, which matches the cleanup threshold above.
-            Call Data_追加データ置換(str基準_発注者別_追加, dicT041, dic発注者別_追加データ置換)
+            If Data_追加データ置換(str基準_発注者別_追加, dicT041, dic発注者別_追加データ置換) = False Then Return False
             Return True
         Catch ex As Exception
             MessageBox.Show("追加データ置換の書式を確認してください。⇒" & str発注者名)
@@ -223,8 +223,8 @@ Partial Public Class H2_SP_HacyusyabetuData
             Call 基準単価_標準(str基準_標準)
 
             Dim str_TuikaData As String = ""
-            ' The table code is fixed here. The Length > 4 checks in 基準単価_発注者別 need a longer code.
-            Call 基準単価_発注者別(str発注者名, str発注者別_基準単価, str_TuikaData, "B3K0")
+            ' The caller's table code is passed on for the Length > 4 checks in 基準単価_発注者別.
+            Call 基準単価_発注者別(str発注者名, str発注者別_基準単価, str_TuikaData, str単価表コード)
 
             ' With no client-specific data, the standard text is returned unchanged.
             If str発注者別_基準単価 = "" Then
@@ -485,10 +485,10 @@ Partial Public Class H2_SP_HacyusyabetuData
                     ' first-character rule applies.
                     Dim str歩掛年度 As String = Split(str, "[,]")(2).Substring(0, 1) & "0 " & Split(str, "[,]")(2)
 
-                    If dic発注者別_追加データ置換.ContainsKey(Split(str, "[,]")(0)) = False Then
+                    If dic発注者別_追加データ置換.ContainsKey(Split(str, "[,]")(0).Trim) = False Then
                         dic発注者別_追加データ置換.Add(Split(str, "[,]")(0).Trim, ";A001=" & str歩掛年度)
                     Else
-                        dic発注者別_追加データ置換(Split(str, "[,]")(0)) = ";A001=" & str歩掛年度
+                        dic発注者別_追加データ置換(Split(str, "[,]")(0).Trim) = ";A001=" & str歩掛年度
                     End If
 
                     Dim strDataT041 As String = ""
