@@ -10,7 +10,7 @@ Partial Public Class H2_SP_JyokenJIdo
             Dim Parts() As String = Split(strRec, vbTab)
             Dim str置換データ As String = ""
 
-            If Parts.Length < 5 Then
+            If Parts.Length < 8 Then
                 Return False
             End If
 
@@ -319,6 +319,7 @@ Partial Public Class H2_SP_JyokenJIdo
                         objSkY.GetHacyuJyokenValue_数値取り出し_施工P条件(str発注名規, strticks_発注)
                         objSkY.GetHacyuJyokenValue_数値取り出し_施工P条件(strCT_名規, strticks_CT)
                         If objSkY.GetHacyuJyokenValue_数値比較_sub(strticks_発注, strticks_CT) = False Then
+                            If String.IsNullOrWhiteSpace(str未対応コード) = False Then str未対応コード &= "[,]"
                             str未対応コード &= "機械規格不一致=" & skData.PrmGet(kvpCT, "CT_A001")
                         End If
                     End If
