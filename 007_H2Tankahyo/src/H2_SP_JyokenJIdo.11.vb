@@ -472,7 +472,7 @@ Partial Public Class H2_SP_JyokenJIdo
                     If String.IsNullOrWhiteSpace(str未対応コード) = False Then
                         str未対応コード = str未対応コード & "[,]"
                     End If
-                    str未対応コード = str未対応コード & "機労材区分=" & kvp.Key & ";対応コード=" & str対応コード & ";strA001=" & strA001 & ";strA004=" & strA004 & "CT_基準構成比" & str基準構成比
+                    str未対応コード = str未対応コード & "機労材区分=" & kvp.Key & ";対応コード=" & str対応コード & ";strA001=" & strA001 & ";strA004=" & strA004 & ";CT_基準構成比=" & str基準構成比
 
                     Dim ctlFm As New H2_ViewModelClass
                     ' The "基準構成比不一致" prefix keeps these keys apart from the plain base codes the
