@@ -72,7 +72,7 @@ Partial Public Class H2_SP_JyokenJIdo
                     If String.IsNullOrWhiteSpace(str未対応コード) = False Then
                         str未対応コード = str未対応コード & "[,]"
                     End If
-                    str未対応コード = str未対応コード & "機労材区分=" & pItem.Key & ";対応コード=" & str対応コード & ";strA001=" & strA001 & ";strA004=" & strA004 & "CT_基準構成比" & str基準構成比
+                    str未対応コード = str未対応コード & "機労材区分=" & pItem.Key & ";対応コード=" & str対応コード & ";strA001=" & strA001 & ";strA004=" & strA004 & ";CT_基準構成比=" & str基準構成比
                     Dim viewmodel As New H2_ViewModelClass
                     Dim strキー As String = viewmodel.コード_先頭3バイト削除(str基準コード)
                     ' Lines whose trimmed 基準コード is the same produce the same key.
