@@ -117,6 +117,10 @@ Partial Public Class H2_SP_JyokenJIdo
                                 Exit For
                             End If
                         Next
+                        If Not String.IsNullOrWhiteSpace(strResult) Then
+                            strHikitugiKey = kvp.Key
+                            Exit For
+                        End If
 
 
                     End If
@@ -235,10 +239,12 @@ Partial Public Class H2_SP_JyokenJIdo
 
 
                                 ' 単価 is written even when the master search finds nothing.
-                                ' TaniSyubetu then stays empty, so both tags below get an empty
-                                ' kind.
+                                ' TaniSyubetu then stays empty: no price tag is written, and
+                                ' spTanka is cleared so an older kind no longer overrides 単価.
                                 lstTankahyoMeisai(indexTanka的行).単価 = Tanka
-                                lstTankahyoMeisai(indexTanka的行).M900 = skData.PrmSet(lstTankahyoMeisai(indexTanka的行).M900, TaniSyubetu & "=" & Tanka.ToString)
+                                If TaniSyubetu <> "" Then
+                                    lstTankahyoMeisai(indexTanka的行).M900 = skData.PrmSet(lstTankahyoMeisai(indexTanka的行).M900, TaniSyubetu & "=" & Tanka.ToString)
+                                End If
                                 lstTankahyoMeisai(indexTanka的行).M900 = skData.PrmSet(lstTankahyoMeisai(indexTanka的行).M900, "spTanka=" & TaniSyubetu)
 
 
@@ -272,6 +278,7 @@ Partial Public Class H2_SP_JyokenJIdo
                             'キーの場合は、立米数量の依存があるため、立米数量を引き連れる読み替え判定とする
 
                             'キー名称を更新
+                            Dim prevMode As String = resultMode
                             resultMode = ""
                             Dim dict As New Dictionary(Of String, String)
                             ' Loop over a copy because entries are removed from gdict421 inside
@@ -300,6 +307,9 @@ Partial Public Class H2_SP_JyokenJIdo
                                     chikanFlag = resultMode
                                 End If
 
+                            End If
+                            If String.IsNullOrEmpty(resultMode) Then
+                                resultMode = prevMode
                             End If
                         End If
                     Next
