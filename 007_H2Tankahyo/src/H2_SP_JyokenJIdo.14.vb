@@ -149,7 +149,7 @@ Partial Public Class H2_SP_JyokenJIdo
             条件追加_sub(blnF, 12, int選択番号, rec.J12_name, rec.J12_data, rec_Old.J12_name, rec_Old.J12_data)
 
             Dim str As String = ""
-            For i As Integer = 0 To 10
+            For i As Integer = 0 To 11
                 If String.IsNullOrWhiteSpace(str) = False Then
                     str &= ","
                 End If
@@ -217,6 +217,7 @@ Partial Public Class H2_SP_JyokenJIdo
                 For i As Integer = 0 To 10
                     If Not IsNumeric(skData.skReplace(str(1), "タイトル", "")) Then
                         System.Windows.MessageBox.Show("タイトル番号が不正です⇒" & str(1))
+                        Exit For
                     End If
                     If CInt(skData.skReplace(str(1), "タイトル", "")) <> i Then Continue For
 
