@@ -40,34 +40,34 @@ Partial Public Class H2_SP_JyokenJIdo
 
                             Case StrConv("タイトル1", VbStrConv.Wide).ToLower, "１"
 
-                                条件追加_sub2(1, strtki, JyokenClass1.J1_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J1
+                                If Not 条件追加_sub2(1, strtki, JyokenClass1.J1_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J1
                             Case StrConv("タイトル2", VbStrConv.Wide).ToLower, "２"
 
-                                条件追加_sub2(2, strtki, JyokenClass1.J2_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J2
+                                If Not 条件追加_sub2(2, strtki, JyokenClass1.J2_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J2
                             Case StrConv("タイトル3", VbStrConv.Wide).ToLower, "３"
 
-                                条件追加_sub2(3, strtki, JyokenClass1.J3_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J3
+                                If Not 条件追加_sub2(3, strtki, JyokenClass1.J3_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J3
                             Case StrConv("タイトル4", VbStrConv.Wide).ToLower, "４"
 
-                                条件追加_sub2(4, strtki, JyokenClass1.J4_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J4
+                                If Not 条件追加_sub2(4, strtki, JyokenClass1.J4_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J4
                             Case StrConv("タイトル5", VbStrConv.Wide).ToLower, "５"
 
-                                条件追加_sub2(5, strtki, JyokenClass1.J5_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J5
+                                If Not 条件追加_sub2(5, strtki, JyokenClass1.J5_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J5
                             Case StrConv("タイトル6", VbStrConv.Wide).ToLower, "６"
 
-                                条件追加_sub2(6, strtki, JyokenClass1.J6_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J6
+                                If Not 条件追加_sub2(6, strtki, JyokenClass1.J6_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J6
                             Case StrConv("タイトル7", VbStrConv.Wide).ToLower, "７"
 
-                                条件追加_sub2(7, strtki, JyokenClass1.J7_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J7
+                                If Not 条件追加_sub2(7, strtki, JyokenClass1.J7_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J7
                             Case StrConv("タイトル8", VbStrConv.Wide).ToLower, "８"
 
-                                条件追加_sub2(8, strtki, JyokenClass1.J8_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J8
+                                If Not 条件追加_sub2(8, strtki, JyokenClass1.J8_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J8
                             Case StrConv("タイトル9", VbStrConv.Wide).ToLower, "９"
 
-                                条件追加_sub2(9, strtki, JyokenClass1.J9_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J9
+                                If Not 条件追加_sub2(9, strtki, JyokenClass1.J9_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J9
                             Case StrConv("タイトル10", VbStrConv.Wide).ToLower, "１０"
 
-                                条件追加_sub2(10, strtki, JyokenClass1.J10_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) 'J10
+                                If Not 条件追加_sub2(10, strtki, JyokenClass1.J10_data, strKey.Value, lstJyokenClass, lstJyokenClass_ワーク, JyokenClass2, strHacyusya) Then Return False 'J10
                             Case Else
                                 System.Windows.MessageBox.Show("タイトル番号が不正です⇒" & strtki(0))
                         End Select
