@@ -52,7 +52,7 @@ Partial Public Class H2_SP_JyokenJIdo
 
             ' Rewrites the PDF wording to the wording of the first combo entry, so that later
             ' matching against lstCombo can find it.
-            If lstCombo.Count > 0 AndAlso lstCombo(0).Disp.Contains("1層当り平均仕上り厚") AndAlso GetStr.Contains("仕上厚") AndAlso Not GetStr.Contains("１層当り") Then
+            If lstCombo.Count > 0 AndAlso lstCombo(0).Disp.Contains("1層当り平均仕上り厚") AndAlso GetStr.Contains("仕上厚") AndAlso Not GetStr.Contains("１層当り") AndAlso Not GetStr.Contains("1層当り") Then
                 GetStr = skData.skReplace(GetStr, "仕上厚", "1層当り平均仕上り厚")
             End If
 
@@ -117,7 +117,7 @@ Partial Public Class H2_SP_JyokenJIdo
 
                             ' The second PDF line is tried only when a DID choice exists and the
                             ' value from the first line does not already name it.
-                            If Not String.IsNullOrWhiteSpace(DID) AndAlso Not GetStr.Contains("DID区間" & DID) Then
+                            If Not String.IsNullOrWhiteSpace(DID) AndAlso strPDF条件リスト.Length > 1 AndAlso Not GetStr.Contains("DID区間" & DID) Then
                                 strPDF対象条件2nd = strPDF条件リスト(1)
                                 If Not String.IsNullOrWhiteSpace(strPDF対象条件2nd) AndAlso strPDF対象条件2nd.Contains("DID区間" & DID) Then
 
