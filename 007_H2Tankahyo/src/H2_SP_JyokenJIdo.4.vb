@@ -346,7 +346,7 @@ Partial Public Class H2_SP_JyokenJIdo
                                     '2021/02/24　単価表[改行]が追加(A)　START
                                     If str発注書条件 IsNot Nothing AndAlso str発注書条件.Contains("材料") AndAlso Not str発注書条件.Contains("材料(") AndAlso Not str発注書条件.Contains("材料（") Then
                                         '2021/02/24　単価表[改行]が追加(A)　END
-                                        strTarget発注書条件 = objKensaku.get発注書_条件リスト(str発注者_条件, str発注書条件, str規格, "", H2_SP_Yobidashi.gdic設定, str検索語)
+                                        strTarget発注書条件 = objKensaku.get発注書_条件リスト(str発注者_条件, str発注書条件, SentakuJyokenTitle, "", H2_SP_Yobidashi.gdic設定, str検索語)
                                         If Not String.IsNullOrWhiteSpace(strTarget発注書条件) Then
                                             strResGenbaJyoken = strTarget発注書条件
                                             lstPDF条件.RemoveAt(i)
@@ -506,7 +506,7 @@ Partial Public Class H2_SP_JyokenJIdo
                                                 ' the value. Example: "なし ABC" becomes "ABC". A
                                                 ' value with no inner space leaves the earlier
                                                 ' lookup result unchanged.
-                                                strResGenbaJyoken = strTarget発注書条件.Substring(2).Trim
+                                                strResGenbaJyoken = strTarget発注書条件.Trim.Substring(2).Trim
                                             End If
                                         End If
                                         lstPDF条件.RemoveAt(i)
