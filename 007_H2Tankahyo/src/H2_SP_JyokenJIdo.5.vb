@@ -77,7 +77,7 @@ Partial Public Class H2_SP_JyokenJIdo
                                                         ' and the scan goes on.
                                                         If SentakuJyokenTitle.Contains("小型車") AndAlso strMeisyou_kikaku.Contains("4t") AndAlso
                                                             strMeisyou_kikaku.Contains("小型車") AndAlso strMeisyou_kikaku.Contains("割増") Then
-                                                            Select Case SentakuJyokenTitle
+                                                            Select Case StrConv(SentakuJyokenTitle, VbStrConv.Wide, 0)
                                                                 Case "アスファルト小型車割増"
                                                                     ' A matching row whose surcharge rate is missing,
                                                                     ' non-numeric or not above zero returns an empty
@@ -95,7 +95,7 @@ Partial Public Class H2_SP_JyokenJIdo
                                                                     End If
                                                             End Select
                                                         ElseIf SentakuJyokenTitle.Contains("夜間") AndAlso strMeisyou_kikaku.Contains("夜間割") Then
-                                                            Select Case SentakuJyokenTitle
+                                                            Select Case StrConv(SentakuJyokenTitle, VbStrConv.Wide, 0)
                                                                 Case "アスファルト夜間割増"
                                                                     If (IsNumeric(CalcManager.ValueGet(gdicHosei, "ｱｽﾌｧﾙﾄ夜間割増", "")) AndAlso CDec(CalcManager.ValueGet(gdicHosei, "ｱｽﾌｧﾙﾄ夜間割増", "")) > 0) Then
                                                                         Return "あり"
