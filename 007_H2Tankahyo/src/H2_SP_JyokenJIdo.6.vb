@@ -405,9 +405,9 @@ Partial Public Class H2_SP_JyokenJIdo
             ElseIf lstCombo.Count > 1 AndAlso lstCombo(0).Name.StartsWith("実数入力") Then
                 Dim keisan As New H2_SP_Keisan
                 Dim bln As Boolean = False
-                ' These hold the range shown in the message. The 下限 starts at 1 and the 上限 at
-                ' 0, so only a 下限 below 1 or a 上限 above 0 replaces the empty text.
-                Dim MinScalePara As Decimal = 1
+                ' These hold the range shown in the message. The 下限 starts at the largest Decimal
+                ' and the 上限 at 0, so any 下限 or a 上限 above 0 replaces the empty text.
+                Dim MinScalePara As Decimal = Decimal.MaxValue
                 Dim MinScaleValue As String = ""
                 Dim MaxScalePara As Decimal = 0
                 Dim MaxScaleValue As String = ""
@@ -449,6 +449,8 @@ Partial Public Class H2_SP_JyokenJIdo
                             If Strings.Split(str実数入力部, ")").Count > 1 Then
                                 str実数入力部 = Strings.Split(str実数入力部, ")")(0) & ")"
                             End If
+                        Else
+                            str実数入力部 = ""
                         End If
 
                         lstJyokenMeisai.Item(intGyo_Jyoken).選択条件 = skData.skReplace(Strings.Split(Strings.Split(lstCombo(ii).Name, "[,]")(0), "[_]")(0),
