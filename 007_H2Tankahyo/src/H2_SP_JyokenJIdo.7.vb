@@ -330,11 +330,12 @@ Partial Public Class H2_SP_JyokenJIdo
             ' Retries once with the two words swapped when the first comparison fails. For
             ' example, "A  B" collapses to "A B" and is retried as "B A".
             If Split(tempStr, " ").Count = 2 Then
+                Dim orgDisp = rec.Disp
                 rec.Disp = Split(tempStr, " ")(1) & " " & Split(tempStr, " ")(0)
 
                 strJyokenti = 文字列比較による判定_sub(rec, Kubun, SentakuJyokenTitle, str発注者条件値, str発注者_条件, strJyokenti, lst)
-                ' rec.Disp is set back to the collapsed text, not to the text it had on entry.
-                rec.Disp = tempStr
+                ' rec.Disp is set back to the text it had on entry.
+                rec.Disp = orgDisp
             End If
         End If
 
