@@ -126,7 +126,7 @@ Partial Public Class H2_SP_JyokenJIdo
 
 
             If strName.Length > 3 AndAlso SentakuJyokenTitle.Contains("施工内容") OrElse
-                SentakuJyokenTitle.Contains("施工規模") Then
+                strName.Length > 1 AndAlso SentakuJyokenTitle.Contains("施工規模") Then
 
                 ' A bare trailing 上 or 下 becomes 以上 or 以下, e.g. "１０ｍ３上" → "１０ｍ３以上". A name already
                 ' ending in 以上 is left alone.
@@ -345,15 +345,17 @@ Partial Public Class H2_SP_JyokenJIdo
             Dim bln選択条件重複 As Boolean = False
             For Each lc In lstCombo
                 Dim strJyoken = ""
+                Dim strJyokenAll = ""
                 ' "name" is matched ignoring case, and any other mode reads Disp. The cache key,
                 ' however, uses strMode exactly as passed.
                 If StrConv(strMode, vbLowerCase) = "name" Then
-                    strJyoken = Split(lc.Name, "[:]")(0)
+                    strJyokenAll = lc.Name
                 Else
-                    strJyoken = Split(lc.Disp, "[:]")(0)
+                    strJyokenAll = lc.Disp
                 End If
+                strJyoken = Split(strJyokenAll, "[:]")(0)
 
-                For Each j In Split(strJyoken, "[:]")
+                For Each j In Split(strJyokenAll, "[:]")
                     ' A per-authority value stored in the option under str発注者_条件 takes precedence
                     ' over its displayed text.
                     If String.IsNullOrWhiteSpace(skData.PrmGet(j, str発注者_条件)) = False Then
@@ -379,7 +381,7 @@ Partial Public Class H2_SP_JyokenJIdo
             Next
             If bln選択条件重複 = False Then
                 str選択値 = str置換後選択条件
-                lstCombo(0).Biko = skData.PrmSet(lstCombo(0).Biko, "条件比較専用のキーワード置換チェック_" & strMode & " = False")
+                If lstCombo.Count > 0 Then lstCombo(0).Biko = skData.PrmSet(lstCombo(0).Biko, "条件比較専用のキーワード置換チェック_" & strMode & " = False")
             Else
                 lstCombo(0).Biko = skData.PrmSet(lstCombo(0).Biko, "条件比較専用のキーワード置換チェック_" & strMode & " = True")
             End If
