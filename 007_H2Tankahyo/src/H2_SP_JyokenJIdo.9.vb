@@ -13,7 +13,7 @@ Partial Public Class H2_SP_JyokenJIdo
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
-            Return False
+            Return ""
         End Try
     End Function
 
@@ -108,12 +108,13 @@ Partial Public Class H2_SP_JyokenJIdo
             Dim strSplit照合リスト() As String = Split(strTmp, "；")
             Dim str発注者_名称_規格 = GetHacyuJyokenValue_MojiSeiri_名称_規格(str発注者_名称 & vbTab & str発注者_規格)
             ' Only the first keyword missing from the client's text is acted on; the loop
-            ' exits either way. The result is "置換なし" in both cases, "エラー" when no standard row
+            ' exits either way. The result is the replacement code when one is found, otherwise
+            ' "置換なし", "エラー" when no standard row
             ' matched, and "" on an exception.
             For Each strSplit照合キーワード In strSplit照合リスト
                 If str発注者_名称_規格.Contains(strSplit照合キーワード) = False Then
                     If Trim(GetChikanKoho_Code(str発注者_名称_規格, dic置換用リスト)) <> "" Then
-                        Exit For
+                        Return GetChikanKoho_Code(str発注者_名称_規格, dic置換用リスト)
                     Else
                         System.Windows.MessageBox.Show("基準の規格以外の明細が計上されていますが、自動で置き換えることができませんでした。" & vbNewLine &
                                                         "お手数ですが、「置換ボタン」をクリックして、手動で明細の置き換えを行ってください。" & vbNewLine &
@@ -418,6 +419,7 @@ Partial Public Class H2_SP_JyokenJIdo
                 For Each str区分 As String In Split("【機械】,【労務】,【材料】,【市場】", ",")
 
                     For Each measai In dicP明細一覧_copy
+                        If TypeOf measai.Value IsNot Dictionary(Of String, Object) Then Continue For
                         If measai.Value.containskey("名称") = True AndAlso str区分.Trim = measai.Value("名称").trim Then
                             Select Case measai.Value("名称").Trim
                                 Case "【機械】"
