@@ -125,9 +125,9 @@ Partial Public Class H2_SP_JyokenJIdo
                     strPDF条件 = strPDF条件.Substring(0, strPDF条件.IndexOf("河川･道路-")).Trim
                 End If
                 ' This removes a dangling " )" left after the truncation above.
-                If strPDF条件.Length > 2 AndAlso
+                If strPDF条件.Trim.Length > 2 AndAlso
                     strPDF条件.Trim.Substring(strPDF条件.Trim.Length - 2, 2) = " )" Then
-                    strPDF条件 = strPDF条件.Substring(0, strPDF条件.Length - 2)
+                    strPDF条件 = strPDF条件.TrimEnd.Substring(0, strPDF条件.TrimEnd.Length - 2)
                 End If
 
                 ' Commas inside numbers are removed before the remaining commas become spaces, so
