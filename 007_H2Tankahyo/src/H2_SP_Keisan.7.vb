@@ -64,6 +64,7 @@ Partial Public Class H2_SP_Keisan
                     If obj.Count = 0 Then
                         'コードの存在チェックでエラーにしているので、エラーだよ
                         MessageBox.Show("基礎単価の取得に失敗しました。getkisotanka⇒" & code)
+                        Continue For
                     End If
                 End If
 
