@@ -85,7 +85,7 @@ Partial Public Class H2_SP_Keisan
                         Dim str As String() = Split(strJyouken, "_")
 
                         If str.Count < 4 OrElse Not IsNumeric(str(2)) Then
-                            MessageBox.Show("実数基準値が不正です⇒" & str(2))
+                            MessageBox.Show("実数基準値が不正です⇒" & If(str.Count > 2, str(2), strJyouken))
                         Else
 
                             ' For example, "(実数入力_A_5_1)" splits into {実数入力, A, 5, 1}, so the key
