@@ -85,10 +85,11 @@ Public Class H2_SP_KisoItiran
             End If
         Next
         Dim bln2nd As Boolean = False
+        Dim oSelectedKisoTanka As KisoTanka = Nothing
         For Each oKisoTanka In _lstKisoTanka
-            ' Every match overwrites SelectedItem, so the last matching row ends up selected.
+            ' Every match overwrites the row to select, so the last matching row ends up selected.
             If oKisoTanka.名称.Contains("[基準]") Or oKisoTanka.名称.Contains("★") Or oKisoTanka.名称.Contains(vbTab) Then
-                dgrKisoItiran.SelectedItem = oKisoTanka
+                oSelectedKisoTanka = oKisoTanka
                 bln2nd = True
             End If
         Next
@@ -114,6 +115,9 @@ Public Class H2_SP_KisoItiran
         ' Clearing the source first makes the grid drop its old rows before the new list is bound.
         Me.dgrKisoItiran.ItemsSource = ""
         Me.dgrKisoItiran.ItemsSource = lstKisoTanka2
+        If oSelectedKisoTanka IsNot Nothing Then
+            dgrKisoItiran.SelectedItem = oSelectedKisoTanka
+        End If
 
     End Sub
 
@@ -218,9 +222,9 @@ Public Class H2_SP_KisoItiran
         Next
 
         For Each kv As KeyValuePair(Of String, String) In dicTmp
-            ' Keys are matched by prefix only, so any key that starts with this list name is
+            ' Keys are matched by prefix, so any key that starts with this list name and "_" is
             ' removed.
-            If Mid(kv.Key, 1, Len(_strItiranMei)) = _strItiranMei Then
+            If Mid(kv.Key, 1, Len(_strItiranMei) + 1) = _strItiranMei & "_" Then
                 H2_SP_Yobidashi.gdicSelecteditiran.Remove(kv.Key)
             End If
         Next
