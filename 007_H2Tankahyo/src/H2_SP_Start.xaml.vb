@@ -34,6 +34,8 @@ Partial Public Class H2_SP_Start
             ' WorkingSet64 is in bytes while the counter reports kilobytes, so the two figures use
             ' different units.
             MessageBox.Show("使用：" & p.WorkingSet64 & "  空き：" & pc.NextValue(), "施行P:" & i)
+            pc.Dispose()
+            p.Dispose()
         Next
 
         Dim strCE As String = "終了" & DateTime.Now.ToString("yyyy/MM/dd/ HH:mm:ss:fff")
