@@ -166,7 +166,7 @@ Partial Public Class H2_SP_Yobidashi
                         End If
                     ElseIf key1 = LCase("jyoukensentaku") Then
                         If Not IsNumeric(list1.Value) Then
-                            gintjyoukensentaku = 0
+                            gintjyoukensentaku = 2
                         Else
                             gintjyoukensentaku = list1.Value
                         End If
@@ -258,7 +258,7 @@ Partial Public Class H2_SP_Yobidashi
                         ' makes the whole value both key and value.
                         If Split(list1.Value, vbTab)(0).Length > 0 Then
                             sguid = skReplace(Split(list1.Value, vbTab)(0), "T055", "T421")
-                            skey = list1.Value.Substring(list1.Value.indexof(sguid) + sguid.Length + 1)
+                            skey = If(CStr(list1.Value).IndexOf(vbTab) >= 0, CStr(list1.Value).Substring(CStr(list1.Value).IndexOf(vbTab) + 1), "")
                         Else
                             sguid = list1.Value
                             skey = list1.Value
