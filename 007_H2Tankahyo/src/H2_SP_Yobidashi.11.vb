@@ -87,17 +87,18 @@ Partial Public Class H2_SP_Yobidashi
                 strValue = strValue.Replace(" ", "").Replace("　", "")
                 strTaisyo = strTaisyo.Replace(" ", "").Replace("　", "")
                 ' "#" becomes digits with optional comma-grouped thousands and an optional decimal
-                ' part. The rest of the template is used as a regular expression as it stands.
-                Dim regValue As String = strTaisyo.Replace("#", "\d+(,\d{3})*(\.\d*)?")
+                ' part. An asterisk matches any text and the rest of the template is matched literally.
+                Dim posSharp As Integer = strTaisyo.IndexOf("#")
+                Dim regValue As String = ToSutiPattern(strTaisyo.Substring(0, posSharp)) & "(?<suti>\d+(,\d{3})*(\.\d*)?)" & ToSutiPattern(strTaisyo.Substring(posSharp + 1))
 
                 Dim m As Match = Regex.Match(strValue, regValue)
                 If m.Success Then
                     strAns = m.Value
-                    Dim pos1 As Integer = strTaisyo.IndexOf("#")
-                    ' pos1 and pos2 count the template characters before and after "#", and the
-                    ' same counts are cut from the match. Example: template "L=#m" and value "L =
+                    Dim pos1 As Integer = m.Groups("suti").Index - m.Index
+                    ' pos1 and pos2 count the matched characters before and after the first "#", and
+                    ' are cut from the match. Example: template "L=#m" and value "L =
                     ' 1,200.5m" give match "L=1,200.5m", pos1 2, pos2 1, result "1,200.5".
-                    Dim pos2 As Integer = strTaisyo.Length - pos1 - 1
+                    Dim pos2 As Integer = (m.Index + m.Length) - (m.Groups("suti").Index + m.Groups("suti").Length)
 
                     If pos1 > 0 Then
                         strAns = strAns.Substring(pos1)
@@ -117,6 +118,10 @@ Partial Public Class H2_SP_Yobidashi
             strAns = String.Empty
         End Try
         Return strAns
+    End Function
+
+    Private Function ToSutiPattern(ByVal strPart As String) As String
+        Return Regex.Escape(strPart).Replace("\*", ".*?").Replace("＊", ".*?").Replace("\#", "\d+(,\d{3})*(\.\d*)?")
     End Function
 
 
