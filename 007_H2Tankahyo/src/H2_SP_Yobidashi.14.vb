@@ -282,7 +282,8 @@ Partial Public Class H2_SP_Yobidashi
                         strPDF条件_Work_new += strPDF条件_Work改行
                     Next
                     gstrPDF条件_Work = strPDF条件_Work_new '<2020年4月16日>
-                    gstrPDF条件_Work += "[改行]Z 排ガス対策]  [イコール]  1 " & strJyoukenti黄色
+                    If Not String.IsNullOrWhiteSpace(gstrPDF条件_Work) Then gstrPDF条件_Work += "[改行]"
+                    gstrPDF条件_Work += "Z 排ガス対策]  [イコール]  1 " & strJyoukenti黄色
                     dicNet.Clear()
                     dicNet.Add("PDF条件_work", gstrPDF条件_Work)
                     dicNet.Add("条件番号", intGyo_Jyoken)
