@@ -162,7 +162,7 @@ Partial Public Class H2_SP_Yobidashi
                 ' The owner-specific key is preferred, with the generic key as the fallback.
                 Dim str発注者キー As String = skData.PrmGet(strM900, "明細有による条件判定_" & str条件_発注者)
                 If String.IsNullOrWhiteSpace(str発注者キー) Then str発注者キー = skData.PrmGet(strM900, "明細有による条件判定")
-                Dim str発注者無キー As String = skData.PrmGet(strM900, "明細有による条件判定_" & str条件_発注者)
+                Dim str発注者無キー As String = skData.PrmGet(strM900, "明細無による条件判定_" & str条件_発注者)
                 If String.IsNullOrWhiteSpace(str発注者無キー) Then str発注者無キー = skData.PrmGet(strM900, "明細無による条件判定")
 
                 If Not String.IsNullOrWhiteSpace(str発注者無キー) Then
