@@ -283,10 +283,12 @@ Partial Public Class H2_SP_Yobidashi
 
                     Dim str文 As String = ViewModel_Kensaku.MojiSeiri_Itigenka(str)
                     Dim int一致 As Integer = 0
+                    Dim item一致 As ListClass = Nothing
                     For Each item As ListClass In lst
                         Dim strWord = ViewModel_Kensaku.MojiSeiri_Itigenka(item.Disp, 4)
                         If strWord.Contains(str文) Then
                             int一致 += 1
+                            item一致 = item
                         End If
                     Next
 
@@ -296,7 +298,7 @@ Partial Public Class H2_SP_Yobidashi
                                 dicNet.Clear()
                                 dicNet.Add("PDF条件_work", gstrPDF条件_Work)
                                 dicNet.Add("条件番号", intGyo_Jyoken)
-                                dicNet.Add("strJyokenti", getLstオリジナル名称(lst(0)))
+                                dicNet.Add("strJyokenti", getLstオリジナル名称(item一致))
                                 gstr自動確定ログ &= vbTab & "⑩特定キーワードによる判定 -[,]成功"
                                 Return "完了"
                             End If
