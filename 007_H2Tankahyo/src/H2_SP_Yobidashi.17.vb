@@ -186,12 +186,12 @@ Partial Public Class H2_SP_Yobidashi
 
 
                                 If str単価表.Contains(判定1) AndAlso str文字列1.Contains(判定2) Then
-                                    str登録単価L002 = "L002=" & strL002 & ";単価表明細コード=" & str単価表コード & ";登録単価単価コード=" & strコード
+                                    Dim str候補 As String = "L002=" & strL002 & ";単価表明細コード=" & str単価表コード & ";登録単価単価コード=" & strコード
 
                                     If Not String.IsNullOrWhiteSpace(str一覧条件名) Then
 
                                         If Not str一覧条件名.Contains(判定3) Then
-                                            str登録単価L002 = ""
+                                            str候補 = ""
                                         Else
                                             'スルー
                                         End If
@@ -202,11 +202,12 @@ Partial Public Class H2_SP_Yobidashi
                                         ' whose part 3 is 土, AS or 桝 are rejected. Contains is
                                         ' a substring test against "土|AS|桝".
                                         If "土|AS|桝".Contains(判定3) Then
-                                            str登録単価L002 = ""
+                                            str候補 = ""
                                         End If
                                     End If
 
-                                    If Not String.IsNullOrWhiteSpace(str登録単価L002) Then
+                                    If Not String.IsNullOrWhiteSpace(str候補) Then
+                                        str登録単価L002 = str候補
                                         hit件数 += 1
                                         Exit For
                                     End If
@@ -251,8 +252,7 @@ Partial Public Class H2_SP_Yobidashi
             Return strK_替
 
         Catch ex As Exception
-            ' On any exception the Boolean False is converted to the string "False" and
-            ' returned, so callers see that text rather than an empty result.
+            ' On any exception an empty string is returned, the same as a failed match.
             myEventlog.WriteEntry(
                 ex.Message,
                 EventLogEntryType.Warning,
@@ -260,7 +260,7 @@ Partial Public Class H2_SP_Yobidashi
                 Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             '障害 
-            Return False
+            Return String.Empty
         End Try
     End Function
 
@@ -520,8 +520,15 @@ Partial Public Class H2_SP_Yobidashi
                 dicNet.Add("result", str結果)
             End If
         Catch ex As Exception
-            ' The exception is swallowed. "result" keeps whatever it held before, and False is
+            ' The exception is logged, "result" is set to the empty string, and False is
             ' returned.
+            myEventlog.WriteEntry(
+                ex.Message,
+                EventLogEntryType.Warning,
+                1,
+                Nothing, Nothing, Nothing)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            If dicNet IsNot Nothing Then dicNet("result") = String.Empty
             blnResult = False
             'ハンドル
         Finally
