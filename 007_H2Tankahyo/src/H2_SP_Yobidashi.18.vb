@@ -66,11 +66,10 @@ Partial Public Class H2_SP_Yobidashi
                         str_参考見積 = vmk.GetHacyuJyokenValue_MojiSeiri(str_参考見積)
                         str_比較対象 = vmk.GetHacyuJyokenValue_MojiSeiri(str_比較対象)
 
-                        ' A code match needs a non-blank document code. It counts as the first hit
+                        ' A code match needs a non-blank document code. It counts as a hit
                         ' without running the string comparison.
                         If Not String.IsNullOrWhiteSpace(strコード) AndAlso str_listコード = strコード Then
-                            strlist名 = strlist行
-                            cnt = 1
+                            str一致判定結果 = strlist行
                         Else
                             Dim lstc As New ListClass
                             lstc.Disp = str_比較対象
@@ -301,10 +300,11 @@ Partial Public Class H2_SP_Yobidashi
                 str発注図書_判定文字列 = StrConv(StrConv(str発注図書_判定文字列, VbStrConv.Wide), VbStrConv.Uppercase)
 
                 ' Accepts a substring match on the master name, or an exact master name together
-                ' with a document substring match, or an exact document match.
+                ' with a document substring match, or an exact document match (with an exact master
+                ' name when the master half is also marked).
                 If (Not blnマスタ完全一致フラグ AndAlso strマスタ条件名.Contains(strマスタ条件名_判定文字列)) OrElse
                         (blnマスタ完全一致フラグ AndAlso strマスタ条件名 = strマスタ条件名_判定文字列 AndAlso Not blnPdf完全一致フラグ AndAlso str発注図書.Contains(str発注図書_判定文字列)) OrElse
-                        (blnマスタ完全一致フラグ AndAlso str発注図書 = str発注図書_判定文字列) Then
+                        (blnPdf完全一致フラグ AndAlso (Not blnマスタ完全一致フラグ OrElse strマスタ条件名 = strマスタ条件名_判定文字列) AndAlso str発注図書 = str発注図書_判定文字列) Then
                     blnF_1 = True
                     Dim int一致カウント As Integer = 0
                     ' If more than one condition title in the full tab-separated title list
@@ -326,6 +326,7 @@ Partial Public Class H2_SP_Yobidashi
                     If int一致カウント > 1 Then
                         str発注者条件 = ""
                         str数値入力値 = ""
+                        blnF_1 = False
                         Return True
                     End If
                     int一致カウント = 0
@@ -357,6 +358,7 @@ Partial Public Class H2_SP_Yobidashi
                     If int一致カウント > 1 Then
                         str発注者条件 = ""
                         str数値入力値 = ""
+                        blnF_1 = False
                         Return True
                     End If
                     ' Only the first matching keyword is considered.
