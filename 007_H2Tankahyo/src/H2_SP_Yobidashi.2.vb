@@ -205,12 +205,12 @@ Partial Public Class H2_SP_Yobidashi
             ' text before the first underscore becomes gstrMode.
             If skData.PrmGet(gstrMode, "mode") <> "" Then
 
-                gstrMode = Strings.Split(skData.PrmGet(gstrMode, "mode"), "_")(0)
                 If skData.PrmGet(gstrMode, "mode").Contains("_") Then
                     gstrMode_sub = Strings.Split(skData.PrmGet(gstrMode, "mode"), "_")(1)
                 Else
                     gstrMode_sub = ""
                 End If
+                gstrMode = Strings.Split(skData.PrmGet(gstrMode, "mode"), "_")(0)
             Else
                 ' This is true when gstrMode contains "mode" or is blank. In that case a test
                 ' mode from getTestMode replaces it, and intFlg = 1 later forces gstr支給品費設定 to
