@@ -113,9 +113,13 @@ Partial Public Class H2_SP_Yobidashi
                         ' the code changes, the finished group is stored. A code that shows up
                         ' again after another code is reported as a duplicate.
                         If wkジョイントコード <> retArgs(0).Trim Then
-                            If dic_WorkListCode.ContainsKey(retArgs(0)) = False Then
+                            If dic_WorkListCode.ContainsKey(retArgs(0).Trim) = False Then
                                 dic_WorkListCode.Add(wkジョイントコード, wk書込)
                                 wkジョイントコード = retArgs(0).Trim
+
+                                ' Fields 1 to 5 are trimmed and joined with "[,]". Entries within one
+                                ' group are separated by tabs, for example "SP1[,]A_x[,]1[,]u[,]c".
+                                wk書込 = retArgs(1).Trim & "[,]" & retArgs(2).Trim & "[,]" & retArgs(3).Trim & "[,]" & retArgs(4).Trim & "[,]" & retArgs(5).Trim
                             Else
 
                                 If Not String.IsNullOrWhiteSpace(W_iKEY) Then
@@ -123,10 +127,6 @@ Partial Public Class H2_SP_Yobidashi
                                 End If
                                 W_iKEY &= "システムコードが重複しています。->" & retArgs(0).Trim
                             End If
-
-                            ' Fields 1 to 5 are trimmed and joined with "[,]". Entries within one
-                            ' group are separated by tabs, for example "SP1[,]A_x[,]1[,]u[,]c".
-                            wk書込 = retArgs(1).Trim & "[,]" & retArgs(2).Trim & "[,]" & retArgs(3).Trim & "[,]" & retArgs(4).Trim & "[,]" & retArgs(5).Trim
                         Else
                             If Not String.IsNullOrWhiteSpace(wk書込) Then
                                 wk書込 &= vbTab
