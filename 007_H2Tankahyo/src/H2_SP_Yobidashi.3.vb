@@ -97,8 +97,10 @@ Partial Public Class H2_SP_Yobidashi
 
                 '仕訳変換したデータを使用して自動抽出情報振分を実行
                 If cls積上.発注図書明細との比較_積上(dic歩掛数量, dicPdf明細一覧, str未確定内容, str未確定チェック結果, dicKeys) = False Then
-                    Dim dicパラメータセンタ設定 As Dictionary(Of String, Object) =
-                        CType(dicKeys("dicパラメータセンタ設定"), Dictionary(Of String, Object))
+                    Dim dicパラメータセンタ設定 As New Dictionary(Of String, Object)
+                    If dicKeys.ContainsKey("dicパラメータセンタ設定") Then
+                        dicパラメータセンタ設定 = CType(dicKeys("dicパラメータセンタ設定"), Dictionary(Of String, Object))
+                    End If
                     Dim str条件設定チェックフラグ As String = dic.valueGet2(dicパラメータセンタ設定, "自動計上設定[,]条件設定チェックフラグ", "").Trim
                     Dim blnMsg表示 As Boolean = False
                     ' Any one of these three conditions is enough to report チェック結果 False along
