@@ -217,9 +217,9 @@ Partial Public Class H2_SP_Yobidashi
 
                 str改訂履歴施工Ｐ = skData.KeywordHenkanToKey(str改訂履歴施工Ｐ)
             Else
-                ' When dicNet has no 改訂履歴施工Ｐ, this fixed text is parsed instead. It goes through
+                ' When dicNet has no 改訂履歴施工Ｐ, the history starts empty. It goes through
                 ' the same KeywordHenkanToKey step as the dicNet value.
-                str改訂履歴施工Ｐ = "改訂年度[イコール]5/14/2018 12:00:00 AM[セミコロン]改訂区分[イコール]改訂[セミコロン]改訂内容_社内[イコール]ふぁえｒ[セミコロン]改訂内容_社外[イコール]ff[セミコロン]担当者[イコール][セミコロン]資料名[イコール][セミコロン]資料頁[イコール][改行][改行][改行]改訂年度[改行]改訂年度[改行]改訂年度[イコール]5/15/2018 12:00:00 AM[セミコロン]改訂区分[イコール]新規[セミコロン]改訂内容_社内[イコール]kyuiouy[セミコロン]改訂内容_社外[イコール]uioyuioyu[セミコロン]担当者[イコール][セミコロン]資料名[イコール][セミコロン]資料頁[イコール][改行]"
+                str改訂履歴施工Ｐ = ""
                 str改訂履歴施工Ｐ = skData.KeywordHenkanToKey(str改訂履歴施工Ｐ)
 
             End If
