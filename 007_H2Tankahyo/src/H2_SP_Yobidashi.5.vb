@@ -37,6 +37,7 @@ Partial Public Class H2_SP_Yobidashi
         ' Nothing is False for a Boolean, so the function returns True only if every step
         ' completes without an exception.
         Renkei_実行 = Nothing
+        Dim dlg As H2_JyokeSentaku = Nothing
         Try
             ''' 2024/03/21
             Const 直近年月 As Date = #4/1/2017#
@@ -56,7 +57,7 @@ Partial Public Class H2_SP_Yobidashi
             ' Recalculation rebuilds the unit-price table through vm.再計算 without showing the
             ' dialog.
             If gstrMode <> "再計算" Then
-                Dim dlg = New H2_JyokeSentaku
+                dlg = New H2_JyokeSentaku
                 If dlg Is Nothing Then dlg = New H2_JyokeSentaku
                 Trace.WriteLine(Date.Now.ToString("2-1 yyyy/MM/dd/ HH:mm:ss:fff"))
 
@@ -393,6 +394,7 @@ Partial Public Class H2_SP_Yobidashi
             ' Recalculation passes the exception on to the caller. Otherwise the error is written
             ' to the event log and the file log, shown in a message box, and the function returns
             ' False.
+            If dlg IsNot Nothing Then dlg.Dispose()
             If gstrMode = "再計算" Then Throw
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
@@ -424,7 +426,7 @@ Partial Public Class H2_SP_Yobidashi
                     ' does not mark the group as in use.
                     If item.Key.Length > 5 AndAlso IsNumeric(item.Key.Substring(item.Key.Length - 4)) AndAlso CInt(item.Key.Substring(item.Key.Length - 3)) = 0 Then
                         Dim strKey As String = item.Key.Substring(0, item.Key.Length - 5)
-                        If item.Value.Trim.Substring(0, 1) <> "×" AndAlso Not dic有効キー.ContainsKey(strKey) Then
+                        If Not item.Value.Trim.StartsWith("×") AndAlso Not dic有効キー.ContainsKey(strKey) Then
                             dic有効キー.Add(strKey, "")
                         End If
                     End If
@@ -463,7 +465,7 @@ Partial Public Class H2_SP_Yobidashi
                             gdicT055(item.Key) = skData.skReplace(item.Value, "×", "")
                         End If
                     End If
-                ElseIf item.Key.Length > 5 AndAlso IsNumeric(item.Key.Substring(item.Key.Length - 4)) AndAlso CInt(item.Key.Substring(item.Key.Length - 3)) = 0 AndAlso item.Value.Trim.Substring(0, 1) = "×" Then
+                ElseIf item.Key.Length > 5 AndAlso IsNumeric(item.Key.Substring(item.Key.Length - 4)) AndAlso CInt(item.Key.Substring(item.Key.Length - 3)) = 0 AndAlso item.Value.Trim.StartsWith("×") Then
                     gdicT055(item.Key) = skData.skReplace(item.Value, "×", "")
                 End If
             Next
