@@ -354,7 +354,7 @@ Partial Public Class H2_SP_Yobidashi
             If gdic設定("ＩＣＴ活用機能使用フラグ").trim = "1" Then
                 gdic設定("ＩＣＴ活用機能使用フラグ") = "単価表ごとに指定"
             ElseIf gdic設定("ＩＣＴ活用機能使用フラグ").trim = "0" Then
-                gdic設定("ＩＣＴ活用機能使用フラグ") = "単価表ごとに指定"
+                gdic設定("ＩＣＴ活用機能使用フラグ") = "使用しない"
             End If
             ' The three tire keys are overwritten here regardless of their defaults. 初期値 is
             ' always "なし".
