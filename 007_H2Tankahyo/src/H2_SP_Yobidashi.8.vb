@@ -406,7 +406,7 @@ Partial Public Class H2_SP_Yobidashi
                                             Dim str明細IDと明細内容_BACK = Strings.Trim(Mid(item, Len((Split(item, " "))(0)) + 1))
                                             If Strings.Trim(str明細IDと明細内容_BACK) <> "" Then
                                                 Dim strKey As String = skData.skReplace((Split(str明細IDと明細内容_BACK, vbTab)(0)), "T055", "T421")
-                                                Dim strValue = skData.skReplace(str明細IDと明細内容_BACK, strKey, "")
+                                                Dim strValue = skData.skReplace(str明細IDと明細内容_BACK, Split(str明細IDと明細内容_BACK, vbTab)(0), "")
                                                 If strValue.Substring(0, 1) = vbTab Then
                                                     strValue = strValue.Substring(1)
                                                 End If
@@ -446,7 +446,7 @@ Partial Public Class H2_SP_Yobidashi
 
                                                     str = skData.skReplace(str, "DZ ", "DZ@")
                                                     Dim strkey As String = Strings.Trim(str.Substring(0, str.IndexOf(" ")))
-                                                    Dim strval As String = Strings.Trim(str.Substring(str.IndexOf(" ")))
+                                                    Dim strval As String = skData.skReplace(Strings.Trim(str.Substring(str.IndexOf(" "))), "DZ@", "DZ ")
                                                     Dim strkey明細名 As String = skData.skReplace((Strings.Trim(str.Substring(0, str.IndexOf(" ")))), "DZ@", "DZ ")
                                                     gdicT055.Add(strkey明細名, strval)
 
