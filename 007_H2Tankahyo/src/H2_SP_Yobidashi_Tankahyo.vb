@@ -420,9 +420,8 @@ Partial Public Class H2_SP_Yobidashi
                             dicNet.Clear()
                             dicNet.Add("PDF条件_work", gstrPDF条件_Work)
                             dicNet.Add("条件番号", intGyo_Jyoken)
-                            ' The value recorded is always the first entry, whichever entry
-                            ' carries the "*".
-                            dicNet.Add("strJyokenti", getLstオリジナル名称(lst(0)))              'strJyokenti=ﾄﾗｯｸ搭載 (dicNET)
+                            ' The value recorded is the entry that carries the "*".
+                            dicNet.Add("strJyokenti", getLstオリジナル名称(listItem))              'strJyokenti=ﾄﾗｯｸ搭載 (dicNET)
                             gstr自動確定ログ &= vbTab & "⑧機械の排ガス基準選択の時の*に関する判定 -" & "[,]" & "成功"
                             strRet = "完了"
                             Exit Try                                            '完了（次の歩掛項目へ）
