@@ -312,6 +312,7 @@ Partial Public Class H2_SP_Yobidashi
             ' strx maps each output column to a tab-separated source column index.
             Dim strx() As String = New String(Split(strTitle, ",").Count - 1) {} 'FromTitleに対するToTitle番号
             For Each str専有_変換元_行 In Split(str専有_変換元, vbCrLf)
+                If String.IsNullOrWhiteSpace(str専有_変換元_行) Then Continue For
                 ' The first non-blank line is the header, and every later line is data.
                 If String.IsNullOrWhiteSpace(str条件突合) Then
                     str条件突合 = str専有_変換元_行 '１行目
@@ -374,7 +375,9 @@ Partial Public Class H2_SP_Yobidashi
 
             Return True
         Catch ex As Exception
-            ' Failures here are not logged; the caller only sees False.
+            ' Failures here are logged; the caller only sees False.
+            myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning)
+            myFilelog.Append(ex.Message, EventLogEntryType.Warning)
             Return False
         End Try
     End Function
