@@ -538,6 +538,7 @@ Partial Public Class H2_insatu_Hikaku
                                 work_Str_ = ""
                             Else
 
+                                work_Str_ = work_str
                                 Do
                                     lenstr = work_str.IndexOf("[", msg_)
                                     intEnd = work_str.IndexOf("]", msg_)
@@ -552,8 +553,8 @@ Partial Public Class H2_insatu_Hikaku
 
                                     '属性の先頭に達する場合
 
-                                    If msg_ = 0 AndAlso
-                                        intEnd < 0 Then
+                                    intEnd = work_str.IndexOf("]", lenstr)
+                                    If intEnd < 0 Then
                                         findstring = work_str
                                         Exit Do
                                     End If
