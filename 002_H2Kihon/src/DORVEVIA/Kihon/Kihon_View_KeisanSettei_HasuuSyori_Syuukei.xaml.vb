@@ -61,7 +61,16 @@ Partial Public Class Kihon_View_KeisanSettei_HasuuSyori_Syuukei
             Dim flg As MessageBoxResult = MessageBox.Show("選択された行を削除します。" & vbCrLf & vbCrLf & "よろしいですか？", "確認", MessageBoxButton.OKCancel)
             If flg = MessageBoxResult.OK Then
                 ''フッタ部分のGcSpreadGridから行削除する
-                Me.GcSpreadGrid_SyukeiHasusyori.Rows.Remove(Me.GcSpreadGrid_SyukeiHasusyori.SelectedRanges.Min().Row, Me.GcSpreadGrid_SyukeiHasusyori.SelectedRanges.Max().RowCount)
+                Dim selectedRows As New System.Collections.Generic.List(Of Integer)
+                For Each r As CellRange In Me.GcSpreadGrid_SyukeiHasusyori.SelectedRanges
+                    For k As Integer = 0 To r.RowCount - 1
+                        If Not selectedRows.Contains(r.Row + k) Then selectedRows.Add(r.Row + k)
+                    Next
+                Next
+                selectedRows.Sort()
+                For i As Integer = selectedRows.Count - 1 To 0 Step -1
+                    Me.GcSpreadGrid_SyukeiHasusyori.Rows.Remove(selectedRows(i), 1)
+                Next
             End If
         Catch ex As Exception
             MessageBox.Show("行を削除できませんでした。" & vbCrLf & vbCrLf & ex.Message, "エラー", MessageBoxButton.OK)
