@@ -4512,6 +4512,9 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                     hederkee = Get計算設定明細(kiso1, AlldataList)
                                     If hederkee Is Nothing Then
                                         hederkee = New Row_KeisanSettei_Meisai
+                                        If Not Get明細種類置換え名称(種類, Shitei小数表題名称) Then
+                                            Shitei小数表題名称 = 種類
+                                        End If
                                         hederkee.名称 = strparamname
                                         hederkee.名称_ID = kiso1
                                         hederkee.分類１ = param
@@ -4595,6 +4598,9 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                     hederkee = Get計算設定明細(kiso1, AlldataList)
                                     If hederkee Is Nothing Then
                                         hederkee = New Row_KeisanSettei_Meisai
+                                        If Not Get明細種類置換え名称(種類, Shitei小数表題名称) Then
+                                            Shitei小数表題名称 = 種類
+                                        End If
                                         hederkee.名称 = strparamname
                                         hederkee.名称_ID = kiso1
                                         hederkee.分類１ = param
@@ -4679,6 +4685,9 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                     hederkee = Get計算設定明細(kiso1, AlldataList)
                                     If hederkee Is Nothing Then
                                         hederkee = New Row_KeisanSettei_Meisai
+                                        If Not Get明細種類置換え名称(種類, Shitei小数表題名称) Then
+                                            Shitei小数表題名称 = 種類
+                                        End If
                                         hederkee.名称 = strparamname
                                         hederkee.名称_ID = kiso1
                                         hederkee.分類１ = param
