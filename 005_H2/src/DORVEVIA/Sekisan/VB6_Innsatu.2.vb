@@ -392,14 +392,14 @@ Partial Public Class VB6_Innsatu
                     ' code are expected to be contiguous.
                     If strMotoSysCod <> strLine(0).Trim Then
                         'Key重複回避
-                        If dicRtn.ContainsKey(strLine(0)) = False Then
+                        If dicRtn.ContainsKey(strLine(0).Trim) = False Then
                             dicRtn.Add(strMotoSysCod, strTmpData)
                             strMotoSysCod = strLine(0).Trim
+                            strTmpData = strLine(1).Trim & "[,]" & strLine(2).Trim & "[,]" & strLine(3).Trim & "[,]" & strLine(4).Trim & "[,]" & strLine(5).Trim
                         Else
                             If String.IsNullOrWhiteSpace(strTmpErr) = False Then strTmpErr = strTmpErr & ":"
                             strTmpErr = strTmpErr & "システムコードが重複しています。->" & strLine(0).Trim
                         End If
-                        strTmpData = strLine(1).Trim & "[,]" & strLine(2).Trim & "[,]" & strLine(3).Trim & "[,]" & strLine(4).Trim & "[,]" & strLine(5).Trim
                     Else
                         If String.IsNullOrWhiteSpace(strTmpData) = False Then
                             strTmpData = strTmpData & vbTab
