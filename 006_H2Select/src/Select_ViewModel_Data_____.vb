@@ -130,7 +130,7 @@ Public Class Select_ViewModel_Data_基礎単価
                         lstT116 = lstT116.Where(Function(a) (Not a.IsM010_階層名_機械運転明細50Byte以内Null AndAlso (a.L002_親No = 7 AndAlso 名称定義.Contains(a.M010_階層名_機械運転明細50Byte以内))) Or Not (a.L002_親No = 7))
                     Else
                         '標準マスタとの同一階層名を絞り込む。選択対象（親マスタ）は全て
-                        lstT116 = lstT116.Where(Function(a) (Not a.IsM010_階層名_機械運転明細50Byte以内Null AndAlso (a.L002_親No = 7 AndAlso 名称定義.Contains(a.M010_階層名_機械運転明細50Byte以内))) Or (a.L002_親No <> 7 AndAlso 標準対象区分.Contains(a.M010_階層名_機械運転明細50Byte以内)))
+                        lstT116 = lstT116.Where(Function(a) (Not a.IsM010_階層名_機械運転明細50Byte以内Null AndAlso (a.L002_親No = 7 AndAlso 名称定義.Contains(a.M010_階層名_機械運転明細50Byte以内))) Or (a.L002_親No <> 7 AndAlso Not a.IsM010_階層名_機械運転明細50Byte以内Null AndAlso 標準対象区分.Contains(a.M010_階層名_機械運転明細50Byte以内)))
                     End If
                 End If
             End If
@@ -564,6 +564,7 @@ Public Class Select_ViewModel_Data_基礎単価
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            Throw
         End Try
     End Sub
 
