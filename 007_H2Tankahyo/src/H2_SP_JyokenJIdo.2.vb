@@ -75,7 +75,7 @@ Partial Public Class H2_SP_JyokenJIdo
                 ' This only applies when the first combo entry uses the full label. It brings
                 ' the looked-up wording in line with that label.
                 If lstCombo.Count > 0 AndAlso lstCombo(0).Disp.Contains("1層当り平均仕上り厚") Then
-                    If strHacyuJyoken.Contains("平均仕上厚") AndAlso Not strHacyuJyoken.Contains("１層当り") Then
+                    If strHacyuJyoken.Contains("平均仕上厚") AndAlso Not strHacyuJyoken.Contains("１層当り") AndAlso Not strHacyuJyoken.Contains("1層当り") Then
                         strHacyuJyoken = skData.skReplace(strHacyuJyoken, "平均仕上厚", "1層当り平均仕上り厚")
                     End If
                 End If
