@@ -90,7 +90,7 @@ Partial Public Class H2_ViewModelClass
                             ' stripping, this returns with an empty list. The only exception is
                             ' the asphalt emulsion list while automatic replacement is 1.
                             If arrKey(2).EndsWith("000") AndAlso IsNumeric(arrKey(2)) Then
-                                If kvp.Value IsNot Nothing AndAlso kvp.Value.Trim.Substring(0, 1) <> "×" Then
+                                If kvp.Value IsNot Nothing AndAlso Not kvp.Value.Trim.StartsWith("×") Then
                                     If toku = コード_先頭3バイト削除(arrKey(1)) Then
                                         If Not (kvp.Value.Contains("ｱｽﾌｧﾙﾄ乳剤の一覧") AndAlso dic設定("条件指定による明細自動置換機能使用フラグ") = 1) Then
                                             Return
