@@ -493,9 +493,9 @@ Public Class Tankahyou_Meisai
                 ' D and E images are numbered by I020: 区分 "D" with I020 2 gives "D2_32px". Other
                 ' values give names like "B_32px", and "__32px" is the blank image.
                 If _区分.Trim = "D" Or _区分.Trim = "E" Then
-                    Return _区分 & _I020.ToString & "_32px"
+                    Return _区分.Trim & _I020.ToString & "_32px"
                 Else
-                    Return _区分 & "_32px"
+                    Return _区分.Trim & "_32px"
                 End If
             End If
         End Get
