@@ -47,99 +47,99 @@ Public Class ImagePathConverter
                         ' Int32Rect.Empty takes the whole bitmap and FromEmptyOptions keeps its
                         ' own pixel size, so the _16px and _32px variants differ only in which
                         ' resource they pick.
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.A_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.A_16px)
                     Case "a_32px"   '[製造部]  (A)2～(未使用)           [塗装部]   原紙貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.A_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.A_32px)
                     Case "b_16px"   '[製造部]  (B)1～(未使用)           [塗装部]   蒸着・塗布
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.B_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.B_16px)
                     Case "b_32px"   '[製造部]  (B)2～(未使用)           [塗装部]   蒸着・塗布
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.B_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.B_32px)
                     Case "bs_16px"  '[製造部]  (BS)1～(未使用)          [塗装部]   裏所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.BS_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.BS_16px)
                     Case "bs_32px"  '[製造部]  (BS)2～(未使用)          [塗装部]   裏所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.BS_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.BS_32px)
                     Case "c_16px"   '[製造部]  (C)1～(未使用)           [塗装部]   発送梱包
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.C_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.C_16px)
                     Case "c_32px"   '[製造部]  (C)2～(未使用)           [塗装部]   発送梱包
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.C_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.C_32px)
                     Case "d_16px"   '[製造部]  (D)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d_32px"   '[製造部]  (D)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     ' The d0 to d5 codes have no icons of their own and reuse the D resources. For
                     ' example, "D3_32px" is lowered to "d3_32px" and shows D_32px. A new digit
                     ' such as d6 needs its own Case, or it falls through to the name lookup in
                     ' Case Else.
                     Case "d0_16px"   '[製造部]  (D)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d0_32px"   '[製造部]  (D)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "d1_16px"   '[製造部]  (D1)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d1_32px"   '[製造部]  (D1)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "d2_16px"   '[製造部]  (D2)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d2_32px"   '[製造部]  (D2)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "d3_16px"   '[製造部]  (D3)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d3_32px"   '[製造部]  (D3)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "d4_16px"   '[製造部]  (D4)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d4_32px"   '[製造部]  (D4)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "d5_16px"   '[製造部]  (D5)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_16px)
                     Case "d5_32px"   '[製造部]  (D5)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.D_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.D_32px)
                     Case "e_16px"   '[製造部]  (E)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e_32px"   '[製造部]  (E)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     ' The e0 to e5 codes likewise reuse the E resources, so "e0_16px", "e3_16px"
                     ' and "e_16px" all show the same picture.
                     Case "e0_16px"   '[製造部]  (E)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e0_32px"   '[製造部]  (E)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "e1_16px"   '[製造部]  (E1)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e1_32px"   '[製造部]  (E1)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "e2_16px"   '[製造部]  (E2)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e2_32px"   '[製造部]  (E2)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "e3_16px"   '[製造部]  (E3)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e3_32px"   '[製造部]  (E3)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "e4_16px"   '[製造部]  (E4)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e4_32px"   '[製造部]  (E4)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "e5_16px"   '[製造部]  (E5)1～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_16px)
                     Case "e5_32px"   '[製造部]  (E5)2～(未使用)           [塗装部]   印刷・印字
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.E_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.E_32px)
                     Case "h_16px"   '[製造部]  (H)1～(未使用)           [塗装部]   全自動・印刷機
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.H_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.H_16px)
                     Case "h_32px"   '[製造部]  (H)2～(未使用)           [塗装部]   全自動・印刷機
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.H_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.H_32px)
                     Case "i_16px"   '[製造部]  (I)1～(未使用)           [塗装部]   包装機
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.I_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.I_16px)
                     Case "i_32px"   '[製造部]  (I)2～(未使用)           [塗装部]   包装機
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.I_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.I_32px)
                     Case "j_16px"   '[製造部]  (J)1～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.J_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.J_16px)
                     Case "j_32px"   '[製造部]  (J)2～(未使用)           [塗装部]   表所貼り付け
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.J_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.J_32px)
                     Case "w_16px"   '[製造部]  (W)1～(未使用)           [塗装部]   表塗包装
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.W_16px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.W_16px)
                     Case "w_32px"   '[製造部]  (W)2～(未使用)           [塗装部]   表塗包装
-                        im = Imaging.CreateBitmapSourceFromHBitmap(My.Resources.W_32px.GetHbitmap(), System.IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                        im = ResourceManager.ToBitmapSource(My.Resources.W_32px)
                     ' The fallback gets value.ToString as it came in, not the lowered text, so
                     ' names outside this list reach the lookup with their casing unchanged.
                     Case Else

@@ -25,145 +25,144 @@ Public Class ResourceManager
             ' match.
             Select Case strResourceName.ToLower()
                 Case "chohyo_16px_1"
-                    ' Each branch makes a new GDI bitmap from the resource and copies it into a
-                    ' BitmapSource. IntPtr.Zero means no palette, Int32Rect.Empty takes the whole
-                    ' bitmap, and FromEmptyOptions keeps its pixel size. New branches should
-                    ' follow the same form.
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    ' Each branch copies the resource bitmap into a BitmapSource through
+                    ' ToBitmapSource, which frees the GDI handle. New branches should follow the
+                    ' same form.
+                    Return ToBitmapSource(My.Resources.Chohyo_16px_1)
                 Case "chohyo_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_16px_2)
                 Case "chohyo_16px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_16px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_16px_3)
                 Case "chohyo_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_32px_1)
                 Case "chohyo_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_32px_2)
                 Case "chohyo_32px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_32px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_32px_3)
                 ' There is no chohyo_64px_1 key, so that name falls through to the shared library.
                 Case "chohyo_64px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_64px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_64px_2)
                 Case "chohyo_64px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Chohyo_64px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Chohyo_64px_3)
 
                 Case "excel_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Excel_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Excel_16px_1)
                 Case "excel_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Excel_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Excel_16px_2)
                 Case "excel_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Excel_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Excel_32px_1)
                 Case "excel_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Excel_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Excel_32px_2)
 
                 Case "hyoushi_16px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_16px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_16px)
                 Case "hyoushi_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_16px_1)
                 Case "hyoushi_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_16px_2)
                 Case "hyoushi_16px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_16px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_16px_3)
                 Case "hyoushi_32px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_32px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_32px)
                 Case "hyoushi_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_32px_1)
                 Case "hyoushi_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_32px_2)
                 Case "hyoushi_32px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_32px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_32px_3)
                 Case "hyoushi_64px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_64px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_64px)
                 Case "hyoushi_64px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_64px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_64px_1)
                 Case "hyoushi_64px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Hyoushi_64px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Hyoushi_64px_2)
 
                 ' The keys are spelled koushubetsu, but the resource properties are spelled
                 ' Kousyubetu. Callers use the key spelling, so renaming either side means changing
                 ' every caller or the resource file.
                 Case "koushubetsu_16px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_16px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_16px)
                 Case "koushubetsu_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_16px_1)
                 Case "koushubetsu_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_16px_2)
                 Case "koushubetsu_16px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_16px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_16px_3)
                 Case "koushubetsu_32px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px)
                 Case "koushubetsu_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_1)
                 Case "koushubetsu_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_2)
                 Case "koushubetsu_32px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_3)
                 Case "pdf_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Pdf_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Pdf_16px_1)
                 Case "pdf_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Pdf_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Pdf_16px_2)
                 Case "pdf_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Pdf_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Pdf_32px_1)
                 Case "pdf_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Pdf_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Pdf_32px_2)
 
                 Case "preview_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Preview_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Preview_16px_1)
                 Case "preview_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Preview_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Preview_16px_2)
                 Case "preview_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.preview_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.preview_32px_1)
                 Case "preview_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.preview_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.preview_32px_2)
 
                 Case "printer_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Printer_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Printer_16px_1)
                 Case "printer_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Printer_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Printer_16px_2)
                 Case "printer_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Printer_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Printer_32px_1)
                 Case "printer_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Printer_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Printer_32px_2)
 
                 Case "uchiwakehyo_16px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_16px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_16px)
                 Case "uchiwakehyo_16px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_16px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_16px_1)
                 Case "uchiwakehyo_16px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_16px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_16px_2)
                 Case "uchiwakehyo_16px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_16px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_16px_3)
                 Case "uchiwakehyo_32px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_32px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_32px)
                 Case "uchiwakehyo_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_32px_1)
                 Case "uchiwakehyo_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_32px_2)
                 Case "uchiwakehyo_32px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_32px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_32px_3)
                 Case "uchiwakehyo_64px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_64px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_64px)
                 Case "uchiwakehyo_64px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_64px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_64px_1)
                 Case "uchiwakehyo_64px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.UchiwakeHyo_64px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.UchiwakeHyo_64px_2)
 
                 ' The ichiranhyo keys reuse the Kousyubetu images, so both names show the same
                 ' icon. The Kousyubetu_64px images are reached only through these keys, so
                 ' koushubetsu_64px and every ichiranhyo 16px name go to the shared library.
                 Case "ichiranhyo_32px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px)
                 Case "ichiranhyo_32px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_1)
                 Case "ichiranhyo_32px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_2)
                 Case "ichiranhyo_32px_3"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_32px_3.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_32px_3)
                 Case "ichiranhyo_64px"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_64px.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_64px)
                 Case "ichiranhyo_64px_1"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_64px_1.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_64px_1)
                 Case "ichiranhyo_64px_2"
-                    Return Imaging.CreateBitmapSourceFromHBitmap(My.Resources.Kousyubetu_64px_2.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                    Return ToBitmapSource(My.Resources.Kousyubetu_64px_2)
                 Case Else
                     ' The original name is passed on, not the lower-cased one, so the shared
                     ' library applies its own matching. Anything it throws is caught and logged
@@ -179,6 +178,25 @@ Public Class ResourceManager
             ' Callers must treat Nothing as "no image" and show the control without an icon.
             Return Nothing
         End Try
+    End Function
+
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")>
+    Private Shared Function DeleteObject(ByVal hObject As IntPtr) As Boolean
+    End Function
+
+    ''' <summary>
+    ''' Copies a resource bitmap into a BitmapSource (no palette, whole bitmap, own pixel size),
+    ''' then frees the GDI handle and the bitmap.
+    ''' </summary>
+    Friend Shared Function ToBitmapSource(ByVal bmp As System.Drawing.Bitmap) As System.Windows.Media.ImageSource
+        Using bmp
+            Dim hBitmap As IntPtr = bmp.GetHbitmap()
+            Try
+                Return Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+            Finally
+                DeleteObject(hBitmap)
+            End Try
+        End Using
     End Function
 
 End Class
