@@ -1,6 +1,9 @@
 Imports H2.Kihon
 Imports H2Classes.Model
 Imports Xunit
+Imports System.Reflection
+Imports H2.Kihon.Kihon_Model
+Imports SkClasses.WPF.Collections
 
 ''' <summary>
 ''' 計算設定 (part 002) rules that need no WPF type: HasuKeisan's banded rounding rules not covered
@@ -211,4 +214,70 @@ Public Class KeisanSetteiTests
         Assert.Contains("ダブルコーテイション", mes)
     End Sub
 
+
+    Private Const H1Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ' 端数処理 table of the 計算設定 window (Get計算設定端数処理From計算設定明細): the 明細_単価 rows show and write back
+    ' their own "<名称>_明細_単価_端数処理" setting, not the quantity one of the same category.
+    <Fact>
+    Public Sub 端数処理一覧_明細単価の行は単価の設定を表示し書き戻す()
+        Dim row単価 As New Row_KeisanSettei_Meisai With {.名称_ID = "内訳_明細_単価_端数処理", .設定値 = "四捨五入"}
+        Dim rows As New ItemPropertyChangedObservableCollection(Of Row_KeisanSettei_Meisai) From {row単価}
+
+        Dim build = GetType(Kihon_ViewModel_KeisanSettei).GetMethod("Get計算設定端数処理From計算設定明細", H1Flags)
+        Dim list = DirectCast(build.Invoke(NewKeisanSetteiWithoutHost(), {rows}), ItemPropertyChangedObservableCollection(Of row_KeisanSettei_HasuSyori))
+        Dim hasu = list.Single(Function(x) x.項目名 = "明細_単価" AndAlso x.名称 = "内訳")
+        Assert.Equal("四捨五入", hasu.端数処理)
+
+        hasu.端数処理 = "切り捨て"
+        hasu.計算設定明細Update()
+        Assert.Equal("切り捨て", row単価.設定値)
+    End Sub
+
+    ' エイリアス関数 (計算設定 window): an edit made while 全表示 is off writes back every alias function, the hidden
+    ' ones (表示区分=-) included, so their formulas stay in the stored setting.
+    <Fact>
+    Public Sub エイリアス関数_非表示の関数も設定値に残る()
+        Dim shown As New AliasFunction With {.L003_Index = 1, .関数変数名 = "A1", .設計書計算式 = "数値*2"}
+        Dim hidden As New AliasFunction With {.L003_Index = 2, .関数変数名 = "A2", .設計書計算式 = "数値*3"}
+        hidden.Set表示設定("表示区分=-;")
+        Dim aliasRow As New Row_KeisanSettei_Meisai With {.名称_ID = "ｴｲﾘｱｽ関数", .設定値 = "ｴﾘｱｽ関数1=数値*2;ｴﾘｱｽ関数2=数値*3;"}
+
+        Dim sut = NewKeisanSetteiWithoutHost()
+        Dim t = GetType(Kihon_ViewModel_KeisanSettei)
+        t.GetProperty("_KeisanSettei_MeisaiCollection", H1Flags).SetValue(sut, New ItemPropertyChangedObservableCollection(Of Row_KeisanSettei_Meisai) From {aliasRow})
+        t.GetField("_lstエイリアス関数", H1Flags).SetValue(sut, New List(Of AliasFunction) From {shown, hidden})
+        t.GetField("_Row_KeisanSettei_Meisai_Alias関数", H1Flags).SetValue(sut, aliasRow)
+
+        Assert.Equal({"A1"}, sut.エイリアス関数Collection.Select(Function(a) a.関数変数名).ToArray())
+        shown.Locked = True
+        Assert.Equal("ｴﾘｱｽ関数1=数値*2;ｴﾘｱｽ関数Lock1=1;ｴﾘｱｽ関数2=数値*3;", aliasRow.設定値)
+    End Sub
+
+    ' 条件付端数処理, dictionary form (band label -> choice): a band set to 処理しない passes the value through as '数値',
+    ' as the list form and the 条件以外 entry do, so the formula holds no choice name.
+    <Fact>
+    Public Sub 条件付端数処理_辞書形式の処理しないは数値になる()
+        Dim sut As New 明細種類別端数処理WithoutHost
+        Dim dic As New Dictionary(Of String, String) From {{"10万円以上", "処理しない"}, {"条件以外", "切り捨て(数値, 0)"}}
+        Dim formula = sut.Get特殊端数処理関数(dic)
+        Assert.Equal("iif(ABS(数値) >= 100000,  数値, 切り捨て(数値, 0))", formula)
+        Assert.DoesNotContain("処理しない", formula)
+    End Sub
+
+    ' 計算設定 item tree (TreeViewModel_KeisanSettei_Komoku.ParentNodeAllExpand, used by the item search): every collapsed
+    ' ancestor is opened, also above a parent that is already open, so the found node is shown.
+    <Fact>
+    Public Sub 計算設定項目ツリー_親を遡って全て展開する()
+        Dim root As New TreeViewModel_KeisanSettei_Komoku()
+        Dim parent As New TreeViewModel_KeisanSettei_Komoku() With {.Parent = root}
+        Dim node As New TreeViewModel_KeisanSettei_Komoku() With {.Parent = parent}
+        parent.IsExpanded = True
+        root.IsExpanded = False
+
+        node.ParentNodeAllExpand()
+
+        Assert.True(parent.IsExpanded)
+        Assert.True(root.IsExpanded)
+    End Sub
 End Class

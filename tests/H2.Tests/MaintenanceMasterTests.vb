@@ -278,4 +278,28 @@ Imports DORVEVIA.Maintenance.H2Cloud_ServiceReference
 
         ' 004's rules (validators, copy/paste/link) sit on GrapeCity grid and WPF window types,
         ' which do not load under Mono (TypeLoadException on PresentationFramework), so they have no test here.
+
+        ' ---- 003: settings text and disc settings ----
+
+        ''' <summary>
+        ''' JSON settings (as dicserialize level 0 writes them) with a number before the wanted section:
+        ''' DicReverse still merges that section into the given dictionary.
+        ''' </summary>
+        <Fact>
+        Public Sub DicReverse_JsonWithNumberBesideSection_MergesSection()
+            Dim fc As New DORVEVIA.Maintenance.Dictionary
+            Dim dic As New Dictionary(Of String, Object) From {{"既存", "x"}}
+            Assert.True(fc.DicReverse("定義", "{""版"": 2, ""定義"": {""列"": ""A""}}", dic))
+            Assert.Equal("A", dic("列"))
+            Assert.Equal("x", dic("既存"))
+        End Sub
+
+        ''' <summary>A DVD written at 2.4 (an entry of the speed list) keeps 2.4, not 2.</summary>
+        <Fact>
+        Public Sub JDFdata_DvdSpeed24_IsKept()
+            Dim d As New JDFdata
+            d.DISC_TYPE = "DVD"
+            d.WRITING_SPEED = 2.4D
+            Assert.Equal(2.4D, d.WRITING_SPEED)
+        End Sub
     End Class

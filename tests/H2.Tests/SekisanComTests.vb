@@ -75,4 +75,23 @@ Public Class SekisanComTests
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' Progress 処理 自動計上開始: the dialog's sub-text carries the start line and time of the automatic posting.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoPostingStartSendsItsStartTime()
+        Dim oldTemp = H2Classes.Model.Global_Variable.Temp_Path
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath, "h2_sekisan_test_" & Guid.NewGuid.ToString("N"))
+        Try
+            H2Classes.Model.Global_Variable.Temp_Path = dir
+            Assert.True(New VB6_Kihon().Show_Kihon(New Dictionary(Of String, Object) From {{"モード", "Progress"}, {"処理", "自動計上開始"}}))
+            Dim text = IO.File.ReadAllText(IO.Path.Combine(dir, H2Classes.View.H2ProgressViewManager.ProgressFileName))
+            Assert.StartsWith("実行番号=5;text=自動計上をしています。;subtext=", text)
+            Assert.Contains("自動計上開始:", text)
+        Finally
+            H2Classes.Model.Global_Variable.Temp_Path = oldTemp
+            If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class

@@ -1,6 +1,8 @@
 Imports System.Collections
 Imports Xunit
 Imports H2.Sekisan
+Imports H2Classes.Model
+Imports H2.[Select]
 
 ''' <summary>
 ''' The start chain of the program (005 ApplicationSub) and the search / selection rules (006) that need no
@@ -115,4 +117,70 @@ Public Class SekisanSelectTests
         Assert.Equal({"1", "3"}, vm.コード検索("1", Nothing).Concat(vm.コード検索("3", Nothing)).Select(Function(r) r.A001).ToArray)
     End Sub
 
+
+    ''' <summary>
+    ''' A path list as the design-document parameters hand it, ending with a comma: its paths, and no empty
+    ''' path after the last one (Select_ViewModel_Files.GetFilePathSplit), also in the dialog's list.
+    ''' </summary>
+    <Fact>
+    Public Sub FilePathListEndingWithCommaGivesOnlyItsPaths()
+        Dim paths = "C:\work\a.pdf,C:\work\b,c.xlsx,"
+        Assert.Equal({"C:\work\a.pdf", "C:\work\b,c.xlsx"}, New Select_ViewModel_Files().GetFilePathSplit(paths))
+        Assert.Equal({"C:\work\a.pdf", "C:\work\b,c.xlsx"}, New Select_ViewModel_Files(paths).ListFilePaths.Select(Function(f) f.FilePath).ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' A file added under "ｺﾌﾞﾘｽ" that the list already holds (in other case) stays listed once, and the
+    ''' category gives its path once; a new list of files forgets the files tracked for the old one.
+    ''' </summary>
+    <Fact>
+    Public Sub CobrisFileAlreadyListedIsGivenOnce()
+        Dim vm As New Select_ViewModel_Files("C:\work\a.pdf")
+        vm.AddFilePaths("C:\WORK\A.pdf", "ｺﾌﾞﾘｽ")
+        Assert.Single(vm.ListFilePaths)
+        Assert.Equal("C:\work\a.pdf", vm.GetFilePaths("ｺﾌﾞﾘｽ"))
+
+        vm.ListFilePaths = New ObjectModel.ObservableCollection(Of pdfFile) From {New pdfFile("C:\work\b.pdf")}
+        Assert.Equal("", vm.GetFilePaths("ｺﾌﾞﾘｽ"))
+    End Sub
+
+    ''' <summary>
+    ''' The calculation-setting picker (Select_ViewModel_KeisanSettei.getItemsSource) lists every standard
+    ''' master: one without its estimate row (T131) does not stop the rows after it, and one without a stored
+    ''' name is named by its design number. A master's ID is its stored name, which the estimates and orderers
+    ''' keep (T031_A042_計算設定マスター_ID).
+    ''' </summary>
+    <Fact>
+    Public Sub KeisanSetteiPickerListsMastersWithoutEstimateRowOrName()
+        Dim dsH As New DataSet_Hyoujyun
+        For Each x In {New Object() {1, "国交省"}, New Object() {2, Nothing}, New Object() {3, "県"}}
+            Dim t = dsH.T130.NewT130Row()
+            t.L000_設計書No = CInt(x(0))
+            If x(1) IsNot Nothing Then t.A008_初期値名称 = CStr(x(1))
+            t.M900_M_予備2 = ""
+            dsH.T130.AddT130Row(t)
+            If CInt(x(0)) = 1 Then Continue For
+            Dim s = dsH.T131.NewT131Row()
+            s.L000_設計書No = CInt(x(0))
+            s.L001_積算No = 0
+            s.A043_A_予備10 = "KW" & x(0).ToString()
+            s.M900_M_予備9 = ""
+            dsH.T131.AddT131Row(s)
+        Next
+        dsH.AcceptChanges()
+
+        Dim vm = DirectCast(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Select_ViewModel_KeisanSettei)), Select_ViewModel_KeisanSettei)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Select_ViewModel_Base).GetField("_ds_Hyoujyun", flags).SetValue(vm, dsH)
+        GetType(Select_ViewModel_Base).GetField("_dm_Hyoujyun", flags).SetValue(vm, New DataManager_Hyoujyun(""))
+        GetType(Select_ViewModel_Base).GetField("_ds_User", flags).SetValue(vm, New DataSet_User)
+        GetType(Select_ViewModel_Base).GetField("_dm_User", flags).SetValue(vm, New DataManager_User(""))
+        GetType(Select_ViewModel_KeisanSettei).GetField("_dsHyoujyun", flags).SetValue(vm, dsH)
+        vm.lstMeisai = New List(Of Row_Select_Base)
+
+        Assert.True(vm.getItemsSource())
+        Assert.Equal({"国交省", "標準 : 2", "県"}, vm.lstMeisai.Select(Function(r) r.Name).ToArray)
+        Assert.Equal({"国交省", "標準 : 2", "県"}, vm.lstMeisai.Select(Function(r) r.ID).ToArray)
+        Assert.Equal({"", "KW2", "KW3"}, vm.lstMeisai.Select(Function(r) If(r.KeyWord, "")).ToArray)
+    End Sub
 End Class

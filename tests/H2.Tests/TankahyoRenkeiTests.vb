@@ -149,4 +149,69 @@ Public Class TankahyoRenkeiTests
         Assert.False(h.追加データ置換_標準(strData, New Dictionary(Of String, Object)))
     End Sub
 
+
+    ' ---- Party-specific data: H2_SP_HacyusyabetuData (extra replacement rows) ----
+
+    <Fact>
+    Public Sub PartyData_ExtraRows_ARepeatedKeyWithSpacesTakesTheLaterYear_AndTheRowsAfterItStay()
+        Dim h = Make(Of H2_SP_HacyusyabetuData)()
+        Dim m = GetType(H2_SP_HacyusyabetuData).GetMethod("Data_追加データ置換", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim strData As String = " K1 [,]x[,]H27" & vbCrLf & " K1 [,]y[,]H28" & vbCrLf & "K2[,]z[,]H27"
+        Dim args() As Object = {strData, New Dictionary(Of String, String), New Dictionary(Of String, String)}
+        Assert.True(CBool(m.Invoke(h, args)))
+        Dim dic = DirectCast(args(2), Dictionary(Of String, String))
+        Assert.Equal(";A001=H0 H28", dic("K1"))
+        Assert.Equal(";A001=H0 H27", dic("K2"))
+        Assert.Equal(3, DirectCast(args(1), Dictionary(Of String, String)).Count)
+    End Sub
+
+    ' ---- Condition matching: H2_SP_JyokenJIdo.条件比較専用のキーワード置換 ----
+
+    <Fact>
+    Public Sub ConditionMatching_ScaleNames_AShortNameKeepsItsValue_AndATrailing未Becomes未満()
+        Dim j = Make(Of H2_SP_JyokenJIdo)()
+        ' A one-character 施工規模 name is kept, not lost to an empty value.
+        Assert.Equal("上", j.条件比較専用のキーワード置換("施工規模", "上"))
+        ' Short 施工規模 names still get the bare 上 / 未 completed; 施工内容 names need more than three characters.
+        Assert.Equal("５ｔ未満", j.条件比較専用のキーワード置換("施工規模", "５ｔ未"))
+        Assert.Equal("５ｔ以上", j.条件比較専用のキーワード置換("施工規模", "５ｔ上"))
+        Assert.Equal("路上", j.条件比較専用のキーワード置換("施工内容", "路上"))
+    End Sub
+
+    ' ---- Numbers taken out of a detail's name and spec by a template: H2_SP_Yobidashi.GetSutiFromString ----
+
+    <Fact>
+    Public Sub NumberFromText_TheAsteriskStandsForAnyText_AndTheRestOfTheTemplateIsLiteral()
+        Dim suti = Function(value As String, template As String) CStr(Mode("GetSutiFromString", value, template))
+        Assert.Equal("1,200.5", suti("L = 1,200.5m", "L=#m"))
+        ' "＊" is any text before "L=".
+        Assert.Equal("12.5", suti("鋼管 全長L=12.5m", "＊L=#m"))
+        ' Brackets are the brackets of the name, not a group of a pattern.
+        Assert.Equal("150", suti("鋼管(150)", "(#)"))
+    End Sub
+
+    ' ---- The conversion of the condition matching data for the AI (H2_SP_Yobidashi_____.vb) ----
+
+    <Fact>
+    Public Sub AiDataConversion_ASourceFileEndingWithALineBreak_IsConvertedWhole()
+        Dim sjis = Text.Encoding.GetEncoding("shift_jis")
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h2_ai_" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Try
+            Dim head() As String = Enumerable.Range(0, 14).Select(Function(i) "c" & i).ToArray
+            head(2) = "条件タイトル" : head(3) = "条件項目リスト" : head(4) = "PDF条件_work" : head(5) = "PDF条件項目値" : head(13) = "判定"
+            Dim row() As String = Enumerable.Range(0, 14).Select(Function(i) "").ToArray
+            row(2) = "施工区分" : row(3) = "人力" : row(4) = "施工 人力" : row(5) = "人力" : row(13) = "正"
+            Dim src As String = IO.Path.Combine(dir, "条件突合.txt")
+            Dim dst As String = IO.Path.Combine(dir, "DeepMatcherJP.csv")
+            IO.File.WriteAllText(src, String.Join(vbTab, head) & vbCrLf & String.Join(vbTab, row) & vbCrLf, sjis)
+            ' The form with the two paths (the other form, without any, converts every file of a folder and ends the program).
+            Dim convert = GetType(H2_SP_Yobidashi).GetMethod("AI用データ変換", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
+                                                              Nothing, {GetType(String), GetType(String)}, Nothing)
+            Assert.True(CBool(convert.Invoke(Make(Of H2_SP_Yobidashi)(), New Object() {src, dst})))
+            Assert.Contains("1,1,施工区分,人力,施工 人力,人力", IO.File.ReadAllText(dst, sjis))
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
