@@ -292,8 +292,6 @@ Partial Public Class d
     End Sub
 
 
-    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
-
     Private Function 単価詳細設定_Validation_Info_OLD(ByVal strMessage_Kiso As String, ByVal strMessage_Sonryou As String) As Boolean
         Try
             '基礎　ツールチップ
@@ -331,16 +329,7 @@ Partial Public Class d
                 '入力　ToolTip
                 Me.Image_単価詳細設定.ToolTip = tltKiso
                 '画像をセット
-                Dim hBmpKiso As IntPtr = My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap()
-                Try
-                    Me.Image_単価詳細設定.Source =
-                        Interop.Imaging.CreateBitmapSourceFromHBitmap _
-                        (hBmpKiso,
-                         IntPtr.Zero, Int32Rect.Empty,
-                         System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
-                Finally
-                    DeleteObject(hBmpKiso)
-                End Try
+                Me.Image_単価詳細設定.Source = ResourceManager.ToBitmapSource(My.Resources._109_AllAnnotations_RedWarning_256)
 
                 Me.ExGcSpreadGrid_TankaSyusaiSettei_Kiso.BorderBrush _
                     = New SolidColorBrush(Colors.Red)
@@ -370,16 +359,7 @@ Partial Public Class d
                 '入力　ToolTip
                 Me.Image_TankaSyousaiSettei_Sonryou.ToolTip = tltSonryou
                 '画像をセット
-                Dim hBmpSonryou As IntPtr = My.Resources._109_AllAnnotations_RedWarning_256.GetHbitmap()
-                Try
-                    Me.Image_TankaSyousaiSettei_Sonryou.Source =
-                        Interop.Imaging.CreateBitmapSourceFromHBitmap(
-                            hBmpSonryou,
-                            IntPtr.Zero, Int32Rect.Empty,
-                            System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
-                Finally
-                    DeleteObject(hBmpSonryou)
-                End Try
+                Me.Image_TankaSyousaiSettei_Sonryou.Source = ResourceManager.ToBitmapSource(My.Resources._109_AllAnnotations_RedWarning_256)
 
 
                 Me.ExGcSpreadGrid_TankaSyusaiSettei_Sonryou.BorderBrush _

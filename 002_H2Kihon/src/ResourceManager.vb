@@ -12,6 +12,21 @@ Public Class ResourceManager
     <System.Runtime.InteropServices.DllImport("gdi32.dll")>
     Private Shared Function DeleteObject(hObject As IntPtr) As Boolean
     End Function
+
+    ''' <summary>
+    ''' Copies a resource bitmap into a BitmapSource (no palette, whole bitmap, own pixel size),
+    ''' then frees the GDI handle and the bitmap.
+    ''' </summary>
+    Friend Shared Function ToBitmapSource(bmp As System.Drawing.Bitmap) As System.Windows.Media.ImageSource
+        Using bmp
+            Dim hBitmap As IntPtr = bmp.GetHbitmap()
+            Try
+                Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+            Finally
+                DeleteObject(hBitmap)
+            End Try
+        End Using
+    End Function
     ''' <summary>
     ''' Names match without regard to case. Names not listed here are passed to
     ''' H2Classes.WPF.Design.ResourceManager. Any failure, including a null name, is logged and
@@ -23,14 +38,7 @@ Public Class ResourceManager
                 Case "warning", "warnig"
                     ' This resource is a bitmap, so it converts through an HBITMAP. The other
                     ' listed resources are icons and convert from their icon handle.
-                    Using bmp As System.Drawing.Bitmap = My.Resources.Warning
-                        Dim hBitmap As IntPtr = bmp.GetHbitmap()
-                        Try
-                            Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
-                        Finally
-                            DeleteObject(hBitmap)
-                        End Try
-                    End Using
+                    Return ToBitmapSource(My.Resources.Warning)
                 Case "cab"
                     Return System.Windows.Interop.Imaging.CreateBitmapSourceFromHIcon(My.Resources.cab.Handle, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
                 Case "delete_16x"
