@@ -31,6 +31,7 @@ Partial Public Class H2_ViewModelClass
             ' and removed from inside it, and changing a Dictionary during For Each over it
             ' throws InvalidOperationException.
             For Each dicRecord In dicT441
+                Diff比較 = False
                 Dim findKisoTanka As IEnumerable(Of KisoTanka)
                 Dim strKankeiCode As String = ""
 
@@ -334,7 +335,7 @@ Partial Public Class H2_ViewModelClass
                             ' price, and if neither is numeric the price becomes -1.
                             If findKisoTanka.First.C014 > -1 Then
                                 If gdicGakusyu.ContainsKey(delCode) AndAlso (IsNumeric(cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "見積単価")) Or IsNumeric(cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "直接単価入力"))) Then
-                                    recT040_Tanka = cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "直接単価入力")
+                                    recT040_Tanka = If(IsNumeric(cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "直接単価入力")), cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "直接単価入力"), cmHyoujyunTanka.PrmGet(gdicGakusyu(delCode), "見積単価"))
                                     recT040_M014 = recT040_Tanka.ToString
                                     recT040_M900 = cmHyoujyunTanka.PrmSet(recT040_M900, "spTanka=直接単価入力")
                                 Else
@@ -537,6 +538,7 @@ Partial Public Class H2_ViewModelClass
                 Dim strKey As String = ""
                 Dim strT040Value As String = ""
                 Dim strM900 As String = ""
+                Dim dicT040更新 As New Dictionary(Of String, String)
                 For Each m In gdicT040
                     ' A record with an empty SPkubun never matches a line.
                     If Not String.IsNullOrWhiteSpace(strSPKubun) AndAlso cmHyoujyunTanka.PrmGet(cmHyoujyunTanka.PrmGet(m.Value, "M900", vbTab), "SPkubun") = strSPKubun Then
@@ -560,17 +562,21 @@ Partial Public Class H2_ViewModelClass
                             lstTankahyoMeisai(Split(strKey, "_")(1) - 1).M900 = strM900
 
                             strKey = m.Key
+                            dicT040更新(strKey) = strM900
                         End If
                         '一つのパッケージでコードが被ってるときもあるから、最後まで
                     End If
                 Next
 
-                ' strKey ends as the last line of this SPkubun that was visited, and only that
-                ' line is written into gdicT040, after the loop for the same enumeration
-                ' reason.
+                ' strKey ends as the last line of this SPkubun that was visited, and that line
+                ' and every matched line are written into gdicT040, after the loop for the same
+                ' enumeration reason.
                 If Not String.IsNullOrWhiteSpace(strKey) Then
                     gdicT040(strKey) = cmHyoujyunTanka.PrmSet(gdicT040(strKey), "M900=" & strM900, vbTab)
                 End If
+                For Each u In dicT040更新
+                    gdicT040(u.Key) = cmHyoujyunTanka.PrmSet(gdicT040(u.Key), "M900=" & u.Value, vbTab)
+                Next
             Next
 
             Return True
