@@ -750,6 +750,7 @@ Partial Public Class H2_ViewModelClass
 
                             If dec損料乗算値 = 0 Then
                                 If Not IsNumeric(value_str) Then
+                                    value_str = CStr(value_dec)
                                     str集計単価 = str現在の価格 * CDec(value_str)
                                 Else
                                     str集計単価 = str現在の価格 * CDec(value_str)
@@ -760,6 +761,7 @@ Partial Public Class H2_ViewModelClass
                                 If IsNumeric(value_str) Then
                                     str集計単価 = (str現在の価格 * CDec(value_str)) * (1 + dec損料乗算値)
                                 Else
+                                    value_str = CStr(value_dec)
                                     str集計単価 = (str現在の価格 * CDec(value_str)) * (1 + dec損料乗算値)
                                 End If
 
