@@ -47,7 +47,8 @@ Partial Public Class H2_ViewModelClass
                     If IsNumeric(Split(strValue, "_")(0)) OrElse
                         (skData.Isアルファベット(CChar(strValue.Substring(0, 1))) = True AndAlso
                             IsNumeric(Split(strValue, "_")(0).Substring(1, 2))) Then
-                        If dicJyoken.ContainsKey(Split(strKey, "_")(0) & Split(strValue, "_")(0)) Then
+                        If dicJyoken.ContainsKey(Split(strKey, "_")(0) & Split(strValue, "_")(0) &
+                                                 If(Split(strKey, "[:]").Count = 2, "_" & Split(strKey, "[:]")(1), "")) Then
                             ' A duplicate is only reported. The first entry is kept and loading
                             ' goes on.
                             MessageBox.Show("条件名読込データに重複があります。元データを修正してください。→" & Split(strKey, "_")(0) &
@@ -203,7 +204,7 @@ Partial Public Class H2_ViewModelClass
                             '検索対象と比較条件が合致している
                             Dim is対応有り As Boolean = False
                             For Each rec1 As KeyValuePair(Of String, Object) In dicJyoken
-                                If rec.Key.StartsWith(str条件記号) <> False Then
+                                If rec1.Key.StartsWith(str条件記号) <> False Then
                                     Dim str比較対象1 As String = ""
                                     If Split(rec1.Value, "[,]").Count > 2 AndAlso Split(Split(rec1.Value, "[,]")(2), "_").Count > 1 Then
                                         str比較対象1 = Split(Split(rec1.Value, "[,]")(2), "_")(1)
