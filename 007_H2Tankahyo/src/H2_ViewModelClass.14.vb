@@ -59,6 +59,7 @@ Partial Public Class H2_ViewModelClass
                         strKeys = Split(strJoken, " ")
                         For intIdx = 0 To strKeys.Length - 1
                             strKey = strKeys(intIdx)
+                            blnFound = False
                             For Each meisai As Jyoken_Meisai In lstJyokenMeisai
                                 If Split(meisai.選択条件, "[,]")(0).Contains(strKey) Then
                                     blnFound = True
@@ -210,7 +211,7 @@ Partial Public Class H2_ViewModelClass
                 jyokenMeisai.備考 = skData.PrmSet(jyokenMeisai.備考, "補正挿入=0")
             End If
         Catch ex As Exception
-
+            myFilelog?.Append(ex.Message, System.Diagnostics.EventLogEntryType.Warning, 1)
         End Try
     End Sub
 
