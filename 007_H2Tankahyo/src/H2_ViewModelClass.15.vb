@@ -312,6 +312,7 @@ Partial Public Class H2_ViewModelClass
                                     If IsNothing(isoriListClass) = False Then
                                         Dim i通番_採用品名 As Integer = 1
                                         Dim lstListClass As List(Of ListClass) = lst.ToList
+                                        Dim lst元表示 = lstListClass.Select(Function(A) Tuple.Create(A.Disp, A.ID)).ToList
                                         Dim i_採用一致数 As Integer = 0
                                         Dim lst発注者の採用する品名sub As List(Of ListClass) = Nothing
                                         If bln追加フラグ = True Then
@@ -320,7 +321,7 @@ Partial Public Class H2_ViewModelClass
                                         End If
 
                                         For Each get_lst As ListClass In lstListClass
-                                            Dim get項目 As String = ""
+                                            Dim get項目 As String = get_lst.Disp
                                             If get_lst.Disp.LastIndexOf("[") > 0 Then
                                                 get項目 = get_lst.Disp.Substring(0, get_lst.Disp.LastIndexOf("["))
                                             End If
@@ -415,6 +416,11 @@ Partial Public Class H2_ViewModelClass
                                         End If
                                         If i_採用一致数 = 1 Then
                                             lst = lstListClass.ToList
+                                        Else
+                                            For i As Integer = 0 To lstListClass.Count - 1
+                                                lstListClass(i).Disp = lst元表示(i).Item1
+                                                lstListClass(i).ID = lst元表示(i).Item2
+                                            Next
                                         End If
                                     End If
                                 End If
@@ -530,6 +536,7 @@ Partial Public Class H2_ViewModelClass
                                 If IsNothing(isoriListClass) = False Then
                                     Dim i通番_採用品名 As Integer = 1
                                     Dim lstListClass As List(Of ListClass) = lst.ToList
+                                    Dim lst元表示 = lstListClass.Select(Function(A) Tuple.Create(A.Disp, A.ID)).ToList
                                     Dim i_採用一致数 As Integer = 0
                                     For Each get_lst As ListClass In lstListClass
                                         Dim get項目 As String = get_lst.Disp
@@ -557,6 +564,11 @@ Partial Public Class H2_ViewModelClass
                                     Next
                                     If i_採用一致数 = 1 Then
                                         lst = lstListClass.ToList
+                                    Else
+                                        For i As Integer = 0 To lstListClass.Count - 1
+                                            lstListClass(i).Disp = lst元表示(i).Item1
+                                            lstListClass(i).ID = lst元表示(i).Item2
+                                        Next
                                     End If
                                 End If
                             End If
