@@ -573,9 +573,9 @@ Partial Public Class H2_ViewModelClass
 
             strDisp = 条件選択名数値項目編集(strDisp)
 
-            ' Two keys with the same display text make Add throw, so the second key gets an empty
+            ' Two keys with the same display text are recorded once, and each key keeps its own
             ' display text.
-            dic.Add(strDisp, "")
+            dic(strDisp) = ""
 
             Return strDisp
         Catch ex As Exception
