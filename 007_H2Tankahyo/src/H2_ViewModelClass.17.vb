@@ -113,7 +113,8 @@ Partial Public Class H2_ViewModelClass
                                 Select Case intColumn
                                     Case 4
                                     Case 6
-                                        If Split(Split(arry後Data_CSV(intLine), vbTab)(intColumn), "[_]")(0) <> Split(Split(arry前Data_CSV(intLine), vbTab)(intColumn), "[_]")(0) Then
+                                        If Split(arry後Data_CSV(intLine), vbTab).Count > intColumn AndAlso Split(arry前Data_CSV(intLine), vbTab).Count > intColumn AndAlso
+                                            Split(Split(arry後Data_CSV(intLine), vbTab)(intColumn), "[_]")(0) <> Split(Split(arry前Data_CSV(intLine), vbTab)(intColumn), "[_]")(0) Then
                                             blnCSV_ERR = True
                                             Exit For
                                         End If
