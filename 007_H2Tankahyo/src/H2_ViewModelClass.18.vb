@@ -425,7 +425,7 @@ Partial Public Class H2_ViewModelClass
             Dim sdSp As New SkClasses.Common.SkStringMath.SkStringData
             Dim strModeTemp = gstrMode
             ' The 最終計算 flag is cleared so the first Saikensan_sub pass is not treated as final. It
-            ' is put back only before the last pass. On the -2 return or an exception it stays
+            ' is put back before the last pass or on the -2 return. On an exception it stays
             ' "False".
             Dim blnFinalCalculation As Boolean = False
             If dic設定.ContainsKey("最終計算") = True Then
@@ -440,8 +440,12 @@ Partial Public Class H2_ViewModelClass
                                         dicAtaiKijyun, dicAtaiTiku, dic設定, dic発注者別_基準単価)
 
             ' A gintautotan of -2 after the first pass stops here. The surcharge carry-over and
-            ' second pass do not run, and gstrMode is not restored.
-            If gintautotan = -2 Then Return False
+            ' second pass do not run; the 最終計算 flag and gstrMode are restored first.
+            If gintautotan = -2 Then
+                If blnFinalCalculation = True Then dic設定("最終計算") = "True"
+                gstrMode = strModeTemp
+                Return False
+            End If
             ' Restore the mode here because Saikensan_sub may have changed gstrMode.
             gstrMode = strModeTemp
             割増_損耗費引継ぎ_sub(dicHosei, strHacyusya, lstJyoken, lstTankahyoShiki, lstTankahyoHyodai, lstTankahyoMeisai,
