@@ -214,7 +214,7 @@ Partial Public Class H2_ViewModelClass
                 wkVal = "0"
             End If
 
-            Dim workTitle As String = "説明=" & strタイトル & "_" & strHenkanHensuKuromi & "を指定します。;単位=" & workValue & ";最小値=" & workMinValue & ";最大値=" & workMaxValue & ";最小値条件=≧;最大値条件=<;最小値条件メッセージ=最小値[" & workMinValue & "]より小さい値です。;最大値条件メッセージ=最大値[" & workMaxValue & "]より大きい値です。;小数点桁数=2" & wkVal
+            Dim workTitle As String = "説明=" & strタイトル & "_" & strHenkanHensuKuromi & "を指定します。;単位=" & workValue & ";最小値=" & workMinValue & ";最大値=" & workMaxValue & ";最小値条件=≧;最大値条件=<;最小値条件メッセージ=最小値[" & workMinValue & "]より小さい値です。;最大値条件メッセージ=最大値[" & workMaxValue & "]より大きい値です。;小数点桁数=2"
             Dim wkValue As Decimal = CType(wkVal, Decimal)
 
             Dim wkc As New SkClasses.WPF.Calculator.CalculatorWindow(wkValue, workTitle)
@@ -431,7 +431,7 @@ Partial Public Class H2_ViewModelClass
 
             'lstJyokenMeisai の不足分追加
             For intRowNo As Integer = ii To intMaxRow
-                strJyoken(ii) = ""
+                strJyoken(intRowNo) = ""
                 Dim visible As String = "Collapsed"
                 lstJyokenMeisai.Add(New Jyoken_Meisai(intRowNo, "", "", "", "", "", visible, "", ""))    '最後の空白行（未使用）追加
             Next
