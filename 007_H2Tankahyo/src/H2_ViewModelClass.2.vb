@@ -172,13 +172,13 @@ Partial Public Class H2_ViewModelClass
 			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージ賃料有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ賃料有効桁")) Then
 				賃料有効桁 = CInt(H2_SP_Yobidashi.gdicKeisan("施工パッケージ賃料有効桁"))
 			End If
-			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージ損料有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ賃料有効桁")) Then
+			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージ損料有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ損料有効桁")) Then
 				損料有効桁 = CInt(H2_SP_Yobidashi.gdicKeisan("施工パッケージ損料有効桁"))
 			End If
-			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージ労務有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ賃料有効桁")) Then
+			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージ労務有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ労務有効桁")) Then
 				労務有効桁 = CInt(H2_SP_Yobidashi.gdicKeisan("施工パッケージ労務有効桁"))
 			End If
-			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージその他最小有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージ賃料有効桁")) Then
+			If H2_SP_Yobidashi.gdicKeisan.ContainsKey("施工パッケージその他最小有効桁") AndAlso IsNumeric(H2_SP_Yobidashi.gdicKeisan("施工パッケージその他最小有効桁")) Then
 				その他最小有効桁 = CInt(H2_SP_Yobidashi.gdicKeisan("施工パッケージその他最小有効桁"))
 			End If
 			If strHacyusya.Contains("広島市") Then
