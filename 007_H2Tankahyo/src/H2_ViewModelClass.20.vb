@@ -100,9 +100,9 @@ Partial Public Class H2_ViewModelClass
                                             ' drops out of the result.
                                             If (登録単価チェック(strKeyWord, dic設定, lstkeydata).Count = 1) Then
                                                 item_List.ID = -2
-                                                lstTemp.Add(item_List)
+                                                If lstTemp.Contains(item_List) = False Then lstTemp.Add(item_List)
                                             ElseIf item_List.ID = -2 Then
-                                                lstTemp.Add(item_List)
+                                                If lstTemp.Contains(item_List) = False Then lstTemp.Add(item_List)
                                             End If
                                         End If
                                     Next
@@ -134,7 +134,7 @@ Partial Public Class H2_ViewModelClass
                                     If item_List.Disp.Substring(0, 1) = "●" OrElse item_List.Disp.StartsWith("[登録]") Then
                                         For Each item_List2 In lst
                                             If item_List2.Disp.Substring(0, 1) = "●" OrElse item_List2.Disp.StartsWith("[登録]") Then
-                                                If item_List2.Disp.IndexOf("【") > 0 And item_List.Disp.IndexOf("【") < item_List.Disp.IndexOf("】") Then
+                                                If item_List2.Disp.IndexOf("【") > 0 AndAlso item_List2.Disp.IndexOf("【") < item_List2.Disp.IndexOf("】") Then
                                                     If strCode = item_List2.Disp.Substring(item_List2.Disp.IndexOf("【") + 1, item_List2.Disp.IndexOf("】") - item_List2.Disp.IndexOf("【") - 1) Then
                                                         Dim pdf参照単価 As String
                                                         Dim strKubun As String = ""
@@ -196,7 +196,7 @@ Partial Public Class H2_ViewModelClass
                                                         ' Entries not marked -2 are kept only in 詳細列 mode or
                                                         ' when pdf参照単価 is set; otherwise they are dropped.
                                                         If strMode = "詳細列" OrElse item_List2.ID < 0 OrElse (String.IsNullOrWhiteSpace(pdf参照単価) = False Or gstr条件_発注者.Contains("川崎市")) Then
-                                                            lstTemp.Add(item_List2)
+                                                            If lstTemp.Contains(item_List2) = False Then lstTemp.Add(item_List2)
                                                         End If
                                                     End If
                                                 End If
@@ -279,7 +279,7 @@ Partial Public Class H2_ViewModelClass
             ' Non-registered entries are always appended after the registered ones, in their
             ' original order.
             For Each item In lst
-                If item.Disp.Substring(0, 1) <> "●" AndAlso item.Disp.StartsWith("[登録]") = False Then
+                If item.Disp.StartsWith("●") = False AndAlso item.Disp.StartsWith("[登録]") = False Then
                     lstTemp.Add(item)
                 End If
             Next
