@@ -118,11 +118,11 @@ Partial Public Class H2_ViewModelClass
                         End If
                         Continue For
                     Next
-                End If
-                If String.IsNullOrWhiteSpace(dic設定(str補正 & "初期値")) = True Then
-                    rec_Jyoken.選択条件 = ""
-                Else
-                    rec_Jyoken.選択条件 = dic設定(str補正 & "初期値")
+                    If String.IsNullOrWhiteSpace(dic設定(str補正 & "初期値")) = True Then
+                        rec_Jyoken.選択条件 = ""
+                    Else
+                        rec_Jyoken.選択条件 = dic設定(str補正 & "初期値")
+                    End If
                 End If
             End If
 
