@@ -93,7 +93,7 @@ Partial Public Class H2_ViewModelClass
 
                 ' The loop reads from the copy and removes from dic_一覧, since removing from a
                 ' dictionary while enumerating it throws. A key of two characters or fewer is
-                ' the short kubun form; such an entry is dropped whenever any other entry
+                ' the short kubun form; such an entry is dropped whenever another kept entry
                 ' resolves to the same kubun and base-code pair, so the longer base-code form
                 ' is the one kept.
                 For i = 0 To lst一覧.Count - 1
@@ -102,7 +102,7 @@ Partial Public Class H2_ViewModelClass
                     Dim str一覧キー As String = ""
                     str一覧キー = Split(lst一覧(i), "=")(0).Trim & "_" & CStr(i)
                     For Each kvp In dic_一覧_削除
-                        If str一覧値 = kvp.Value AndAlso str一覧キー <> kvp.Key Then
+                        If str一覧値 = kvp.Value AndAlso str一覧キー <> kvp.Key AndAlso dic_一覧.ContainsKey(str一覧キー) Then
                             If Split(kvp.Key, "_")(0).Length <= 2 Then
                                 dic_一覧.Remove(kvp.Key)
                             End If
@@ -306,7 +306,7 @@ Partial Public Class H2_ViewModelClass
                     Dim lst1 As IEnumerable(Of KisoTanka) = KisoKensaku(str検索キー1, lstKisoTanka, コード1, dic設定)
                     ' Exactly one base price is required. Zero or several matches show the
                     ' warning and clear the flag setting in the caller's dictionary.
-                    If lst1.Count = 1 Then
+                    If Not IsNothing(lst1) AndAlso lst1.Count = 1 Then
                         'ややこしいＤコードを普通作業員コードに変換する
                         Dim コード1A As String = lst1.First.dicNo
                         Dim str名称1A As String = gdicT010(コード1A)
@@ -333,7 +333,7 @@ Partial Public Class H2_ViewModelClass
 
                     str検索キー1 = "D081013100000000000000"
                     lst1 = KisoKensaku(str検索キー1, lstKisoTanka, コード1, dic設定)
-                    If lst1.Count = 1 Then
+                    If Not IsNothing(lst1) AndAlso lst1.Count = 1 Then
                         'ややこしいＤコードを山林砂防工コードに変換する
                         Dim コード2A As String = lst1.First.dicNo
                         Dim str名称2A As String = gdicT010(コード2A)
