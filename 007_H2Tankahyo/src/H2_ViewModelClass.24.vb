@@ -242,23 +242,22 @@ Partial Public Class H2_ViewModelClass
                             Next
 
                             If blnFuyo = False Then
-                                blnFuyo = True
                                 For Each str1 In Split(str単価Mdf補正後, ",")
                                     If str1.Contains("小型車割増") OrElse
                                        str1.Contains("夜間割増") OrElse
                                        str1.Contains("冬季割増") Then
-                                        blnFuyo = False
+                                        blnFuyo = True
                                         Exit For
                                     End If
                                 Next
                                 If blnFuyo = False Then Continue For
                             End If
                         End If
-                        If str補正後単価表示名 <> "" Then str補正後単価表示名 &= ","
                         Dim str補正後単価 As String = Hosei_Hantei_Sub(str単価計算式, "", "", str補正_区分, str補正_基準id, dic設定, "", "")
                         ' The check is a substring test on the joined names, so a name already
                         ' contained in the list is not added again.
                         If str補正後単価表示名.Contains(str補正後単価) = False Then
+                            If str補正後単価表示名 <> "" Then str補正後単価表示名 &= ","
                             str補正後単価表示名 &= " " & str補正後単価
                         End If
                     End If
