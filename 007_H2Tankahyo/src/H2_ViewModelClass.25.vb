@@ -50,6 +50,7 @@ Partial Public Class H2_ViewModelClass
                 If String.IsNullOrWhiteSpace(str損率補正対象基礎単価コード) Then Continue For
 
                 Dim str損率コード = sk.ParameterCenter値取出(dic設定("歩掛年月"), str損率補正対象基礎単価コード, strHosei_コード, "コード")
+                If String.IsNullOrWhiteSpace(str損率コード) Then Continue For
                 Dim Hosei_分類 = sk.ParameterCenter値取出(dic設定("歩掛年月"), str損率補正対象基礎単価コード, strHosei_コード, "分類")
 
                 If Not String.IsNullOrWhiteSpace(strHosei_表記) Then
