@@ -76,6 +76,7 @@ Partial Public Class H2_ViewModelClass
             Next
 
             Dim sdicT010 As SortedDictionary(Of String, String) = New SortedDictionary(Of String, String)
+            Dim dicOrgKey As New Dictionary(Of String, String)
             For Each de In dicT010
                 Dim T010Key As String = de.Key
                 '2016/02/08 デフォルトのkeyが機能しない対応
@@ -83,6 +84,7 @@ Partial Public Class H2_ViewModelClass
                     T010Key = "T010_" & "000".Substring(0, 3 - Split(de.Key, "_")(1).Length) & Split(de.Key, "_")(1)
                 End If
                 sdicT010.Add(T010Key, de.Value)
+                dicOrgKey(T010Key) = de.Key
             Next
 
             For Each de In sdicT010
@@ -141,7 +143,7 @@ Partial Public Class H2_ViewModelClass
                     Kisotanka.基準単価 = skStr.PrmGet(dicKey, "C015", vbTab)
                     Kisotanka.比較単価 = skStr.PrmGet(dicKey, "C011", vbTab)
 
-                    Kisotanka.dicNo = de.Key
+                    Kisotanka.dicNo = dicOrgKey(de.Key)
                     Kisotanka.行 = 行
                     Kisotanka.区分 = A006
                     Kisotanka.ユーザー = A007
@@ -185,9 +187,9 @@ Partial Public Class H2_ViewModelClass
                             lstKisoTanka.Add(Kisotanka)
                         End If
 
-                        ' de.Key is the padded key, so for an entry that was padded this adds a
-                        ' new entry to dicT010 rather than updating the original one.
-                        dicT010(de.Key) = dicKey
+                        ' de.Key is the padded key, so the original dicT010 key is looked up
+                        ' and that entry is updated.
+                        dicT010(dicOrgKey(de.Key)) = dicKey
 
                     Else
                         '既存の基礎単価を読込
@@ -196,16 +198,17 @@ Partial Public Class H2_ViewModelClass
                             lstKisoTanka.Remove(上書き対象(0))
                             lstKisoTanka.Add(Kisotanka)
                             dicDetatexKisoKey(cd & " " & A004) = de.Key
-                            dicT010(de.Key) = dicKey
+                            dicT010(dicOrgKey(de.Key)) = dicKey
                         Else
                             '2020/12/8 A004がく単価番号変わっていたとき
                             For Each k In 上書き対象
-                                If Kisotanka.A001 & " " & Kisotanka.名称 & " " & Kisotanka.規格 & " " & Kisotanka.単位 = 名称規格単位key Then
+                                If k.A001 & " " & k.名称 & " " & k.規格 & " " & k.単位 = 名称規格単位key Then
                                     lstKisoTanka.Remove(k)
                                     lstKisoTanka.Add(Kisotanka)
 
                                     dicDetatexKisoKey(cd & " " & A004) = de.Key
-                                    dicT010(de.Key) = dicKey
+                                    dicT010(dicOrgKey(de.Key)) = dicKey
+                                    Exit For
                                 End If
                             Next
                         End If
