@@ -327,7 +327,7 @@ Partial Public Class H2_ViewModelClass
                 Dim strM900kubun As String = sk.PrmGet(strM900, "SPkubun")
                 If Not strM900kubun.Contains("Xr") Then
 
-                    decKoujiSeikyuGokei = decKoujiSeikyuGokei + CDec(sk.PrmGet(ikey.Value, "SPr_2"))
+                    decKoujiSeikyuGokei = decKoujiSeikyuGokei + CDec(sk.PrmGet(strM900, "SPr_2"))
                 End If
 
             Next
