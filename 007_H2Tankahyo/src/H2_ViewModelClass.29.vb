@@ -29,7 +29,7 @@ Partial Public Class H2_ViewModelClass
             For Each keyvalue As KeyValuePair(Of String, String) In dicT040
                 Dim 共通Ｊ040 As String = X1.PrmGet(keyvalue.Value, "M900", vbTab)
                 If Not X1.PrmGet(共通Ｊ040, "SPkubun").Contains("Xr") Then
-                    dcm案分_100dc = dcm案分_100dc + CDec(X1.PrmGet(keyvalue.Value, "SPr_2"))
+                    dcm案分_100dc = dcm案分_100dc + CDec(X1.PrmGet(共通Ｊ040, "SPr_2"))
                 End If
             Next
 
