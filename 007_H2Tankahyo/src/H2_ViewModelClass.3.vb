@@ -112,7 +112,7 @@ Partial Public Class H2_ViewModelClass
             ' In H2 mode, several matches are accepted only if they all share one A001.
             ' Otherwise an empty code is returned. Outside H2 mode the first match is used
             ' even when there are several.
-            If gblnH2Mode = False OrElse Enume.Count = 1 OrElse (gblnH2Mode AndAlso Enume.Count > 1 AndAlso 同一コード判定結果 <> False) Then
+            If Enume IsNot Nothing AndAlso Enume.Any() AndAlso (gblnH2Mode = False OrElse Enume.Count = 1 OrElse (gblnH2Mode AndAlso Enume.Count > 1 AndAlso 同一コード判定結果 <> False)) Then
                 Return Enume.First.A001
             Else
                 Return ""
@@ -203,6 +203,7 @@ Partial Public Class H2_ViewModelClass
                         Enume = lstKisoTanka.Where(Function(x) x.dicNo = "T002" AndAlso
                                                      x.A001 = 対象コード)
                         If Enume.Count > 0 Then
+                            strCode = 対象コード
                             Exit For
                         End If
                     Next
