@@ -108,12 +108,12 @@ Partial Public Class H2_ViewModelClass
                             Dim objModels As List(Of KensakuTaisyoMeisai_Model) = KiniriVm.コード検索(strA001, dicPdf_Model)
                             If objModels.Count = 1 AndAlso
                                objModels(0).A010 = strCode Then
-                                BmeisaiInf(BmeisaiInf.Keys(0)) = skData.PrmSet(BmeisaiInf.Values(0), "A011=" & objModels(0).pdf名称)
-                                BmeisaiInf(BmeisaiInf.Keys(0)) = skData.PrmSet(BmeisaiInf.Values(0), "A012=" & objModels(0).pdf規格)
-                                BmeisaiInf(BmeisaiInf.Keys(0)) = skData.PrmSet(BmeisaiInf.Values(0), "A014=" & objModels(0).pdf単位)
+                                BmeisaiInf(pdfReader.Key) = skData.PrmSet(BmeisaiInf(pdfReader.Key), "A011=" & objModels(0).pdf名称, vbTab)
+                                BmeisaiInf(pdfReader.Key) = skData.PrmSet(BmeisaiInf(pdfReader.Key), "A012=" & objModels(0).pdf規格, vbTab)
+                                BmeisaiInf(pdfReader.Key) = skData.PrmSet(BmeisaiInf(pdfReader.Key), "A014=" & objModels(0).pdf単位, vbTab)
                             End If
                         End If
-                        Dim value As String = pdfReader.Value
+                        Dim value As String = BmeisaiInf(pdfReader.Key)
                         Dim IsFind As Boolean = False
                         ' The T055 search runs only for codes longer than three characters. A
                         ' match replaces strKey, and that value carries into later iterations.
@@ -159,7 +159,7 @@ Partial Public Class H2_ViewModelClass
                                 ' or several matches fall through to the normal numbering.
                                 If recKisoTanka.Count = 1 Then
                                     recKisoTanka.First().dicNo = strKey
-                                    dic.ValueSet(H2_SP_Yobidashi.gdicT010, strKey, pdfReader.Value)
+                                    dic.ValueSet(H2_SP_Yobidashi.gdicT010, strKey, value)
                                     Continue For
                                 End If
                             End If
@@ -179,9 +179,9 @@ Partial Public Class H2_ViewModelClass
                             Dim strA002_list As String = skData.PrmGet(strValue010, "A012", vbTab)
                             Dim strA003_list As String = skData.PrmGet(strValue010, "A014", vbTab)
                             '010の名称などが異なっていれば追加
-                            Dim strA001_010 As String = skData.PrmGet(pdfReader.Value, "A011", vbTab)
-                            Dim strA002_010 As String = skData.PrmGet(pdfReader.Value, "A012", vbTab)
-                            Dim strA003_010 As String = skData.PrmGet(pdfReader.Value, "A014", vbTab)
+                            Dim strA001_010 As String = skData.PrmGet(value, "A011", vbTab)
+                            Dim strA002_010 As String = skData.PrmGet(value, "A012", vbTab)
+                            Dim strA003_010 As String = skData.PrmGet(value, "A014", vbTab)
                             ' When the stored name, spec or unit differs from the fetched one,
                             ' a T055 three-part key above 2000 moves to the next number. For
                             ' example, "T055_3_2001" becomes "T055_3_2002". This keeps the
