@@ -248,7 +248,7 @@ Partial Public Class H2_ViewModelClass
                 Case LCase("Shijou_Percentage")
                     Return recJyokenClass.Shijou_Percentage
 
-                Case LCase("strPropertyName")
+                Case LCase("Standard_price")
                     Return recJyokenClass.Standard_price
 
                 Case LCase("J1_name")
