@@ -255,6 +255,13 @@ Partial Public Class H2_ViewModelClass
             lstTankahyoMeisai(intGyo).単価 = s042.TankaHsusyori_Keisan(gdicKeisan("keisan_7"), decTanka, "", 0, "", "", "", "", "", "", "", "")
             Dim str基礎コード As String
             str基礎コード = skData.PrmGet(lstTankahyoMeisai(intGyo).M900, "SPKijyun_Code")
+            ' When exactly one base price matches, the key becomes its A001 code. With none or
+            ' several, the raw SPKijyun_Code stays the key. 名称_規格_単位_編集 normalizes the code
+            ' the same way.
+            kekka1 = KisoKensaku(str基礎コード, lstKisotanka, "", dic設定)
+            If kekka1.Count = 1 Then
+                str基礎コード = kekka1.First.A001
+            End If
             ' The whole _置換 entry is rebuilt here, so earlier name, spec and unit edits for
             ' this code are replaced by the row's name, the parsed option and the row's unit.
             If Not gdicGakusyu.ContainsKey(str基礎コード & "_置換") Then
@@ -271,13 +278,6 @@ Partial Public Class H2_ViewModelClass
                                                             ";M900_A014org=" & strA014
 
 
-            ' When exactly one base price matches, the key becomes its A001 code. With none or
-            ' several, the raw SPKijyun_Code stays the key. 名称_規格_単位_編集 normalizes the code
-            ' the same way.
-            kekka1 = KisoKensaku(str基礎コード, lstKisotanka, "", dic設定)
-            If kekka1.Count = 1 Then
-                str基礎コード = kekka1.First.A001
-            End If
             If gdicGakusyu.ContainsKey(str基礎コード) Then
                 gdicGakusyu(str基礎コード) = "直接単価入力=" & decTanka
             Else
