@@ -20,7 +20,7 @@ Partial Public Class H2_ViewModelClass
 
         ' Only 厚み補正 labels get value names; 締固め密度 labels just gain a space.
         If strDisp.Contains("厚み補正") = True Then
-            Dim strBase As String = Split(strDisp, "厚み補正")(1)
+            Dim strBase As String = Split(strDisp, "厚み補正", 2)(1)
             ' Count 1 renames only the first 国 and, on the next line, the first 都 after the
             ' marker; later occurrences stay unchanged.
             strBase = Replace(strBase, "国", "基準計算厚", 1, 1)
