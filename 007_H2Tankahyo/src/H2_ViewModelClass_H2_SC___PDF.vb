@@ -900,7 +900,7 @@ Partial Public Class H2_ViewModelClass
                     strDicNo = lstKisotankaItiran(0).dicNo
                 End If
 
-                If String.IsNullOrWhiteSpace(strDicNo) Then
+                If Not String.IsNullOrWhiteSpace(strDicNo) AndAlso gdicT010.ContainsKey(strDicNo) Then
                     Dim strコードT010 As String = sds.PrmGet(gdicT010(strDicNo), "A006", vbTab) & "0 " & sds.PrmGet(gdicT010(strDicNo), "A001", vbTab)
                     For Each recT055 In gdicT055
                         Dim strコードT055 As String = sds.PrmGet(recT055.Value, "A006", vbTab) & "0 " & sds.PrmGet(recT055.Value, "A001", vbTab)
@@ -953,6 +953,8 @@ Partial Public Class H2_ViewModelClass
                 lstJyokenMeisai(intJyoken_Gyo).選択条件 = strDicNo
             End If
 
+            win_一覧.Dispose()
+            win_一覧 = Nothing
             Return ""
 
         Catch ex As Exception
