@@ -209,7 +209,7 @@ Partial Public Class H2_ViewModelClass
                                         lstJyokenMeisai(intGyo_Jyoken).選択条件 = lst選択Doboku.Disp
                                         Dim pdf_Work_Jyouken As String = ""
                                         For Each str条件_Work In Split(gstrPDF条件_Work, "[改行]")
-                                            If (str条件_Work.Substring(0, 1) <> strDoboku_HanteiFlg) Then
+                                            If (str条件_Work.Length <= 0 OrElse str条件_Work.Substring(0, 1) <> strDoboku_HanteiFlg) Then
                                                 If Not String.IsNullOrWhiteSpace(pdf_Work_Jyouken) Then
                                                     pdf_Work_Jyouken &= "[改行]"
                                                 End If
@@ -260,7 +260,7 @@ Partial Public Class H2_ViewModelClass
                             s発注者項目 = Split(s発注者項目, "：")(1).Trim
                         End If
                         s発注者項目 = StrConv(StrConv(s発注者項目, VbStrConv.Wide), VbStrConv.Uppercase)
-                        If (str立地物名.Substring(0, 1) <> "@" AndAlso s発注者項目.Contains(str立地物名)) OrElse (str立地物名.Substring(0, 1) = "@" AndAlso s発注者項目 = str立地物名.Substring(1)) Then
+                        If (str立地物名.Substring(0, 1) <> "@" AndAlso s発注者項目.Contains(StrConv(StrConv(str立地物名, VbStrConv.Wide), VbStrConv.Uppercase))) OrElse (str立地物名.Substring(0, 1) = "@" AndAlso s発注者項目 = str立地物名.Substring(1)) Then
                             blnDoboku_Hantei = True
                             If s値_Work.Contains("各種") OrElse s値_Work.Contains("無") OrElse s値_Work.Contains("なし") Then
                                 bln各種_無_なし_検出 = True
@@ -289,7 +289,7 @@ Partial Public Class H2_ViewModelClass
                             lstJyokenMeisai(intGyo_Jyoken).選択条件 = lst選択Doboku.Disp
                             Dim pdf_Work_Jyouken As String = ""
                             For Each str条件_Work In Split(gstrPDF条件_Work, "[改行]")
-                                If (str条件_Work.Substring(0, 1) <> strDoboku_HanteiFlg) Then
+                                If (str条件_Work.Length <= 0 OrElse str条件_Work.Substring(0, 1) <> strDoboku_HanteiFlg) Then
                                     If Not String.IsNullOrWhiteSpace(pdf_Work_Jyouken) Then
                                         pdf_Work_Jyouken &= "[改行]"
                                     End If
@@ -376,7 +376,8 @@ Partial Public Class H2_ViewModelClass
                     Next
 
                     If lst2.Count = 1 Then
-                        lst = lst2
+                        lst.Clear()
+                        lst.AddRange(lst2)
                         Return "使用しない"
                     End If
                 End If
@@ -406,7 +407,8 @@ Partial Public Class H2_ViewModelClass
                 ' Works on a copy. The result is used only when exactly one entry remains.
                 lst_Work = PDF明細一覧_神奈川県(lst_Work, dic設定)
                 If lst_Work.Count = 1 Then
-                    lst = lst_Work.ToList()
+                    lst.Clear()
+                    lst.AddRange(lst_Work)
                     Return "使用しない"
                 End If
             End If
