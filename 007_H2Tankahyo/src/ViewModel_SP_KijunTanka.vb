@@ -79,7 +79,7 @@ Public Class ViewModel_SP_KijunTanka : Implements INotifyPropertyChanged
             If _SP_KijunTankaDataCollection Is Nothing Then Return False
             Dim dicNew As New Dictionary(Of String, Object)
 
-            For Each mdl In _SP_KijunTankaDataCollection
+            For Each mdl In _lst_SP_KijunTankaData
                 ' Rows with no edited price are left out of the saved overrides.
                 If mdl.基準単価編集 IsNot Nothing Then
                     ' Example: 基準コード "K123" gives "K0 K123". An empty 基準コード throws here, and
