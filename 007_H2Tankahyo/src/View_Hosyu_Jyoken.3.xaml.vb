@@ -99,11 +99,10 @@ Partial Public Class View_Hosyu_Jyoken
 
                             For Each Item In GcSpreadGrid_コード_一覧定義1.ItemsSource
 
-                                If Not String.IsNullOrWhiteSpace(cols) Then cols = cols & ":"
-
                                 ' Each A001 is written once, and later rows with the same A001 add
                                 ' nothing.
                                 If Not dic一覧定義.ContainsKey(Item.A001) Then
+                                    If Not String.IsNullOrWhiteSpace(cols) Then cols = cols & ":"
                                     cols = cols & Item.A006 & Item.A007 & Item.A008 & Item.A001
 
                                     If Not String.IsNullOrWhiteSpace(Item.条件) Then
@@ -114,7 +113,7 @@ Partial Public Class View_Hosyu_Jyoken
                             Next
                         End If 'エンジニアリング会社　土研　定義の確認
                         ' The entry format is 区分=タイトル[:]columns, e.g. "ABC=定義_T[:]c1:c2".
-                        arr(i) = strKubun.Trim & "=" & strタイトル名 & "[:]" & cols
+                        If Not String.IsNullOrWhiteSpace(arr(i)) Then arr(i) = strKubun.Trim & "=" & strタイトル名 & "[:]" & cols
 
                     End If
                     blnFlg = True
@@ -371,8 +370,8 @@ Partial Public Class View_Hosyu_Jyoken
 
                 検索結果表示(str使用KeyWord, str評価順, str所要時間, lst検索結果)
 
-                ' This shows the search-method setting, not the engine name returned in str検索エンジン.
-                Label_検索エンジン.Content = "検索エンジン：" & strKeyWord変換
+                ' This shows the engine name returned in str検索エンジン.
+                Label_検索エンジン.Content = "検索エンジン：" & str検索エンジン
 
             End If
 
@@ -448,7 +447,7 @@ Partial Public Class View_Hosyu_Jyoken
 
 
             If _lstKensakuTaisyoMeisai Is Nothing Then
-                Label_対象データ.Content = "P区分:" & Global_Protect.ProKubu & "  検索対象:" & strPath & "T116_基礎単価_明細.txt" & "  ※対象データがないかまたは不正です。"
+                Label_対象データ.Content = "P区分:" & Global_Protect.ProKubu & "  検索対象:" & Path.Combine(strPath, "T116_基礎単価_明細.txt") & "  ※対象データがないかまたは不正です。"
             Else
                 ' The count covers all loaded detail rows, not the matches shown.
                 Label_対象データ.Content = "P区分:" & Global_Protect.ProKubu & "  検索対象:" & strPath & "　　T116件数:" & _lstKensakuTaisyoMeisai.Count
@@ -474,9 +473,8 @@ Partial Public Class View_Hosyu_Jyoken
 
         Try
 
-            ' Non-integer numbers pass and are rounded by CInt, e.g. "2.5" gives 2. "0" also
-            ' passes and then adds no rows.
-            If Not IsNumeric(TextBox_追加行数.Text) OrElse CInt(TextBox_追加行数.Text) < 0 OrElse CInt(TextBox_追加行数.Text) > 100 Then
+            ' Only whole numbers from 1 to 100 pass, e.g. "2.5" and "0" are rejected.
+            If Not IsNumeric(TextBox_追加行数.Text) OrElse CDbl(TextBox_追加行数.Text) <> Fix(CDbl(TextBox_追加行数.Text)) OrElse CDbl(TextBox_追加行数.Text) < 1 OrElse CDbl(TextBox_追加行数.Text) > 100 Then
                 MessageBox.Show("入力された行数が不正です。1以上、100以下の数値を入力してください。")
                 Exit Sub
             End If
@@ -503,15 +501,15 @@ Partial Public Class View_Hosyu_Jyoken
 
 #Region "CSVPlus項目を選択して閉じる"
     ''' <summary>
-    ''' Stores the chosen definition name and closes with True. With nothing selected, SelectedItem
-    ''' is Nothing, the exception is logged and the dialog stays open.
+    ''' Stores the chosen definition name and closes with True. With nothing selected, a message
+    ''' is shown and the dialog stays open.
     ''' </summary>
     Private Sub Button_OK_定義選択_Click(sender As Object, e As RoutedEventArgs)
         Try
 
 
             '未選択確認
-            If String.IsNullOrWhiteSpace(ComboBox_一覧定義選択.SelectedItem.Name) Then
+            If IsNothing(ComboBox_一覧定義選択.SelectedItem) OrElse String.IsNullOrWhiteSpace(ComboBox_一覧定義選択.SelectedItem.Name) Then
                 MessageBox.Show("一覧定義が選択されていません。")
                 Exit Sub
             End If
