@@ -89,11 +89,12 @@ Public Class View_Hosyu_Kosei
             Dim kosei_header_C() As String = Microsoft.VisualBasic.Split(sp_j1.条件, vbTab)
             Dim kosei_header As String = ""
             Dim cs() As String = Microsoft.VisualBasic.Split(skData.PrmGet(sp_j1.Rem2, "条件選択番号"), ",")
-            ' This only warns and does not stop the load, so the loop below still reads cs(0) to
-            ' cs(9).
+            ' This warns and does not stop the load; a row with fewer than ten entries is skipped,
+            ' since the loop below reads cs(0) to cs(9).
             If cs.Count < 11 Then
                 MessageBox.Show("データ不正　条件選択番号が不正です。→" & sp_j1.Rem2)
             End If
+            If cs.Count < 10 Then Continue For
             For ii As Integer = 0 To 9
                 If String.IsNullOrWhiteSpace(kosei_header_C(ii + 1)) = False Then
                     If String.IsNullOrWhiteSpace(kosei_header) = False Then
