@@ -127,10 +127,9 @@ Public Class View_SP_ParametaOut
 
 			Dim str地区名 As String = ComboBox_地区名.Text.Trim()
 
-			' The prefix is added even when no region is chosen. In that case the file is
-			' 施工P追加パラメータ_EH.txt and the key is 施工パッケージ追加EH. The import handler adds it only when a
-			' region is chosen.
-			If gblnEH公土研 = True Then
+			' "EH" is added only when a region is chosen, as in the import handler. With no region,
+			' the file is 施工P追加パラメータ.txt and the key is 施工パッケージ追加.
+			If Not String.IsNullOrWhiteSpace(str地区名) AndAlso gblnEH公土研 = True Then
 				str地区名 = "EH" & str地区名
 			End If
 
@@ -139,12 +138,11 @@ Public Class View_SP_ParametaOut
 				str読み込みファイル = str読み込みファイル & "_" & str地区名
 			End If
 			str読み込みファイル = str読み込みファイル & ".txt"
-			' Built by plain concatenation, so the folder must end with "\" (as in c:\work\) for
-			' this to name the same file that Path.Combine targets below.
-			If System.IO.File.Exists(str保存先フォルダー & str読み込みファイル) Then
+			' Built with Path.Combine, so this names the same file that the writes below target.
+			If System.IO.File.Exists(System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル)) Then
 				' Any earlier export is removed first, because the header and every row are added
 				' with Textfile_Append.
-				System.IO.File.Delete(str保存先フォルダー & str読み込みファイル)
+				System.IO.File.Delete(System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル))
 			End If
 
 			Dim vm As New ViewModel_SP_Kensaku
@@ -216,7 +214,7 @@ Public Class View_SP_ParametaOut
 			strMes &= "一覧定義リスト" & vbTab
 			strMes &= "一覧定義_選択列" & vbCrLf
 
-			skfile.Textfile_Append(str保存先フォルダー & str読み込みファイル, strMes)
+			skfile.Textfile_Append(System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル), strMes)
 
 			For Each rowH In lst_H_T154
 				If rowH.IsM900_M_予備1Null = False Then
@@ -662,7 +660,8 @@ Public Class View_SP_ParametaOut
 						Case "ﾕｰｻﾞｰ"
 							If str書き出しコード <> arrRow(2) Then
 								Dim str書き出しキー As String = sk.skReplace(str書き出しコード, "EH_", "")
-								' If the pending code has no user row, the line is skipped.
+								' If the pending code has no user row, its group is skipped and this
+								' line starts the next group.
 								' tmp_strMaterialname keeps the last reported arrRow(2), so the
 								' message is not repeated for consecutive lines with the same
 								' code.
@@ -671,6 +670,9 @@ Public Class View_SP_ParametaOut
 										MessageBox.Show("ﾕｰｻﾞｰ.mdbと標準.mdbのバージョンが不一致の可能性があります。標準.mdbのA000とﾕｰｻﾞｰ.mdb　の　A000　が一致しているか確認してください。⇨" & arrRow(2))
 									End If
 									tmp_strMaterialname = arrRow(2)
+									str書き出しコード = arrRow(2)
+									str書き出し単価表名 = arrRow(4)
+									str一時保存条件名 = Split(str書き出しユーザー, vbCrLf)(i)
 									Continue For
 								End If
 
@@ -723,13 +725,12 @@ Public Class View_SP_ParametaOut
 									Dim intGyo As Integer = 0
 									書出データ条件名称照合チェック(intGyo, maxrow, strjyōken, lstJyōkenMeisai_Chioced, lstJyōken_Choiced, strCurPath, str書き出し単価表名, str書き出しキー)
 								End If
-								' For user rows a [削除] name leaves M900_M_予備1 as read; only the
-								' update date below is stamped.
+								' For user rows a [削除] name stores an empty value under
+								' strTargetPath, as for standard rows.
 								If str書き出し単価表名.Contains("[削除]") Then
 									str書き出しデータ = ""
-								Else
-									str一時保存Mem1 = sk.PrmSet(str一時保存Mem1, strTargetPath & "=" & str書き出しデータ)
 								End If
+								str一時保存Mem1 = sk.PrmSet(str一時保存Mem1, strTargetPath & "=" & str書き出しデータ)
 
 								ds_U.T254(dic_U_index(sk.skReplace(str書き出しコード, "EH_", ""))).M900_M_予備1 = str一時保存Mem1
 
@@ -870,7 +871,7 @@ Public Class View_SP_ParametaOut
 							& rowCsvP.基準項目名 & vbCrLf
 
 							Dim skfile As New SkClasses.Common.SkFile.SkFile
-							skfile.Textfile_Append("C:\work\基準名照合チェック.txt", str書き出し)
+							skfile.Textfile_Append(System.IO.Path.Combine(TextBox_フォルダー.Text.Trim(), "基準名照合チェック.txt"), str書き出し)
 
 						End If
 
@@ -962,7 +963,7 @@ Public Class View_SP_ParametaOut
 							' strMes is ByRef, so the caller's strCurPath receives the last line
 							' logged.
 							strMes = strコード & vbTab & str単価表名 & vbTab & intGyo & vbTab & lstLn_Choiced(i).Disp & vbTab & a & vbCrLf
-							mySkFile.Textfile_Append("c:\work\コンボリスト連番チェック.txt", strMes)
+							mySkFile.Textfile_Append(System.IO.Path.Combine(TextBox_フォルダー.Text.Trim(), "コンボリスト連番チェック.txt"), strMes)
 
 						End If
 					End If
