@@ -229,7 +229,7 @@ Public Class Tankahyou_Meisai
             Return _基準構成比
         End Get
         Set(ByVal Value As Decimal?)
-            _基準構成比 = Value
+            _基準構成比 = Value.GetValueOrDefault()
             OnPropertyChanged("基準構成比")
         End Set
     End Property
