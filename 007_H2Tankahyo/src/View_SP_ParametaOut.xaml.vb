@@ -371,8 +371,8 @@ Public Class View_SP_ParametaOut
 				str読み込みファイル = str読み込みファイル & "_" & str地区名
 			End If
 			str読み込みファイル = str読み込みファイル & ".txt"
-			If System.IO.File.Exists(str保存先フォルダー & str読み込みファイル) = False Then
-				MessageBox.Show("読み込みファイルがありません。⇒" & str保存先フォルダー & str読み込みファイル)
+			If System.IO.File.Exists(System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル)) = False Then
+				MessageBox.Show("読み込みファイルがありません。⇒" & System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル))
 				Exit Sub
 			End If
 
@@ -417,10 +417,10 @@ Public Class View_SP_ParametaOut
 			Dim strName As String = "施工パッケージ条件名" & str地区名
 			'読み込み------------------------------------------------------------------------------------
 			Dim strMes As String = ""
-			skfile.Textfile_Input(str保存先フォルダー & str読み込みファイル, strMes)
+			skfile.Textfile_Input(System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル), strMes)
 			' A file needs at least a header and one more line.
 			If Split(strMes, vbCrLf).Count < 2 Then
-				MessageBox.Show("指定されたファイルに有効なデータがありません。⇒" & str保存先フォルダー & str読み込みファイル)
+				MessageBox.Show("指定されたファイルに有効なデータがありません。⇒" & System.IO.Path.Combine(str保存先フォルダー, str読み込みファイル))
 				Exit Sub
 			End If
 
