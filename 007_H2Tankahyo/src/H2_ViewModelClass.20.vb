@@ -87,7 +87,7 @@ Partial Public Class H2_ViewModelClass
                                     Dim Data明細 As New KensakuTaisyoMeisai_Model
                                     For Each item_List In lst
                                         lstkeydata.Clear()
-                                        If item_List.Disp.Substring(0, 1) = "●" OrElse item_List.Disp.StartsWith("[登録]") Then
+                                        If item_List.Disp.StartsWith("●") OrElse item_List.Disp.StartsWith("[登録]") Then
                                             Data明細.名称 = StrConv(ViewModel_Kensaku.MojiSeiri_Itigenka(item_List.Disp), VbStrConv.Narrow)
                                             ' The trailing "[...]" part of the name is dropped
                                             ' before matching.
@@ -133,7 +133,7 @@ Partial Public Class H2_ViewModelClass
                                 If strCode = srtコード Then
                                     If item_List.Disp.Substring(0, 1) = "●" OrElse item_List.Disp.StartsWith("[登録]") Then
                                         For Each item_List2 In lst
-                                            If item_List2.Disp.Substring(0, 1) = "●" OrElse item_List2.Disp.StartsWith("[登録]") Then
+                                            If item_List2.Disp.StartsWith("●") OrElse item_List2.Disp.StartsWith("[登録]") Then
                                                 If item_List2.Disp.IndexOf("【") > 0 AndAlso item_List2.Disp.IndexOf("【") < item_List2.Disp.IndexOf("】") Then
                                                     If strCode = item_List2.Disp.Substring(item_List2.Disp.IndexOf("【") + 1, item_List2.Disp.IndexOf("】") - item_List2.Disp.IndexOf("【") - 1) Then
                                                         Dim pdf参照単価 As String
@@ -215,7 +215,7 @@ Partial Public Class H2_ViewModelClass
                 For Each item_List In lst
                     Dim lstkeydata As New List(Of KensakuTaisyoMeisai_Model)
                     Dim lstkekka As New List(Of KensakuTaisyoMeisai_Model)
-                    If item_List.Disp.Substring(0, 1) = "●" OrElse item_List.Disp.StartsWith("[登録]") Then
+                    If item_List.Disp.StartsWith("●") OrElse item_List.Disp.StartsWith("[登録]") Then
                         Dim pdf参照単価 As String
                         pdf参照単価 = skData.PrmGet(skData.PrmGet(gdicT040("T040_0"), "M900", vbTab), "pdf参照単価")
                         If gstr条件_発注者.Contains("川崎市") OrElse gstr条件_発注者.Contains("横浜市") OrElse gblnEH公土研 = True Then
