@@ -118,9 +118,8 @@ Public Class ViewModel_SP_KijunTanka : Implements INotifyPropertyChanged
             If Not String.IsNullOrWhiteSpace(_表示するData) Then
                 strData = _表示するData
             End If
-            ' This walks the displayed collection, so rows hidden by 検索_名称規格 are not written.
-            ' If the collection was never created this throws and the method returns False.
-            For Each mdl In _SP_KijunTankaDataCollection
+            ' This walks the full list, so rows hidden by 検索_名称規格 are written too.
+            For Each mdl In _lst_SP_KijunTankaData
                 If Not String.IsNullOrWhiteSpace(strData) Then strData &= vbNewLine
                 strData &= mdl.Get基準単価データ()
             Next
