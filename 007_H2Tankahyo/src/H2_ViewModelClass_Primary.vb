@@ -153,7 +153,7 @@ Partial Public Class H2_ViewModelClass
 
                 ' star ends up as the Name of the last ★ entry kept, or "" when there is none. It
                 ' becomes the Name of the 99 and 100 entries.
-                If obj.Disp.Substring(0, 1) = "★" Then
+                If obj.Disp.StartsWith("★") Then
                     star = obj.Name
                 End If
                 lst2.Add(obj)
