@@ -181,10 +181,9 @@ Partial Public Class H2_ViewModelClass
             Dim stringData As New SkStringData
             Dim sc As New SkClasses.Common.Dictionary
             Dim temp As Decimal  '一時保存用
-            ' Outside H2 mode an empty list returns Nothing instead of an empty sequence.
-            ' Callers that call Count or First on the result then throw.
+            ' Outside H2 mode an empty list returns an empty sequence at once.
             If gblnH2Mode = False AndAlso lstKisoTanka.Count = 0 Then
-                Return Nothing
+                Return Enumerable.Empty(Of KisoTanka)()
             End If
 
             '末尾の「0」を「#」または「$」にする
