@@ -149,7 +149,6 @@ Public Class TankahyoRenkeiTests
         Assert.False(h.追加データ置換_標準(strData, New Dictionary(Of String, Object)))
     End Sub
 
-
     ' ---- Party-specific data: H2_SP_HacyusyabetuData (extra replacement rows) ----
 
     <Fact>
@@ -213,5 +212,128 @@ Public Class TankahyoRenkeiTests
         Finally
             IO.Directory.Delete(dir, True)
         End Try
+    End Sub
+
+    ' ---- Tokyo condition names (東京都_条件対応表): H2_ViewModelClass.13 ----
+
+    <Fact>
+    Public Sub TokyoConditionNames_AnEntryOfAnotherGroupWithTheSameName_DoesNotStopTheRename()
+        ' Group A's row 01 renames the choice "人力"; group B also has an entry named "人力", which is not A's.
+        Dim tbl As New Dictionary(Of String, Object) From {
+            {"A", "施工方法[,][,]"}, {"A01", "人力施工[,][,]1_人力"}, {"B", "施工時間帯[,][,]"}, {"B01", "人力[,][,]1_昼間"}}
+        Dim settings = DirectCast(GetType(H2_SP_Yobidashi).GetField("gdic設定", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), Dictionary(Of String, Object))
+        settings("東京都_条件対応表") = tbl
+        Try
+            Dim args() As Object = {"A", "人力", New List(Of Jyoken_Meisai)}
+            Dim name = GetType(H2_ViewModelClass).GetMethod("get_JyokenList_名称_sub", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Assert.Equal("01:人力施工", CStr(name.Invoke(Make(Of H2_ViewModelClass)(), args)))
+        Finally
+            settings.Remove("東京都_条件対応表")
+        End Try
+    End Sub
+
+    ' ---- Display texts of the condition list: H2_ViewModelClass.get_JyokenList_sub_MakeDisp ----
+
+    <Fact>
+    Public Sub ConditionList_TwoKeysWithTheSameDisplayText_BothKeepTheText()
+        Dim vm = Make(Of H2_ViewModelClass)()
+        Dim dic As New Dictionary(Of String, String)
+        Dim n As Integer = 0
+        ' A key with the leading "×" and one without show the same text; neither is blank.
+        Assert.Equal("A", vm.get_JyokenList_sub_MakeDisp("×A[,]x", dic, n))
+        Assert.Equal("A", vm.get_JyokenList_sub_MakeDisp("A[,]x", dic, n))
+    End Sub
+
+    ''' <summary>Runs body with shared fields of H2_SP_Yobidashi (Friend) set to the given values, then puts them back.</summary>
+    Private Shared Sub WithShared(ByVal values As Dictionary(Of String, Object), ByVal body As Action)
+        Dim saved As New Dictionary(Of FieldInfo, Object)
+        For Each kvp In values
+            Dim f = GetType(H2_SP_Yobidashi).GetField(kvp.Key, BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public)
+            saved(f) = f.GetValue(Nothing)
+            f.SetValue(Nothing, kvp.Value)
+        Next
+        Try
+            body()
+        Finally
+            For Each kvp In saved
+                kvp.Key.SetValue(Nothing, kvp.Value)
+            Next
+        End Try
+    End Sub
+
+    ' ---- The registered prices of a unit-price list: H2_ViewModelClass.登録単価_神奈川県県土整備局 ----
+
+    <Fact>
+    Public Sub RegisteredPrices_AnEntryWithAnEmptyText_TheListIsStillReturned()
+        Dim plain As New ListClass(0, "b", "")
+        Dim lst As New List(Of ListClass) From {New ListClass(0, "a", "●【12】砂"), plain}
+        WithShared(New Dictionary(Of String, Object) From {{"gstr条件_発注者", ""}, {"gblnEH公土研", False}},
+                      Sub()
+                          Dim result = Make(Of H2_ViewModelClass)().登録単価_神奈川県県土整備局("選択列", lst, New List(Of Tankahyou_Meisai), "砂の一覧", "", New Dictionary(Of String, Object))
+                          Assert.NotNull(result)
+                          Assert.Contains(plain, result)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RegisteredPrices_ACodeBracketLeftOpen_TheListIsStillReturned()
+        ' The detail's code 12 starts the check of the registered entries; "●【34 砕石" has no closing bracket.
+        Dim plain As New ListClass(0, "c", "砂利")
+        Dim lst As New List(Of ListClass) From {New ListClass(0, "a", "●【12】砂"), New ListClass(0, "b", "●【34 砕石"), plain}
+        Dim dic設定 As New Dictionary(Of String, Object) From {
+            {"DicPdf明細一覧", New Dictionary(Of String, Object) From {{"明細_1", New Dictionary(Of String, Object) From {{"標準コード", "D1"}, {"コード", "12"}}}}}}
+        WithShared(New Dictionary(Of String, Object) From {{"gstr条件_発注者", ""}, {"gblnEH公土研", False},
+                                                              {"gdicT040", New Dictionary(Of String, String) From {{"T040_0", ""}}}},
+                      Sub()
+                          Dim result = Make(Of H2_ViewModelClass)().登録単価_神奈川県県土整備局("選択列", lst, New List(Of Tankahyou_Meisai) From {New Tankahyou_Meisai With {.M900 = ""}}, "砂の一覧", "", dic設定)
+                          Assert.NotNull(result)
+                          Assert.Contains(plain, result)
+                      End Sub)
+    End Sub
+
+    ' ---- The corrections shown for the details: H2_ViewModelClass.hosei_Hantei ----
+
+    <Fact>
+    Public Sub Corrections_公土研_ADetailOutsideTheChoicesIsKeptForItsNightSurcharge()
+        ' Detail A1 takes the night surcharge, B1 only the mountain one; no choice of 一覧_選択 names either.
+        Dim dic設定 As New Dictionary(Of String, Object) From {
+            {"生ｺﾝｸﾘｰﾄ割増自動設定機能使用フラグ", "しない"}, {"夜間割増自動設定機能使用フラグ", "1"}, {"小型車割増自動設定機能使用フラグ", "0"},
+            {"冬季割増自動設定機能使用フラグ", "0"}, {"山岳割増自動設定機能使用フラグ", "0"}, {"タイヤ損耗費自動設定機能使用フラグ", "0"},
+            {"賃料補正自動設定機能使用フラグ", "0"}, {"賃料長期補正自動設定機能使用フラグ", "0"}, {"損率補正自動設定機能使用フラグorg", "しない"},
+            {"施工量補正自動設定機能使用フラグ", ""}, {"鉄筋工補正自動設定機能使用フラグ", "しない"}, {"豪雪補正自動設定機能使用フラグ", "しない"},
+            {"１日未満補正自動設定機能使用フラグ", "しない"}, {"条件指定による明細自動置換機能使用フラグ", "0"}, {"条件自動設定機能使用フラグ", "0"},
+            {"適用基準単価", ""}}
+        Dim detail = Function(kubun As String, code As String) New Tankahyou_Meisai With {.A001 = "D0 " & code, .M900 = "SPKubun=" & kubun & ";SPKijyun_Code=" & code}
+        Dim t040 As New Dictionary(Of String, String) From {
+            {"T040_1", "M900=SPKubun=A1;SPKijyun_Code=K1;夜間割増=あり"}, {"T040_2", "M900=SPKubun=B1;SPKijyun_Code=K2;山岳割増=あり"}}
+        WithShared(New Dictionary(Of String, Object) From {{"gblnEH公土研", True}, {"gdicT040", t040}},
+                      Sub()
+                          Dim result = Make(Of H2_ViewModelClass)().hosei_Hantei(New List(Of Jyoken_Meisai), New List(Of Tankahyou_Meisai) From {detail("A1", "K1"), detail("B1", "K2")}, dic設定, "")
+                          Assert.Equal("夜間割増", result.Trim)
+                      End Sub)
+    End Sub
+
+    ' ---- Condition names with numeric items: H2_ViewModelClass.条件選択名数値項目編集 ----
+
+    <Fact>
+    Public Sub ConditionName_TwoThicknessLabels_TheTextAfterTheSecondStays()
+        Dim vm = Make(Of H2_ViewModelClass)()
+        ' Only the first label's 国 is renamed; the second label and what follows it are kept.
+        Assert.Equal("A[厚み補正  基準計算厚10][厚み補正 国20]B", vm.条件選択名数値項目編集("A[厚み補正国10][厚み補正国20]B"))
+    End Sub
+
+    ' ---- The user base prices of the base-price window in maintenance mode: ViewModel_SP_KijunTanka ----
+
+    <Fact>
+    Public Sub UserBasePrices_RowsHiddenByANameSearch_AreStillSaved()
+        Dim vm = Make(Of ViewModel_SP_KijunTanka)()
+        Dim row = Function(code As String, name As String) New Model_SP_KijunTanka With {.コード = code, .基準コード = "K" & code, .名称規格 = name, .基準単価編集 = 100D}
+        GetType(ViewModel_SP_KijunTanka).GetField("_lst_SP_KijunTankaData", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(vm, New List(Of Model_SP_KijunTanka) From {row("1", "砂"), row("2", "砕石")})
+        Assert.Equal(2, vm.SP_KijunTankaCollection.Count)
+        Assert.True(vm.検索_名称規格("砂"))
+        Assert.Equal(1, vm.SP_KijunTankaCollection.Count)
+        Dim strData As String = ""
+        Assert.True(vm.Get_SP_UserKijunTankaData保守(strData))
+        Assert.Equal({"1", "2"}, Split(strData, vbNewLine).Select(Function(s) Split(s, "[,]")(0)).ToArray)
     End Sub
 End Class
