@@ -3,7 +3,7 @@ Imports System.Windows.Data
 Imports System.Windows.Media
 Imports System.Windows.Media.Imaging
 Imports H2.Innsatu.H2_insatu_Hikaku
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 #Region "画像変換"
 ''' <summary>
 ''' パラメータのPathをBitmapSourceに変換する

@@ -3,7 +3,7 @@ Imports System.Windows.Threading
 Imports System.Windows.Automation
 Imports SkClasses
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     '20231101　【帳票】生コンスラムプレビューが5月目までしか表示されない

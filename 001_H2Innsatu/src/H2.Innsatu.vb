@@ -28,7 +28,7 @@ Imports SkClasses.WPF.Commands
 Imports SkClasses.Model.ModelLog
 Imports GrapeCity
 
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
 	Inherits UserControl
 	Implements IDisposable
 

@@ -22,7 +22,7 @@ Imports SkClasses.Common.SkLog
 Imports SkClasses.Win.SkGcSpread
 Imports SkClasses.WPF.Layout
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "定義"

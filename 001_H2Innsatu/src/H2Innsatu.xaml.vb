@@ -16,7 +16,7 @@ Imports System.IO
 Imports H2Classes.ViewModel
 Imports SkClasses.WPF.Common
 Imports Microsoft.Windows.Controls.Ribbon
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     Function kaishi(strMode As String) As Boolean

@@ -6,7 +6,7 @@ Imports clsR = H2.Innsatu.Models.clsShHyo.Row_Ryousiki
 Imports r_utiN = H2.Innsatu.Models.Row_utiwake
 Imports GrapeCity.Windows.SpreadGrid
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "広島伝票とSSの入力イベント"

@@ -10,7 +10,7 @@ Imports SkClasses.Win.SkGcSpread.SkGcSS_Common
 Imports SkClasses.Win.SkGcSpread.SkGcSS_Function
 Imports SkClasses.Win.SkGcSpread
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 End Class

@@ -22,7 +22,7 @@ Imports System.Threading
 Imports System.Windows.Controls.Primitives
 Imports H2.Kihon
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     '' ADD 2020/11/11 START ENTYOU_KOUJI_SUURYOU

@@ -14,7 +14,7 @@ Imports SkClasses
 ''' <summary>
 ''' H2_InsatuSttei_UC.xaml の相互作用ロジック
 ''' </summary>
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
     Inherits UserControl
 
     ''' <summary>

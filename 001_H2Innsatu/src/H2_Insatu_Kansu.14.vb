@@ -8,7 +8,7 @@ Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.Model
 
 Imports System.Diagnostics
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 Partial Public Class H2_Insatu_Kansu
     Implements IDisposable
 

@@ -18,7 +18,7 @@ Imports jp.co.ixtevia.h2.spreadsheet.SpreadOperator
 Imports GrapeCity.Documents.Text
 
 Imports H2Classes.Model
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_Kansu
 

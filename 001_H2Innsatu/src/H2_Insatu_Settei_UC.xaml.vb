@@ -3,7 +3,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses.Common.SkLog
 Imports H2Classes.Model
 
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
     Inherits System.Windows.Controls.UserControl
     Implements IDisposable
 

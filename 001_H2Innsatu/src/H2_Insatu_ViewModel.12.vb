@@ -103,7 +103,7 @@ Partial Public Class H2_Insatu_ViewModel
                     ' Only templates with 帳票種類 = 0 have a scroll viewer panel to rescale.
                     If lstTemplateProperty(ii - 1).帳票種類 = 0 Then
                         Dim dpscrollviewer As New ScrollViewer
-                        Dim dpsupport As New g
+                        Dim dpsupport As New H2_InsatuSttei_UC
 
                         ' If the viewer is not found, TryCast yields Nothing and .Content
                         ' throws. The inner Catch then skips all remaining templates.
@@ -223,7 +223,7 @@ Partial Public Class H2_Insatu_ViewModel
 
                     Dim dpscrollviewer As New ScrollViewer
 
-                    Dim dpsupport As New g
+                    Dim dpsupport As New H2_InsatuSttei_UC
                     dpscrollviewer = TryCast(TabControl1.FindName("ScrollViewer_" & strIndex), ScrollViewer)
                     If dpscrollviewer.Content IsNot Nothing Then
                         dpsupport = dpscrollviewer.Content
@@ -306,7 +306,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' There is no null check on H2_InsatuSttei_UC1, so passing Nothing makes the call return
     ''' False.
     ''' </summary>
-    Public Function Hyoshi_Update(ByRef dic設定値 As Dictionary(Of String, Object), ByRef dic基本項目 As Dictionary(Of String, String), ByRef dic追加項目 As Dictionary(Of String, String), H2_InsatuSttei_UC1 As g) As Boolean
+    Public Function Hyoshi_Update(ByRef dic設定値 As Dictionary(Of String, Object), ByRef dic基本項目 As Dictionary(Of String, String), ByRef dic追加項目 As Dictionary(Of String, String), H2_InsatuSttei_UC1 As H2_InsatuSttei_UC) As Boolean
 
 
         Try

@@ -501,8 +501,8 @@ Partial Public Class H2_Insatu_ViewModel
             If Not bexist Then
                 ' When 備考_表紙 is not in the list, its text comes from d.Current.dic基本項目, and a new
                 ' 備考_表紙 item is returned instead.
-                If Not IsNothing(d.Current) AndAlso Not IsNothing(d.Current.dic基本項目) Then
-                    Dim dic基本 As Dictionary(Of String, String) = d.Current.dic基本項目
+                If Not IsNothing(H2_Insatu.Current) AndAlso Not IsNothing(H2_Insatu.Current.dic基本項目) Then
+                    Dim dic基本 As Dictionary(Of String, String) = H2_Insatu.Current.dic基本項目
                     If dic基本.Keys.Contains(strBikou) Then
                         Dim bikouItem As String = dic基本(strBikou)
                         ostrValueatai = SS.PrmGet(bikouItem, "項目値")

@@ -29,7 +29,7 @@ Imports SkClasses.Win
 Imports FarPoint.Excel
 Imports D = H2.Innsatu.ModelData
 
-Partial Public Class d
+Partial Public Class H2_Insatu
 
     ''' <summary>
     ''' Builds the preview and output for template intNo. It returns the file paths and Excel object

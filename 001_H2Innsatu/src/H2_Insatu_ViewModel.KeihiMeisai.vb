@@ -95,7 +95,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' </summary>
     Public Sub dicPageKomokuAll_テキスト削除(ByVal strテンプレートID As String)
         For Each strPrefix As String In {"", "複数単価表ページ番号_", "調整ページ番号_", "調整行高さ_"}
-            Dim strPath As String = IO.Path.Combine(d.gstrWorkExcelFileFullPath, strPrefix & strテンプレートID & ".txt")
+            Dim strPath As String = IO.Path.Combine(H2_Insatu.gstrWorkExcelFileFullPath, strPrefix & strテンプレートID & ".txt")
             If IO.File.Exists(strPath) Then IO.File.Delete(strPath)
         Next
     End Sub

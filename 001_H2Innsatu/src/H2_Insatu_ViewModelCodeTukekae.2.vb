@@ -7,7 +7,7 @@ Imports SkClasses.Common.SkStringMath
 Imports SkClasses.Common
 Imports H2Classes.Common
 Imports H2Classes.Model
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_ViewModelCodeTukekae
     Implements INotifyPropertyChanged, IDisposable

@@ -20,8 +20,8 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                                     ByVal TreeView1 As System.Windows.Controls.TreeView, ByVal lstZenhyoList As List(Of ZenhyoList),
                                     ByRef tvModel As IEnumerable(Of TreeView_Model)) As Boolean
         Try
-            If dicTreeExpand IsNot Nothing Then d._dicTreeExpand = dicTreeExpand
-            If dicTreeCheck IsNot Nothing Then d._dicTreeCheck = dicTreeCheck
+            If dicTreeExpand IsNot Nothing Then H2_Insatu._dicTreeExpand = dicTreeExpand
+            If dicTreeCheck IsNot Nothing Then H2_Insatu._dicTreeCheck = dicTreeCheck
             Dim lstData As New List(Of TreeView_Model)
             For Each rec As ZenhyoList In lstZenhyoList
                 lstData.Add(New TreeView_Model(rec.ID, rec.ParentID, rec.Line, rec.Level, rec.Expand, rec.Text, rec.行番号, rec.出力,

@@ -16,7 +16,7 @@ Imports H2Classes.Win.Gakusyu
 Imports RibbonLib.Controls
 Imports GrapeCity.Windows.SpreadGrid
 Imports GrapeCity.Windows.SpreadGrid.Designer.UIs.Commands
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_ViewModelCodeTukekae
     Implements INotifyPropertyChanged, IDisposable

@@ -29,7 +29,7 @@ Imports GrapeCity.Spreadsheet.Data
 Imports GrapeCity.Spreadsheet
 Imports System.Windows.Media
 Imports System.ComponentModel
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 #Disable Warning CA1416 'プラットフォームの互換性を検証
 

@@ -13,7 +13,7 @@ Imports H2Classes.ViewModel.共通
 Imports SkClasses
 Imports SkClasses.Common
 Imports SkClasses.Common.SkStringMath.SkStringData
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_ViewModelHyoji
 

@@ -4,7 +4,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2.Innsatu.H2_Insatu_ViewModelHyoji
 Imports H2Classes.Model
 Imports SkClasses.Common
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 ''' <summary>
 ''' ユーザー表示プログラム用モデル

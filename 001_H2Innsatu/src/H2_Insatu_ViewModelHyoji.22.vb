@@ -4,7 +4,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses
 Imports SkClasses.Common
 Imports H2Classes.Model
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_ViewModelHyoji
     Implements IDisposable, System.ComponentModel.INotifyPropertyChanged

@@ -9,7 +9,7 @@ Imports H2Classes.Model
 Imports H2.Kihon
 Imports GrapeCity.Windows.SpreadGrid
 Imports GrapeCity.Windows.SpreadGrid.Data
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 
 Partial Public Class H2_Insatu_ViewModelHyoji

@@ -210,7 +210,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                                 ByRef Grid_ColumnDefinition_TabContorl0_Width As GridLength
                                 ) As Boolean
         Try
-            Dim c1_CtrlTemplateHyouhi As New g
+            Dim c1_CtrlTemplateHyouhi As New H2_InsatuSttei_UC
             Dim scr1 As New ScrollViewer
 
 
@@ -218,7 +218,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
             ' overwritten below rather than rebuilt.
             scr1 = TryCast(TabControl1.FindName("ScrollViewer_" & strNo), ScrollViewer)
             If scr1.Content IsNot Nothing Then
-                c1_CtrlTemplateHyouhi = CType(scr1.Content, g)
+                c1_CtrlTemplateHyouhi = CType(scr1.Content, H2_InsatuSttei_UC)
             Else
                 scr1.Content = c1_CtrlTemplateHyouhi
             End If

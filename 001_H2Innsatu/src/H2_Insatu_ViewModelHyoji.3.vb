@@ -466,7 +466,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                             If strPdfDataTmp <> "" Then
                                 strPdfDataTmp = strPdfDataTmp & "[;][pdfデータ][;]" & strPdfMeisaiTmp & "[pdfデータ]"
                                 DicPageKomoku.Add(DicPageKomoku.Count + 1, strPdfDataTmp)
-                                dicKanmaWk.ValueSet(d._dicPageKomokuAll, recTemplateProperty.テンプレートID, DicPageKomoku)
+                                dicKanmaWk.ValueSet(H2_Insatu._dicPageKomokuAll, recTemplateProperty.テンプレートID, DicPageKomoku)
                             End If
                             strPdfDataTmp = ""
                             If Not G2_GetAtaiData_Tanhyou_Hyodai(intSheetNo,

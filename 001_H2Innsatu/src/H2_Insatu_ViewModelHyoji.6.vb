@@ -12,7 +12,7 @@ Imports SkClasses.WPF.Common
 Imports System.Windows
 Imports System.Windows.Controls.Primitives
 Imports GrapeCity.Windows.SpreadGrid
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class H2_Insatu_ViewModelHyoji
     Implements IDisposable, System.ComponentModel.INotifyPropertyChanged

@@ -40,13 +40,13 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                  lstU000_U040_Kijyun As List(Of Row_U000_U040),
                  lstU000_U040_Taisyo As List(Of Row_U000_U040),
                  HyoshiMode As HyoshiMode,
-                   ByRef H2_InsatuSttei_UC1 As H2.Innsatu.g) As Boolean
+                   ByRef H2_InsatuSttei_UC1 As H2.Innsatu.H2_InsatuSttei_UC) As Boolean
 
         Try
 
             ' The control is created when the caller passes Nothing. It is ByRef, so the caller
             ' receives the new instance.
-            If H2_InsatuSttei_UC1 Is Nothing Then H2_InsatuSttei_UC1 = New g
+            If H2_InsatuSttei_UC1 Is Nothing Then H2_InsatuSttei_UC1 = New H2_InsatuSttei_UC
 
             '帳票定義値をUserControlに引き渡す
             H2_InsatuSttei_UC1.GcSSImage_01 = gcss

@@ -8,7 +8,7 @@ Imports System.Windows.Input
 Imports System.Windows.Media
 Imports H2.Innsatu.H2_NaiwakeInsatu_Main
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
 #Region "広島県内訳書"
     Private Sub GcSS_Hiroshima00_MeisaiOutPut_CheckBox_Unchecked(sender As Object, e As RoutedEventArgs)

@@ -6,7 +6,7 @@ Imports System.IO.Compression
 Imports SkClasses.Common
 Imports SkClasses.Common.SkStringMath
 Imports SkClasses.WPF.Windows.SpreadGrid
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
 
     Private Sub Disp_Preview_Hiroshima()

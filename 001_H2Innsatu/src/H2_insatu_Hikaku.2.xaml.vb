@@ -76,7 +76,7 @@ Partial Public Class H2_insatu_Hikaku
     Dim _intSelectedRecNo_00 As Integer = -1
     Dim _intSelectedRecNo_01 As Integer = -1
 
-        Dim _H2_Insatu1 As d = New d
+        Dim _H2_Insatu1 As H2_Insatu = New H2_Insatu
     Dim _dicTreeview_Err_00 As New Dictionary(Of Integer, String)
     Dim _dicTreeview_Err_01 As New Dictionary(Of Integer, String)
 

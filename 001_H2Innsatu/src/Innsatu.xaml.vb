@@ -10,7 +10,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports GrapeCity.Windows.BarCode.Internal
 Imports System.Runtime.CompilerServices
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 

@@ -212,8 +212,8 @@ Partial Public Class Innsatu_ViewModel
             Dim dblReturn As Double = 0
             ' Only exact scales of 1.25, 1.5 and 1.75 match, so a value such as 1.2 falls to
             ' 0. The IH edition uses 90 for all three, and other editions use 97, 96 or 95.
-            If d.gblnIH版 Then
-                Select Case d.gdbl拡大率
+            If H2_Insatu.gblnIH版 Then
+                Select Case H2_Insatu.gdbl拡大率
                     Case 1.25
                         dblReturn = 90
                     Case 1.5
@@ -224,7 +224,7 @@ Partial Public Class Innsatu_ViewModel
                         dblReturn = 0
                 End Select
             Else
-                Select Case d.gdbl拡大率
+                Select Case H2_Insatu.gdbl拡大率
                     Case 1.25
                         dblReturn = 97
                     Case 1.5

@@ -256,7 +256,7 @@ Public Class Innsatu_View_Excel
                             ' next to the workbook under the workbook's name, and no dialog is
                             ' shown. For example, "C:\out\book.xlsx" becomes "C:\out\book.pdf". An
                             ' existing file with that name is deleted without asking.
-                            If m_Dictionary.valueGet2(d.gdic定数, "パラメータセンタ設定_優先順,印刷等出力機能設定,印刷対象のファイル形式指定", m_vstrValue).Trim.ToUpper = "PDF" Then
+                            If m_Dictionary.valueGet2(H2_Insatu.gdic定数, "パラメータセンタ設定_優先順,印刷等出力機能設定,印刷対象のファイル形式指定", m_vstrValue).Trim.ToUpper = "PDF" Then
                                 strFilePath = BookExcel.Path & "\" & BookExcel.name
                                 If strFilePath.LastIndexOf(".xls") > -1 Then
                                     strFilePath = strFilePath.Substring(0, strFilePath.LastIndexOf(".xls")) & ".pdf"
@@ -298,8 +298,8 @@ Public Class Innsatu_View_Excel
 
                         ' The shared constants replace _gdic定数 only when they hold entries;
                         ' otherwise a dictionary set by the caller is kept.
-                        If d.gdic定数.Count > 0 Then
-                            _gdic定数 = d.gdic定数
+                        If H2_Insatu.gdic定数.Count > 0 Then
+                            _gdic定数 = H2_Insatu.gdic定数
                         End If
 
 
@@ -818,9 +818,9 @@ Public Class Innsatu_View_Excel
                         ' starting at 点在設計番号. z.Add throws on a repeated template name.
                         Dim z As New Dictionary(Of String, Integer)
 
-                        If IsNumeric(m_Dictionary.ValueGet(d.gdic定数, "点在設計番号", "")) Then
+                        If IsNumeric(m_Dictionary.ValueGet(H2_Insatu.gdic定数, "点在設計番号", "")) Then
 
-                            intBunkatuNo = CInt(m_Dictionary.ValueGet(d.gdic定数, "点在設計番号", ""))
+                            intBunkatuNo = CInt(m_Dictionary.ValueGet(H2_Insatu.gdic定数, "点在設計番号", ""))
 
                             For Each item As TemplateProperty In lstTemplateProperty
 
@@ -842,7 +842,7 @@ Public Class Innsatu_View_Excel
 
                             '***** 工事点在分割印刷機能追加 2019/04/16 * STR *************************************************************************************************************************************
 
-                            If IsNumeric(m_Dictionary.ValueGet(d.gdic定数, "点在設計番号", "")) Then
+                            If IsNumeric(m_Dictionary.ValueGet(H2_Insatu.gdic定数, "点在設計番号", "")) Then
 
                                 For Each item As TemplateProperty In lstTemplateProperty
 
@@ -904,12 +904,12 @@ Public Class Innsatu_View_Excel
                 End If
 
                 '********************************** 2022/03/03 ****************************************
-                If strMode = "Excel" AndAlso TypeOf Me.Owner Is d Then
+                If strMode = "Excel" AndAlso TypeOf Me.Owner Is H2_Insatu Then
                     ' In Excel mode, sheets are renamed to 工事名 only when the pattern's 定義情報 gives
                     ' する for 工事の点在 and 工事名 for 工事の点在Excelシート名.
-                    Dim innsatu_win As d = DirectCast(Me.Owner, d)
+                    Dim innsatu_win As H2_Insatu = DirectCast(Me.Owner, H2_Insatu)
                     If Not IsNothing(innsatu_win.dic帳票) Then
-                        Dim strnnnn As Object = m_Dictionary.ValueGet(d.gdic定数, "パターンID", "")
+                        Dim strnnnn As Object = m_Dictionary.ValueGet(H2_Insatu.gdic定数, "パターンID", "")
                         If Not String.IsNullOrEmpty(strnnnn) Then
                             Dim objTyouyou = m_Dictionary.ValueGet(innsatu_win.dic帳票, strnnnn, "")
                             If TypeOf objTyouyou Is Dictionary(Of String, Object) Then
@@ -995,7 +995,7 @@ Public Class Innsatu_View_Excel
                 excelSheetsList.Add(excelSheet)
             Next
 
-            Dim check_dic = h2_innsatu_ExecelOutPut.CheckAndCreate工事名ExcelSheetNameDictionary(excelSheetNameList, d.gdic定数)
+            Dim check_dic = h2_innsatu_ExecelOutPut.CheckAndCreate工事名ExcelSheetNameDictionary(excelSheetNameList, H2_Insatu.gdic定数)
             If check_dic.Count > 0 Then
                 For Each excelSheet In excelSheetsList
                     Dim keyName = excelSheet.Name

@@ -6,7 +6,7 @@
 ''' (007) hands it over in GcSpreadGrid_Preview_Property, which is then shown on the first preview tab.
 ''' </summary>
 Public Class Innsatu_View_Keihi
-    Inherits d
+    Inherits H2_Insatu
 
     Private _GcSpreadGrid_Preview As GrapeCity.Windows.SpreadGrid.GcSpreadGrid
 

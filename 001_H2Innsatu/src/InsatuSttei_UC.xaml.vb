@@ -6,7 +6,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports GrapeCity.Windows.SpreadGrid
 
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
     Inherits System.Windows.Controls.UserControl
 
 #Region "コントロールの配置"

@@ -18,7 +18,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses.Common.Runtime
 Imports System.Windows.Controls
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     ''' <summary>

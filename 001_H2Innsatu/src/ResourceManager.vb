@@ -2,7 +2,7 @@ Imports System.Windows.Interop
 Imports System.Windows.Media.Imaging
 Imports System.Windows.Media
 Imports SkClasses.Common.SkLog
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 
 ''' <summary>

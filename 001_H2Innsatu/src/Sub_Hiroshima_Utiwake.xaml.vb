@@ -10,7 +10,7 @@ Imports H2.Common.ViewModels
 Imports H2.Common.ViewModels.WindowsModels
 Imports H2.Common.SK
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "Disp_Preview_内訳_各項目以外_広島_Setを分割"

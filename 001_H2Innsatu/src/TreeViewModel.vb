@@ -1,7 +1,7 @@
 Imports H2Classes.Model
 Imports SkClasses.Common.SkStringMath
 Imports H2.Innsatu.H2_insatu_Hikaku
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 
 '**************************************************************************

@@ -12,7 +12,7 @@ Imports SkClasses.Common.SkStringMath
 Imports SkClasses.WPF.Windows.SpreadGrid
 Imports H2Classes.Model.DataSet_Sonota
 
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
 	Inherits System.Windows.Controls.UserControl
 
 

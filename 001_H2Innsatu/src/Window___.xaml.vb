@@ -1,7 +1,7 @@
 Imports H2Classes.Model
 Imports H2Classes.ViewModel
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     Public Function kaishi_IK_設計書テキスト() As Boolean

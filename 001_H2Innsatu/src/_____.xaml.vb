@@ -8,7 +8,7 @@ Imports SkClasses.Common.SkStringMath
 Imports SkClasses.WPF
 Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses.Common
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
     Implements System.IDisposable
 

@@ -16,7 +16,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     Private Sub Button_Tukekae_Hozon_Click(sender As Object, e As RoutedEventArgs)

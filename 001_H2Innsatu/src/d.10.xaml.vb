@@ -17,7 +17,7 @@ Imports SkClasses.WPF
 Imports SkClasses.WPF.Design
 Imports SkClasses.WPF.Windows
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     Private Sub Button_ZenhyoList_Click(sender As Object, e As RoutedEventArgs)

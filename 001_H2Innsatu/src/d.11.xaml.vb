@@ -31,7 +31,7 @@ Imports SkClasses.Common.FileSystem
 Imports GrapeCity.Windows.Themes.Themes.office2016colorful
 Imports SkClasses.FarPoint.FpSpread
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "メンバー"

@@ -4,7 +4,7 @@ Imports System.Windows.Controls
 Imports GrapeCity.Windows.SpreadGrid.Modeling
 Imports Microsoft.Win32
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     '当クラスのインスタンス

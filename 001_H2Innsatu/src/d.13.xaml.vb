@@ -12,7 +12,7 @@ Imports SkClasses.Common.SkStringMath
 Imports SkClasses.WPF.Gakusyu.GakusyuWin
 Imports GrapeCity.Windows.SpreadGrid.Annotation
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 

@@ -19,7 +19,7 @@ Imports H2Classes.PrintSettingsPage
 Imports GrapeCity.Windows.SpreadGrid
 Imports GrapeCity.Windows
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
     Implements IDisposable
 

@@ -12,7 +12,7 @@ Imports FarPoint.Excel
 Imports GrapeCity.Windows.SpreadGrid.ExcelFile
 Imports System.Windows.Markup
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 

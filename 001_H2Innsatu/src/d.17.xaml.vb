@@ -3,7 +3,7 @@ Imports System.Windows.Controls.Primitives
 Imports Microsoft.Windows.Controls.Ribbon
 Imports H2.Select
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     'ウィンドウ

@@ -18,7 +18,7 @@ Imports GrapeCity.Windows.RibbonControls
 Imports GrapeCity.Windows.Ribbon
 Imports SkClasses
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     '初期表示設定

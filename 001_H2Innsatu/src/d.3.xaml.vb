@@ -35,7 +35,7 @@ Imports SkClasses.Common.SkLangProcess
 Imports SkClasses.WPF.TypeConversions.Converter
 Imports SkClasses.WPF.Windows.GcSpreadSpecialCells
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "一覧リスト・選択中リスト"

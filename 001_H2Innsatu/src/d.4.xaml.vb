@@ -7,7 +7,7 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports Microsoft.Office.Interop
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
 
 #Region "フィールド"

@@ -17,7 +17,7 @@ Imports GrapeCity.Spreadsheet
 
 Imports H2.Innsatu.businessUtil
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 

@@ -4,7 +4,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes
 Imports H2.Select
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
 
     'ログ記録

@@ -23,7 +23,7 @@ Imports H2Innsatu
 
 #End Region
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "コントロール"

@@ -31,7 +31,7 @@ Imports SkClasses.WPF.Windows.Print
 
 #End Region
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "クラス変数"

@@ -13,7 +13,7 @@ Imports SkClasses.Common
 Imports SkClasses.WPF.Windows
 
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
 #Region "一覧Class"

@@ -12,7 +12,7 @@ Imports SkClasses.Common.SkStringMath
 ''' members the other pieces of d call (ControlConfig*, RibbonButtonSyuryo, Progress_Change,
 ''' HiroshimaUtiwakeSave). Each one is written from its callers and from the neighbouring code.
 ''' </summary>
-Partial Public Class d
+Partial Public Class H2_Insatu
 
 #Region "Window"
 

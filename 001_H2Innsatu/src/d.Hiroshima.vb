@@ -1,5 +1,5 @@
 ''' <summary>Input check of the Hiroshima new-form breakdown grid that d's pieces call and no file held.</summary>
-Partial Public Class d
+Partial Public Class H2_Insatu
 
     ''' <summary>
     ''' True when any row of the breakdown grid holds input in column intCol (a subcontractor amount column):

@@ -4,7 +4,7 @@ Imports H2Classes.Model
 ''' Design-document loading of the print window, as the comparison window's SekeisyoYomikomi does it
 ''' (H2_insatu_Hikaku.4.xaml.vb): the loaders in d (opening, pattern change, reload buttons) call it with d's fields.
 ''' </summary>
-Partial Public Class d
+Partial Public Class H2_Insatu
 
     ''' <summary>
     ''' Loads the estimate's lines into lstU000_U040_Kijyun through H2_Insatu_ViewModel.Load_Sekeisyo, unless a list

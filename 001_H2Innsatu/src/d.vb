@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop.Excel
 Imports SkClasses
 Imports System.Windows.Media.Animation
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     Public Function Excel_Export(ByVal intNo As Integer, ByVal dicPageKomoku As Generic.Dictionary(Of Integer, String), ByRef recTemplateProperty As TemplateProperty, ByVal strパターンID As String,

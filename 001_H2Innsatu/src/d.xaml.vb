@@ -21,7 +21,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 Imports SkProtection.SkProtection
 Imports System.IO.Path
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
     Implements System.IDisposable
 
@@ -175,7 +175,7 @@ Partial Public Class d
     ''' Shared, so there is one value per process, not one per window. With two of these windows
     ''' open, both read and write the same reference.
     ''' </summary>
-    Public Shared Current As d
+    Public Shared Current As H2_Insatu
 
 #End Region
 
@@ -192,8 +192,8 @@ Partial Public Class d
     Private _GcSS_00_Showed As Boolean
     Private _GcSSCodeTukekaePatern_Showed As Boolean
     Private _Grid_ColumnDefinition_TabControl0_Collespand As Boolean
-    Private _H2_InsatuSttei_UC1_Hiroshima As g
-    Private _H2_InsatuSttei_UC1_Hiroshima_2 As g
+    Private _H2_InsatuSttei_UC1_Hiroshima As H2_InsatuSttei_UC
+    Private _H2_InsatuSttei_UC1_Hiroshima_2 As H2_InsatuSttei_UC
     Private _blnButton_HiroshimaUtiwakeReview_IsEnabled As Boolean
     Private _HirosimaUtiwakeData As H2_HiroshimaUtiwake
     Private _InputMeisaiOutputCkeckbox As Boolean

@@ -3,7 +3,7 @@ Imports System.Windows.Controls
 Imports GrapeCity.Windows.SpreadGrid
 Imports SkClasses
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
     Implements IDisposable
 

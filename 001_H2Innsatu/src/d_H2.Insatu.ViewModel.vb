@@ -11,7 +11,7 @@ Imports GrapeCity.Immutability
 Imports GrapeCity.Windows.SpreadGrid
 Imports System.Windows.Threading
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits Window
 
     ''' <summary>

@@ -21,7 +21,7 @@ Imports H2Classes.Model
 Imports H2Classes.Model.Global_Variable
 
 
-Partial Public Class d
+Partial Public Class H2_Insatu
     Inherits System.Windows.Window
 
     ''' <summary>

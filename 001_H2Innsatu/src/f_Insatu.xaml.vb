@@ -5,7 +5,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
 Imports H2Classes.Model.Global_Variable
 
-Partial Public Class d
+Partial Public Class H2_Insatu
 
     ''' <summary>
     ''' Saves the print-window state on close in a fixed order, moving the progress bar through 5,

@@ -3,7 +3,7 @@
 ''' of g expect to have happened (the item lists read by the cell editors, the tooltip timer, the
 ''' template grid's mouse handler and the display properties the host sets before showing it).
 ''' </summary>
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
 
     Private Sub H2_InsatuSttei_UC_Loaded(sender As Object, e As RoutedEventArgs)
         Try

@@ -7,7 +7,7 @@ Imports System.Data.OleDb
 Imports H2Classes.Model
 Imports FarPoint.Win.Spread.FpSpread
 
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
     Inherits System.Windows.Controls.UserControl
 
     ''' <summary>

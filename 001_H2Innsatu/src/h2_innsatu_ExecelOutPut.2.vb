@@ -237,7 +237,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
             End If
 
 
-            Dim cls_H2_Insatu As d = OwnerInsatu()
+            Dim cls_H2_Insatu As H2_Insatu = OwnerInsatu()
             Dim strExcelPath As String = ""
 
             If blnIsComplete = True AndAlso _strMode = "Excel" Then

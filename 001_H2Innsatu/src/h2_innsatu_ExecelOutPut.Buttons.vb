@@ -8,8 +8,8 @@ Imports System.Windows.Forms
 Partial Public Class h2_innsatu_ExecelOutPut
 
     ''' <summary>The window that opened this form (d.Current), or a new one for its helpers.</summary>
-    Private Function OwnerInsatu() As d
-        If d.Current IsNot Nothing Then Return d.Current
+    Private Function OwnerInsatu() As H2_Insatu
+        If H2_Insatu.Current IsNot Nothing Then Return H2_Insatu.Current
         Return _H2_Insatu1
     End Function
 

@@ -8,7 +8,7 @@ Imports H2Classes.ViewModel
 Imports stdole
 Imports H2Classes.ViewModel.h2_innsatu_ExecelOutPutVM
 Imports SkClasses.Common.SkErrCheck
-Imports H2.Innsatu.d
+Imports H2.Innsatu.H2_Insatu
 
 Partial Public Class h2_innsatu_ExecelOutPut
     Inherits System.Windows.Forms.Form

@@ -18,7 +18,7 @@ Imports SkClasses
 Imports SkClasses.WPF.Windows.SpreadGrid
 Imports System.Windows
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
     Implements System.IDisposable
 

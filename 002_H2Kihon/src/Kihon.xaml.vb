@@ -12,7 +12,7 @@ Imports H2.PDFConv
 ''' 基本設定画面のクラス
 ''' </summary>
 ''' <remarks></remarks>
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
     Implements IDisposable
 

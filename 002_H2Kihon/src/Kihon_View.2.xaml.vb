@@ -21,7 +21,7 @@ Imports SkClasses.Common
 Imports H2.Master
 
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "コンボボックスSelectionChangedイベント"

@@ -7,7 +7,7 @@ Imports H2.ViewModel
 Imports H2Classes.Common
 Imports H2Classes.Model
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
 
     Private Sub Image_計算設定_MouseUp(sender As Object, e As System.Windows.Input.MouseButtonEventArgs)

@@ -5,7 +5,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2.Select
 Imports SkClasses.WPF.Windows.SpreadGrid
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "Kihon_ViewModel"

@@ -12,7 +12,7 @@ Imports H2Classes
 Imports H2Classes.View
 Imports H2Classes.ViewModel
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
     ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.Windows
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
 
     ''' <summary>

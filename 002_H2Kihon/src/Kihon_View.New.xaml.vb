@@ -6,7 +6,7 @@ Imports SkClasses.Common.SkLog
 ' 基本設定 window (class d): the constructor, IDisposable and the members the pieces call that no
 ' file of the first commit holds. Written from their callers: the pieces read the fields set here
 ' and never assign them, and views/kihon_view.xaml wires the handlers below.
-Partial Public Class d
+Partial Public Class Kihon_View
 
     ''' <summary>
     ''' Opens the window on a design document. 表示モード_新規or変更 is True for a new document

@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
     Implements System.IDisposable
     Implements System.Windows.Markup.IComponentConnector

@@ -7,7 +7,7 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkUtil
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
     Implements IDisposable
 

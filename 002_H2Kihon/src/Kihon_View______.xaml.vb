@@ -378,14 +378,14 @@ Partial Public Class Kihon_View_複数設計書
                         '②設計書の場合
 
                         Dim parent As DependencyObject = System.Windows.Media.VisualTreeHelper.GetParent(Me)
-                        Dim parentNode As d = Nothing
+                        Dim parentNode As Kihon_View = Nothing
                         Try
                             ' Walks up the visual tree to the nearest d. A failure
                             ' while walking is treated as no ancestor found, which gives the ①
                             ' message.
                             While parent IsNot Nothing
-                                If TypeOf parent Is d Then
-                                    parentNode = DirectCast(parent, d)
+                                If TypeOf parent Is Kihon_View Then
+                                    parentNode = DirectCast(parent, Kihon_View)
                                     Exit While
                                 End If
                                 parent = System.Windows.Media.VisualTreeHelper.GetParent(parent)

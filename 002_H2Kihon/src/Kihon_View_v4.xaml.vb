@@ -62,7 +62,7 @@ Imports H2.Model.ModelSekkeisyoSub
 
 
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
     Implements System.IDisposable, System.Windows.Markup.IComponentConnector
 
@@ -81,7 +81,7 @@ Partial Public Class d
         ' CType throws InvalidCastException if the element's type in the markup no longer matches
         ' its field.
         If (connectionId = 1) Then
-            Me.Kihon_View = CType(target, d)
+            Me.Kihon_View = CType(target, Kihon_View)
             ' Kihon_View_Closing receives a CancelEventArgs, and setting e.Cancel keeps the window
             ' open.
             AddHandler Me.Kihon_View.Closing, New System.ComponentModel.CancelEventHandler(AddressOf Me.Kihon_View_Closing)

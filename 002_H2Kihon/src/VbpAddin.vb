@@ -1,7 +1,7 @@
 Imports System.Windows
 Imports H2.Select
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "Fields And Properties (Models And Services)"

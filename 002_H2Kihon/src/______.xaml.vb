@@ -1,4 +1,4 @@
-Partial Public Class d
+Partial Public Class Kihon_View
 
     Inherits System.Windows.Window
     Implements System.IDisposable

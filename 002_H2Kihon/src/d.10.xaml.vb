@@ -7,7 +7,7 @@ Imports SkClasses.Common.SkStringMath
 Imports H2Classes.Model
 Imports H2Classes.ViewModel
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
     Implements System.IDisposable, IComponentConnector
 

@@ -12,7 +12,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 ''' <summary>
 ''' d.xaml の相互作用ロジック
 ''' </summary>
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "同じコード"

@@ -8,7 +8,7 @@ Imports SkClasses.Model
 Imports SkClasses.WPF.Windows
 Imports H2.Select
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Global.System.Windows.Window
 
 #Region "ViewModel"

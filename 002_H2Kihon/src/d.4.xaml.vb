@@ -10,7 +10,7 @@ Imports System.Data.SqlClient
 Imports H2Classes.Model.Global_Const_発注者マスター
 Imports System.Windows.Threading
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
     Private _LoadedSekkeisyoSelectedKeisanSetteiMaster As Row_KeisanSetteiMaster

@@ -20,7 +20,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 Imports H2Classes.WPF.Design.Windows.Controls.SpreadGrid
 Imports H2Classes.WPF.Design.Windows.Controls.Select.SelectViews
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "Log"

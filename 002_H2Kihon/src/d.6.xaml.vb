@@ -13,7 +13,7 @@ Imports H2Classes.ViewModel
 Imports Microsoft.Web.WebView2.Wpf
 Imports SkClasses
 Imports SkClasses.Common
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
 
     Private Sub Button_印刷プレビュー入力_Click(sender As Object, e As RoutedEventArgs)

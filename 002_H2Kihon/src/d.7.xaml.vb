@@ -10,7 +10,7 @@ Imports System.Windows.Markup.XamlReader
 Imports System.Windows.Threading
 
 
-Partial Public Class d
+Partial Public Class Kihon_View
 
     Inherits System.Windows.Window
 

@@ -28,7 +28,7 @@ Imports H2Classes.ViewModel
 
 Imports H2.Innsatu
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "変数"

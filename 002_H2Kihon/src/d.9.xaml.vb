@@ -4,7 +4,7 @@ Imports System.Windows.Threading
 Imports H2Classes.Model
 Imports H2Classes.ViewModel
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 

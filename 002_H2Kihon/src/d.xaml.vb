@@ -21,7 +21,7 @@ Imports SkClasses.WPF.Collections
 Imports SkClasses.WPF.Design
 Imports SkClasses.WPF.Windows.SpreadGrid
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
     Private _Kihon_ViewModel As Kihon_ViewModel                                 'ViewModel

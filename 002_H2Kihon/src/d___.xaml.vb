@@ -8,7 +8,7 @@ Imports SkClasses.WPF.Controls
 '*******************************************************************************
 '　処理概要：　積算画面(積算画面部分抽出)のコードビハインド
 '*******************************************************************************
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 #Region "インターフェース"

@@ -22,7 +22,7 @@ Imports SkClasses.WPF.Common.SkCommonWpfFunc
 Imports SkClasses.WPF.View
 Imports SkClasses.WPF.ViewModel
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
 
     ''' <summary>

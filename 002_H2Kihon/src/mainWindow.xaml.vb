@@ -5,7 +5,7 @@ Imports H2Classes
 Imports H2Classes.Model
 Imports SkClasses.Common
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 

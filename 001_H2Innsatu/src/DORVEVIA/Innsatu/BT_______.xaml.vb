@@ -22,7 +22,7 @@ Imports H2Classes.Model.H2GcSpread
 
 Namespace Global.H2.Innsatu
 
-    Partial Public Class d
+    Partial Public Class H2_Insatu
         Inherits Window
 
 

@@ -8,7 +8,7 @@ Imports GrapeCity.Windows.SpreadGrid
 Imports H2Classes.Model
 Imports SkClasses.WPF.WPF.Controls.SpreadGridExtensions
 Namespace Global.H2.Innsatu
-Partial Public Class g
+Partial Public Class H2_InsatuSttei_UC
     Inherits UserControl
     Implements IDisposable
 

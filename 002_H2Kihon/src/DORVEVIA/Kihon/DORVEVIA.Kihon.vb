@@ -6,7 +6,7 @@ Imports H2Classes.Model
 Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkLog
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits Window
 
 

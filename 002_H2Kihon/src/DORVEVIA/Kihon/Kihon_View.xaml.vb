@@ -10,7 +10,7 @@ Imports System.Windows.Controls.Primitives
 Imports System.Windows.Documents
 Imports System.Windows.Interop
 
-Partial Public Class d
+Partial Public Class Kihon_View
     Inherits System.Windows.Window
 
 

@@ -8,7 +8,7 @@ Imports DORVEVIA.[Select]
 Imports SkClasses.Common.SkLog
 Imports SkClasses.Common.SkStringMath
 
-    Partial Public Class d
+    Partial Public Class Kihon_View
         Inherits System.Windows.Window
 
 

@@ -45,7 +45,7 @@ Namespace H2.Sekisan
                 Dim blnRet As Boolean = False
                 Select Case モード
                     Case "新規", "変更", "HK_Web起動"
-                        Dim view As New H2.Kihon.d(_vm_T030_設計書, モード = "新規")
+                        Dim view As New H2.Kihon.Kihon_View(_vm_T030_設計書, モード = "新規")
                         Dim center As System.Windows.Point = GetCenterLocation(gdicPrm)
                         If center.X <> 0 OrElse center.Y <> 0 Then
                             view.WindowStartupLocation = System.Windows.WindowStartupLocation.Manual
