@@ -1,5 +1,5 @@
 ''' <summary>
-''' Event IDs the printing view model logs under (H2_Insatu_ViewModel.10.vb writes caught exceptions as
+''' Event IDs the printing view model logs under (H2_Insatu_ViewModel.ExcelFormula.vb writes caught exceptions as
 ''' OtherError). The value is the library's ID for a caught exception.
 ''' </summary>
 Public Enum EventIdentifier As Integer

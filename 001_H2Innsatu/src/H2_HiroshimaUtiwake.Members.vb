@@ -65,8 +65,8 @@ Partial Public Class H2_HiroshimaUtiwake
     End Function
 
     ''' <summary>
-    ''' The special template of the breakdown (d.13 GetTemplateHiroshimaUtiwake, when the breakdown data
-    ''' exists): the fixed identity of the new-form template as d.13 builds it, with the expense-line
+    ''' The special template of the breakdown (H2_Insatu.HiroshimaTemplate GetTemplateHiroshimaUtiwake, when the breakdown data
+    ''' exists): the fixed identity of the new-form template as H2_Insatu.HiroshimaTemplate builds it, with the expense-line
     ''' list (経費明細情報) of the kind from the Get帳票Template経費情報_* builders.
     ''' </summary>
     Public Function Get帳票Template(kind As 広島県内訳書種類) As TemplateProperty

@@ -2,19 +2,19 @@ Imports H2Classes.Model
 
 ''' <summary>
 ''' Constants and the look-up key the H2_Insatu_Kansu pieces use and no file declared, written from their
-''' callers (H2_Insatu_Kansu.9 / .18).
+''' callers (H2_Insatu_Kansu.Kenchiku / .HensuItiran).
 ''' </summary>
 Partial Public Class H2_Insatu_Kansu
 
     ' T152 attribute kinds, the numbers of column I011_属性 (0 シート名, 1 メモ, 2 タイトル, 3 選択項目,
-    ' 4 項目値, 5 一覧選択, 6 計算式, 7 特記): H2_Insatu_Kansu.18 項目計算_変数一覧_*.
+    ' 4 項目値, 5 一覧選択, 6 計算式, 7 特記): H2_Insatu_Kansu.HensuItiran 項目計算_変数一覧_*.
     Friend Const gcnT152_FUNCTION_3 As Short = 3
     Friend Const gcnT152_VALUE_4 As Short = 4
     Friend Const gcnT152_CALC_6 As Short = 6
 
     ''' <summary>
     ''' The key of one parts row (T042 of a design document / U042 of a work copy): design document number,
-    ''' variable name, estimate number and hierarchy ID (H2_Insatu_Kansu.9 項目計算_標準_部材集計_sub).
+    ''' variable name, estimate number and hierarchy ID (H2_Insatu_Kansu.Kenchiku 項目計算_標準_部材集計_sub).
     ''' </summary>
     Public Class 設計書と変数で部材取得キー
         Public Property 設計書No As Integer

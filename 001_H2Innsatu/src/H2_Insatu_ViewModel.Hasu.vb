@@ -1,8 +1,8 @@
 Imports SkClasses.Common
 
 ''' <summary>
-''' Rounding of the Excel formulas the printing writes (H2_Insatu_ViewModel.10.vb wraps "表題単位当り金額(...)" and
-''' "明細金額(...)" formulas). The rules come from 005 (VB6_Innsatu.4.vb) as the nested dictionary
+''' Rounding of the Excel formulas the printing writes (H2_Insatu_ViewModel.ExcelFormula.vb wraps "表題単位当り金額(...)" and
+''' "明細金額(...)" formulas). The rules come from 005 (VB6_Innsatu.ConvertInnsatuDic.vb) as the nested dictionary
 ''' _dic定数("dic端数処理"), keyed "積算{n}" & rule name, n = the estimate number 1-4. Rounding codes are those of
 ''' the 端数処理 enum of 002: 0 四捨五入, 1 切り上げ, 2 切り捨て, 3 処理しない.
 ''' </summary>

@@ -10,7 +10,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' <summary>
     ''' Applies a template's 経費明細情報 to the expense-detail rows (明細種別 "経費明細") of lstZenhyoList. The text
     ''' holds one record per "[改行]", each "項目名=..;出力=..;明細種別=..;階層の深さ=..;コード_編集=..;名称編集=..;
-    ''' 規格編集=..;数量編集=..;単位編集=..;出力順=.." (the H2_HiroshimaUtiwake / d.13 builders); a row takes the
+    ''' 規格編集=..;数量編集=..;単位編集=..;出力順=.." (the H2_HiroshimaUtiwake / H2_Insatu.HiroshimaTemplate builders); a row takes the
     ''' record whose 項目名 is its key名称. Rows without a record keep their values.
     ''' </summary>
     Public Function ZenhyoList_KeihiMeisai_Set(ByRef GcSS_00 As GcSpreadGrid,
@@ -90,7 +90,7 @@ Partial Public Class H2_Insatu_ViewModel
     End Sub
 
     ''' <summary>
-    ''' Deletes the text files a template's page data was saved to (d's work folder gstrWorkExcelFileFullPath:
+    ''' Deletes the text files a template's page data was saved to (H2_Insatu's work folder gstrWorkExcelFileFullPath:
     ''' "<ID>.txt", "複数単価表ページ番号_<ID>.txt", "調整ページ番号_<ID>.txt", "調整行高さ_<ID>.txt"), where they exist.
     ''' </summary>
     Public Sub dicPageKomokuAll_テキスト削除(ByVal strテンプレートID As String)

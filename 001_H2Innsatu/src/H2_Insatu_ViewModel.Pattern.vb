@@ -76,7 +76,7 @@ Partial Public Class H2_Insatu_ViewModel
 
     ''' <summary>
     ''' The template IDs of lstTemplateProperty into strTemplateID, in the same order (at least 11 slots); the other
-    ''' slots hold "0", the empty-slot mark the output loop (d.4 Disp_Preview) skips.
+    ''' slots hold "0", the empty-slot mark the output loop (H2_Insatu.DispPreview Disp_Preview) skips.
     ''' </summary>
     Public Sub strTemplateID_Set(ByRef strTemplateID() As String, ByVal lstTemplateProperty As List(Of TemplateProperty))
         If strTemplateID Is Nothing OrElse strTemplateID.Length < lstTemplateProperty.Count Then ReDim Preserve strTemplateID(Math.Max(10, lstTemplateProperty.Count - 1))

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' get_SeikaFileNameString with the template list, the basic items and the pattern ID, which d
-''' (d.7.xaml.vb get_SeikaFileNameString) and h2_innsatu_ExecelOutPut (Kaishi) call and no file held; and which report a
+''' (H2_Insatu.CyohyoButton.vb get_SeikaFileNameString) and h2_innsatu_ExecelOutPut (Kaishi) call and no file held; and which report a
 ''' work book handed to the writer belongs to (TemplateNoOfFile, for the writer's page build).
 ''' </summary>
 Partial Public Class H2_Insatu_ViewModel

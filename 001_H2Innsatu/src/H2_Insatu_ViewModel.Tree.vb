@@ -1,7 +1,7 @@
 Imports H2Classes.Model
 
 ''' <summary>
-''' Tree helpers of H2_Insatu_ViewModel that the print window (d) and the comparison window (H2_insatu_Hikaku) call
+''' Tree helpers of H2_Insatu_ViewModel that the print window (H2_Insatu) and the comparison window (H2_insatu_Hikaku) call
 ''' and no file held. A node's path is the TreeNode text of TreeViewItem_Dic_Sub: child indices joined by "_"
 ''' ("0", "0_1", ...).
 ''' </summary>
@@ -119,7 +119,7 @@ Partial Public Class H2_Insatu_ViewModel
     End Sub
 
     ''' <summary>
-    ''' Where a tree node of the print window (d) leads: intSScGcSS is the row of the table list GcSS_00 whose レコードID
+    ''' Where a tree node of the print window (H2_Insatu) leads: intSScGcSS is the row of the table list GcSS_00 whose レコードID
     ''' (first entry) is the node's record number, intScGcSS that row's page (累積ページ番号, the page the preview scrolls
     ''' to). Both stay -1 when no row shows the record; the page stays -1 when the row has no page number.
     ''' </summary>

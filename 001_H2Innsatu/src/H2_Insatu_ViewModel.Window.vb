@@ -1,9 +1,9 @@
 ''' <summary>
-''' Members of H2_Insatu_ViewModel that the print window d calls and no file held.
+''' Members of H2_Insatu_ViewModel that the print window H2_Insatu calls and no file held.
 ''' </summary>
 Partial Public Class H2_Insatu_ViewModel
 
-    ''' <summary>Enables or disables the window's working areas while a long job runs (d.4 Disp_Preview, d.9 code re-assignment).</summary>
+    ''' <summary>Enables or disables the window's working areas while a long job runs (H2_Insatu.DispPreview Disp_Preview, H2_Insatu.CodeTukekae code re-assignment).</summary>
     Public Sub GamenIsEnable(bln As Boolean, ParamArray controls() As UIElement)
         For Each c As UIElement In controls
             If c IsNot Nothing Then c.IsEnabled = bln
@@ -11,7 +11,7 @@ Partial Public Class H2_Insatu_ViewModel
     End Sub
 
     ''' <summary>
-    ''' One of the four output buttons (プレビュー, 印刷, Excel, PDF) for the output run of d.8
+    ''' One of the four output buttons (プレビュー, 印刷, Excel, PDF) for the output run of H2_Insatu.Syuturyokusaki
     ''' RibbonButton_Syuturyokusaki_Click: the button whose Tag carries the "*" marker is the chosen
     ''' one, and its output mode ("Preview", "Printer", "Excel", "PDF", from its name) is handed back
     ''' for Disp_Preview.
@@ -94,7 +94,7 @@ End Class
 Partial Public Class H2_Insatu_ViewModel
 
     ''' <summary>
-    ''' 帳票定義を変更する (RibbonCheckBox_PaternHenkoCheck, _________ GcSSTeigi): while it is ticked the
+    ''' 帳票定義を変更する (RibbonCheckBox_PaternHenkoCheck, H2_Insatu.PaternHosyu GcSSTeigi): while it is ticked the
     ''' definition list can be edited and the Option設定 group is offered; otherwise the list is locked.
     ''' </summary>
     Public Sub CheckBox_TeigiHenkoChecked(chk As CheckBox, GcSSTeigi As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, Group01_16 As Microsoft.Windows.Controls.Ribbon.RibbonGroup)

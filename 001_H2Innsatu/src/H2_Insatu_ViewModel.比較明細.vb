@@ -67,7 +67,7 @@ Partial Public Class H2_Insatu_ViewModel
     End Function
 
     ''' <summary>
-    ''' Marks one differing item of the design-document comparison (H2_Insatu_ViewModel.18
+    ''' Marks one differing item of the design-document comparison (H2_Insatu_ViewModel.設計書比較先
     ''' 設計書比較_先_sub): when the two values differ, the row gets "item=×:A⇔B" and strChk "×",
     ''' the way the 明細数 check there writes it.
     ''' </summary>

@@ -4,13 +4,13 @@
 ''' </summary>
 Public Module InnsatuKansuModule
 
-    ''' <summary>T150 kinds passed to DataManager_Hyoujyun.T151_FillBy_L000_A000_L003_I000_I001 (H2_Insatu_Kansu.18): 0 標準, 11 変数設定.</summary>
+    ''' <summary>T150 kinds passed to DataManager_Hyoujyun.T151_FillBy_L000_A000_L003_I000_I001 (H2_Insatu_Kansu.HensuItiran): 0 標準, 11 変数設定.</summary>
     Public Const gcnT150_0_標準 As Integer = 0
     Public Const gcnT150_11_変数設定 As Integer = 11
 
     ''' <summary>
     ''' An A1-style range ("A1:C3") for 1-based Excel rows and columns (the indices Worksheet.Cells
-    ''' takes in H2_Insatu_ViewModel.11 / _ExcelOutput). An index below 1 gives "".
+    ''' takes in H2_Insatu_ViewModel.ExcelMerge / _ExcelOutput). An index below 1 gives "".
     ''' </summary>
     Public Function GetExcelRangeStringFromIndex(intRowS As Integer, intColS As Integer, intRowE As Integer, intColE As Integer) As String
         If intRowS < 1 OrElse intColS < 1 OrElse intRowE < 1 OrElse intColE < 1 Then Return ""
@@ -78,7 +78,7 @@ Public Module InnsatuKansuModule
 
 End Module
 
-''' <summary>Kinds of detail that 印刷変数_明細種別 (H2_Insatu_Kansu.17) returns.</summary>
+''' <summary>Kinds of detail that 印刷変数_明細種別 (H2_Insatu_Kansu.InsatuTeisuHensu) returns.</summary>
 Public Enum eHYOJI_ID_明細種類
     _01_直接工 = 1
     _02_経費積上 = 2

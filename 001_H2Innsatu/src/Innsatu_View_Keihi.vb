@@ -2,7 +2,7 @@
 ''' The print window as 005 (VB6_Innsatu: 印刷経費, 印刷合算, 印刷機労材, 印刷単価表, 印刷設計書明細,
 ''' ランダム係数表), 007 (H2_JyokeSentaku: unit-price table output) and H2_insatu_Hikaku_List open it:
 ''' New Innsatu_View_Keihi(dic定数) and ShowDialog. No file of the project held it. It is the print
-''' window d with the constants dictionary of its caller; a caller that has built its sheet itself
+''' window H2_Insatu with the constants dictionary of its caller; a caller that has built its sheet itself
 ''' (007) hands it over in GcSpreadGrid_Preview_Property, which is then shown on the first preview tab.
 ''' </summary>
 Public Class Innsatu_View_Keihi

@@ -1,7 +1,7 @@
 Namespace Global.NorsaVik.NorsaVik
 
     ''' <summary>
-    ''' The protection object under the name H2_Insatu_ViewModelHyoji.4 reads it as
+    ''' The protection object under the name H2_Insatu_ViewModelHyoji.PDFPage reads it as
     ''' (TryCast(Application.Current.Properties("protect"), NorsaVik_GI), field Gloval_Protect,
     ''' which no member of this part uses). 003's class of this name is compiled in SkProtection, which
     ''' this part references, but under 003's namespace DORVEVIA.Maintenance.NorsaVik, not the

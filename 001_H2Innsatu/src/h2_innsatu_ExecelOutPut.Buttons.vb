@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Partial Public Class h2_innsatu_ExecelOutPut
 
-    ''' <summary>The window that opened this form (d.Current), or a new one for its helpers.</summary>
+    ''' <summary>The window that opened this form (H2_Insatu.Current), or a new one for its helpers.</summary>
     Private Function OwnerInsatu() As H2_Insatu
         If H2_Insatu.Current IsNot Nothing Then Return H2_Insatu.Current
         Return _H2_Insatu1

@@ -2,7 +2,7 @@ Imports FarPoint.Win.Spread
 
 ''' <summary>
 ''' The page build of the writer form, which Kaishi and 帳票の作成 call (dispPage_All), the sheet order of the
-''' output book (シートの並替) and the form's own printer output (Printer出力_GCss). The host (d, fast output) hands
+''' output book (シートの並替) and the form's own printer output (Printer出力_GCss). The host (H2_Insatu, fast output) hands
 ''' over the work books it wrote: one template book per report (_strFilePathAll_表紙以外, each named
 ''' "パターンID_テンプレートID….xls" by TemplateRead_fromField_toFile) and the finished cover books
 ''' (_strFilePathAll_表紙, each named "パターン名_テンプレートID成果….xls" by Disp_Preview_Hyoshi), both lists joined by
@@ -19,7 +19,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
     ''' the print range of the sheet. For the special form 発注者エクセルに上書き the client's workbook is asked for and
     ''' written into instead of the template; a cancelled choice leaves gintEsc = 2, which ends Kaishi. In split-site
     ''' output a 点在 report gets a sheet per site n, "<テンプレート名>【工事n】" as Innsatu_View_Excel names it, from that
-    ''' site's items (点在PageKomoku); its cover books, one per site in d's order, are named so too.
+    ''' site's items (点在PageKomoku); its cover books, one per site in H2_Insatu's order, are named so too.
     ''' </summary>
     Private Sub dispPage_All()
         Try
@@ -135,7 +135,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
     End Sub
 
     ''' <summary>
-    ''' Sites a 点在 report (工事の点在=点在) is built for in split-site output: d's passes 1 to 点在設計番号, the last
+    ''' Sites a 点在 report (工事の点在=点在) is built for in split-site output: H2_Insatu's passes 1 to 点在設計番号, the last
     ''' of which it leaves in _dic定数; 0 for any other report or output.
     ''' </summary>
     Private Function 点在工事数(recTemplateProperty As TemplateProperty) As Integer

@@ -28,7 +28,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
 
             RaiseEvent ProgressBaer_changed(20, "20%")
 
-            ' When d.gintEsc is 2 the method returns True before any output.
+            ' When H2_Insatu.gintEsc is 2 the method returns True before any output.
             If H2_Insatu.gintEsc = 2 Then
                 Return True
             End If

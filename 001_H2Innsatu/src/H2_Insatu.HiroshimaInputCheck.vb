@@ -1,4 +1,4 @@
-''' <summary>Input check of the Hiroshima new-form breakdown grid that d's pieces call and no file held.</summary>
+''' <summary>Input check of the Hiroshima new-form breakdown grid that H2_Insatu's pieces call and no file held.</summary>
 Partial Public Class H2_Insatu
 
     ''' <summary>

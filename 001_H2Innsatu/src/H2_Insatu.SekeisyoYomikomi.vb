@@ -2,7 +2,7 @@ Imports H2Classes.Model
 
 ''' <summary>
 ''' Design-document loading of the print window, as the comparison window's SekeisyoYomikomi does it
-''' (H2_insatu_Hikaku.4.xaml.vb): the loaders in d (opening, pattern change, reload buttons) call it with d's fields.
+''' (H2_insatu_Hikaku.TorokuTankaCheck.vb): the loaders in H2_Insatu (opening, pattern change, reload buttons) call it with H2_Insatu's fields.
 ''' </summary>
 Partial Public Class H2_Insatu
 

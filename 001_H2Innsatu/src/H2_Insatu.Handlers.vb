@@ -8,8 +8,8 @@ Imports H2Classes.Model
 Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
-''' Handlers of the print window d that the markup names and no file of the part held, and the
-''' members the other pieces of d call (ControlConfig*, RibbonButtonSyuryo, Progress_Change,
+''' Handlers of the print window H2_Insatu that the markup names and no file of the part held, and the
+''' members the other pieces of H2_Insatu call (ControlConfig*, RibbonButtonSyuryo, Progress_Change,
 ''' HiroshimaUtiwakeSave). Each one is written from its callers and from the neighbouring code.
 ''' </summary>
 Partial Public Class H2_Insatu
@@ -317,7 +317,7 @@ Partial Public Class H2_Insatu
 
 #End Region
 
-    ' Members of the print window d that its pieces call and no file held: list and tree building, the page
+    ' Members of the print window H2_Insatu that its pieces call and no file held: list and tree building, the page
     ' helpers of dispPage (and of the writer h2_innsatu_ExecelOutPut, which calls them on H2_Insatu), the
     ' code re-assignment display, the learned layout of the window, and the Hiroshima cover and detail
     ' checks. Each one is written from its callers, its name and the neighbouring code.
