@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Program kinds (製品区分, SkProtection_GI.ProKubu) the basic settings tell apart. Written from its user
-''' (Kihon_ViewModel.4 update表示設定: the kind whose display setting becomes "IPH土木" / "IPH建築"),
+''' (Kihon_ViewModel.JidoYomikomi update表示設定: the kind whose display setting becomes "IPH土木" / "IPH建築"),
 ''' numbered as H2Classes ViewModel_Path.getsystem_OEM_name names the kinds (10 = IPH積算システム).
 ''' </summary>
 Friend Enum PK As Integer
@@ -11,7 +11,7 @@ End Enum
 ''' The unit-price kinds (単価種類No, Row_TankaSyurui.TankaSyuruiNo) the basic settings look for among an
 ''' estimate's ranked tables, found by name in the kind list Application.Current.Properties("lst_tankasyurui"):
 ''' 基礎 the basic unit prices (基本単価, as 006 names the kind), 共通仮設 the kind named for common temporary
-''' works. -1 (no kind, as in an unset row) when the list has no such kind. Written from its users (Kihon_ViewModel.4 get単価適用日 / get地区名 /
+''' works. -1 (no kind, as in an unset row) when the list has no such kind. Written from its users (Kihon_ViewModel.JidoYomikomi get単価適用日 / get地区名 /
 ''' get単価適用日文字_労務単価名取得).
 ''' </summary>
 Friend Module TankaSyuruiNo

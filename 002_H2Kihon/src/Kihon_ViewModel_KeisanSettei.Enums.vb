@@ -67,7 +67,7 @@ End Enum
 ''' <summary>
 ''' Program kinds (Global_Variable.Program_Kubu, the protection's ProKubu) that Kihon_View_パラメータセンタ設定
 ''' colours its selected tab for. The other windows apply the program colours only for Program_Kubu 17
-''' and 19, and where one handler takes only one of them it is 17 (d.6.xaml.vb), as this window's first
+''' and 19, and where one handler takes only one of them it is 17 (Kihon_View.Buttons.vb), as this window's first
 ''' handler takes only 積算; hence 積算 = 17 and 内訳書 = 19.
 ''' </summary>
 Public Enum Kubun As Integer

@@ -82,8 +82,8 @@ Public Class row_KeisanSettei_HasuSyori
     Public Property MaxLevel As Integer
     Public Property MinLevel As Integer
 
-    ' Members the 計算設定 view model uses (Kihon_ViewModel_KeisanSettei.22.vb builds the rows,
-    ' DORVEVIA/Kihon/Kihon_ViewModel.KeisanSettei.vb writes them back before saving).
+    ' Members the 計算設定 view model uses (Kihon_ViewModel_KeisanSettei.HasuSyoriData.vb builds the rows,
+    ' Kihon_ViewModel_KeisanSettei.HasuSyoriOldData.vb writes them back before saving).
     Public Property 分類１ As String
     Public Property 分類２ As String
     Public Property 分類３ As String

@@ -248,7 +248,7 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
     End Function
 
     ''' <summary>
-    ''' The form GetKeisanSettei_Sagyo (.21) calls: the first setting whose 名称_ID matches; when an
+    ''' The form GetKeisanSettei_Sagyo (.GetSagyo) calls: the first setting whose 名称_ID matches; when an
     ''' item ID is given, its 端数処理設定項目 (the part before "@") must match too. Nothing when none.
     ''' </summary>
     Protected Function Get計算設定明細(ByVal lst計算設定明細 As List(Of Row_KeisanSettei_Meisai), ByVal str端数処理設定項目ID As String, ByVal str名称_ID As String) As Row_KeisanSettei_Meisai

@@ -3,9 +3,9 @@ Imports System.Windows.Threading
 Imports H2Classes.ViewModel
 Imports SkClasses.Common.SkLog
 
-' 基本設定 window (class d): the constructor, IDisposable and the members the pieces call that no
+' 基本設定 window (class Kihon_View): the constructor, IDisposable and the members the pieces call that no
 ' file of the first commit holds. Written from their callers: the pieces read the fields set here
-' and never assign them, and views/kihon_view.xaml wires the handlers below.
+' and never assign them, and Views/Kihon_View.xaml wires the handlers below.
 Partial Public Class Kihon_View
 
     ''' <summary>
@@ -266,7 +266,7 @@ Partial Public Class Kihon_View
 
 #Region "工事情報の入力シート"
     ''' <summary>
-    ''' The automatic fit queued after a template is opened (d.8, through the parameterless
+    ''' The automatic fit queued after a template is opened (Kihon_View.CyohyoTeigi, through the parameterless
     ''' Delegete1) shows the whole sheet.
     ''' </summary>
     Private Sub xlViewFitToViewer()
@@ -414,7 +414,7 @@ Partial Public Class Kihon_View
 #Region "共通部品"
     ''' <summary>
     ''' The window's common parts (共通部品) its rules hand on: dic_DocumentTypeID_to_H2年度版, the H2 year edition of
-    ''' each document type, given to the unit-price pattern rule (Kihon_View.2 Validation_Info_歩掛年月日). Nothing in
+    ''' each document type, given to the unit-price pattern rule (Kihon_View.ValidationInfo Validation_Info_歩掛年月日). Nothing in
     ''' this repository names an entry, so it stays empty.
     ''' </summary>
     Private ReadOnly ViewModel共通部品作成 As New 共通部品作成

@@ -11,7 +11,7 @@ Public Class TreeViewModel_計算設定_端数処理
     End Sub
 
     ''' <summary>
-    ''' A category node (Kihon_ViewModel_KeisanSettei.6.vb): only its 明細区分, which is also its
+    ''' A category node (Kihon_ViewModel_KeisanSettei.HasuSyoriTreeUpdate.vb): only its 明細区分, which is also its
     ''' 親明細区分.
     ''' </summary>
     Public Sub New(ByVal HyoujyunUser As String, ByVal ID As String, ByVal ParentID As String, ByVal Line As Integer, Level As Integer, ByVal Expand As Boolean, ByVal Text As String, ByVal Item As Object, ByVal MeisaiKubun As String)
@@ -19,7 +19,7 @@ Public Class TreeViewModel_計算設定_端数処理
     End Sub
 
     ''' <summary>
-    ''' As the 15-argument form, with no 参照設定ID (Kihon_ViewModel_KeisanSettei.6.vb, 機械運転).
+    ''' As the 15-argument form, with no 参照設定ID (Kihon_ViewModel_KeisanSettei.HasuSyoriTreeUpdate.vb, 機械運転).
     ''' </summary>
     Public Sub New(ByVal HyoujyunUser As String, ByVal ID As String, ByVal ParentID As String, ByVal Line As Integer, Level As Integer, ByVal Expand As Boolean, ByVal Text As String, ByVal Item As Object, ByVal MeisaiKubun As String, ByVal 共通仮設費 As Boolean, ByVal UtiwakeType As String, ByVal Kubun As String, ByVal KubunMei As String, ByVal Taisyo As String)
         Me.New(HyoujyunUser, ID, ParentID, Line, Level, Expand, Text, Item, MeisaiKubun, 共通仮設費, UtiwakeType, Kubun, KubunMei, Taisyo, "")

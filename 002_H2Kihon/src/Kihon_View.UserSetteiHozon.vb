@@ -10,7 +10,7 @@ Imports SkClasses.WPF.Windows.SpreadGrid
 
 
 ''' <summary>
-''' d.xaml の相互作用ロジック
+''' Kihon_View.xaml の相互作用ロジック
 ''' </summary>
 Partial Public Class Kihon_View
     Inherits System.Windows.Window

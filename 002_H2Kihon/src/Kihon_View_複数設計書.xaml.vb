@@ -380,7 +380,7 @@ Partial Public Class Kihon_View_複数設計書
                         Dim parent As DependencyObject = System.Windows.Media.VisualTreeHelper.GetParent(Me)
                         Dim parentNode As Kihon_View = Nothing
                         Try
-                            ' Walks up the visual tree to the nearest d. A failure
+                            ' Walks up the visual tree to the nearest Kihon_View. A failure
                             ' while walking is treated as no ancestor found, which gives the ①
                             ' message.
                             While parent IsNot Nothing
