@@ -14,7 +14,7 @@ Partial Public Class VB6_Innsatu
 #Region "定数 & メンバー変数"
 
 #Region "メンバー変数"
-    ' The fields of this class are declared (initialised) in DORVEVIA/Sekisan/VB6_Innsatu.vb.
+    ' The fields of this class are declared (initialised) in VB6_Innsatu.ComClass.vb.
 #End Region
 
 #End Region

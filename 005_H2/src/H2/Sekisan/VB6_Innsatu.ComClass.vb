@@ -59,7 +59,7 @@ Partial Public Class VB6_Innsatu
 
     Dim skDBAccess As New SkClasses.Common.Access
 
-    ' A plain property, as VB6_Innsatu.7.vb declared it: it reads nothing of the Application, so a host's first
+    ' A plain property: it reads nothing of the Application, so a host's first
     ' call works before a WPF Application exists; the start-up stages assign it (Show_Innsatu Case Else).
     Private Property Global_Variable As H2Classes.Model.Global_Variable
 
