@@ -1,6 +1,6 @@
 Imports System.Windows
 
-' Part 001 (Common/ComboBox_ChyohyoPatern.xaml, d.2.xaml) sets MaxDropDownHeight on this box,
+' Part 001 (Common/ComboBox_ChyohyoPatern.xaml, H2_Insatu.OldLayout.xaml) sets MaxDropDownHeight on this box,
 ' as on a WPF ComboBox: it caps the height of the drop-down list shown in the popup.
 Partial Public Class Select_View_ComboBox
 

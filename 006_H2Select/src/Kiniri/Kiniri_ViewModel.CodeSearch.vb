@@ -5,7 +5,7 @@ Namespace Global.H2.Kiniri
     Partial Public Class Kiniri_ViewModel
 
         ''' <summary>
-        ''' The candidates whose code (A001) is strCode (H2_ViewModelClass.15 of 007 calls this form). The
+        ''' The candidates whose code (A001) is strCode (H2_ViewModelClass.ListHoshiHenko of 007 calls this form). The
         ''' candidates are the same whether or not bln直工明細 asks for the direct-cost details, since no
         ''' 対象区分 narrows them.
         ''' </summary>
