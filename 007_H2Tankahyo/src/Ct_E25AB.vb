@@ -2,7 +2,7 @@ Namespace Global.Ct
 
     ''' <summary>
     ''' Stand-in for the package-data component Ct.E25AB of the larger program, which no file of this
-    ''' repository holds (its one caller is H2_ViewModelClass.4 KisoKensaku_get). It has no package data to
+    ''' repository holds (its one caller is H2_ViewModelClass.KisoCode KisoKensaku_get). It has no package data to
     ''' read, so it finds nothing: it returns False with the reason in strErrMes, and the caller goes on
     ''' as it does for any code the component can't supply.
     ''' </summary>

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Event numbers the condition window writes its exceptions under (H2_JyokeSentaku.10): SySal is the exception entry
+''' Event numbers the condition window writes its exceptions under (H2_JyokeSentaku.PopupMenu): SySal is the exception entry
 ''' of the shared event log (SkClasses.Common.SkLog.EventID.Exception).
 ''' </summary>
 Friend Enum EventLogNo As Integer

@@ -4,7 +4,7 @@ Option Explicit On
 Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
-''' Columns of a base price's T010 record that H2_ViewModelClass.11 matches codes against (A113, A310) and no file held:
+''' Columns of a base price's T010 record that H2_ViewModelClass.MitsumoriChikan matches codes against (A113, A310) and no file held:
 ''' read from the record the entry stands for (H2_SP_Yobidashi.gdicT010 under dicNo); "" when there is none.
 ''' </summary>
 Partial Public Class KisoTanka

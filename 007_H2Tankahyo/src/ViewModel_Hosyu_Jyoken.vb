@@ -7,10 +7,10 @@ Imports SkClasses.Common.SkStringMath
 ''' <summary>
 ''' View model of the condition / additional-data maintenance (View_Hosyu_Jyoken, 追加データ編集) and of the
 ''' additional-parameter export/import (View_SP_ParametaOut). No file held it; its members are written from their
-''' callers (H2_SP_Yobidashi.4, H2_SP_JyokenJIdo.15, View_SP_ParametaOut, View_Hosyu_Jyoken).
+''' callers (H2_SP_Yobidashi.DataHensyu, H2_SP_JyokenJIdo.条件追加_sub, View_SP_ParametaOut, View_Hosyu_Jyoken).
 ''' The additional data ("csv+", handed by the outside program) is text: one row per line (CRLF), fields by tab.
 ''' The first line is the header (its fifth field "1" = rows carry their display order). A data row has the columns
-''' in the order H2_SP_JyokenJIdo reads them (.15 dic追加コンボリスト_準備 and 新一覧定義の適用, .16 条件追加データ取込):
+''' in the order H2_SP_JyokenJIdo reads them (.条件追加_sub: dic追加コンボリスト_準備 and 新一覧定義の適用, .条件追加データ取込):
 ''' 0 テキスト(単価表コード), 1 No, 2 単価表名, 3 "タイトル" &amp; 条件番号, 4 表示順, 5 基準項目名 &amp; "[_]" &amp; 表示項目名,
 ''' 6 "基準" (a row naming its own base item; blank otherwise, the row then takes the base item of the row before),
 ''' 7 計算式 (基準明細コード), 8 the code (置換明細コード), 9 and 10 the two flags (一覧定義, 一覧定義_選択列: the
@@ -52,7 +52,7 @@ Public Class ViewModel_Hosyu_Jyoken
         ' The name stands at 4 in an eight-field row, at 5 after the display order in a longer one.
         Dim k As Integer = If(s.Length = 8, 4, 5)
         If k = 5 Then r.表示順 = Fld(s, 4)
-        ' As H2_SP_JyokenJIdo.16 takes the representative: the head of the name when the next field is "基準", else that field.
+        ' As H2_SP_JyokenJIdo.条件追加データ取込 takes the representative: the head of the name when the next field is "基準", else that field.
         Dim str名称() As String = Split(Fld(s, k), "[_]")
         r.表示項目名 = str名称(str名称.Length - 1).Trim
         r.基準項目名 = If(Split(Fld(s, k + 1), "[_]")(0).Trim = "基準", str名称(0).Trim, Fld(s, k + 1))

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' The additional-data grid's combo editor handler that View_Hosyu_Jyoken.4 (DORVEVIA) attaches while a combo cell is
+''' The additional-data grid's combo editor handler that View_Hosyu_Jyoken.Sort attaches while a combo cell is
 ''' edited and no file held: the chosen item goes into the active cell at once.
 ''' </summary>
 Partial Public Class View_Hosyu_Jyoken

@@ -12,8 +12,8 @@ Partial Public Class H2_SP_Yobidashi
     ''' <summary>Key of the print header ("名称／規格" and the table's name/spec) in the dictionary handed to the expense print view.</summary>
     Friend Const PrmKey_印刷ヘッダー As String = "印刷ヘッダー"
 
-    ' The marker constants below are read by H2_SP_JyokenJIdo.8 only; no file held their values. They follow the
-    ' bracketed markers the code's other literals use ("[,]", "[_]", "[:]", "[条件]" in View_Hosyu_Jyoken.2).
+    ' The marker constants below are read by H2_SP_JyokenJIdo.条件比較専用のキーワード置換 only; no file held their values. They follow the
+    ' bracketed markers the code's other literals use ("[,]", "[_]", "[:]", "[条件]" in View_Hosyu_Jyoken.HoseiCheckBox).
 
     ''' <summary>Separator in a combo entry's option text: the words after it must all appear in some chosen condition.</summary>
     Friend Const ComboHyoujiPlusStr As String = "[+]"
@@ -21,7 +21,7 @@ Partial Public Class H2_SP_Yobidashi
     ''' <summary>"And" separator inside a chosen condition (選択条件): the part before it is the choice proper.</summary>
     Friend Const strJohAndMark As String = "[&]"
 
-    ''' <summary>Marker of the condition part of a choice (as the "[条件]" suffix View_Hosyu_Jyoken.2 splits off).</summary>
+    ''' <summary>Marker of the condition part of a choice (as the "[条件]" suffix View_Hosyu_Jyoken.HoseiCheckBox splits off).</summary>
     Friend Const strJohJoken As String = "[条件]"
 
     ''' <summary>The choice "none" (the code's choices read "なし").</summary>

@@ -4,7 +4,7 @@ Option Explicit On
 Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
-''' Condition-window helpers of H2_ViewModelClass that H2_JyokeSentaku.6/.7/.13 and H2_JyokenSentaku.2 call and no file
+''' Condition-window helpers of H2_ViewModelClass that H2_JyokeSentaku.SyosaiShitei/.JyokenNext/.TabControl and H2_JyokeSentaku.MeisaiCheck call and no file
 ''' held: the detail (詳細な指定) choice of a row, whether its list needs showing, the list rows ("…の一覧") of the
 ''' table's list-priced details and the condition-combo entries (T055) of the details.
 ''' </summary>

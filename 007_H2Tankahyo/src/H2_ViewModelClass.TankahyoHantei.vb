@@ -5,13 +5,13 @@ Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
 ''' Unit-price-table tests and small helpers of H2_ViewModelClass that its callers use and no file held. The tables are
-''' told apart by their code (gstr単価表コード, e.g. B3K00011-422510-00) as in the code tables of H2_ViewModelClass.25
+''' told apart by their code (gstr単価表コード, e.g. B3K00011-422510-00) as in the code tables of H2_ViewModelClass.HoseiKobetsu
 ''' (施工量補正) and H2_SP_Data (施工P年度改訂コードリスト_2016, 施工P2017_締固め後密度).
 ''' </summary>
 Partial Public Class H2_ViewModelClass
 
     ''' <summary>
-    ''' True when strCode is one of strTables, compared from the fifth character on as H2_ViewModelClass.17 and
+    ''' True when strCode is one of strTables, compared from the fifth character on as H2_ViewModelClass.Saikeisan and
     ''' Hosei施工量補正_hantei compare table codes (a code carrying the three-character prefix is taken without it).
     ''' </summary>
     Private Function 単価表コード一致(ByVal strCode As String, ByVal ParamArray strTables() As String) As Boolean
@@ -25,7 +25,7 @@ Partial Public Class H2_ViewModelClass
         Return False
     End Function
 
-    ''' <summary>歩車道境界ブロック (B3K00011-422510-00) or 地先境界ブロック (B3K00011-422520-00, see H2_SP_JyokenJIdo.14).</summary>
+    ''' <summary>歩車道境界ブロック (B3K00011-422510-00) or 地先境界ブロック (B3K00011-422520-00, see H2_SP_JyokenJIdo.条件追加).</summary>
     Public Function 歩車道境界ブロック_判定(ByVal strCode As String, ByVal strMode As String) As Boolean
         Return 単価表コード一致(strCode, "B3K00011-422510-00", "B3K00011-422520-00")
     End Function
@@ -37,7 +37,7 @@ Partial Public Class H2_ViewModelClass
 
     ''' <summary>
     ''' A boundary-block table priced for 大阪府: its block quantity is entered per m ("m当たり…使用量", unit m) instead of
-    ''' per piece (H2_SP_JyokenJIdo.14, H2_ViewModelClass.9, H2_JyokenSentaku.2).
+    ''' per piece (H2_SP_JyokenJIdo.条件追加, H2_ViewModelClass.ChokusetsuTanka, H2_JyokeSentaku.MeisaiCheck).
     ''' </summary>
     Public Function 歩車道境界ブロック各種大阪府() As Boolean
         If Not 歩車道境界ブロック_判定(H2_SP_Yobidashi.gstr単価表コード, "各種") Then Return False
@@ -92,7 +92,7 @@ Partial Public Class H2_ViewModelClass
 
     ''' <summary>
     ''' The codes whose ★ is to be taken off the lists: those recorded under "dic星消去_発注図書明細チェック" in dic設定
-    ''' (the starred items the order documents did not confirm, H2_SP_JyokenJIdo.11/.12, H2_ViewModelClass.15).
+    ''' (the starred items the order documents did not confirm, H2_SP_JyokenJIdo.発注図書明細との比較/.指定条件による自動置換, H2_ViewModelClass.ListHoshiHenko).
     ''' </summary>
     Public Sub 星消去(ByVal dic設定 As Dictionary(Of String, Object), ByRef dic星消去 As Dictionary(Of String, String))
         If dic星消去 Is Nothing Then dic星消去 = New Dictionary(Of String, String)

@@ -42,7 +42,7 @@ Partial Public Class H2_ViewModelClass
     ''' corrections asked for (space/comma separated; a bare "割増" asks for every surcharge), or is a price formula
     ''' whose correction names are asked for. Returns the applicable names joined by ","; str補正名 and
     ''' str変更後略称 get the same list, str適用範囲 and str変更後工種 the row's value of the first one (e.g. タイヤ損耗費
-    ''' "4t級", which H2_SP_Keisan.7 reads as the class).
+    ''' "4t級", which H2_SP_Keisan.GetKisoTanka_New reads as the class).
     ''' </summary>
     Public Function Hosei_Hantei_Sub(ByVal strHosei As String, ByRef str補正名 As String, ByRef str適用範囲 As String,
                                      ByVal strSPKubun As String, ByVal strSPKijyun_Code As String,

@@ -104,7 +104,7 @@ Partial Public Class H2_ViewModelClass
         Return Nothing
     End Function
 
-    ''' <summary>The M900 without the manual edits of name, spec, code and unit (their keys left blank, as H2_ViewModelClass.11 does).</summary>
+    ''' <summary>The M900 without the manual edits of name, spec, code and unit (their keys left blank, as H2_ViewModelClass.MitsumoriChikan does).</summary>
     Private Function 編集キー削除(ByVal strM900 As String) As String
         Dim sd As New SkStringData
         For Each strKey As String In {"名称_編集", "規格_編集", "ｺｰﾄﾞ_編集", "単位_編集"}

@@ -4,7 +4,7 @@ Option Explicit On
 ''' <summary>
 ''' The print tab's saved layout (表示幅保存 / 表示幅読込 of the condition window): the output grid's column widths and the
 ''' three output check boxes, kept with skClasses.WPF.Gakusyu.ControlConfigManager in the same settings folder the
-''' window uses for its own layout (OEM folder\ConfigData\H2Tankahyo, see H2_JyokeSentaku.12).
+''' window uses for its own layout (OEM folder\ConfigData\H2Tankahyo, see H2_JyokeSentaku.ControlConfigLoad).
 ''' </summary>
 Partial Public Class H2_ViewModelClass
 

@@ -5,7 +5,7 @@ Imports H2Classes.Model
 
 Partial Public Class H2_SP_Yobidashi
 
-    ''' <summary>The choices of the condition at hand, kept by the 東京都 rule for its night-work checks (H2_SP_Yobidashi.13).</summary>
+    ''' <summary>The choices of the condition at hand, kept by the 東京都 rule for its night-work checks (H2_SP_Yobidashi.HanteiTokyoSuido).</summary>
     Private Property 条件_追加_new As List(Of ListClass)
 
 

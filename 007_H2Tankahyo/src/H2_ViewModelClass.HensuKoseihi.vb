@@ -4,8 +4,8 @@ Option Explicit On
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Variable and composition helpers of H2_ViewModelClass that the condition window (H2_JyokeSentaku.4, H2_JyokenSentaku)
-''' and the maintenance window (View_Hosyu_Jyoken.3) call and no file held. The composition variables are named by
+''' Variable and composition helpers of H2_ViewModelClass that the condition window (H2_JyokeSentaku.Kaishi, H2_JyokenSentaku)
+''' and the maintenance window (View_Hosyu_Jyoken.CsvPlusEdit) call and no file held. The composition variables are named by
 ''' letter, number and "r" as H2_SP_Keisan builds them ("Z1r" = Z1_Percentage of the condition set): K 機械, R 労務,
 ''' Z 材料, S 市場単価.
 ''' </summary>

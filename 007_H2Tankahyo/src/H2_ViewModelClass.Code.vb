@@ -17,7 +17,7 @@ Partial Public Class H2_ViewModelClass
 
     ''' <summary>
     ''' The code with the three-character prefix the program builds for it: the given 区分/タイプ letter and "0 "
-    ''' (as H2_ViewModelClass_H2_SC___PDF and ViewModel_SP_KijunTanka do: "K5678" with "K" gives "K0 K5678"). A code
+    ''' (as H2_ViewModelClass.JyokenItiranDisp and ViewModel_SP_KijunTanka do: "K5678" with "K" gives "K0 K5678"). A code
     ''' that already carries a prefix (third character a space, the test MakeKisoCode uses) is returned unchanged.
     ''' </summary>
     Public Function コード_先頭3バイト付加(ByVal strタイプ区分 As String, ByVal strCode As String) As String

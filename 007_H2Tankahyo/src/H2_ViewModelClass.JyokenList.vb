@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' The choice list of a condition row as the condition window (H2_JyokeSentaku.7/.8) and the order-document check
+''' The choice list of a condition row as the condition window (H2_JyokeSentaku.JyokenNext/.JissuNyuryoku) and the order-document check
 ''' (H2_SP_JyokenJIdo) ask for it; no file held these two entry points.
 ''' </summary>
 Partial Public Class H2_ViewModelClass
@@ -34,7 +34,7 @@ Partial Public Class H2_ViewModelClass
         Return lst
     End Function
 
-    ''' <summary>The same list under the name H2_JyokeSentaku.8 uses.</summary>
+    ''' <summary>The same list under the name H2_JyokeSentaku.JissuNyuryoku uses.</summary>
     Public Function JyokenList(ByVal intGyo As Integer, ByVal lstJyokenMeisai As List(Of Jyoken_Meisai), ByVal strHacyusya As String,
                                ByVal lstJyoken As List(Of H2Classes.Model.JyokenClass), ByVal lstTankahyoShiki As List(Of Tankahyou_Shiki),
                                ByVal lstTankahyoHyodai As List(Of Tankahyou_Hyodai), ByVal lstTankahyoMeisai As List(Of Tankahyou_Meisai),

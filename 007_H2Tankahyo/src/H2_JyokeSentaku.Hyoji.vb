@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Display steps of the condition window that its other pieces (H2_JyokeSentaku.4/.7, DORVEVIA H2_JyokeSentaku.xaml.vb)
+''' Display steps of the condition window that its other pieces (H2_JyokeSentaku.Kaishi/.JyokenNext, H2_JyokeSentaku.AtaiGotFocus)
 ''' call and no file held.
 ''' </summary>
 Partial Public Class H2_JyokeSentaku

@@ -4,7 +4,7 @@ Option Explicit On
 Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
-''' The table-building steps of H2_ViewModelClass that the run (H2_ViewModelClass.17/.18, H2_JyokeSentaku.4/.15) calls
+''' The table-building steps of H2_ViewModelClass that the run (H2_ViewModelClass.Saikeisan/.SaikeisanCheck, H2_JyokeSentaku.Kaishi/.Warimashi) calls
 ''' and no file held: build the table for the narrowed conditions, bring its rows up to date, make its name and spec,
 ''' keep the stored conditions (gdict423) in step with the rows, and the boundary-block code conversion.
 ''' </summary>

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' 神奈川県 (県土整備局) registered prices after a recalculation (H2_JyokeSentaku.7), which no file held: a list row
+''' 神奈川県 (県土整備局) registered prices after a recalculation (H2_JyokeSentaku.JyokenNext), which no file held: a list row
 ''' ("…の一覧") whose choice is a registered price ("●…" or "[登録]…", code in 【】) that the order document's detail list
 ''' (dic設定 "DicPdf明細一覧", entries with "コード") no longer names loses its choice, so the row is asked again.
 ''' </summary>

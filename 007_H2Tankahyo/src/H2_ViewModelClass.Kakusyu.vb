@@ -4,7 +4,7 @@ Option Explicit On
 Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
-''' The "各種" (various) choice of a condition row that the condition window (DORVEVIA H2_JyokeSentaku.xaml.vb) applies and
+''' The "各種" (various) choice of a condition row that the condition window (H2_JyokeSentaku.AtaiGotFocus.vb) applies and
 ''' no file held: the base price the choice names (its third "[,]" field, a code) replaces every detail row that stands for
 ''' a 各種 base price (Set_lstKisoTanka_各種), through Chikan_Jiko_Sub.
 ''' </summary>

@@ -29,7 +29,7 @@ Partial Public Class H2_ViewModelClass
 
     ''' <summary>
     ''' The compacted-density correction: dec国 and dec都 get the two densities of the parameter and the factor 都/国 is
-    ''' returned (the fraction H2_ViewModelClass.7 shows). 0 when the parameter gives no two densities or 国 is 0.
+    ''' returned (the fraction H2_ViewModelClass.MakeShikiSub shows). 0 when the parameter gives no two densities or 国 is 0.
     ''' </summary>
     Public Function 締固め密度補正計算(ByVal strPara As String, ByRef dec国 As Decimal, ByRef dec都 As Decimal) As Decimal
         If Not 国都値取出(strPara, dec国, dec都) OrElse dec国 = 0D Then Return 0D
