@@ -3,7 +3,7 @@ Namespace H2Classes.Model
     ''' <summary>
     ''' The section a construction-information item (Row_工事情報.工事情報_項目分類) comes from in a report
     ''' pattern's item settings ("セクション=環境設定" / "基本情報" / "追加項目"). Written from its users
-    ''' (002 Kihon_ViewModel.5 / .3).
+    ''' (002 Kihon_ViewModel.CyouhyouKoumoku / .UpdateSekisan).
     ''' </summary>
     Public Enum EnumKomokuCategory As Integer
         ''' <summary>環境設定: the output company, address, name, telephone, fax and answerer.</summary>

@@ -2,7 +2,7 @@ Namespace H2Classes.View
 
     ''' <summary>
     ''' The unit-price document conversion window (単価資料変換) that part 007's mode 基礎単価改訂 opens modally
-    ''' (H2_SP_Yobidashi.__________.vb) before the run goes on into the normal unit-price table. It is handed the
+    ''' (H2_SP_Yobidashi.HikitugiHantei.vb) before the run goes on into the normal unit-price table. It is handed the
     ''' caller's data (dic設定: Renkei's dicNet) and revises in it the base prices the run then reads back: the T010
     ''' records ("T010_…", tab-separated "A001=code", "C014=current price"). The user names a unit-price document,
     ''' text with one price a line in the layout the program writes its unit prices in (Data_AI用単価情報: コード,

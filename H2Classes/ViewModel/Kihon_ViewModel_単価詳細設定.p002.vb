@@ -62,7 +62,7 @@ Namespace H2Classes.ViewModel
         End Function
 
         ''' <summary>
-        ''' The same rule in the form the labour-estimate year rule calls it (002 Kihon_View.2 Validation_Info_歩掛年月日):
+        ''' The same rule in the form the labour-estimate year rule calls it (002 Kihon_View.ValidationInfo Validation_Info_歩掛年月日):
         ''' dat歩掛適用開始日 gets the pattern's labour-estimate date. str適用開始年月 is left as it is and
         ''' dic_DocumentTypeID_to_H2年度版 is not consulted: the pattern names its 歩掛年度 itself. (The map is taken as Object so
         ''' that a call with Nothing in the last two places still finds the form above.)

@@ -120,7 +120,7 @@ Namespace H2Classes.ViewModel
         End Sub
 
         ''' <summary>
-        ''' 積算の追加 (d RibbonButton_積算追加_Click after Kihon_View_積算_変更出来高設計書_編集): the estimate int積算ID
+        ''' 積算の追加 (Kihon_View RibbonButton_積算追加_Click after Kihon_View_積算_変更出来高設計書_編集): the estimate int積算ID
         ''' under the document's title for it, with a copy of source's settings when one is given (元設計の内容を複写する),
         ''' else blank. Its row is added at the next save_DataSet.
         ''' </summary>

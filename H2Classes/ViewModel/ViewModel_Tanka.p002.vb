@@ -9,7 +9,7 @@ Namespace H2Classes.ViewModel
         ''' ":採用:地区:適用年月"): the unit-price kind of the table, the price name and the 採用 / 地区 / 適用年月
         ''' rules. strComments gets "_lstTankaNameに無い" when the table is not among the known unit-price tables
         ''' (its kind then stays 0). False when the setting holds no table before a ":". Written from its callers
-        ''' (002 Kihon_ViewModel.6 SetCollection_HaccyuusyaMaster_To_TankaSyousaiSettei_Sub, .7 Check_HaccyuusyaMaster_…).
+        ''' (002 Kihon_ViewModel.FromMaster SetCollection_HaccyuusyaMaster_To_TankaSyousaiSettei_Sub, .HaccyuusyaMasterCheck Check_HaccyuusyaMaster_…).
         ''' </summary>
         Public Function Get_HaccyuusyaMaster_Tanka(ByRef intTankaSyuruiNo As Integer, ByRef strTankaName As String, ByRef strComments As String,
                                                    ByRef strSaiyou As String, ByRef strChiku As String, ByRef strTekiyouNengetu As String,

@@ -193,7 +193,7 @@ Public Class InnsatuViewModelTests
 
     <Fact>
     Public Sub TemplateSlots_UnusedSlotsHoldTheEmptyMark()
-        ' The output loop (d.4 Disp_Preview) skips slot "0" and reads the template of every other slot.
+        ' The output loop (H2_Insatu.DispPreview Disp_Preview) skips slot "0" and reads the template of every other slot.
         Dim lst As New List(Of H2.Innsatu.TemplateProperty) From {
             New H2.Innsatu.TemplateProperty With {.テンプレートID = "T01"}, New H2.Innsatu.TemplateProperty With {.テンプレートID = "T02"}}
         Dim strTemplateID(10) As String
@@ -220,7 +220,7 @@ Public Class InnsatuViewModelTests
     End Sub
 
     ''' <summary>
-    ''' A template range split as the first-commit callers split it (g.vb's TemplateRangeAdjust, dispPage_GyoHeight,
+    ''' A template range split as the first-commit callers split it (H2_InsatuSttei_UC.MouseOperation.vb's TemplateRangeAdjust, dispPage_GyoHeight,
     ''' Excel数式配置: Integer variables for column and row): "B3:F10" gives columns 2 to 6 (5 wide) and rows 3 to 10;
     ''' a caller holding the column as text still gets the letters.
     ''' </summary>

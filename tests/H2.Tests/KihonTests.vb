@@ -165,7 +165,7 @@ Public Class KihonTests
         Assert.False(vm.複数設計書チェック())
     End Sub
 
-    ' 基本設定の保存 (d 積算保存 → Kihon_ViewModel save設計書): 002 saves through the estimates' save_DataSet, which
+    ' 基本設定の保存 (Kihon_View 積算保存 → Kihon_ViewModel save設計書): 002 saves through the estimates' save_DataSet, which
     ' writes the document's title and estimates into their DataSet rows and hands both tables to the design-document
     ' DataManager's update. No Access database answers here, so the rows stay as the update got them: modified.
     <Fact>
@@ -217,7 +217,7 @@ Public Class KihonTests
         Return ds
     End Function
 
-    ' The basic-settings save of the document (d 積算保存 → Kihon_ViewModel save設計書 → the estimates' save_DataSet); no
+    ' The basic-settings save of the document (Kihon_View 積算保存 → Kihon_ViewModel save設計書 → the estimates' save_DataSet); no
     ' Access database answers here, so the rows stay in the DataSet as the update got them.
     Private Shared Sub Save(ByVal vm As H2Classes.ViewModel.ViewModel_T030_設計書)
         Dim keep As Boolean = Global_Variable.Sekkeisyo_Data
@@ -252,7 +252,7 @@ Public Class KihonTests
         Assert.False(again._T030_設計書.T030_M015_dic追加項目.ContainsKey("帳票パターン_ID"))
     End Sub
 
-    ' 積算の追加と削除 (d RibbonButton_積算追加_Click / RibbonButton_積算削除_Click, then the save): the save adds the T031 row
+    ' 積算の追加と削除 (Kihon_View RibbonButton_積算追加_Click / RibbonButton_積算削除_Click, then the save): the save adds the T031 row
     ' of an added estimate, with its title and the settings of the 元設計 it copies, and deletes the row of a removed one.
     <Fact>
     Public Sub 基本設定保存_積算の追加と削除がT031の行になる()

@@ -22,7 +22,7 @@ Public Class TankahyoRenkeiTests
         Return DirectCast(o, T)
     End Function
 
-    ''' <summary>The method Renkei calls for a mode (H2_SP_Yobidashi.2.vb), with the caller's dictionary.</summary>
+    ''' <summary>The method Renkei calls for a mode (H2_SP_Yobidashi.Renkei.vb), with the caller's dictionary.</summary>
     Private Shared Function Mode(ByVal method As String, ParamArray args() As Object) As Object
         Dim m = GetType(H2_SP_Yobidashi).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic)
         Return m.Invoke(Make(Of H2_SP_Yobidashi)(), args)
@@ -189,7 +189,7 @@ Public Class TankahyoRenkeiTests
         Assert.Equal("150", suti("鋼管(150)", "(#)"))
     End Sub
 
-    ' ---- The conversion of the condition matching data for the AI (H2_SP_Yobidashi_____.vb) ----
+    ' ---- The conversion of the condition matching data for the AI (H2_SP_Yobidashi.KeywordItchiYokohama.vb) ----
 
     <Fact>
     Public Sub AiDataConversion_ASourceFileEndingWithALineBreak_IsConvertedWhole()
@@ -214,7 +214,7 @@ Public Class TankahyoRenkeiTests
         End Try
     End Sub
 
-    ' ---- Tokyo condition names (東京都_条件対応表): H2_ViewModelClass.13 ----
+    ' ---- Tokyo condition names (東京都_条件対応表): H2_ViewModelClass.SekoPJyokenMei ----
 
     <Fact>
     Public Sub TokyoConditionNames_AnEntryOfAnotherGroupWithTheSameName_DoesNotStopTheRename()

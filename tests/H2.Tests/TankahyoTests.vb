@@ -39,13 +39,13 @@ Public Class TankahyoTests
         Assert.Equal(3, rows.Length)
         ' The header's fifth field "1": the rows carry their display order.
         Assert.Equal("1", Split(rows(0), vbTab)(4))
-        ' The columns H2_SP_JyokenJIdo.16 reads: 3 the title number, 6 "基準", 7 the formula (base detail), 8 the code.
+        ' The columns H2_SP_JyokenJIdo.条件追加データ取込 reads: 3 the title number, 6 "基準", 7 the formula (base detail), 8 the code.
         Dim c() As String = Split(rows(1), vbTab)
         Assert.Equal({"タイトル1", "1", "人力[_]人力(夜間)", "基準", "D099150000011000000000", "D081013100000000000000"}, {c(3), c(4), c(5), c(6), c(7), c(8)})
         ' A row without its own base item takes the one of the row before (no "基準").
         Assert.Equal("", Split(rows(2), vbTab)(6))
 
-        ' 新一覧定義の適用 (H2_SP_JyokenJIdo.15) puts the list choice of column 10 on the condition sets whose choice
+        ' 新一覧定義の適用 (H2_SP_JyokenJIdo.条件追加_sub) puts the list choice of column 10 on the condition sets whose choice
         ' of that condition is the row's base item.
         Dim sets As New List(Of H2Classes.Model.JyokenClass) From {
             New H2Classes.Model.JyokenClass With {.J1_data = "人力"}, New H2Classes.Model.JyokenClass With {.J1_data = "機械"}}
@@ -57,7 +57,7 @@ Public Class TankahyoTests
         Assert.Equal("施設利用料", sd.PrmGet(sets(0).Itiran, "費目", ","))
         Assert.True(String.IsNullOrEmpty(sets(1).Itiran))
 
-        ' dic追加コンボリスト_準備 (H2_SP_JyokenJIdo.15) takes each row's entry as Get_Parameter_sub reads it.
+        ' dic追加コンボリスト_準備 (H2_SP_JyokenJIdo.条件追加_sub) takes each row's entry as Get_Parameter_sub reads it.
         Dim back As New List(Of H2Classes.Model.SP_CsvPlus)
         vm.Get_Parameter(Nothing, Nothing, Nothing, Nothing, back, "", strCsv, "", Nothing)
         Assert.Equal(2, back.Count)

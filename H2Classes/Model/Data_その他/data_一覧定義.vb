@@ -3,7 +3,7 @@ Namespace H2Classes.Model.Data_その他
     ''' <summary>
     ''' The list definitions (一覧定義) of an ordering party, read from the その他 database's list-data table T400
     ''' (DataManager_Sonota, connection Global_Variable.CS_Sonota): the rows whose 名称_区分 (A000) is "一覧定義" and whose
-    ''' セクション (A001) is the ordering party or blank (shared by all). Part 007 (H2_SP_Yobidashi.3, 一覧定義読込) stores
+    ''' セクション (A001) is the ordering party or blank (shared by all). Part 007 (H2_SP_Yobidashi.ModeShori, 一覧定義読込) stores
     ''' the result in its settings as "dic一覧定義" (read as "一覧定義_" &amp; code) and the whole text as "一覧定義".
     ''' </summary>
     Public Class data_一覧定義
