@@ -1,6 +1,6 @@
 ''' <summary>
-''' Loaded of the print-settings control g: nothing joined it. It does the set-up the other pieces
-''' of g expect to have happened (the item lists read by the cell editors, the tooltip timer, the
+''' Loaded of the print-settings control H2_InsatuSttei_UC: nothing joined it. It does the set-up the other pieces
+''' of H2_InsatuSttei_UC expect to have happened (the item lists read by the cell editors, the tooltip timer, the
 ''' template grid's mouse handler and the display properties the host sets before showing it).
 ''' </summary>
 Partial Public Class H2_InsatuSttei_UC
@@ -60,7 +60,7 @@ Partial Public Class H2_InsatuSttei_UC
     Private Function get_CellPosition(gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid, intCol As Integer, intRow As Integer, ByRef intFoundRow As Integer) As Boolean
         Dim s座標 As String = String.Format("{0}:{1}", intCol + 1, intRow + 1)
         For i As Integer = 0 To gcss.RowCount - 1
-            Dim z As String = CStr(gcss(i, "座標").Text)
+            Dim z As String = gcss(i, "座標").Text
             If z = s座標 OrElse (z IsNot Nothing AndAlso z.StartsWith(s座標 & ",")) Then
                 intFoundRow = i
                 Return True
@@ -136,7 +136,7 @@ Partial Public Class H2_InsatuSttei_UC
         For Each gcss As GrapeCity.Windows.SpreadGrid.GcSpreadGrid In {GcSSFiledKomoku, GcSSNiniKomoku}
             If gcss Is Nothing Then Continue For
             For r As Integer = 0 To gcss.RowCount - 1
-                Dim str座標 As String = CStr(gcss(r, "座標").Text)
+                Dim str座標 As String = gcss(r, "座標").Text
                 If String.IsNullOrWhiteSpace(str座標) Then Continue For
                 Dim intCol As Integer = -1
                 Dim intRow As Integer = -1
