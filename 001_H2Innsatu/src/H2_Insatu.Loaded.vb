@@ -69,7 +69,7 @@ Partial Public Class H2_Insatu
                                                      ' PM_REMOVE (1) takes each message off the queue, so
                                                      ' the loop ends once the queue is empty.
                                                      While PeekMessage(msg, 0, 0, 0, PeekMsgOption.PM_REMOVE)
-                                                         If msg.message = &HF OrElse msg.message = &H202 OrElse msg.message = WM_MOUSELEAVE Then
+                                                         If msg.message = WM_PAINT OrElse msg.message = WM_LBUTTONUP OrElse msg.message = WM_MOUSELEAVE Then
                                                              DispatchMessage(msg)
                                                          End If
                                                      End While

@@ -187,7 +187,7 @@ RecTemplateKomokuProperty As TemplateKomokuProperty _
             If LCase(StrConv(skdata.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), VbStrConv.Wide, 0)) = LCase(StrConv("％", VbStrConv.Wide, 0)) Then
                 ' When the coefficient is Nothing, the comparison yields Nothing, which If treats
                 ' as False, so such rows keep the compared price.
-                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = 2, rec_2, rec)
+                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = Define.enmKikaku.Waku2, rec_2, rec)
                 If rec係数.U040_C020_係数 <> 0 Then
                     strValue1 = M900から値の取り出し(rec係数, "諸雑費対象額", "")
                     If IsNumeric(strValue1) Then
@@ -478,7 +478,7 @@ RecTemplateKomokuProperty As TemplateKomokuProperty _
             ' This mirrors the ％ rule in the unit price method, so a row whose price shows 諸雑費対象額
             ' also shows ％ as its unit.
             If LCase(StrConv(skdata.PrmGet(recTemplateProperty.定義情報, "諸雑費表示単位"), VbStrConv.Wide, 0)) = LCase(StrConv("％", VbStrConv.Wide, 0)) Then
-                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = 2, rec_2, rec)
+                Dim rec係数 As Row_U000_U040 = If(Me.印刷変数_枠 = Define.enmKikaku.Waku2, rec_2, rec)
                 If rec係数.U040_C020_係数 <> 0 Then
                     strAtai = "％"
                 End If
