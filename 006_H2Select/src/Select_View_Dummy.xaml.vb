@@ -11,7 +11,6 @@ Imports SkClasses.WPF.TextBoxDoubleClickDragCopy
 Imports System.Windows
 Imports H2.Kiniri
 Imports System.Windows.Media
-Imports h = H2.Select.Select_View_UserControl
 
 
 ''' <summary>
@@ -30,7 +29,7 @@ Partial Public Class Select_View_Dummy
     Dim myEventlog As SkEventLog = TryCast(Application.Current.Properties("eventlog"), SkEventLog)
     Dim myFilelog As SKFileLog = TryCast(Application.Current.Properties("filelog"), SKFileLog)
 
-    Private _Select_View_UserControl As h
+    Private _Select_View_UserControl As Select_View_UserControl
 
     ''' <summary>
     ''' WindowのIcon変更 WindowStyle="NONE" で使用不可
@@ -54,11 +53,11 @@ Partial Public Class Select_View_Dummy
     ''' The setter takes the window title from the panel and places the panel in Gridroot.
     ''' Exceptions are only logged, so a Nothing value leaves the window empty.
     ''' </summary>
-    Public Property Select_View_UserControl_property As h
+    Public Property Select_View_UserControl_property As Select_View_UserControl
         Get
             Return _Select_View_UserControl
         End Get
-        Set(value As h)
+        Set(value As Select_View_UserControl)
             ' Each handler is removed before it is added, so assigning the same panel again does
             ' not subscribe twice.
             Try

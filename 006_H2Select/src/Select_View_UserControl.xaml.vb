@@ -1,7 +1,6 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Controls.Primitives
-Imports h = H2.Select.Select_View_UserControl
 
 Partial Public Class Select_View_UserControl
     Inherits UserControl
@@ -13,7 +12,7 @@ Partial Public Class Select_View_UserControl
 End Class
 
 Public Class Select_View_UserControl_xaml_マスター
-    Inherits h
+    Inherits Select_View_UserControl
 
     Public Sub New()
 
@@ -39,7 +38,7 @@ Public Class Select_View_UserControl_xaml_マスター
 End Class
 
 Public Class Select_View_UserControl_xaml_単独選択画面
-    Inherits h
+    Inherits Select_View_UserControl
 
     Public Sub New()
 
@@ -70,7 +69,7 @@ Public Class Select_View_UserControl_xaml_単独選択画面
 End Class
 
 Public Class Select_View_UserControl_xaml_単価表
-    Inherits h
+    Inherits Select_View_UserControl
 
     Public Sub New()
 
@@ -135,7 +134,7 @@ Public Class Select_View_UserControl_xaml_単価表
 End Class
 
 Public Class Select_View_UserControl_xaml_基礎単価
-    Inherits h
+    Inherits Select_View_UserControl
 
     Public Sub New()
         MyBase.New()
