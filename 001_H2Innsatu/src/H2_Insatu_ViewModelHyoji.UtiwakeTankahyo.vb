@@ -522,16 +522,16 @@ Partial Public Class H2_Insatu_ViewModelHyoji
                         End If
                         Dim InsatuKansu As H2_Insatu_Kansu = New H2_Insatu_Kansu(_dic定数, 0, "")
                         If Item.Key < 0 Then Continue For
-                        Dim BBB As Row_U000_U040 = lstU000_U040_Kijyun(Item.Key)
+                        Dim recU000_U040_Kijyun As Row_U000_U040 = lstU000_U040_Kijyun(Item.Key)
 
-                        If InsatuKansu.セクション出力条件_対象表(recTemplateProperty.対象表, BBB) = False Then Continue For 'A12-040-1(UPDATE-021)帳票印刷 内訳表 対象表=一枚目*で選択すると正常に動作しません
+                        If InsatuKansu.セクション出力条件_対象表(recTemplateProperty.対象表, recU000_U040_Kijyun) = False Then Continue For 'A12-040-1(UPDATE-021)帳票印刷 内訳表 対象表=一枚目*で選択すると正常に動作しません
 
                         ' These are heading records and are never printed: a blank 明細種類 with a
                         ' code that is a single tab, or user ID 直接工事費 or 経費. VB Trim removes
                         ' spaces only, so the tab survives the Trim.
-                        If ((String.IsNullOrWhiteSpace(Trim(SSData.PrmGet(BBB.U040_M900_M_予備2, "明細種類"))) = True AndAlso vbTab = Trim(SSData.PrmGet(BBB.U040_M900_M_予備2, "ｺｰﾄﾞ_編集"))) Or
-                                            "直接工事費" = Trim(BBB.U040_A004_ユーザーID) Or
-                                            "経費" = Trim(BBB.U040_A004_ユーザーID)) = False Then
+                        If ((String.IsNullOrWhiteSpace(Trim(SSData.PrmGet(recU000_U040_Kijyun.U040_M900_M_予備2, "明細種類"))) = True AndAlso vbTab = Trim(SSData.PrmGet(recU000_U040_Kijyun.U040_M900_M_予備2, "ｺｰﾄﾞ_編集"))) Or
+                                            "直接工事費" = Trim(recU000_U040_Kijyun.U040_A004_ユーザーID) Or
+                                            "経費" = Trim(recU000_U040_Kijyun.U040_A004_ユーザーID)) = False Then
                             Dim sss As String = "False"
                             Dim keep1_行数 As Integer = -1       ' 下位代価表用の改行制御情報を退避
 

@@ -222,8 +222,8 @@ Partial Public Class H2_insatu_Hikaku
             Dim HVM = New H2_Insatu_ViewModel
             _intScrollF = 1
             If e.NewValue Is Nothing Then Exit Sub
-            Dim aatree = TryCast(sender, TreeView)
-            Call TreeviewSelectedItemChanged(aatree, e.NewValue)
+            Dim senderTree = TryCast(sender, TreeView)
+            Call TreeviewSelectedItemChanged(senderTree, e.NewValue)
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)

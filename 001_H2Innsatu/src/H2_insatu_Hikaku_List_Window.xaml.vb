@@ -84,11 +84,11 @@ Partial Public Class H2_insatu_Hikaku_List_Window
                     Dim shohinBack As System.Windows.Media.Brush = CType(New System.Windows.Media.BrushConverter().ConvertFromString(Global_Variable.BackgroundColor_WindowBase), System.Windows.Media.Brush)
 
                     'アンカー1  スタイルシートから「TabItemSelectedBackground」を探し色を設定
-                    Dim test As SolidColorBrush = DirectCast(TryFindResource("TabItemSelectedBackground"), SolidColorBrush)
+                    Dim tabSelectedBrush As SolidColorBrush = DirectCast(TryFindResource("TabItemSelectedBackground"), SolidColorBrush)
                     ' TryFindResource returns Nothing for a missing key, so the tab colour is
                     ' only changed when the resource exists.
-                    If test IsNot Nothing AndAlso TypeOf test Is SolidColorBrush Then
-                        Dim scb As SolidColorBrush = test
+                    If tabSelectedBrush IsNot Nothing AndAlso TypeOf tabSelectedBrush Is SolidColorBrush Then
+                        Dim scb As SolidColorBrush = tabSelectedBrush
                         ' This changes the shared resource brush, so every element using
                         ' TabItemSelectedBackground changes too; a frozen brush throws here
                         ' and the outer Catch absorbs it.

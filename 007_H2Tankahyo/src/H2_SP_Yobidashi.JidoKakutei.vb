@@ -347,7 +347,7 @@ Partial Public Class H2_SP_Yobidashi
             str明細数量による確定 = skData.skReplace(str明細数量による確定, "単位=", "")
             '明細数量による確定がある場合は判定する
             Dim cViewModel As New H2Classes.ViewModel.ViewModel_Kensaku
-            Dim lll As Integer = 0
+            Dim int一致件数 As Integer = 0
             Dim strPdf数量 As String = ""
             For Each kvp As KeyValuePair(Of String, Object) In dic積上PDF明細一覧
                 If TypeOf kvp.Value Is Dictionary(Of String, Object) Then
@@ -376,18 +376,18 @@ Partial Public Class H2_SP_Yobidashi
                     If bln比較一致 Then
                         ' A second matching row makes the result ambiguous and ends the search
                         ' with "".
-                        If lll = 1 Then
+                        If int一致件数 = 1 Then
                             Return ""
                         Else
-                            lll += 1
+                            int一致件数 += 1
                             strPdf数量 = str積上PDF数量
                         End If
                     End If
                 End If
             Next
-            If lll = 1 Then
+            If int一致件数 = 1 Then
                 Return strPdf数量
-            ElseIf lll = 0 Then
+            ElseIf int一致件数 = 0 Then
                 If IsNumeric(str明細無確定) Then
                     Return str明細無確定
                 Else
@@ -482,7 +482,7 @@ Partial Public Class H2_SP_Yobidashi
             Dim cViewModel As New H2Classes.ViewModel.ViewModel_Kensaku
 
             Dim h2spはJYokenを使用条件絞込のために使用するh2spビュアの機能を使用する = New H2_SP_JyokenJIdo
-            Dim lll As Integer = 0
+            Dim int一致件数 As Integer = 0
             Dim str文字列比較結果 As String = ""
             Dim str一致するリスト As String = ""
             If String.IsNullOrWhiteSpace(str一覧のリスト) Then
@@ -543,19 +543,19 @@ Partial Public Class H2_SP_Yobidashi
                         If Not String.IsNullOrWhiteSpace(str文字列比較結果) Then
                             ' A second hit, across any PDF row and any list entry, is treated as
                             ' ambiguous.
-                            If lll = 1 Then
+                            If int一致件数 = 1 Then
 
                                 Return ""
 
                             Else
-                                lll += 1
+                                int一致件数 += 1
                                 str一致するリスト = strValue
                             End If
                         End If
                     End If
                 Next
             Next
-            If lll = 1 Then
+            If int一致件数 = 1 Then
                 Return str一致するリスト
 
             Else
@@ -577,22 +577,22 @@ Partial Public Class H2_SP_Yobidashi
         Try
             Dim cDic As New SkClasses.Common.Dictionary
             Dim cViewModel As New H2Classes.ViewModel.ViewModel_Kensaku
-            Dim lll As Integer = 0
+            Dim int一致件数 As Integer = 0
             Dim str一致するリスト As String = ""
             For Each strValue As String In Split(str一覧のリスト, "[改行]")
                 ' Apostrophes are removed from the designated code, and both sides are uppercased
                 ' and trimmed, so "'ab-1" matches 標準コード "AB-1". A second match returns "".
                 If StrConv(skData.skReplace(str一覧の指定コード, "'", ""), VbStrConv.Uppercase).Trim = StrConv(skData.PrmGet(strValue, "標準コード", "[:]").Trim, VbStrConv.Uppercase) _
                         AndAlso Not String.IsNullOrWhiteSpace(strValue) Then
-                    If lll = 1 Then '複数意味あるか？
+                    If int一致件数 = 1 Then '複数意味あるか？
                         Return ""
                     Else
-                        lll += 1
+                        int一致件数 += 1
                         str一致するリスト = strValue
                     End If
                 End If
             Next
-            If lll = 1 Then
+            If int一致件数 = 1 Then
                 Return str一致するリスト
             Else
                 Return ""

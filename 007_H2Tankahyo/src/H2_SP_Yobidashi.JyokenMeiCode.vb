@@ -10,11 +10,11 @@ Partial Public Class H2_SP_Yobidashi : Implements IDisposable
     Private Function EH_条件名称データ作成_コード変換() As Dictionary(Of String, String)
         ' Each call parses this text afresh and returns a new dictionary, so a caller that changes
         ' its copy does not affect what any other call returns.
-        Dim a As String
+        Dim str変換表 As String
         ' Each row is condition code, unit-price item code and item name, separated by ASCII
         ' commas, with rows joined by vbCrLf. Only the first two fields are kept, and the name is
         ' there for readers.
-        a = "C1203010,B3K00130-010410-00,現場発生品・支給品運搬" & vbCrLf &
+        str変換表 = "C1203010,B3K00130-010410-00,現場発生品・支給品運搬" & vbCrLf &
             "C2102010,B3K00001-210100-00,掘削" & vbCrLf &
             "C2102020,B3K00001-210110-00,土砂等運搬" & vbCrLf &
             "C2102030,B3K00001-210610-00,整地" & vbCrLf &
@@ -452,19 +452,19 @@ Partial Public Class H2_SP_Yobidashi : Implements IDisposable
 
         ' The default string comparer is ordinal and case-sensitive, so "c2102010" or a full-width
         ' "Ｃ2102010" finds nothing.
-        Dim d As New Dictionary(Of String, String)
-        Dim b() As String
+        Dim dic変換表 As New Dictionary(Of String, String)
+        Dim arr行() As String
         ' Because the text has no trailing separator, Split returns exactly one element per row.
-        b = Split(a, vbCrLf)
-        For Each c As String In b
+        arr行 = Split(str変換表, vbCrLf)
+        For Each str行 As String In arr行
             ' Add is used instead of the indexer, so a condition code that appears twice throws
             ' ArgumentException instead of quietly overwriting the earlier mapping. New rows must
             ' use codes not already present.
-            d.Add(Split(c, ",")(0), Split(c, ",")(1))
+            dic変換表.Add(Split(str行, ",")(0), Split(str行, ",")(1))
         Next
         ' On any malformed or duplicated row the exception leaves this function, and no partial
         ' table is returned.
-        Return d
+        Return dic変換表
     End Function
 
 
