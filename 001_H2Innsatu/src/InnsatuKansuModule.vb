@@ -10,7 +10,7 @@ Public Module InnsatuKansuModule
 
     ''' <summary>
     ''' An A1-style range ("A1:C3") for 1-based Excel rows and columns (the indices Worksheet.Cells
-    ''' takes in H2_Insatu_ViewModel.ExcelMerge / _ExcelOutput). An index below 1 gives "".
+    ''' takes in H2_Insatu_ViewModel.ExcelMerge / .ExcelOutput). An index below 1 gives "".
     ''' </summary>
     Public Function GetExcelRangeStringFromIndex(intRowS As Integer, intColS As Integer, intRowE As Integer, intColE As Integer) As String
         If intRowS < 1 OrElse intColS < 1 OrElse intRowE < 1 OrElse intColE < 1 Then Return ""

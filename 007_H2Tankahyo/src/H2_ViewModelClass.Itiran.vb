@@ -5,7 +5,7 @@ Imports SkClasses.Common.SkStringMath
 
 ''' <summary>
 ''' The base-price pick list (条件一覧) and condition-learning helpers of H2_ViewModelClass that
-''' H2_ViewModelClass.JyokenItiranDisp/_Kensaku/_SpYobidasi/_Tankahyo, H2_SP_JyokenJIdo.条件引継ぎによる自動置換 and H2_ViewModelClass.TankaNyuryoku/.ChokusetsuTanka/.HensuSettei
+''' H2_ViewModelClass.JyokenItiranDisp/.KisoItiranHyoji/.JyokenMeisaiHyoji/.ShikiKigo, H2_SP_JyokenJIdo.条件引継ぎによる自動置換 and H2_ViewModelClass.TankaNyuryoku/.ChokusetsuTanka/.HensuSettei
 ''' call and no file held. A list entry is a KisoTanka built from a T010 record (A001 code, A011 name, A012 spec,
 ''' A014 unit, C014 price); a learned choice is held in dicSelectedJoken under the condition's title.
 ''' </summary>
