@@ -276,7 +276,7 @@ Partial Public Class H2_Insatu_Kansu
                 strAtai = 数値項目_小数桁合わせ("表題合計", strAtai, RecTemplateKomokuProperty)
             ElseIf IsNumeric(strAtai) Then
                 Dim DecData As Decimal = CDec(strAtai)
-                Dim ZeroBeforeData As String = Format(Math.Floor(DecData), "#,###")
+                Dim ZeroBeforeData As String = Format(Math.Floor(DecData), "#,##0")
                 Dim keta As Integer = 0
                 If ZeroBeforeData = "0" Then
                     keta = 0

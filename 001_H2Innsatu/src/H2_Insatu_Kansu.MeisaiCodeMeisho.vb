@@ -445,6 +445,11 @@ Partial Public Class H2_Insatu_Kansu
             If lstU000_U040_Waku_1(strOyaRecNo_1).U040_A000_カウントID IsNot Nothing Then
                 値1 = getコード(lstU000_U040_Waku_1(strOyaRecNo_1), "ユーザーID")
             End If
+            ' Frame 2's parent is its line with the same 設計書階層カウントNo, as the frames are paired.
+            Dim recOya_2 As Row_U000_U040 = lstU000_U040_Waku_2.FirstOrDefault(Function(r) r.U000_L002_設計書階層カウントNo.HasValue AndAlso r.U000_L002_設計書階層カウントNo.Equals(lstU000_U040_Waku_1(strOyaRecNo_1).U000_L002_設計書階層カウントNo))
+            If recOya_2 IsNot Nothing AndAlso recOya_2.U040_A000_カウントID IsNot Nothing Then
+                値2 = getコード(recOya_2, "ユーザーID")
+            End If
             strAtai = 基準枠による分岐_文字(値1, 値2)
             strAtai = strAtai.Replace("直接工事費", "")
 

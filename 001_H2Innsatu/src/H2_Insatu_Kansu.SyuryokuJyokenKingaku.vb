@@ -286,6 +286,10 @@ Partial Public Class H2_Insatu_Kansu
                     bolSyuturyokuF = False
                     Return True
                 End If
+                If Not 支給品費の判定(rec_2, pos) Then
+                    bolSyuturyokuF = False
+                    Return True
+                End If
 
                 Dim stryousiki As String = M900から値の取り出し(rec_2, "経費明細", "")
 

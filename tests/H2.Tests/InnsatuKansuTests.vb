@@ -106,4 +106,35 @@ Public Class InnsatuKansuTests
         Assert.Equal(")d", args(4))
     End Sub
 
+    <Fact>
+    Public Sub ParentCode_Frame2_PrintsTheSecondFramesParent()
+        Dim oya_1 = Row("A", "P1", "")
+        oya_1.U000_L002_設計書階層カウントNo = 5
+        Dim oya_2 = Row("A", "P2", "")
+        oya_2.U000_L002_設計書階層カウントNo = 5
+        Dim args As Object() = {Row("A", "A1", ""), Row("A", "A2", ""), New List(Of Row_U000_U040) From {oya_1},
+                                New List(Of Row_U000_U040) From {Row("A", "X2", ""), oya_2}, "親レコードID=0", "", ""}
+        Calc(NewKansu(2), "項目計算_標準_明細親コード_枠", args)
+        Assert.Equal("P2", args(6))
+    End Sub
+
+    <Fact>
+    Public Sub AmountCompare_Frame2SuppliedGoodsRow_IsNotPrinted()
+        Dim k = NewKansu(2)
+        Dim dic = DirectCast(GetType(H2_Insatu_Kansu).GetField("_dic定数", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(k), Dictionary(Of String, Object))
+        dic.Add("定数_積算2支給品費", "支給品費")
+        Dim rec_2 = Row("A", "A2", "")
+        rec_2.U040_A040_明細ユーザー集計区分 = "支給品費"
+        Dim print As Boolean = True
+        k.出力条件_標準_明細金額_枠1_枠2_値比較(Row("A", "A1", ""), rec_2, print, False, Nothing)
+        Assert.False(print)
+    End Sub
+
+    <Fact>
+    Public Sub SpStandardPrice_BelowOneYen_IsFormattedWithYen()
+        Dim args As Object() = {Row("A", "A1", "SPT=0.5"), Row("A", "A2", ""), "", "", New TemplateKomokuProperty With {.項目名 = "単価"}}
+        Calc(NewKansu(1), "項目計算_標準_表題SP標準単価_枠", args)
+        Assert.Equal("0.50000円", args(3))
+    End Sub
+
 End Class
