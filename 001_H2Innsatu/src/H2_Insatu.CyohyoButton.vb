@@ -130,6 +130,9 @@ Partial Public Class H2_Insatu
             Panal1.Children.Add(Image1)
             MessageBox.Show("使用しない")
 
+            TextBlock1.Text = GcSS_00.Cells(intGyo, "レコードID").Value
+            NameScope.SetNameScope(Panal1, New NameScope)
+            Panal1.RegisterName("Treeview_TextBloc_RecNo", TextBlock1)
             Panal1.Children.Add(TextBlock1)
 
 

@@ -131,6 +131,7 @@ Partial Public Class H2_Insatu_ViewModel
                         End If
                     Next
                     If (BlSP単位00 And BlSP単位01) OrElse (BlSP単位00 = False And BlSP単位01 = False) Then
+                        str名規 = "" : str単位比較 = "" : str数量 = ""
                         For i As Integer = 0 To 1
 
                             If dicPrm("チェック_比較項目").contains("名規") = True Then

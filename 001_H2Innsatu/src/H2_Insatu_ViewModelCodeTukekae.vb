@@ -211,8 +211,8 @@ Partial Public Class H2_Insatu_ViewModelCodeTukekae
                 If lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_A006_区分 <> "" Then
                     Dim recZenhyo As New ZenhyoList()
                     recZenhyo.数量 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_C010_数量.Value
-                    recZenhyo.単価 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_C010_数量.Value
-                    recZenhyo.金額 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_C010_数量.Value
+                    recZenhyo.単価 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_C011_単価_単位当り_I055で計上の場合は_C051PlusC052PlusC052_になる.GetValueOrDefault
+                    recZenhyo.金額 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_C012_金額.GetValueOrDefault
                     recZenhyo.名称 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_A011_名称
                     recZenhyo.規格 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_A012_規格
                     recZenhyo.単位 = lstU000_U040_Kijyun(CInt(kvKaiso.Key)).U040_A014_単位

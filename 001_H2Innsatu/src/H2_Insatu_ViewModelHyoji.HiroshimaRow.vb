@@ -20,6 +20,7 @@ Partial Public Class H2_Insatu_ViewModelHyoji
         Dim dt As New DataTable
         Dim int合算項目 As Integer = 30
         Try
+            Integer.TryParse(skstr.PrmGet(strdicrec_value, "階層の深さ"), intLevel)
             If 広島内訳設計書Data.帳票種類 = 広島県内訳書種類.業務委託土木 Then
                 If intLevel = 0 Then
                     ' A level-0 直工ルート row in 業務委託土木 keeps its amount cells but draws them with a

@@ -540,7 +540,7 @@ Partial Public Class h2_innsatu_ExecelOutPut
             printInfo.EnhancePreview = True
             printInfo.PrintToPdf = True
 
-            ダイアログ表示_Save("PDF", str指定保存先Path, str保存先Path)
+            If ダイアログ表示_Save("PDF", str指定保存先Path, str保存先Path) = False Then Return False
             printInfo.PdfFileName = str保存先Path
 
             ' Every sheet receives the same print settings and PDF file name.
