@@ -730,7 +730,7 @@ Public Class HasuKeisan
                         ElseIf .端数処理丸め桁 > 10000 Then
                             Get端数処理計算結果VB6 = Get端数処理計算結果VB6(OriginalValue, .端数処理方法, .端数処理丸め桁, .端数処理有効桁, .自動位下げ)
                             If .有効桁処理後に小数第３位四捨五入 = True Then
-                                Get端数処理計算結果VB6 = Get端数処理計算結果VB6(Get端数処理計算結果VB6, "", 2, 0)
+                                Get端数処理計算結果VB6 = Get端数処理計算結果VB6(Get端数処理計算結果VB6, "四捨五入", 2, 0)
                             End If
                         ElseIf .端数処理後ゼロ自動位下げ = True Then
                             Dim int丸め桁 As Integer = .端数処理丸め桁

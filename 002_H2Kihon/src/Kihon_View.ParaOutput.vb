@@ -311,6 +311,8 @@ Partial Public Class Kihon_View
 
                                 End If
                             End If
+                        Else
+                            str設定レベル = "-"
                         End If
 
                         Select Case 設定レベル優先順

@@ -229,11 +229,11 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                     .区分 = ""
                                     .設定区分 = "端数処理_表題_単位当り金額"
                                     .集計区分 = ""
-                                    If dr_U031.IsI016_明細_直工_内訳表_左大_N階層_端数処理Null Then
+                                    If dr_U031.IsI062_表題_直工_内訳表_左大_N階層_端数処理Null Then
                                         .設定値 = ""
                                     Else
                                         If HasusyoriConvertFromOldDataToString(
-                                            "端数処理", dr_U031.I016_明細_直工_内訳表_左大_N階層_端数処理.ToString, .設定値) = False Then
+                                            "端数処理", dr_U031.I062_表題_直工_内訳表_左大_N階層_端数処理.ToString, .設定値, x10_選択ItemsResult) = False Then
                                             .設定値 = ""
                                         End If
                                     End If

@@ -2121,6 +2121,7 @@ Namespace H2Classes.Model
             Private columnA030_機械運転_明細数量端数処理1_損料 As Global.System.Data.DataColumn
             Private columnI016_明細_直工_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
             Private columnI061_表題_直工_内訳表_含右大_N階層_端数処理 As Global.System.Data.DataColumn
+            Private columnI062_表題_直工_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
             Private columnA011_経費区分名称_子設計書基本情報_事業名称タイトル As Global.System.Data.DataColumn
             Private columnM012_基礎単価_冬期補正 As Global.System.Data.DataColumn
             Private columnM014_基礎単価_機械賃貸長期割引 As Global.System.Data.DataColumn
@@ -2854,6 +2855,12 @@ Namespace H2Classes.Model
                 End Get
             End Property
 
+            Public ReadOnly Property I062_表題_直工_内訳表_左大_N階層_端数処理Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理
+                End Get
+            End Property
+
             Public ReadOnly Property A011_経費区分名称_子設計書基本情報_事業名称タイトルColumn() As Global.System.Data.DataColumn
                 Get
                     Return Me.columnA011_経費区分名称_子設計書基本情報_事業名称タイトル
@@ -3051,6 +3058,7 @@ Namespace H2Classes.Model
                 Me.columnA030_機械運転_明細数量端数処理1_損料 = MyBase.Columns("A030_機械運転_明細数量端数処理1_損料")
                 Me.columnI016_明細_直工_内訳表_左大_N階層_端数処理 = MyBase.Columns("I016_明細_直工_内訳表_左大_N階層_端数処理")
                 Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理 = MyBase.Columns("I061_表題_直工_内訳表_含右大_N階層_端数処理")
+                Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理 = MyBase.Columns("I062_表題_直工_内訳表_左大_N階層_端数処理")
                 Me.columnA011_経費区分名称_子設計書基本情報_事業名称タイトル = MyBase.Columns("A011_経費区分名称_子設計書基本情報_事業名称タイトル")
                 Me.columnM012_基礎単価_冬期補正 = MyBase.Columns("M012_基礎単価_冬期補正")
                 Me.columnM014_基礎単価_機械賃貸長期割引 = MyBase.Columns("M014_基礎単価_機械賃貸長期割引")
@@ -3297,6 +3305,8 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnI016_明細_直工_内訳表_左大_N階層_端数処理)
                 Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理 = New Global.System.Data.DataColumn("I061_表題_直工_内訳表_含右大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnI061_表題_直工_内訳表_含右大_N階層_端数処理)
+                Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理 = New Global.System.Data.DataColumn("I062_表題_直工_内訳表_左大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnI062_表題_直工_内訳表_左大_N階層_端数処理)
                 Me.columnA011_経費区分名称_子設計書基本情報_事業名称タイトル = New Global.System.Data.DataColumn("A011_経費区分名称_子設計書基本情報_事業名称タイトル", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnA011_経費区分名称_子設計書基本情報_事業名称タイトル)
                 Me.columnM012_基礎単価_冬期補正 = New Global.System.Data.DataColumn("M012_基礎単価_冬期補正", GetType(Global.System.String), Nothing, Global.System.Data.MappingType.Element)
@@ -4896,6 +4906,19 @@ Namespace H2Classes.Model
                 End Set
             End Property
 
+            Public Property I062_表題_直工_内訳表_左大_N階層_端数処理() As Short
+                Get
+                    Try
+                        Return CType(Me(Me.tableU031.I062_表題_直工_内訳表_左大_N階層_端数処理Column), Short)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'U031' にある列 'I062_表題_直工_内訳表_左大_N階層_端数処理' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Short)
+                    Me(Me.tableU031.I062_表題_直工_内訳表_左大_N階層_端数処理Column) = value
+                End Set
+            End Property
+
             Public Property A011_経費区分名称_子設計書基本情報_事業名称タイトル() As String
                 Get
                     Try
@@ -5907,6 +5930,10 @@ Namespace H2Classes.Model
 
             Public Function IsI061_表題_直工_内訳表_含右大_N階層_端数処理Null() As Boolean
                 Return Me.IsNull(Me.tableU031.I061_表題_直工_内訳表_含右大_N階層_端数処理Column)
+            End Function
+
+            Public Function IsI062_表題_直工_内訳表_左大_N階層_端数処理Null() As Boolean
+                Return Me.IsNull(Me.tableU031.I062_表題_直工_内訳表_左大_N階層_端数処理Column)
             End Function
 
             Public Sub SetI061_表題_直工_内訳表_含右大_N階層_端数処理Null()

@@ -72,6 +72,16 @@ Public Class KeisanSetteiTests
         Assert.Equal(120000D, result)
     End Sub
 
+    ' An 有効桁 setting marked ※ rounds at the 3rd decimal place after the significant digits in the VB6 form (0)
+    ' too, as the 計算設定 form (1) does.
+    <Fact>
+    Public Sub 有効桁_末尾に印のある設定は有効桁の後に小数第３位で四捨五入する()
+        Dim result As Decimal
+        Dim message As String = Nothing
+        Assert.True(New HasuKeisan().端数処理計算(1.23456D, "有効４桁四捨五入※", 0, result, message), message)
+        Assert.Equal(1.24D, result)
+    End Sub
+
     ' 計算設定 quick pick (Kihon_ViewModel_KeisainSettei_SubWindow, Show_MeisaiPropertyPopUp): the line's two choices
     ' are rows of their own, found by 名称_ID, so the second is added beside the first rather than found in it.
     <Fact>
