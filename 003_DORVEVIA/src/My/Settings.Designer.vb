@@ -59,7 +59,7 @@ Namespace My
         ''' <summary>Server of the blank list database 000000.mdb (H2_ListAccdb.FileExist).</summary>
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://updates.example/")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/")>  _
         Public Property ダウンロードサーバー() As String
             Get
                 Return CType(Me("ダウンロードサーバー"),String)
@@ -72,7 +72,7 @@ Namespace My
         ''' <summary>Second server of 000000.mdb, tried when the first fails.</summary>
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://mirror.example/")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://mirror.example/")>  _
         Public Property ミラーサーバー() As String
             Get
                 Return CType(Me("ミラーサーバー"),String)

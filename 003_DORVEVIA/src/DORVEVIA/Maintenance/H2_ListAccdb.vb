@@ -85,6 +85,7 @@ Namespace DORVEVIA.Maintenance
                 wc.DownloadFile(New Uri(New Uri(My.Settings.ミラーサーバー), "000000.mdb"), Path.Combine(strDownPath, "000000.mdb"))
             Catch ex As Exception
                 App_Properties.myLogFile.Append(My.Settings.ミラーサーバー & "000000.mdbのダウンロードに失敗しました。", EventLogEntryType.Information, 999)
+                Return False
             End Try
             Return True
         End Function

@@ -94,10 +94,10 @@ Partial Public Class VB6_Kihon
 
             strMeisai = strMeisai.Replace("　", " ")
             Dim words As String() = strMeisai.Split(New Char() {" "c})
-            ' This loop runs even after a bracketed code matched. row always holds the result of
-            ' the most recent lookup. It stops at the first Z word that finds a row.
+            ' A row already found by the bracketed code is kept. Otherwise the loop stops at the
+            ' first Z word that finds a row.
             For Each strWord As String In words
-                If strWord.StartsWith("Z") Then
+                If row Is Nothing AndAlso strWord.StartsWith("Z") Then
                     keyword.コード = strWord
                     row = _Select_ViewModel_Kensaku_Controller.登録単価_マスター照合(keyword)
                     If row IsNot Nothing Then
@@ -113,7 +113,7 @@ Partial Public Class VB6_Kihon
                 If row IsNot Nothing Then
                     strKenCode = keyword.コード
                 End If
-            ElseIf blnPro19 AndAlso Regex.IsMatch(strMeisai, "L\d{9}") Then
+            ElseIf blnPro19 AndAlso row Is Nothing AndAlso Regex.IsMatch(strMeisai, "L\d{9}") Then
                 keyword.コード = Regex.Match(strMeisai, "L\d{9}").Value
                 row = _Select_ViewModel_Kensaku_Controller.登録単価_マスター照合(keyword)
                 If row IsNot Nothing Then
