@@ -168,6 +168,7 @@ Public Class Select_ViewModel_Data_基礎単価
     Friend Overrides Function getItemsSource_Meisai() As Boolean
         Try
             getItemsSource_Meisai_テキスト対応版()
+            Return True
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)

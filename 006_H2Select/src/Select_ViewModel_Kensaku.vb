@@ -402,7 +402,7 @@ Start2:
                         Dim bln単位チェックB As Boolean = False
                         bln単位チェックB = System.Text.RegularExpressions.Regex.IsMatch(row_検索キーワード.単位, "^個$|^組$")
 
-                        Dim intポイント確定値 As Integer = -1
+                        Dim intポイント確定値 As Integer? = Nothing
                         Dim str単価コード確定値 As String = ""
                         For Each row In (From a In lst検索結果 Order By a.ポイント Descending)
                             Dim row_基礎 As H2Classes.Model.Row_Select_検索結果_基礎単価 = TryCast(row, H2Classes.Model.Row_Select_検索結果_基礎単価)
@@ -410,7 +410,7 @@ Start2:
                             If row_検索キーワード.単価 Is Nothing Then
                                 '単価情報なし
                                 If ViewModel_Kensaku1.単位チェック(row_基礎.単位, row_検索キーワード.単位) Then
-                                    If intポイント確定値 > 0 Then
+                                    If intポイント確定値.HasValue Then
                                         If row_基礎.ポイント = intポイント確定値 Then
                                             '同点の場合、先に見つけた単価コードと同じ場合は上書きする
                                             If row_基礎.単価コード = str単価コード確定値 Then
@@ -442,7 +442,7 @@ Start2:
                                 Else
                                     If bln単位チェックB Then
                                         If System.Text.RegularExpressions.Regex.IsMatch(row_基礎.単位, "^個$|^組$") Then
-                                            If intポイント確定値 > 0 Then
+                                            If intポイント確定値.HasValue Then
                                                 If row_基礎.ポイント = intポイント確定値 Then
                                                     If row_基礎.単価コード = str単価コード確定値 Then
                                                         GoTo 同点時の単価コード一致
@@ -469,7 +469,7 @@ Start2:
 
                                     '単価一致するか？
                                     If row_基礎.単価 = row_検索キーワード.単価 Then '　単価が入力されている場合抽出表示されている単価と一致しているか確認する
-                                        If intポイント確定値 > 0 Then
+                                        If intポイント確定値.HasValue Then
                                             If row_基礎.ポイント = intポイント確定値 Then
                                                 If row_基礎.単価コード = str単価コード確定値 Then
                                                     GoTo 同点時の単価コード一致
@@ -494,7 +494,7 @@ Start2:
                                 End If
                             End If
 同点時の単価コード一致:
-                            If intポイント確定値 < 0 AndAlso Not Row_Select_検索結果_基礎単価1 Is Nothing Then
+                            If Not intポイント確定値.HasValue AndAlso Not Row_Select_検索結果_基礎単価1 Is Nothing Then
                                 intポイント確定値 = Row_Select_検索結果_基礎単価1.ポイント
                                 str単価コード確定値 = Row_Select_検索結果_基礎単価1.単価コード
                             End If
