@@ -99,7 +99,7 @@ Partial Public Class H2_JyokeSentaku
                             blnret = True
                         End If
                         If blnret = False Then
-                            Dispatcher.BeginInvoke(New Action(AddressOf strLog.ToString), Windows.Threading.DispatcherPriority.SystemIdle)
+                            Dispatcher.BeginInvoke(New Action(Of String)(Sub(msg) MessageBox.Show(msg)), Windows.Threading.DispatcherPriority.SystemIdle, strLog)
                         End If
                     End If
                 ElseIf myViewModel.鉄筋コンクリート台付管_判定(gstr単価表コード, "") AndAlso
@@ -119,7 +119,7 @@ Partial Public Class H2_JyokeSentaku
                             blnret = True
                         End If
                         If blnret = False Then
-                            Dispatcher.BeginInvoke(New Action(AddressOf strLog.ToString), Windows.Threading.DispatcherPriority.SystemIdle)
+                            Dispatcher.BeginInvoke(New Action(Of String)(Sub(msg) MessageBox.Show(msg)), Windows.Threading.DispatcherPriority.SystemIdle, strLog)
                         End If
                     End If
                 Else
@@ -155,7 +155,7 @@ Partial Public Class H2_JyokeSentaku
                                 End If
                             End If
                             If blnret = False Then
-                                Dispatcher.BeginInvoke(New Action(AddressOf strLog.ToString), Windows.Threading.DispatcherPriority.SystemIdle)
+                                Dispatcher.BeginInvoke(New Action(Of String)(Sub(msg) MessageBox.Show(msg)), Windows.Threading.DispatcherPriority.SystemIdle, strLog)
                             End If
                         End If
                     End If

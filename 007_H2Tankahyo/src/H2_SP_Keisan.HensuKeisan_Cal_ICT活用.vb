@@ -99,8 +99,8 @@ Partial Public Class H2_SP_Keisan
                             '------R-パターン--------------------
 
                             Dim R1 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
-                            Dim R2 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
-                            Dim R3 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
+                            Dim R2 As String = "Rr2係数"
+                            Dim R3 As String = "Rr3係数"
                             dicShiki_Hosei.Add(R2, Kr1補正)
                             dicShiki_Hosei_Moji.Add(R2, "記号" & Kr1補正.ToString())
 
@@ -250,7 +250,7 @@ Partial Public Class H2_SP_Keisan
                                 zifu_Z1r2 = "分数" & dicAbs("Z1r") & "/100;記号 *;分数" & dicAta_str("Z1") & "/" & dicWariai_str("Z1") & ";記号 * 0.15"
 
                             End If
-                            If lstJyokenMeisai.Item(0).選択条件_データ = "4.0m以上" AndAlso base2 = "10,000m3以上" AndAlso r1補正2 = "有り" Then
+                            If base1 = "4.0m以上" AndAlso base2 = "10,000m3以上" AndAlso r1補正2 = "有り" Then
                                 Z1r = 0.85 * 1 / 1.2
                                 Z1r2 = 0.15
                                 zifu_Z1r = "記号 0.85 *;分数1 / 1.2"
@@ -268,7 +268,7 @@ Partial Public Class H2_SP_Keisan
                                 dicShiki_Hosei_Moji.Add("Kr1係数", "分数 1 / 1.2")
 
                                 Dim R1 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
-                                Dim R2 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
+                                Dim R2 As String = "Rr2係数"
 
                                 dicShiki_Hosei.Add(R1, 0.5 * 1 / 1.2 + 0.5)
                                 dicShiki_Hosei_Moji.Add(R1, "分数 1 / 2 ;記号 * ;分数 1 / 1.2 ;記号+ ;分数 " & dicAbs("R1r") & "/ 100;記号 * ;分数" & dicAta_str("R1") & "/" & dicWariai_str("R1") & ";記号 * ;分数 1 / 2")
@@ -282,7 +282,7 @@ Partial Public Class H2_SP_Keisan
                                 dicShiki_Hosei.Add("Kr1係数", 0.5 * 1 / 1.2 + 0.5)
                                 dicShiki_Hosei_Moji.Add("Kr1係数", "分数 1 / 2 ;記号 * ;分数 1 / 1.2 ;記号+ ;分数 " & dicAbs("K1r") & "/ 100;記号 * ;分数" & dicAta_str("K1") & "/" & dicWariai_str("K1") & ";記号 * ;分数 1 / 2")
                                 Dim R1 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
-                                Dim R2 As String = ＩＣＴ活用_労務選択(String.Empty, dicCode)
+                                Dim R2 As String = "Rr2係数"
 
                                 dicShiki_Hosei.Add(R1, 0.5 * 1 / 1.2 + 0.5)
                                 dicShiki_Hosei_Moji.Add(R1, "分数 1 / 2 ;記号 * ;分数 1 / 1.2 ;記号+ ;分数 " & dicAbs("R1r") & "/ 100;記号 * ;分数" & dicAta_str("R1") & "/" & dicWariai_str("R1") & ";記号 * ;分数 1 / 2")

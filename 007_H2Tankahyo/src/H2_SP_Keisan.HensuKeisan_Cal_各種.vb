@@ -44,7 +44,7 @@ Partial Public Class H2_SP_Keisan
                         dicShiki_Hosei.Add(key, (1 / 3) * (1 / 1.5) + (2 / 3))
                         dicShiki_Hosei_Moji.Add(key, "記号(;分数1 / 3;記号 * ;分数1 / 1.5;記号 + ;分数2 / 3;記号)")
 
-                        key = ＩＣＴ活用_労務選択("", dicCode)
+                        key = "Rr2係数"
                         dicShiki_Hosei.Add(key, 1 / 3)
                         dicShiki_Hosei_Moji.Add(key, "分数1 / 3")
 

@@ -213,7 +213,8 @@ Partial Public Class H2_ViewModelClass
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, CType(Nothing, Short?), CType(Nothing, String), CType(Nothing, String))
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
             System.Windows.MessageBox.Show(ex.Message, "施工P年度改訂　に失敗しました")
-            Return False
+            str改訂要素 = "改訂情報不正"
+            Return ""
         End Try
 
     End Function

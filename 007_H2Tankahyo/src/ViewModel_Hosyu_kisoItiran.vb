@@ -256,6 +256,8 @@ Public Class ViewModel_Hosyu_kisoItiran
                 recRL_Add.担当者 = skData.PrmGet(strline, "担当者")
                 recRL_Add.資料名 = skData.PrmGet(strline, "資料名")
                 recRL_Add.資料頁 = skData.PrmGet(strline, "資料頁")
+                recRL_Add.備考 = skData.PrmGet(strline, "備考")
+                recRL_Add.備考_社内 = skData.PrmGet(strline, "備考_社内")
                 recRL.lst一覧定義履歴.Add(recRL_Add)
             Next
 
