@@ -45,7 +45,7 @@ Public Class HasuKeisan
                         int_マイナス数量端数処理 = 0
                     Case 0, 2
                         int_マイナス数量端数処理 = sdicPrm("マイナス数値端数処理")
-                    Case 1
+                    Case -1, 1
                         int_マイナス数量端数処理 = 1
                     Case Else
                         int_マイナス数量端数処理 = 0
@@ -83,7 +83,7 @@ Public Class HasuKeisan
                         int_マイナス数量端数処理 = 0
                     Case 0, 2
                         int_マイナス数量端数処理 = gdicPrm("マイナス数値端数処理")
-                    Case 1
+                    Case -1, 1
                         int_マイナス数量端数処理 = 1
                     Case Else
                         int_マイナス数量端数処理 = 0

@@ -1157,10 +1157,10 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                                     Else
                                         y0 = dr_U031.I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁
                                     End If
-                                    If dr_U031.IsI061_表題_直工_内訳表_含右大_N階層_端数処理Null Then
+                                    If dr_U031.IsI018_明細_共通仮設費_内訳表_左大_N階層_端数処理Null Then
                                         strHasunashi = ""
                                     Else
-                                        If HasusyoriConvertFromOldDataToString("端数処理方法", dr_U031.I061_表題_直工_内訳表_含右大_N階層_端数処理.ToString, strHasunashi, x10_選択ItemsResult) = False Then
+                                        If HasusyoriConvertFromOldDataToString("端数処理方法", dr_U031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理.ToString, strHasunashi) = False Then
                                             strHasunashi = ""
                                         End If
                                     End If
@@ -1331,12 +1331,12 @@ Partial Public Class Kihon_ViewModel_KeisanSettei
                             End If
                             c20_端数処理CollectionFromMeisaiCollection.Add(q)
                         Case 138
-                            Dim q As Row_KeisanSettei_Meisai = Get計算設定明細(ListDoKeisanMeisai, "", "単価表_基礎単価_損料単価_明細_数量_端数処理強制")
+                            Dim q As Row_KeisanSettei_Meisai = Get計算設定明細(ListDoKeisanMeisai, "", "単価表_損料単価_明細_数量_端数処理強制")
                             If q Is Nothing Then
                                 q = New Row_KeisanSettei_Meisai
                                 With q
-                                    .名称 = "単価表_基礎単価_損料単価_明細_数量_端数処理強制"
-                                    .名称_ID = "単価表_基礎単価_損料単価_明細_数量_端数処理強制"
+                                    .名称 = "単価表_損料単価_明細_数量_端数処理強制"
+                                    .名称_ID = "単価表_損料単価_明細_数量_端数処理強制"
                                     .分類１ = "単価表"
                                     .分類２ = "損料単価"
                                     .設定区分 = "端数処理_明細_数量_強制"

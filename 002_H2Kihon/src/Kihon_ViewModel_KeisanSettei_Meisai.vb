@@ -460,9 +460,9 @@ Public Class Kihon_ViewModel_KeisanSettei_Meisai
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 7, .項目名 = "豪雪地域補正", .区分 = "損料単価補正", .ID = 1702, .親ID = 17})
 
             .Add(tf)
-            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "供用係数ランク", .区分 = "補正設定②", .ID = 1405, .親ID = 14})
-            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "歩掛指定", .区分 = "補正設定②", .ID = 1406, .親ID = 14})
-            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 6, .項目名 = "明細プロパティ", .区分 = "明細プロパティM900", .ID = 17, .親ID = 1})
+            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "供用係数ランク", .区分 = "補正設定②", .ID = 1407, .親ID = 14})
+            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 4, .項目名 = "歩掛指定", .区分 = "補正設定②", .ID = 1408, .親ID = 14})
+            .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 6, .項目名 = "明細プロパティ", .区分 = "明細プロパティM900", .ID = 16, .親ID = 1})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 9, .項目名 = "機械運転（港湾・漁港）", .区分 = "機械運転補正", .ID = 19, .親ID = 1})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 9, .項目名 = "供用係数ランク", .区分 = "機械運転補正", .ID = 1901, .親ID = 19})
             .Add(New Row_KeisanSettei_Koumoku With {.タブIndex = 8, .項目名 = "その他", .区分 = "その他補正設定", .ID = 18, .親ID = 1})

@@ -44,7 +44,11 @@ Public Class Kihon_View_Sonota
     ''' <param name="e"></param>
     Private Sub menuSonota_MenuItem_Add_Click(sender As Object, e As RoutedEventArgs)
         Try
-            If ComboBox_A020.Items.Add(ComboBox_A020.Text) <> -1 Then
+            If ComboBox_A020.ItemsSource IsNot Nothing Then
+                ' Filled from the lookup: the item goes into the bound collection, as the delete takes it from there.
+                _Kihon_ViewModel_Sonota._Collection_Sonota_SanshoData_A020.Add(New row_Sonota_SanshoData With {.A010 = ComboBox_A020.Text})
+                MsgBox("追加しました")
+            ElseIf ComboBox_A020.Items.Add(ComboBox_A020.Text) <> -1 Then
                 MsgBox("追加しました")
             End If
         Catch ex As Exception

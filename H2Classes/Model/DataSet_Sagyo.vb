@@ -2030,6 +2030,7 @@ Namespace H2Classes.Model
             Private columnI013_明細_共通仮設費_内訳表_含右大_N階層_端数処理 As Global.System.Data.DataColumn
             Private columnI015_明細_直工_内訳表_左大_N階層_丸め桁 As Global.System.Data.DataColumn
             Private columnI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁 As Global.System.Data.DataColumn
+            Private columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 As Global.System.Data.DataColumn
             Private columnI020_明細_標準単価表_丸め桁 As Global.System.Data.DataColumn
             Private columnI021_明細_標準単価表_端数処理 As Global.System.Data.DataColumn
             Private columnI022_表題_標準単価表_端数処理 As Global.System.Data.DataColumn
@@ -2306,6 +2307,12 @@ Namespace H2Classes.Model
             Public ReadOnly Property I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁Column() As Global.System.Data.DataColumn
                 Get
                     Return Me.columnI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁
+                End Get
+            End Property
+
+            Public ReadOnly Property I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column() As Global.System.Data.DataColumn
+                Get
+                    Return Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理
                 End Get
             End Property
 
@@ -2967,6 +2974,7 @@ Namespace H2Classes.Model
                 Me.columnI013_明細_共通仮設費_内訳表_含右大_N階層_端数処理 = MyBase.Columns("I013_明細_共通仮設費_内訳表_含右大_N階層_端数処理")
                 Me.columnI015_明細_直工_内訳表_左大_N階層_丸め桁 = MyBase.Columns("I015_明細_直工_内訳表_左大_N階層_丸め桁")
                 Me.columnI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁 = MyBase.Columns("I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁")
+                Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 = MyBase.Columns("I018_明細_共通仮設費_内訳表_左大_N階層_端数処理")
                 Me.columnI020_明細_標準単価表_丸め桁 = MyBase.Columns("I020_明細_標準単価表_丸め桁")
                 Me.columnI021_明細_標準単価表_端数処理 = MyBase.Columns("I021_明細_標準単価表_端数処理")
                 Me.columnI022_表題_標準単価表_端数処理 = MyBase.Columns("I022_表題_標準単価表_端数処理")
@@ -3123,6 +3131,8 @@ Namespace H2Classes.Model
                 MyBase.Columns.Add(Me.columnI015_明細_直工_内訳表_左大_N階層_丸め桁)
                 Me.columnI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁 = New Global.System.Data.DataColumn("I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁)
+                Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理 = New Global.System.Data.DataColumn("I018_明細_共通仮設費_内訳表_左大_N階層_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
+                MyBase.Columns.Add(Me.columnI018_明細_共通仮設費_内訳表_左大_N階層_端数処理)
                 Me.columnI020_明細_標準単価表_丸め桁 = New Global.System.Data.DataColumn("I020_明細_標準単価表_丸め桁", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
                 MyBase.Columns.Add(Me.columnI020_明細_標準単価表_丸め桁)
                 Me.columnI021_明細_標準単価表_端数処理 = New Global.System.Data.DataColumn("I021_明細_標準単価表_端数処理", GetType(Global.System.Int16), Nothing, Global.System.Data.MappingType.Element)
@@ -3720,6 +3730,19 @@ Namespace H2Classes.Model
                 End Get
                 Set(ByVal value As Short)
                     Me(Me.tableU031.I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁Column) = value
+                End Set
+            End Property
+
+            Public Property I018_明細_共通仮設費_内訳表_左大_N階層_端数処理() As Short
+                Get
+                    Try
+                        Return CType(Me(Me.tableU031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column), Short)
+                    Catch e As Global.System.InvalidCastException
+                        Throw New Global.System.Data.StrongTypingException("テーブル 'U031' にある列 'I018_明細_共通仮設費_内訳表_左大_N階層_端数処理' の値は DBNull です。", e)
+                    End Try
+                End Get
+                Set(ByVal value As Short)
+                    Me(Me.tableU031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column) = value
                 End Set
             End Property
 
@@ -5202,6 +5225,10 @@ Namespace H2Classes.Model
 
             Public Function IsI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁Null() As Boolean
                 Return Me.IsNull(Me.tableU031.I017_明細_共通仮設費_内訳表_左大_N階層_丸め桁Column)
+            End Function
+
+            Public Function IsI018_明細_共通仮設費_内訳表_左大_N階層_端数処理Null() As Boolean
+                Return Me.IsNull(Me.tableU031.I018_明細_共通仮設費_内訳表_左大_N階層_端数処理Column)
             End Function
 
             Public Sub SetI017_明細_共通仮設費_内訳表_左大_N階層_丸め桁Null()

@@ -290,4 +290,13 @@ Public Class KeisanSetteiTests
         Assert.True(parent.IsExpanded)
         Assert.True(root.IsExpanded)
     End Sub
+
+    ' A line's 計算設定 item tree (Kihon_ViewModel_KeisanSettei_Meisai, linked by 親ID): each item has its own ID, so
+    ' 風浪海域補正 and 豪雪地域補正 (親ID 17) hang under 損料単価補正 only, not under 明細プロパティ too.
+    <Fact>
+    Public Sub 明細の計算設定項目ツリー_項目ごとに別のIDを持つ()
+        Dim sut = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Kihon_ViewModel_KeisanSettei_Meisai))
+        Dim list = DirectCast(GetType(Kihon_ViewModel_KeisanSettei_Meisai).GetMethod("GetKeisanSetteiKoumokuList", H1Flags).Invoke(sut, Nothing), List(Of Row_KeisanSettei_Koumoku))
+        Assert.Equal(list.Count, list.Select(Function(x) x.ID).Distinct().Count())
+    End Sub
 End Class
