@@ -686,8 +686,7 @@ Public Class Select_ViewModel_Data_基礎単価
     Protected Overrides Function 明細_FillとStructureセット(ByRef lst_検索対象明細_Model As List(Of KensakuTaisyoMeisai_Model_Structure)) As Boolean
         Try
             Dim _dm_Hyoujyun As New DataManager_Hyoujyun(Global_Variable.CS_Hyoujyun)
-            Dim lst As New List(Of KensakuTaisyoMeisai_Model_Structure)
-            If _dm_Hyoujyun.T116_接続型_Structure_L000_L004(0, 1, lst) = False Then
+            If _dm_Hyoujyun.T116_接続型_Structure_L000_L004(0, 1, lst_検索対象明細_Model) = False Then
                 MessageBox.Show("False")
             End If
             Return True
