@@ -321,10 +321,8 @@ Partial Public Class H2_SP_JyokenJIdo
                         End If
 
                     Next
+                    strPDF条件 = strPDF
                 End If
-                ' This runs even when the head result lacks 損料率 or 率乗算. In that case strPDF is
-                ' still "" and every remaining PDF line is cleared.
-                strPDF条件 = strPDF
 
                 Return str発注者_条件_jyouken
             End If

@@ -56,7 +56,7 @@ Partial Public Class H2_SP_JyokenJIdo
             Dim KomokuLetter As String = "KRZ_code" & vbTab & "区分１" & vbTab & "区分２" & vbTab & "KRZ_name1" & vbTab & "キーワード" & vbTab & "KRZ_tani" & vbTab & "A004" & vbTab & "A006" & vbTab & "A007" & vbTab & "A008" & vbTab & "A011" & vbTab & "A012" & vbTab & "A014" & vbTab & "一覧" & vbTab & "一覧名称" & vbTab & "KRZ_itiran" & vbTab & "備考" & vbTab & "B_code" & vbTab & "換算有無" & vbTab & "注意" & vbTab & "メモ"
             Dim Parts() As String = Split(KomokuLetter, vbTab)
             Dim contents As String = ""
-            objSkF.Textfile_Input("C:\Users\user01\Desktop\施工パッケージ\施工パッケージ明細.csv", contents)
+            objSkF.Textfile_Input(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location), "施工パッケージ明細.csv"), contents)
             Dim R() As String = Split(contents, vbCrLf)
             For Each line As String In R
                 ' Reading stops at the first blank line, so rows after it are never loaded.

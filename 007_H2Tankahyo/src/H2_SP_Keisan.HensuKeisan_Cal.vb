@@ -1128,7 +1128,7 @@ Partial Public Class H2_SP_Keisan
                             dicCode(tanka費kubun) = skData.PrmSet(dicCode(tanka費kubun), "施工パッケージ明細金額=" & hosei単価)
 
                             Dim _dicTanka As New Dictionary(Of String, String)
-                            Dim wk_SPkubun As String = ""
+                            Dim wk_SPkubun As String = tanka費kubun
                             _dic.dicCopy(_dicTanka, gdicT040)
 
                             For Each row As KeyValuePair(Of String, String) In _dicTanka

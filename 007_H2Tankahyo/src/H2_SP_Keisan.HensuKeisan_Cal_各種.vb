@@ -192,7 +192,7 @@ Partial Public Class H2_SP_Keisan
 
                     If tyusyahan1 <> Decimal.Zero Or HensuKeisan_Cal_各種_sub(dicCode, "K1", lstKisotanka, "ブルドーザ", dic設定) = True Then
 
-                        If HensuKeisan_Cal_各種_sub(dicCode, "K2", lstKisotanka, "タイヤローラ", dic設定) = True Then
+                        If tyusyahan1 <> Decimal.Zero AndAlso HensuKeisan_Cal_各種_sub(dicCode, "K2", lstKisotanka, "タイヤローラ", dic設定) = True Then
 
                             dicShiki_Hosei.Add("Kr1係数", 1 / 1.35)
                             dicShiki_Hosei_Moji.Add("Kr1係数", "分数1 / 1.35")

@@ -197,7 +197,7 @@ Partial Public Class H2_ViewModelClass
                 If String.IsNullOrWhiteSpace(item.Value) Then
                     Continue For
                 End If
-                If Split(item.Value, "[,]").Count < 3 Then
+                If Split(item.Value, "[,]").Count < 4 OrElse String.IsNullOrWhiteSpace(Split(item.Value, "[,]")(3)) Then
                     Continue For
                 End If
                 Dim str検索コード = Split(item.Value, "[,]")(2)

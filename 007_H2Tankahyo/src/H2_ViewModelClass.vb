@@ -173,6 +173,7 @@ Partial Public Class H2_ViewModelClass
                     If Sp_Jyoken_旧.Count <> Sp_Jyoken_新.Count Then
                         System.Windows.MessageBox.Show(str単価表名 & " 新旧件数不一致　処理できません。" & "str改訂要素:" & str改訂要素 & vbCrLf & "旧年度:" & Sp_Jyoken_旧.Count & "     新年度:" & Sp_Jyoken_新.Count)
                         str改訂要素 = "改訂情報不正"
+                        Return ""
                     End If
                 End If
                 If str改訂要素.Contains("鏡") = False Then

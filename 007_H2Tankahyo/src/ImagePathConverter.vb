@@ -22,6 +22,9 @@ Public Class ImagePathConverter
     ''' <returns></returns>
     Public Function Convert(value As Object, targetType As System.Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.Convert
 
+        ' A Nothing value (e.g. before data loads) shows no image.
+        If value Is Nothing Then Return Nothing
+
         '画面に表示するイメージ
         Dim im As Object
 
@@ -35,9 +38,8 @@ Public Class ImagePathConverter
             ' through CInt and lands in Case Else.
             Case 3, 9, 15, 18
                 ' Matching ignores case because the text is lowered with the current culture
-                ' first, so every Case label must be written in lower case. value must not be
-                ' Nothing, since ToString is called on it directly both here and in the fallback
-                ' branches.
+                ' first, so every Case label must be written in lower case. A Nothing value has
+                ' already returned above, so ToString is safe here and in the fallback branches.
                 Select Case value.ToString().ToLower()
 
                     '新名称                                          旧名称

@@ -84,7 +84,7 @@ Public Class View_Hosyu_kisoItiran
             Next
             Dim MyDictionaryClass As New SkClasses.Common.Dictionary
             If Not strBuf = _str発注者階層.Trim Then
-                Dim path保存場所 As String = MyDictionaryClass.ValueGet(_dic設定, "発注者階層パス", "")
+                Dim path保存場所 As String = MyDictionaryClass.ValueGet(_dic設定, "一覧定義パス", "")
                 If MessageBox.Show("発注者階層情報が変更されています。終了する前に保存しますか？" & vbCrLf & path保存場所, "発注者階層情報の保存", MessageBoxButton.YesNo) = MessageBoxResult.Yes Then
                     Dim SkFile As New SkClasses.Common.SkFile.SkFile
                     If Not path保存場所.Substring(path保存場所.Length - 1, 1) = "\" Then

@@ -108,6 +108,20 @@ Public Class TankahyoRenkeiTests
         Assert.Equal("", Hantei("東京都_その他", "施工時間帯", "", ""))
     End Sub
 
+    <Fact>
+    Public Sub PackageStandardData_IsReadFromTheProgramFolder()
+        Dim path As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(H2_SP_JyokenJIdo).Assembly.Location), "施工パッケージ明細.csv")
+        Dim skfile As New SkClasses.Common.SkFile.SkFile
+        skfile.Textfile_Output(path, "K001" & New String(","c, 20) & vbCrLf)
+        Try
+            Dim dic As New Dictionary(Of String, String)
+            Assert.True(Make(Of H2_SP_JyokenJIdo)().Yomikomi_SekoPKijyun(dic))
+            Assert.True(dic.ContainsKey("K001"))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
     ' ---- Fractions of the parameter center: H2_SP_Keisan ----
 
     <Fact>
