@@ -236,9 +236,6 @@ Partial Public Class H2_ViewModelClass
                         コード_先頭3バイト削除(Split(str選択条件, "[,]")(4)) = コード_先頭3バイト削除(strDaibikoudo1) Then
 
                     Dim intType As Integer = 0
-                    If String.IsNullOrWhiteSpace(Split(strLine, "[,]")(3)) Then
-                        Continue For
-                    End If
                     Dim strshubetu = Split(str選択条件, "[,]")(1)
                     Dim strBuhinKey = Split(str選択条件, "[,]")(4)
                     If Not blnSousho Then
