@@ -11,7 +11,7 @@ Partial Public Class H2_Insatu
     ''' already holds lines: as the comparison window does, intSekisanNo(0) is the estimate dic定数 names (積算No),
     ''' intSekisanNo(1) is -1 (none compared) and 基準枠 is 1 unless dic定数 names one. Then it fills dicL002_L003:
     ''' 設計書階層カウントNo of each base line -> index of the compared line with that number, -1 when it has none
-    ''' (H2_Insatu_ViewModelHyoji reads the compared line by it). A failed load is reported and still returns True,
+    ''' (H2_Insatu_ViewModelHyoji reads the compared line by it). A failed load is reported and returns False,
     ''' as in the comparison window.
     ''' </summary>
     Public Function SekeisyoYomikomi(ByVal intSekeisyoNo As Integer, ByVal intSekisanNo() As Integer,
@@ -32,6 +32,8 @@ Partial Public Class H2_Insatu
                                                       dic定数, _dicL005, Global_Variable.CS_Sekkeisyo, Global_Variable.CS_Sagyo,
                                                       Global_Variable.Sekkeisyo_Data, RibbonTab_Hiroshima.IsSelected) = False Then
                     MessageBox.Show("設計書データの読み込みに失敗しました⇒" & intSekeisyoNo)
+                    RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
+                    Return False
                 End If
                 RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
             End If

@@ -365,7 +365,7 @@ Partial Public Class H2_Insatu_ViewModel
     ''' <param name="intPageCyo"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function ExcelSheetPageCyoSyutoku(ByVal FromSheet As Object, ByVal intPageCyo As Object) As Boolean
+    Public Function ExcelSheetPageCyoSyutoku(ByVal FromSheet As Object, ByRef intPageCyo As Object) As Boolean
         Dim oPageSetup As Object
         Dim mld As New SkClasses.Common.Runtime.Mershal
 

@@ -170,9 +170,9 @@ Partial Public Class H2_insatu_Hikaku
         If _H2_Insatu_ViewModel1.Read_Sekeisyo("印刷", iSekkeisyoNo_1, DM_Sekisan, DM_Sagyo, Sekkeisyo_Data,
                             _dsSekkeisyo, _dsSagyo) = False Then MessageBox.Show("設計書データの読み込み(Fill)に失敗しました。")
 
-        SekeisyoYomikomi(_intSekeisyoNo_1, _intSekisanNo_1, _recU030_Kijyun_00,
+        If SekeisyoYomikomi(_intSekeisyoNo_1, _intSekisanNo_1, _recU030_Kijyun_00,
                           glstU000_U040_Kijyun_00, _lstU000_U040_Taisyo, _dsSekkeisyo, _dsSagyo,
-                          _dic定数, _dic帳票, _パターンID, strCS_Sekkeisyo, strCS_Sagyo, Sekkeisyo_Data)
+                          _dic定数, _dic帳票, _パターンID, strCS_Sekkeisyo, strCS_Sagyo, Sekkeisyo_Data) = False Then Return False
 
         If Sekkeisyo_Data = True Then
             If _dsSekkeisyo.T030(0).IsA021_工事名1Null = True Then
@@ -327,9 +327,9 @@ Partial Public Class H2_insatu_Hikaku
         If _H2_Insatu_ViewModel1.Read_Sekeisyo("印刷", iSekkeisyoNo_2, DM_Sekisan2, DM_Sagyo2, Sekkeisyo_Data,
                             _dsSekkeisyo, _dsSagyo) = False Then MessageBox.Show("設計書データの読み込み(Fill)に失敗しました。")
 
-        SekeisyoYomikomi(_intSekeisyoNo_2, _intSekisanNo_2, _recU030_Kijyun_01,
+        If SekeisyoYomikomi(_intSekeisyoNo_2, _intSekisanNo_2, _recU030_Kijyun_01,
                           glstU000_U040_Kijyun_01, _lstU000_U040_Taisyo, _dsSekkeisyo, _dsSagyo,
-                          _dic定数, _dic帳票, _パターンID, strCS_Sekkeisyo, strCS_Sagyo, Sekkeisyo_Data)
+                          _dic定数, _dic帳票, _パターンID, strCS_Sekkeisyo, strCS_Sagyo, Sekkeisyo_Data) = False Then Return False
 
         Dim dicL005_01 = New Dictionary(Of String, String)
         If Sekkeisyo_Data = True Then

@@ -718,6 +718,7 @@ Partial Public Class H2_insatu_Hikaku
             ' by reference.
             intSekisanNo(1) = -1
             Dim clsDic As New SkClasses.Common.Dictionary
+            Dim blnRet As Boolean = True
             If _H2_Insatu_ViewModel1.Load_Sekeisyo(intSekeisyoNo, dic定数("基準枠"),
                                                     intSekisanNo, dicTaisyoSekisanNo,
                                                   recU030_Kijyun, lstU000_U040_Kijyun,
@@ -726,12 +727,12 @@ Partial Public Class H2_insatu_Hikaku
                                                   str_Global_Variable_CS_Sekkeisyo,
                                                   str_Global_Variable_CS_Sagyo,
                                                   bln_Global_Variable_Sekkeisyo_Data, False) = False Then
-                ' A failed load shows a message but still returns True. Callers cannot tell it
-                ' apart from success by the result.
+                ' A failed load shows a message and returns False.
                 System.Windows.MessageBox.Show("設計書データの読み込みに失敗しました⇒" & intSekeisyoNo)
+                blnRet = False
             End If
             RemoveHandler _H2_Insatu_ViewModel1.ProgressBaer_changed, AddressOf Progress_Change
-            Return True
+            Return blnRet
 
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, System.Diagnostics.EventLogEntryType.Warning)

@@ -135,12 +135,17 @@ Partial Public Class H2_insatu_Hikaku
                 _tv_Model_01.ToList, glstZenhyoList_01, glstU000_U040_Kijyun_01, _dicTreeview_Err_01)
 
         Else
-            ' When unchecked, the filter is removed and every row header of GcSS_00 gets its
-            ' normal color and a height of 40.
+            ' When unchecked, the filter is removed and every row header of GcSS_00 and GcSS_01
+            ' gets its normal color and a height of 40.
             GcSS_00.FilterDescriptions.Clear()
             For i = 0 To GcSS_00.RowCount - 1
                 GcSS_00.RowHeader.Rows(i).Background = Nothing
                 GcSS_00.RowHeader.Rows(i).Height = 40
+            Next
+            GcSS_01.FilterDescriptions.Clear()
+            For i = 0 To GcSS_01.RowCount - 1
+                GcSS_01.RowHeader.Rows(i).Background = Nothing
+                GcSS_01.RowHeader.Rows(i).Height = 40
             Next
 
 

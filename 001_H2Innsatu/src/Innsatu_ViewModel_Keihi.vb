@@ -15,7 +15,7 @@ Public Class Innsatu_ViewModel_Keihi
 
     ''' <summary>
     ''' Joins the 予備1 text of the detail rows with 区分 10 for the given 設計書No into one text.
-    ''' Exceptions are logged, not rethrown.
+    ''' Gives "" when no row matches or the read fails. Exceptions are logged, not rethrown.
     ''' </summary>
     Friend Function load総量集計表(ByVal 設計書No As Integer) As String
         Try
@@ -29,7 +29,7 @@ Public Class Innsatu_ViewModel_Keihi
                     ' nothing.
                     If _dsSekkeisyo.T041.Count = 0 Then
                         If New H2Classes.Model.DataManager_Sekkeisyo(Global_Variable.CS_Sekkeisyo).T041_FillBy_L000(_dsSekkeisyo, 設計書No) = False Then
-                            Return False
+                            Return ""
                         End If
                     End If
                     Dim dtls = From data In _dsSekkeisyo.T041 Where data.L000_設計書No = 設計書No And data.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価 = 10
@@ -55,12 +55,12 @@ Public Class Innsatu_ViewModel_Keihi
                             End If
                         Next
                     Else
-                        Return False
+                        Return ""
                     End If
                 Case Else
                     If _dsSagyo.U041.Count = 0 Then
                         If New H2Classes.Model.DataManager_Sagyo(Global_Variable.CS_Sagyo).U041_FillBy_L000(_dsSagyo, 設計書No) = False Then
-                            Return False
+                            Return ""
                         End If
                     End If
                     Dim dtls = From data In _dsSagyo.U041 Where data.L000_設計書No = 設計書No And data.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価 = 10
@@ -80,7 +80,7 @@ Public Class Innsatu_ViewModel_Keihi
                             End If
                         Next
                     Else
-                        Return False
+                        Return ""
                     End If
             End Select
             ' Removes only leading and trailing CR and LF characters.
@@ -90,7 +90,7 @@ Public Class Innsatu_ViewModel_Keihi
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)                      '2020/03/11
         End Try
         ' Reached only after an exception has been logged.
-        Return False
+        Return ""
     End Function
 
     ''' <summary>

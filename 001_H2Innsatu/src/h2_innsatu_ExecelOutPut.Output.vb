@@ -275,8 +275,8 @@ Partial Public Class h2_innsatu_ExecelOutPut
 
             'マクロからはないが印刷ボタンに設定してあれば表示される教えてくださいVBAでの印刷操作メニュー　確認
             appExcel.Visible = True
-            appExcel.WindowState = System.Windows.Forms.FormWindowState.Maximized
-            appExcel.WindowState = System.Windows.Forms.FormWindowState.Minimized
+            appExcel.WindowState = Excel.XlWindowState.xlMaximized
+            appExcel.WindowState = Excel.XlWindowState.xlMinimized
             'PDFの方などNothingをセットするとしているところはパラメータがない場合に警告としてNothingは入ったままなのでmissingに変更
             appExcel.Dialogs(Excel.XlBuiltInDialog.xlDialogPrint).Show(Reflection.Missing.Value,
                                                                        Reflection.Missing.Value,
@@ -447,28 +447,32 @@ Partial Public Class h2_innsatu_ExecelOutPut
                     ' Excel2007以降は直接出力を試みる
 
 
-                    Try ' 重複させず
-                        ' Range.ExportAsFixedFormatメソッドを使ってPDFに出力
-                        CType(objBooks(1), Microsoft.Office.Interop.Excel._Workbook).ExportAsFixedFormat(Microsoft.Office.Interop.Excel.XlFixedFormatType.xlTypePDF, strPdfPath, Microsoft.Office.Interop.Excel.XlFixedFormatQuality.xlQualityMinimum, True, False, OpenAfterPublish:=False)
-                        ' Saved is set to True so the Finally block closes the workbook without a
-                        ' save prompt.
-                        objBooks(1).Saved = True 'Excelクラッシュ防止
+                    While blnPrintOk = False
+                        Try ' 重複させず
+                            ' Range.ExportAsFixedFormatメソッドを使ってPDFに出力
+                            CType(objBooks(1), Microsoft.Office.Interop.Excel._Workbook).ExportAsFixedFormat(Microsoft.Office.Interop.Excel.XlFixedFormatType.xlTypePDF, strPdfPath, Microsoft.Office.Interop.Excel.XlFixedFormatQuality.xlQualityMinimum, True, False, OpenAfterPublish:=False)
+                            ' Saved is set to True so the Finally block closes the workbook without a
+                            ' save prompt.
+                            objBooks(1).Saved = True 'Excelクラッシュ防止
+                            blnPrintOk = True
 
-                    Catch ex As Exception
+                        Catch ex As Exception
 
-                        Dim msgresult As String = ""
-                        If IsNothing(ex.InnerException) = False AndAlso
-                            ex.InnerException.ToString.Contains("別のプロセスで使用されているため") Then
-                            msgresult = System.Windows.MessageBox.Show(Split(ex.InnerException.ToString, vbCrLf)(0) & vbCrLf & "PDFファイルを開いているときは閉じて「OK」をクリックしてください。", "保存エラー", System.Windows.MessageBoxButton.OKCancel)
-                            If msgresult = System.Windows.MessageBoxResult.OK Then Exit Try
+                            Dim msgresult As String = ""
+                            If IsNothing(ex.InnerException) = False AndAlso
+                                ex.InnerException.ToString.Contains("別のプロセスで使用されているため") Then
+                                msgresult = System.Windows.MessageBox.Show(Split(ex.InnerException.ToString, vbCrLf)(0) & vbCrLf & "PDFファイルを開いているときは閉じて「OK」をクリックしてください。", "保存エラー", System.Windows.MessageBoxButton.OKCancel)
+                                ' OK retries the export after the user closes the file.
+                                If msgresult = System.Windows.MessageBoxResult.OK Then Continue While
 
-                        End If
-                        'ユーザーキャンセル　しかしbolに保存成功していなくとも中断ならOK
-                        msgresult = System.Windows.MessageBox.Show(Split(ex.InnerException.ToString, vbCrLf)(0) & vbCrLf & "保存を中止します。", System.Windows.MessageBoxResult.OK)
-                        blnPrintOk = True '閉じるチェックがなされたら処理をぬける
-                        Return True
+                            End If
+                            'ユーザーキャンセル　しかしbolに保存成功していなくとも中断ならOK
+                            msgresult = System.Windows.MessageBox.Show(Split(ex.InnerException.ToString, vbCrLf)(0) & vbCrLf & "保存を中止します。", System.Windows.MessageBoxResult.OK)
+                            blnPrintOk = True '閉じるチェックがなされたら処理をぬける
+                            Return True
 
-                    End Try
+                        End Try
+                    End While
 
                 End If
             End If

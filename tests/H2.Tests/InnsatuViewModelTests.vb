@@ -285,4 +285,26 @@ Public Class InnsatuViewModelTests
         Assert.Same(taisyo(2), args(12))
     End Sub
 
+    ''' <summary>The last row of the print area reaches the caller's variable, as ExcelCopyPageSetup hands it in.</summary>
+    <Fact>
+    Public Sub PrintAreaLastRow_ReachesTheCallersVariable()
+        Dim sheet = New Microsoft.Office.Interop.Excel.Application().Workbooks.Add().Sheets.Add()
+        sheet.PageSetup.PrintArea = "$A$1:$H$40"
+        Dim intRow As Integer = 0
+        Assert.True(NewViewModel().ExcelSheetPageCyoSyutoku(sheet, intRow))
+        Assert.Equal(40, intRow)
+    End Sub
+
+    ''' <summary>A 設計書No with no 区分 10 rows gives no text, not the text "False".</summary>
+    <Fact>
+    Public Sub TotalQuantityText_WithoutRowsOfKind10_IsEmpty()
+        Dim vm = DirectCast(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(H2.Innsatu.Innsatu_ViewModel_Keihi)), H2.Innsatu.Innsatu_ViewModel_Keihi)
+        vm._dsSekkeisyo = New DataSet_Sekkeisyo
+        vm._dsSagyo = New DataSet_Sagyo
+        Dim t041 = vm._dsSekkeisyo.T041.NewT041Row() : t041.L000_設計書No = 2 : t041.I000_区分_Minus1_明細_5_共通基礎単価_6_共通損料単価 = 10 : vm._dsSekkeisyo.T041.AddT041Row(t041)
+        Dim u041 = vm._dsSagyo.U041.NewU041Row() : u041.L000_設計書No = 2 : u041.I000_区分_1_明細_5_共通基礎単価_6_共通損料単価 = 10 : vm._dsSagyo.U041.AddU041Row(u041)
+        Dim load = GetType(H2.Innsatu.Innsatu_ViewModel_Keihi).GetMethod("load総量集計表", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal("", load.Invoke(vm, New Object() {1}))
+    End Sub
+
 End Class
