@@ -601,6 +601,7 @@ Public Class Select_ViewModel_Data_基礎単価
         Catch ex As Exception
             myEventlog.WriteEntry(ex.Message, EventLogEntryType.Warning, 1, Nothing, Nothing, Nothing)
             myFilelog.Append(ex.Message, EventLogEntryType.Warning, 1)
+            Throw
         End Try
     End Sub
 

@@ -240,8 +240,8 @@ Partial Public Class VB6_Kihon
                     If m.Success Then
                         intMode = intMode Or 2
                         strPage = m.Value
-                        ' Piece 1 after splitting on P. For example, 積算資料P45 gives 045.
-                        keyword.経調Page = strPage.Split(New Char() {"P"c, "Ｐ"c}, StringSplitOptions.RemoveEmptyEntries)(1).Trim().PadLeft(3, "0"c)
+                        ' Piece 1 after splitting on P or a dot. For example, 積算資料P.45 gives 045.
+                        keyword.経調Page = strPage.Split(New Char() {"P"c, "Ｐ"c, "."c, "．"c}, StringSplitOptions.RemoveEmptyEntries)(1).Trim().PadLeft(3, "0"c)
                     End If
                     If intMode > 0 Then
                         strSaiyouMode = "建設物価積算資料ページ指定"

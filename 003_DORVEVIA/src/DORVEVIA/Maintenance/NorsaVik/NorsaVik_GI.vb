@@ -301,7 +301,7 @@ Public Class NorsaVik_GI
                     Dim intNow_New As Integer
                     intNow_New = FreeFile()
                     FileOpen(intNow_New, strFile, OpenMode.Binary, OpenAccess.Write)
-                    ' FirstRecord:=1 rewinds to the start. Later FileGet calls continue
+                    ' RecordNumber:=1 rewinds to the start. Later FileGet calls continue
                     ' sequentially from the current position.
                     FileGet(intNow, Pro, RecordNumber:=1)
                     Do Until EOF(intNow)
