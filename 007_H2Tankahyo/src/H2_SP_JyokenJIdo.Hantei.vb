@@ -218,7 +218,7 @@ Partial Public Class H2_SP_JyokenJIdo
                     Dim str発注者条件値_数値比較 = vm_k.GetHacyuJyokenValue_MojiSeiri(str発注者条件値_r)
                     If vm_k.GetHacyuJyokenValue_sub_判定_必須文字(str発注者条件値, str選択値, str選択値_org, str発注者条件値_数値比較, str発注者条件値_r, SentakuJyokenTitle) Then
 
-                        strJyokenti = 数値比較による判定(strJyokenti, str選択値_数値比較, str選択値, str選択値_org, SentakuJyokenTitle, x, recListClass)
+                        strJyokenti = 数値比較による判定(strJyokenti, str選択値_数値比較, str選択値, str選択値_org, SentakuJyokenTitle, x, recListClass, str発注者_条件)
                         If strJyokenti = "判定の重複" Then
                             ' "判定の重複" never reaches the caller. str判定 is cleared here, so the
                             ' containment stage runs and overwrites strJyokenti with its own
@@ -389,17 +389,17 @@ Partial Public Class H2_SP_JyokenJIdo
         End Try
     End Function
 
-    Public Function 数値比較による判定(ByVal strJyokenti As String, ByVal str選択値_数値比較 As String, ByVal str選択値 As String, ByVal str選択値_org As String, ByVal SentakuJyokenTitle As String, ByVal rec As ListClass, ByRef rec_jyoukennti As ListClass) As String
+    Public Function 数値比較による判定(ByVal strJyokenti As String, ByVal str選択値_数値比較 As String, ByVal str選択値 As String, ByVal str選択値_org As String, ByVal SentakuJyokenTitle As String, ByVal rec As ListClass, ByRef rec_jyoukennti As ListClass, ByVal str発注者_条件 As String) As String
         Try
             Dim vm_k As New H2Classes.ViewModel.ViewModel_Kensaku
 
             Dim str発注者条件値 = Split(rec.Disp, "[:]")(0)
 
             For Each x In Split(rec.Disp, "[:]")
-                ' The segment is chosen with the normalized selected value as the PrmGet key, not
-                ' the authority name used by the caller.
-                If String.IsNullOrWhiteSpace(skData.PrmGet(x, str選択値_数値比較)) = False Then
-                    str発注者条件値 = skData.PrmGet(x, str選択値_数値比較)
+                ' The segment is chosen with the authority name as the PrmGet key, as the caller
+                ' chooses it.
+                If String.IsNullOrWhiteSpace(skData.PrmGet(x, str発注者_条件)) = False Then
+                    str発注者条件値 = skData.PrmGet(x, str発注者_条件)
                     Exit For
                 End If
             Next

@@ -589,7 +589,7 @@ Partial Public Class H2_SP_Keisan
                                                     End If
                                                 End If
 
-                                            ElseIf dic設定("施工パッケージ計算ブロック端数処理") = "川崎市" Then
+                                            ElseIf dic設定.ContainsKey("施工パッケージ計算ブロック端数処理") AndAlso dic設定("施工パッケージ計算ブロック端数処理") = "川崎市" Then
                                                 '川崎市
                                                 pTiku = pTiku * CalcRoundingFront
 

@@ -227,6 +227,13 @@ Partial Public Class H2_SP_Keisan
                             'B3K00001-210520-00 フィニッシャ（小型[ICT]　[4.0m以上]10,000m3未満  　　　   0.80(4.0未満),
                             'B3K00001-210520-00 フィニッシャ（小型[ICT]　[4.0m以上]10,000m3以上  0.85(4.0以上10,000m3未満)
 
+                            If base1 = "4.0m未満" Then
+                                Z1r = 0.8 * 1 / 1.2
+                                Z1r2 = 0.2
+                                zifu_Z1r = "記号 0.80 *;分数1 / 1.2"
+                                zifu_Z1r2 = "分数" & dicAbs("Z1r") & "/100;記号 *;分数" & dicAta_str("Z1") & "/" & dicWariai_str("Z1") & ";記号 * 0.20"
+
+                            End If
 
                             If base1 = "4.0m以上" AndAlso base2 = "10,000m3未満" AndAlso r1補正2 = "無し" Then
                                 Z1r = 0.8 * 1 / 1.2
@@ -275,8 +282,10 @@ Partial Public Class H2_SP_Keisan
                                 dicShiki_Hosei.Add(R2, 0.45)
                                 dicShiki_Hosei_Moji.Add(R2, "記号 0.45")
 
-                                dicShiki_Hosei.Add("Zr1係数", Z1r + Z1r2)
-                                dicShiki_Hosei_Moji.Add("Zr1係数", zifu_Z1r & ";記号 + ;" & zifu_Z1r2)
+                                If Z1r > 0 Then
+                                    dicShiki_Hosei.Add("Zr1係数", Z1r + Z1r2)
+                                    dicShiki_Hosei_Moji.Add("Zr1係数", zifu_Z1r & ";記号 + ;" & zifu_Z1r2)
+                                End If
                             Else
 
                                 dicShiki_Hosei.Add("Kr1係数", 0.5 * 1 / 1.2 + 0.5)

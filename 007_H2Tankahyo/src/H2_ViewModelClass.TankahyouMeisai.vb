@@ -496,7 +496,7 @@ Partial Public Class H2_ViewModelClass
                                                 End If
 
                                             Else
-                                                If strTanka_kubun = "見積単価" OrElse strTanka_kubun = "標準単価表" Then
+                                                If strTanka_kubun = "見積単価" OrElse strTanka_kubun = "標準単価表" OrElse 基準検索_実数.Count = 0 Then
 
                                                 Else
                                                     dblT040_M014 = K.Cal_M014(strTanka, 基準検索_実数.First().C014, strT010KizonCode, dic設定, strKubm)

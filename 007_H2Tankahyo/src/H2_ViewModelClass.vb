@@ -432,6 +432,7 @@ Partial Public Class H2_ViewModelClass
             End If
             I += 1
         Next
+        If cnt = -1 Then Return cnt
         strSPKijyun_Code = skData.PrmGet(lstTankahyoMeisai.Item(cnt).M900, "SPKijyun_Code")
         strSPKijyun_DCode = skData.PrmGet(lstTankahyoMeisai.Item(cnt).M900, "SPKijyun_DCode")
         strSPKijyun_KCode = skData.PrmGet(lstTankahyoMeisai.Item(cnt).M900, "SPKijyun_KCode")

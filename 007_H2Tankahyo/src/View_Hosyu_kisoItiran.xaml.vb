@@ -74,12 +74,12 @@ Public Class View_Hosyu_kisoItiran
         Try
             Dim strBuf As String = ""
             For Each item In _lst_発注者階層
-                If String.IsNullOrWhiteSpace(item.Name) Or item.Name.Trim = "指定なし" Then
+                If String.IsNullOrWhiteSpace(item.Name) OrElse item.Name.Trim = "指定なし" Then
                 Else
                     If Not String.IsNullOrWhiteSpace(strBuf) Then
                         strBuf += ";"
                     End If
-                    strBuf += item.Name.Trim + ":" + item.Disp.Trim
+                    strBuf += item.Name.Trim + ":" + item.Disp?.Trim
                 End If
             Next
             Dim MyDictionaryClass As New SkClasses.Common.Dictionary
@@ -191,7 +191,7 @@ Public Class View_Hosyu_kisoItiran
                 For Each strBuf1 In Split(strBuf, vbCrLf)
 
                     If Not String.IsNullOrWhiteSpace(strBuf1) Then
-                        If Split(strBuf1, "[,]").Count >= 3 Then
+                        If Split(strBuf1, "[,]").Count >= 3 AndAlso MyViewModel_Hosyu_kisoItiran.一覧定義リスト_index(_lst一覧定義リスト, Split(strBuf1, "[,]")(1)) = -1 Then
                             Dim ary As String() = Split(strBuf1, "[,]")
                             Dim rec定義一覧リスト As New Row_一覧定義リスト
                             rec定義一覧リスト.一覧定義名 = ary(1)
@@ -236,6 +236,10 @@ Public Class View_Hosyu_kisoItiran
     Private Sub 検索実行()
         Dim myViewModel_Hosyu_kisoItiran As New ViewModel_Hosyu_kisoItiran
         Dim int定義index As Integer = myViewModel_Hosyu_kisoItiran.一覧定義リスト_index(_lst一覧定義リスト, skData.PrmGet(skData.PrmGet(Me._str一覧定義_Old, "一覧定義表題", vbTab), "一覧定義名"))
+        If int定義index = -1 Then
+            MessageBox.Show("指定された一覧定義名が有りません。")
+            Exit Sub
+        End If
         検索(_lst一覧定義リスト(int定義index).lst一覧定義詳細)
     End Sub
     Private Sub GcSpreadGrid_Itiran_Key_KeyDown(sender As Object, e As KeyEventArgs)
@@ -246,6 +250,10 @@ Public Class View_Hosyu_kisoItiran
                 mySpreadGrid.ActiveCell.Value = e.OriginalSource.text
                 Dim mViewModel_Hosyu_kisoItiran As New ViewModel_Hosyu_kisoItiran
                 Dim int定義index As Integer = mViewModel_Hosyu_kisoItiran.一覧定義リスト_index(_lst一覧定義リスト, skData.PrmGet(skData.PrmGet(Me._str一覧定義_Old, "一覧定義表題", vbTab), "一覧定義名"))
+                If int定義index = -1 Then
+                    MessageBox.Show("指定された一覧定義名が有りません。")
+                    Exit Sub
+                End If
                 検索(_lst一覧定義リスト(int定義index).lst一覧定義詳細)
             End If
         End If
@@ -714,6 +722,7 @@ Public Class View_Hosyu_kisoItiran
             RemoveHandler ProgressBaer_changed, AddressOf Progress_Change
             AddHandler ProgressBaer_changed, AddressOf Progress_Change
             Dim int件数 As Integer = 0
+            _intEsc = 1
 
             For Each item In _lst一覧定義リスト
                 int項目 += 1 * _lst_発注者階層.Count

@@ -122,6 +122,13 @@ Public Class TankahyoRenkeiTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ConditionMatching_NumericComparison_TakesTheSegmentOfTheOrderer()
+        ' The first segment says 5 or less; the orderer's own segment says 10 or more, which 12 meets.
+        Dim rec As New ListClass(0, "B", "A 5以下[:]広島県=10以上")
+        Assert.Equal("B", Make(Of H2_SP_JyokenJIdo)().数値比較による判定("", "12", "12", "12", "施工幅", rec, Nothing, "広島県"))
+    End Sub
+
     ' ---- Fractions of the parameter center: H2_SP_Keisan ----
 
     <Fact>
@@ -325,6 +332,14 @@ Public Class TankahyoRenkeiTests
                           Dim result = Make(Of H2_ViewModelClass)().hosei_Hantei(New List(Of Jyoken_Meisai), New List(Of Tankahyou_Meisai) From {detail("A1", "K1"), detail("B1", "K2")}, dic設定, "")
                           Assert.Equal("夜間割増", result.Trim)
                       End Sub)
+    End Sub
+
+    ' ---- The detail row of a kind: H2_ViewModelClass.getTankahyoMeisai_SPKubun ----
+
+    <Fact>
+    Public Sub DetailRowOfAKind_NoRowOfThatKind_GivesMinusOne()
+        Dim rows As New List(Of Tankahyou_Meisai) From {New Tankahyou_Meisai With {.M900 = "SPkubun=Z1;SPKijyun_Code=K1"}}
+        Assert.Equal(-1, Make(Of H2_ViewModelClass)().getTankahyoMeisai_SPKubun(rows, "K1", "", "", ""))
     End Sub
 
     ' ---- Condition names with numeric items: H2_ViewModelClass.条件選択名数値項目編集 ----
