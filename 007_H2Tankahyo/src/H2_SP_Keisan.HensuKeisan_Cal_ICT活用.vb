@@ -227,15 +227,8 @@ Partial Public Class H2_SP_Keisan
                             'B3K00001-210520-00 フィニッシャ（小型[ICT]　[4.0m以上]10,000m3未満  　　　   0.80(4.0未満),
                             'B3K00001-210520-00 フィニッシャ（小型[ICT]　[4.0m以上]10,000m3以上  0.85(4.0以上10,000m3未満)
 
-                            If base1 = "4.0m未満" Then
-                                Z1r = 0.8 * 1 / 1.2
-                                Z1r2 = 0.2
-                                zifu_Z1r = "記号 0.80 *;分数1 / 1.2"
-                                zifu_Z1r2 = "分数" & dicAbs("Z1r") & "/100;記号 *;分数" & dicAta_str("Z1") & "/" & dicWariai_str("Z1") & ";記号 * 0.20"
 
-                            End If
-
-                            If base1 = "4.0m以上" AndAlso base2 = "10,000m3未満" AndAlso r1補正2 = "無し" Then
+                            If base1 = "4.0m未満" OrElse (base1 = "4.0m以上" AndAlso base2 = "10,000m3未満" AndAlso r1補正2 = "無し") Then
                                 Z1r = 0.8 * 1 / 1.2
                                 Z1r2 = 0.2
                                 zifu_Z1r = "記号 0.80 *;分数1 / 1.2"

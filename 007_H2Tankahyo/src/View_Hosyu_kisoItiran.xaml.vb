@@ -248,13 +248,7 @@ Public Class View_Hosyu_kisoItiran
         If Not mySpreadGrid.ActiveCell Is Nothing Then
             If e.Key = Key.Enter Then
                 mySpreadGrid.ActiveCell.Value = e.OriginalSource.text
-                Dim mViewModel_Hosyu_kisoItiran As New ViewModel_Hosyu_kisoItiran
-                Dim int定義index As Integer = mViewModel_Hosyu_kisoItiran.一覧定義リスト_index(_lst一覧定義リスト, skData.PrmGet(skData.PrmGet(Me._str一覧定義_Old, "一覧定義表題", vbTab), "一覧定義名"))
-                If int定義index = -1 Then
-                    MessageBox.Show("指定された一覧定義名が有りません。")
-                    Exit Sub
-                End If
-                検索(_lst一覧定義リスト(int定義index).lst一覧定義詳細)
+                検索実行()
             End If
         End If
     End Sub
